@@ -1,0 +1,65 @@
+Imports System.Threading
+
+''' <summary>
+''' Shows Window_public_progresslist1 on a separate STA thread. Because IsBackground is False, this
+''' thread keeps the process running.
+''' </summary>
+Public Class Class_Progress_CAL
+    Private Thread1 As Thread = Nothing
+    Sub New()
+        '新建一个线程显示进度窗口，不阻塞主线程
+        Thread1 = New Thread(AddressOf DoSome)                  'New一个线程显示进度窗口
+        Thread1.SetApartmentState(ApartmentState.STA)
+        Thread1.IsBackground = False
+    End Sub
+
+    Public Sub Start()
+        Thread1.Start()                                         '开始显示进度
+        stops = 0
+        alltime = 0
+    End Sub
+
+    Private WithEvents windowa As Window_public_progresslist1
+    Private WithEvents timer As Windows.Threading.DispatcherTimer
+    Private time As Integer
+    Private Messagesstr As String
+    Private alltime As Integer = 0
+    Private stops As Integer
+    Private msg As String = ""
+    Private all_msg As String = ""
+    Private all_msgBK As String = ""
+    Private BK_name As String = ""
+    Private isis As Integer = 0
+    Public nowtimes As String
+    Dim DaSet As DataSet
+    Dim txtMsg, txtAffectRows As Object
+
+    Dim cost_time As Integer = 0                                '定时器时间
+
+    Dim time1 As Double = 0                                 '开始时间
+    Dim time2 As Double = 0                                 '结束时间
+    Dim SQL As String = "" 'DBMS_CAL 存储过程名称
+    Dim the_svc As New torlanix.SVC.Service1           '实例化查询统计web服务
+    Dim sp As Boolean = True                                 '是否继续执行存储过程
+
+    '摧毁
+    Public Sub Sstop()
+        ' windowa is Nothing until DoSome has run on the new thread, and in that case Sstop does
+        ' nothing.
+        If windowa IsNot Nothing Then
+            windowa.Dispatcher.Invoke(New Action(Sub()
+                                                     windowa.Close()
+                                                 End Sub))
+        End If
+    End Sub
+
+    Public Sub DoSome()
+        windowa = New Window_public_progresslist1  'New一个窗口
+        windowa.Show()     '显示窗口
+        ' Dispatcher.Run is restarted whenever it returns, so Thread1 does not finish after Sstop
+        ' closes the window.
+        Do
+            Windows.Threading.Dispatcher.Run()
+        Loop
+    End Sub
+End Class

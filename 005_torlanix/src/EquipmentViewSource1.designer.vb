@@ -1,0 +1,3 @@
+Friend Class EquipmentViewSource1
+
+End Class

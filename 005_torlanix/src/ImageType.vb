@@ -1,0 +1,10 @@
+Public Enum ImageType
+    UNKNOWN
+    bmp
+    jpg
+    gif
+    tif
+    png
+    emf
+    wmf
+End Enum

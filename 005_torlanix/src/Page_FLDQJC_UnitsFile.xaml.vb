@@ -1,0 +1,349 @@
+Imports System
+Imports System.Data
+Imports System.Windows
+Imports System.Windows.Controls
+Imports System.Windows.Input
+Imports System.ComponentModel
+Imports Microsoft.Reporting.WinForms
+Imports C1.WPF.C1Chart
+
+
+Partial Public Class Page_FLDQJC_UnitsFile
+    Inherits Page
+
+    Private Sub DataInformation(ByVal DataTable As String, ByVal DataType As String)
+
+        Try
+            Dim hh1, hh2, zhyjya1, aqjy1, zzjg1, ccdw, zcrq1 As String
+
+            hh1 = "" : hh2 = "" : zhyjya1 = "" : aqjy1 = "" : zzjg1 = "" : ccdw = ""
+
+
+            Dim isValid As DateTime
+
+            If DataTable = "FLDQJC_UnitsFile" And DataType = "Insert" Or DataTable = "FLDQJC_UnitsFile" And DataType = "Update" Then
+                '建立时效验证
+                If TextBox_BuildDate.Text = "" Or TextBox_BuildDate.Text Is Nothing Then
+                    hh1 = "NULL" : TextBox_BuildDate.Text = Nothing
+                Else
+                    If Date.TryParse(TextBox_BuildDate.Text, isValid) Then
+                        hh1 = "'" + Format(CDate(TextBox_BuildDate.Text), "yyyy-MM-dd") + "'"
+                    Else
+                        MsgBox("成立日期录入格式不正确，请重新录入", MsgBoxStyle.Information, "提示")
+                        TextBox_BuildDate.Focus() : Msg = "2" : Exit Sub
+                    End If
+                End If
+                If TextBox_Closingtime.Text = "" Or TextBox_Closingtime.Text Is Nothing Then
+                    hh2 = "NULL" : TextBox_Closingtime.Text = Nothing
+                Else
+                    If Date.TryParse(TextBox_Closingtime.Text, isValid) Then
+                        hh2 = "'" + Format(CDate(TextBox_Closingtime.Text), "yyyy-MM-dd") + "'"
+                    Else
+                        MsgBox("状态变更时间录入格式不正确，请重新录入", MsgBoxStyle.Information, "提示")
+                        TextBox_Closingtime.Focus() : Msg = "2" : Exit Sub
+                    End If
+                End If
+                '从业人数验证
+                Dim znum As Integer
+                If TextBox_personnelnumber.Text = "" Or TextBox_personnelnumber.Text Is Nothing Then
+                    zhyjya1 = "NULL" : TextBox_personnelnumber.Text = Nothing
+                Else
+                    If Integer.TryParse(TextBox_personnelnumber.Text, znum) Then
+                        zhyjya1 = "'" + TextBox_personnelnumber.Text + "'"
+                    Else
+                        MsgBox("从业人员数录入格式不正确，请重新录入", MsgBoxStyle.Information, "提示")
+                        TextBox_personnelnumber.Focus() : Msg = "2" : Exit Sub
+                    End If
+                End If
+                '分支机构数验证
+                If TextBox_BranchNumber.Text = "" Or TextBox_BranchNumber.Text Is Nothing Then
+                    zzjg1 = "NULL" : TextBox_BranchNumber.Text = Nothing
+                Else
+                    If Integer.TryParse(TextBox_BranchNumber.Text, znum) Then
+                        zzjg1 = "'" + TextBox_BranchNumber.Text + "'"
+                    Else
+                        MsgBox("分支机构数数录入格式不正确，请重新录入", MsgBoxStyle.Information, "提示")
+                        TextBox_BranchNumber.Focus() : Msg = "2" : Exit Sub
+                    End If
+                End If
+            End If
+
+            If DataTable = "FLDQJC_UnitsFile_Branch" And DataType = "Insert" Or DataTable = "FLDQJC_UnitsFile_Branch" And DataType = "Update" Then
+                '建立时效验证
+                If TextBox_BRBuildDate.Text = "" Or TextBox_BRBuildDate.Text Is Nothing Then
+                    aqjy1 = "NULL" : TextBox_BRBuildDate.Text = Nothing
+                Else
+                    If Date.TryParse(TextBox_BRBuildDate.Text, isValid) Then
+                        aqjy1 = "'" + TextBox_BRBuildDate.Text + "'"
+                    Else
+                        MsgBox("下属机构成立日期录入格式不正确，请重新录入", MsgBoxStyle.Information, "提示")
+                        TextBox_BRBuildDate.Focus() : Msg = "2" : Exit Sub
+                    End If
+                End If
+                '下属机构状态变更时间验证
+                If TextBox_BRClosingTime.Text = "" Or TextBox_BRClosingTime.Text Is Nothing Then
+                    ccdw = "NULL" : TextBox_BRClosingTime.Text = Nothing
+                Else
+                    If Date.TryParse(TextBox_BRClosingTime.Text, isValid) Then
+                        ccdw = "'" + Format(CDate(TextBox_BRClosingTime.Text), "yyyy-MM-dd HH:mm:ss") + "'"
+                    Else
+                        MsgBox("下属机构状态变更时间录入格式不正确，请重新录入", MsgBoxStyle.Information, "提示")
+                        TextBox_BRClosingTime.Focus() : Msg = "2" : Exit Sub
+                    End If
+                End If
+            End If
+
+            '场所数据验证
+            If DataTable = "FLDQJC_UnitsFile_Site" And DataType = "Insert" Or DataTable = "FLDQJC_UnitsFile_Site" And DataType = "Update" Then
+                '场所建立时间
+                If TextBox_SiteBuildDate.Text = "" Or TextBox_SiteBuildDate.Text Is Nothing Then
+                    TextBox_SiteBuildDate.Text = Nothing : hh2 = "NULL"
+                Else
+                    If Date.TryParse(TextBox_SiteBuildDate.Text, isValid) Then
+                        hh2 = "'" + Format(CDate(TextBox_SiteBuildDate.Text), "yyyy-MM-dd") + "'"
+                    Else
+                        MsgBox("场所创建日期录入格式不正确，请重新录入", MsgBoxStyle.Information, "提示")
+                        TextBox_SiteBuildDate.Focus() : Msg = "2" : Exit Sub
+                    End If
+                End If
+                '状态变更时间
+                If TextBox_SiteClosingTime.Text = "" Or TextBox_SiteClosingTime.Text Is Nothing Then
+                    TextBox_SiteClosingTime.Text = Nothing : aqjy1 = "NULL"
+                Else
+                    If Date.TryParse(TextBox_SiteClosingTime.Text, isValid) Then
+                        aqjy1 = "'" + Format(CDate(TextBox_SiteClosingTime.Text), "yyyy-MM-dd") + "'"
+                    Else
+                        MsgBox("状态变更时间录入格式不正确，请重新录入", MsgBoxStyle.Information, "提示")
+                        TextBox_SiteClosingTime.Focus() : Msg = "2" : Exit Sub
+                    End If
+                End If
+                '下属机构验证
+                If TextBox_SiteBranchID.Text = "" Or TextBox_SiteBranchID.Text Is Nothing Then
+                End If
+            End If
+
+
+            Select Case TextBox_SiteTypeID.Text
+                '车辆注册日期(注册制)
+                Case "37"
+                    If TextBox_RegistryDate.Text = "" Or TextBox_RegistryDate.Text Is Nothing Then
+                        TextBox_RegistryDate.Text = Nothing : zcrq1 = "NULL"
+                    Else
+                        If Date.TryParse(TextBox_RegistryDate.Text, isValid) Then
+                            zcrq1 = "'" + Format(CDate(TextBox_RegistryDate.Text), "yyyy-MM-dd") + "'"
+                        Else
+                            MsgBox("车辆注册日期录入格式不正确，请重新录入", MsgBoxStyle.Information, "提示")
+                            TextBox_RegistryDate.Focus() : Msg = "2" : Exit Sub
+                        End If
+                    End If
+                    '车辆注册日期(备案制)
+                Case "38"
+                    If TextBox_RegistryDate.Text = "" Or TextBox_RegistryDate.Text Is Nothing Then
+                        TextBox_RegistryDate.Text = Nothing : zcrq1 = "NULL"
+                    Else
+                        If Date.TryParse(TextBox_RegistryDate.Text, isValid) Then
+                            zcrq1 = "'" + Format(CDate(TextBox_RegistryDate.Text), "yyyy-MM-dd") + "'"
+                        Else
+                            MsgBox("车辆注册日期录入格式不正确，请重新录入", MsgBoxStyle.Information, "提示")
+                            TextBox_RegistryDate.Focus() : Msg = "2" : Exit Sub
+                        End If
+                    End If
+
+                Case Else
+                    If TextBox_RegistryDate.Text = "" Or TextBox_RegistryDate.Text Is Nothing Then
+                        TextBox_RegistryDate.Text = Nothing : zcrq1 = "NULL"
+                    Else
+                        If Date.TryParse(TextBox_RegistryDate.Text, isValid) Then
+                            zcrq1 = "'" + Format(CDate(TextBox_RegistryDate.Text), "yyyy-MM-dd") + "'"
+                        Else
+                            MsgBox("车辆注册日期录入格式不正确，请重新录入", MsgBoxStyle.Information, "提示")
+                            TextBox_RegistryDate.Focus() : Msg = "2" : Exit Sub
+                        End If
+                    End If
+
+
+            End Select
+
+
+            Select Case DataTable
+                Case "FLDQJC_UnitsFile"
+                    Select Case DataType
+                        Case "Select"
+
+
+                            strSQL = "SELECT * FROM FLDQJC_UnitsFile WHERE DetectionUnit_Code='" & DetectionUnit_Code & "' And TestMark='1' Or TestMark is NULL   ORDER BY SortID DESC"
+                            dada_Unit = the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, True, Nothing, province_name, city_name, district_name, sp1, True)
+
+                            Grid5.DataContext = dada_Unit.Tables(0).DefaultView
+                            WrapPanel_UnitsFile.DataContext = dada_Unit.Tables(0).DefaultView
+
+
+                            If FLJC_UnitsFileDataGrid.Items.Count > 0 Then
+                                FLJC_UnitsFileDataGrid.SelectedIndex = 0
+                            End If
+
+                        Case "Select_Search"
+                            strSQL = "select * from ( select * from FLDQJC_UnitsFile where unitname like '%" + TextBox_UnitsFile_Filter.Text + "%') as a   where ((len('" + TextBox_UnitsFile_Filter.Text + "')*0.1)/(len(a.unitname)*0.1))>0.00 "
+                            dada_Unit = the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, sp, Nothing, province_name, city_name, district_name, sp1, True)
+                            FLJC_UnitsFileDataGrid.ItemsSource = dada_Unit.Tables(0).DefaultView
+
+                        Case "Select_1"
+
+                            strSQL = "Select * From FLDQJC_UnitsFile Where UnitName Like '%" & DataGrid_Search.SelectedItem("UnitName").ToString & "%' and DetectionUnit_Code='" & DetectionUnit_Code & "' And TestMark='1' Or UnitName Like '%" & DataGrid_Search.SelectedItem("UnitName").ToString & "%' and DetectionUnit_Code='" & DetectionUnit_Code & "' And TestMark IS NULL "
+                            dada_Unit = the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, sp, Nothing, province_name, city_name, district_name, sp1, True)
+
+                            FLJC_UnitsFileDataGrid.ItemsSource = dada_Unit.Tables(0).DefaultView
+                            FLJC_UnitsFileDataGrid.SelectedIndex = 0
+
+                        Case "Insert"
+                            strSQL = "INSERT INTO FLDQJC_UnitsFile (UnitID,CreateTime,EntryPersonnel,UnitName,AdministrativeUnit,CertificateNumber,ORGCode,UnitNature,IndustryID,Industry_Type,BusinessScope,DangerousSource,Product,RegisteredCapital,Province,City,District,Address,ZIP,GPS_E,GPS_N,GPS_H,Corporation,CorporationPost, Corporation_TEL,Corporation_TEL1,SafetyOfficer,SafetyOfficerPost,SafetyOfficer_TEL,SafetyOfficer_TEL1,ContactPerson,ContactPersonPost,ContactPerson_TEL,ContactPerson_TEL1,Email,BuildDate,ISClosing,ClosingTime,UnitOverview,PersonnelNumbers,BuildingHighest,BuildingArea,FloorArea,LPSafeDuty,LWReceiving,RiskEvaluation,CheckORacceptance,LPSInstall,LDEP,DisasterHistory,SafeEducation,LSWfile,BranchNumber,SiteNumber,State_Change_Info,DepartmentID,DepartmentName,DetectionUnit,DetectionUnit_Code,TestMark,State,LicenseNumber) values ( '" & TextBox_UnitID.Text & "','" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "','" & TextBox_EntryPersonnel.Text & "','" & TextBox_Unitname.Text & "','" & TextBox15.Text & "','" & TextBox90.Text & "','" & TextBox91.Text & "','" & TextBox_UnitNature.Text & "','" & TextBox_IndustryID.Text & "' ,'" & TextBox_industrytype.Text & "','" & TextBox94.Text & "','" & TextBox2.Text & "','" & TextBox1.Text & "','" & TextBox_registeredcapital.Text & "','" & TextBox_pro.Text & "','" & TextBox_city.Text & "','" & TextBox_dis.Text & "','" & TextBox_Address.Text & "','" & TextBox73.Text & "','" & TextBox_gpse.Text & "','" & TextBox_gpsn.Text & "','" & TextBox_gpsh.Text & "','" & TextBox36.Text & "','" & TextBox70.Text & "', '" & TextBox79.Text & "','" & TextBox80.Text & "','" & TextBox12.Text & "','" & TextBox26.Text & "','" & TextBox74.Text & "','" & TextBox84.Text & "','" & TextBox_contPerson.Text & "','" & TextBox13.Text & "','" & TextBox_contPerson_tel.Text & "','" & TextBox_contPerson_tel1.Text & "','" & TextBox7.Text & "'," & hh1 & ",'" & CheckBox_UnitsFileIsclosing.IsChecked.ToString & "'," & hh2 & ",'" & TextBox6.Text & "','" & TextBox_personnelnumber.Text & "','" & TextBox_buildinghighest.Text & "','" & TextBox_buildingarea.Text & "','" & TextBox_floorarea.Text & "', '" & TextBox_aqzrz.Text & "','" & TextBox_ldyjjs.Text & "','" & TextBox_fxpg.Text & "','" & TextBox_shys.Text & "','" & TextBox17.Text & "','" & TextBox_zhyjya.Text & "','" & TextBox_lzls.Text & "','" & TextBox_aqjy.Text & "','" & TextBox_flaqda.Text & "'," & zzjg1 & ",'" & TextBox_SiteNumber.Text & "','" & TextBox_Unitsfile_StateNotes.Text & "','" & TextBox_UnitDepartmentID.Text & "','" & TextBox_UnitDepartmentName.Text & "','" & TextBox_UnitsfileDetection.Text & "','" & TextBox_UnitsfileDetectionCode.Text & "','1','" & TextBox_Unitsfile_stateTag.Text & "','" & LicenseNumber & "')"
+                            the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, True, Nothing, province_name, city_name, district_name, sp1, True)
+
+                        Case "Update"
+                            strSQL = "update FLDQJC_UnitsFile Set UnitID='" & TextBox_UnitID.Text & "',EntryPersonnel='" & TextBox_EntryPersonnel.Text & "',UnitName='" & TextBox_Unitname.Text & "',AdministrativeUnit='" & TextBox15.Text & "',AdministrativeArea='',CertificateNumber='" & TextBox90.Text & "',ORGCode='" & TextBox91.Text & "',UnitNature='" & TextBox_UnitNature.Text & "',UnitType='',IndustryID='" & TextBox_IndustryID.Text & "',Industry_Type='" & TextBox_industrytype.Text & "',BusinessScope='" & TextBox94.Text & "',DangerousSource='" & TextBox2.Text & "',Product='" & TextBox1.Text & "',RegisteredCapital='" & TextBox_registeredcapital.Text & "',Province='" & TextBox_pro.Text & "',City='" & TextBox_city.Text & "',District='" & TextBox_dis.Text & "',Address='" & TextBox_Address.Text & "',ZIP='" & TextBox73.Text & "',GPS_E='" & TextBox_gpse.Text & "',GPS_N='" & TextBox_gpsn.Text & "',GPS_H='" & TextBox_gpsh.Text & "',Corporation='" & TextBox36.Text & "',CorporationPost='" & TextBox70.Text & "', Corporation_TEL='" & TextBox79.Text & "',Corporation_TEL1='" & TextBox80.Text & "',SafetyOfficer='" & TextBox12.Text & "',SafetyOfficerPost='" & TextBox26.Text & "',SafetyOfficer_TEL='" & TextBox74.Text & "',SafetyOfficer_TEL1='" & TextBox84.Text & "',ContactPerson='" & TextBox_contPerson.Text & "',ContactPersonPost='" & TextBox13.Text & "',ContactPerson_TEL='" & TextBox_contPerson_tel.Text & "',ContactPerson_TEL1='" & TextBox_contPerson_tel1.Text & "',Email='" & TextBox7.Text & "',BuildDate=" & hh1 & ",ISClosing='" & CheckBox_UnitsFileIsclosing.IsChecked.ToString & "',ClosingTime=" & hh2 & ",UnitOverview='" & TextBox6.Text & "',PersonnelNumbers=" & zhyjya1 & ",BuildingHighest='" & TextBox_buildinghighest.Text & "',BuildingArea='" & TextBox_buildingarea.Text & "',FloorArea='" & TextBox_floorarea.Text & "',LPSafeDuty='" & TextBox_aqzrz.Text & "',LWReceiving='" & TextBox_ldyjjs.Text & "',RiskEvaluation='" & TextBox_fxpg.Text & "',CheckORacceptance='" & TextBox_shys.Text & "',LPSInstall='" & TextBox17.Text & "',LDEP='" & TextBox_zhyjya.Text & "',DisasterHistory='" & TextBox_lzls.Text & "',SafeEducation='" & TextBox_aqjy.Text & "',LSWfile='" & TextBox_flaqda.Text & "',BranchNumber=" & zzjg1 & ",SiteNumber='" & TextBox_SiteNumber.Text & "',State_Change_Info='" & TextBox_Unitsfile_StateNotes.Text & "',DepartmentID='" & TextBox_UnitDepartmentID.Text & "',DepartmentName='" & TextBox_UnitDepartmentName.Text & "',DetectionUnit='" & TextBox_UnitsfileDetection.Text & "',DetectionUnit_Code='" & TextBox_UnitsfileDetectionCode.Text & "',State='" & TextBox_Unitsfile_stateTag.Text & "' Where UnitID='" & TextBox_UnitID.Text & "'"
+                            the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, True, Nothing, province_name, city_name, district_name, sp1, True)
+
+                        Case "Delete" '标记删除
+                            strSQL = "Update FLDQJC_UnitsFile Set TestMark='-1' Where UnitID='" & TextBox_UnitID.Text & "'"
+                            the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, True, Nothing, province_name, city_name, district_name, sp1, True)
+
+                            Dim dsBranch As DataSet = the_svc.EXE_SQL_UnitsFile("", "SELECT * FROM FLDQJC_UnitsFile_Branch Where UnitID='" & TextBox_UnitID.Text & "'", txtMsg, txtAffectRows, sp, False, sp, Nothing, province_name, city_name, district_name, sp1, True)
+                            Dim jj1, jj2, jj3 As Integer
+                            jj1 = 0 : jj2 = dsBranch.Tables(0).Rows.Count - 1
+                            For jj3 = jj1 To jj2
+                                '分支机构
+                                Dim strBranchId As String = dsBranch.Tables(0).Rows(jj3).Item("BranchID").ToString
+                                the_svc.EXE_SQL_UnitsFile("", "Update FLDQJC_UnitsFile_Branch Set TestMark='-1' Where UnitID='" & TextBox_UnitID.Text & "'", txtMsg, txtAffectRows, sp, False, sp, Nothing, province_name, city_name, district_name, sp1, True)
+
+                                the_svc.EXE_SQL_UnitsFile("", "Update FLDQJC_UnitsFile_Site Set TestMark='-1' Where BranchID='" & strBranchId.ToString & "'", txtMsg, txtAffectRows, sp, False, sp, Nothing, province_name, city_name, district_name, sp1, True)
+
+                            Next
+                    End Select
+
+                Case "FLDQJC_UnitsFile_Branch"
+                    Select Case DataType
+
+                        Case "Select"
+                            strSQL = "SELECT * FROM FLDQJC_UnitsFile_Branch Where UnitID='" & UnitId.ToString & "' And TestMark='1' Or UnitID='" & UnitId.ToString & "' And TestMark IS NULL"
+                            dada_Branch = the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, sp, Nothing, province_name, city_name, district_name, sp1, True)
+                            FLJC_UnitsFile_BranchDataGrid.ItemsSource = Nothing
+                            FLJC_UnitsFile_BranchDataGrid.ItemsSource = dada_Branch.Tables(0).DefaultView
+                            If FLJC_UnitsFile_BranchDataGrid.Items.Count > 0 Then
+                                FLJC_UnitsFile_BranchDataGrid.SelectedIndex = 0
+                            End If
+
+                        Case "Select_Search"
+                            strSQL = "select * from ( select * from FLDQJC_UnitsFile_Branch where BrName like '%" + TextBox_UnitsFile_Filter.Text + "%') as a   where ((len('" + TextBox_UnitsFile_Filter.Text + "')*0.1)/(len(a.BrName)*0.1))>0.00"
+                            dada_Branch = the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, sp, Nothing, province_name, city_name, district_name, sp1, True)
+                            FLJC_UnitsFile_BranchDataGrid.ItemsSource = dada_Branch.Tables(0).DefaultView
+                            If FLJC_UnitsFile_BranchDataGrid.Items.Count > 0 Then
+                                FLJC_UnitsFile_BranchDataGrid.SelectedIndex = FLJC_UnitsFile_BranchDataGrid.Items.Count - 1
+                            End If
+
+                        Case "Select_1"
+                            dada_Branch = the_svc.EXE_SQL_UnitsFile("", "Select * From  FLDQJC_UnitsFile_Branch Where BranchID='" & DataGrid_Search.SelectedItem("BranchID").ToString & "' and  TestMark='1' Or  BranchID='" & DataGrid_Search.SelectedItem("BranchID").ToString & "' And  TestMark IS NULL", txtMsg, txtAffectRows, sp, False, sp, Nothing, province_name, city_name, district_name, sp1, True)
+
+                            FLJC_UnitsFile_BranchDataGrid.ItemsSource = dada_Branch.Tables(0).DefaultView
+                            If FLJC_UnitsFile_BranchDataGrid.Items.Count > 0 Then
+                                FLJC_UnitsFile_BranchDataGrid.SelectedIndex = 0
+                            End If
+
+                        Case "Insert"
+                            strSQL = "INSERT INTO FLDQJC_UnitsFile_Branch (BranchID,BrName,CreateTime,EntryPersonnel,BranchTag,UnitID,City,District,BrAddress,BrDangerousSource,BranchTypeID,Branch_Type,BrZIP,BrEmail,BrGPS_E,BrGPS_N,BrGPS_H,BrSafetyOfficer,BrSafetyOfficerPost,BrSafetyOfficer_TEL,BrSafetyOfficer_TEL1,BrContactPerson,BrContactPersonPost,BrContactPerson_TEL,BrContactPerson_TEL1,BrProduct, BrOverview,BrBuildDate,BrISClosing,BrClosingTime,BrLPSInstall,DepartmentID,DepartmentName,SiteNumber,BRDepartment,State,State_Change_Info,DetectionUnit,DetectionUnit_Code,TestMark,LicenseNumber) values ( '" & TextBox_BranchID.Text & "','" & TextBox_BRName.Text & "','" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "','" & TextBox_BranchEntryPersonnel.Text & "','" & TextBox_BranchTag.Text & "','" & TextBox_BRUnitID.Text & "','" & TextBox_BranchCity.Text & "','" & TextBox_BranchDis.Text & "','" & TextBox_BRAddress.Text & "' ,'" & TextBox31.Text & "','" & TextBox_BranchTypeID.Text & "','" & TextBox_BranchType.Text & "','" & TextBox21.Text & "','" & TextBox25.Text & "','" & TextBox_BrGpse.Text & "','" & TextBox_BrGpsn.Text & "','" & TextBox_BrGpsh.Text & "','" & TextBox_BrSafetyOfficer.Text & "','" & TextBox_BrSafetyOfficer_part.Text & "','" & TextBox_BrSafetyOfficer_tel.Text & "','" & TextBox_BrSafetyOfficer_tel1.Text & "','" & TextBox_contPersoncontPerson.Text & "','" & TextBox_BRcontPerson_part.Text & "','" & TextBox_BRcontPerson_tel.Text & "', '" & TextBox_BRcontPerson_tel1.Text & "','" & TextBox30.Text & "','" & TextBox29.Text & "'," & aqjy1 & ",'" & CheckBox_BranchIsclosing.IsChecked.ToString & "'," & ccdw & ",'" & TextBox39.Text & "','" & TextBox_DepartmentID.Text & "','" & TextBox_DepartmentName.Text & "','" & TextBox_SiteNumbers.Text & "','" & TextBox_DepartmentName.Text & "','" & TextBox_BRStateTag.Text & "','" & TextBox_BR_StateNotes.Text & "','" & TextBox_BranchDetection.Text & "','" & TextBox_BranchDetectionCode.Text & "','1','" & LicenseNumber & "')"
+                            the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, True, Nothing, province_name, city_name, district_name, sp1, True)
+
+                        Case "Update"
+                            strSQL = "update FLDQJC_UnitsFile_Branch set BranchID='" & TextBox_BranchID.Text & "',BrName='" & TextBox_BRName.Text & "',EntryPersonnel='" & TextBox_BranchEntryPersonnel.Text & "',BranchTag='" & TextBox_BranchTag.Text & "',UnitID='" & TextBox_BRUnitID.Text & "',City='" & TextBox_BranchCity.Text & "',District='" & TextBox_BranchDis.Text & "',BrAddress='" & TextBox_BRAddress.Text & "',BrDangerousSource='" & TextBox31.Text & "',BranchTypeID='" & TextBox_BranchTypeID.Text & "',Branch_Type='" & TextBox_BranchType.Text & "',BrZIP='" & TextBox21.Text & "',BrEmail='" & TextBox25.Text & "',BrGPS_E='" & TextBox_BrGpse.Text & "',BrGPS_N='" & TextBox_BrGpsn.Text & "',BrGPS_H='" & TextBox_BrGpsh.Text & "',BrSafetyOfficer='" & TextBox_BrSafetyOfficer.Text & "',BrSafetyOfficerPost='" & TextBox_BrSafetyOfficer_part.Text & "',BrSafetyOfficer_TEL='" & TextBox_BrSafetyOfficer_tel.Text & "',BrSafetyOfficer_TEL1='" & TextBox_BrSafetyOfficer_tel1.Text & "',BrContactPerson='" & TextBox_contPersoncontPerson.Text & "',BrContactPersonPost='" & TextBox_BRcontPerson_part.Text & "',BrContactPerson_TEL='" & TextBox_BRcontPerson_tel.Text & "',BrContactPerson_TEL1='" & TextBox_BRcontPerson_tel1.Text & "',BrProduct='" & TextBox30.Text & "', BrOverview='" & TextBox29.Text & "',BrBuildDate=" & aqjy1 & ",BrISClosing='" & CheckBox_BranchIsclosing.IsChecked.ToString & "',BrClosingTime=" & ccdw & ",BrLPSInstall='" & TextBox39.Text & "',DepartmentID='" & TextBox_DepartmentID.Text & "',DepartmentName='" & TextBox_DepartmentName.Text & "',SiteNumber='" & TextBox_SiteNumbers.Text & "',BRDepartment='" & TextBox_DepartmentName.Text & "',State='" & TextBox_BRStateTag.Text & "',State_Change_Info='" & TextBox_BR_StateNotes.Text & "',DetectionUnit='" & TextBox_BranchDetection.Text & "', DetectionUnit_Code='" & TextBox_BranchDetectionCode.Text & "'  where BranchID='" & TextBox_BranchID.Text & "'"
+                            the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, True, Nothing, province_name, city_name, district_name, sp1, True)
+
+                        Case "Delete"
+                            strSQL = "Update FLDQJC_UnitsFile_Branch Set TestMark='-1' Where BranchID='" & TextBox_BranchID.Text.ToString & "'"
+                            the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, True, Nothing, province_name, city_name, district_name, sp1, True)
+                            strSQL = "Update FLDQJC_UnitsFile_Site Set TestMark='-1' Where BranchID='" & TextBox_BranchID.Text & "'"
+                            the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, True, Nothing, province_name, city_name, district_name, sp1, True)
+
+                    End Select
+
+                Case "FLDQJC_UnitsFile_Site"
+                    Select Case DataType
+                        Case "Select"
+
+                            strSQL = "SELECT * FROM FLDQJC_UnitsFile_Site Where TestMark='1' Or TestMark='0' Or TestMark IS NULL"
+                            dada_Site = the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, sp, Nothing, province_name, city_name, district_name, sp1, True)
+
+                            Label_Branch.DataContext = dada_Branch.Tables(0).DefaultView
+                            FLJC_UnitsFile_SiteDataGrid.ItemsSource = dada_Site.Tables(0).DefaultView
+
+                        Case "Select_Search"
+                            strSQL = "select * from ( select * from FLDQJC_UnitsFile_Site where SiteName like '%" + TextBox_UnitsFile_Filter.Text + "%') as a   where ((len('" + TextBox_UnitsFile_Filter.Text + "')*0.1)/(len(a.SiteName)*0.1))>0.00"
+                            dada_Site = the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, sp, Nothing, province_name, city_name, district_name, sp1, True)
+                            FLJC_UnitsFile_SiteDataGrid.ItemsSource = dada_Site.Tables(0).DefaultView
+                            If FLJC_UnitsFile_SiteDataGrid.Items.Count > 0 Then
+                                FLJC_UnitsFile_SiteDataGrid.SelectedIndex = FLJC_UnitsFile_SiteDataGrid.Items.Count - 1
+                            End If
+
+
+                        Case "Select1"
+                            strSQL = "SELECT * FROM FLDQJC_UnitsFile_Site Where BranchID='" & TextBox_BranchID.Text & "' And TestMark='1' Or BranchID='" & TextBox_BranchID.Text & "' And TestMark='0' Or BranchID='" & TextBox_BranchID.Text & "' And TestMark IS NULL"
+                            dada_Site = the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, sp, Nothing, province_name, city_name, district_name, sp1, True)
+
+                            Label_Branch.DataContext = dada_Branch.Tables(0).DefaultView
+                            FLJC_UnitsFile_SiteDataGrid.ItemsSource = dada_Site.Tables(0).DefaultView
+                            If FLJC_UnitsFile_SiteDataGrid.Items.Count > 0 Then
+                                FLJC_UnitsFile_SiteDataGrid.SelectedIndex = 0
+                            End If
+
+                        Case "Select_DataGrid"
+                            If FLJC_UnitsFile_BranchDataGrid.Items.Count = 0 Then
+                                BranchId = Guid.NewGuid
+                            Else
+                                BranchId = TypeDescriptor.GetConverter(ConvertGuid).ConvertFrom(FLJC_UnitsFile_BranchDataGrid.SelectedItem("branchid").ToString)
+                            End If
+
+                            strSQL = "SELECT * FROM FLDQJC_UnitsFile_Site Where BranchID='" & BranchId.ToString & "' And TestMark='1' Or BranchID='" & BranchId.ToString & "' And TestMark='0' Or BranchID='" & BranchId.ToString & "' And TestMark IS NULL"
+                            dada_Site = the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, sp, Nothing, province_name, city_name, district_name, sp1, True)
+
+                        Case "Select_1"
+                            dada_Site = the_svc.EXE_SQL_UnitsFile("", "Select * From  FLDQJC_UnitsFile_Site Where SiteID='" & DataGrid_Search.SelectedItem("SiteID").ToString & "' and TestMark='1' Or SiteID='" & DataGrid_Search.SelectedItem("SiteID").ToString & "' and TestMark='0' Or SiteID='" & DataGrid_Search.SelectedItem("SiteID").ToString & "' and TestMark IS NULL", txtMsg, txtAffectRows, sp, False, sp, Nothing, province_name, city_name, district_name, sp1, True)
+
+                            FLJC_UnitsFile_SiteDataGrid.ItemsSource = dada_Site.Tables(0).DefaultView
+                            If FLJC_UnitsFile_SiteDataGrid.Items.Count > 0 Then
+                                FLJC_UnitsFile_SiteDataGrid.SelectedIndex = 0
+                            End If
+
+                        Case "Insert"
+                            strSQL = "INSERT INTO FLDQJC_UnitsFile_Site (SiteID,SiteName,CreateTime,EntryPersonnel,UnitID,UnitName,IndustryID,IndustryType,BranchTypeID,BranchType,BranchID,BranchName,SiteTypeID,SiteType,DetectionCycle,City,District,SiteAddress,SiteGPS_E,SiteGPS_N,SiteGPS_H,Environment,Scale,SiteOverview, SiteBuildDate,SiteIsClosing,SiteClosingTime,SiteProduct,SiteDangerousSource,LPSInstall,LightningFrequency,ProtectionGrade,TotalFloor,TheFloor,BrandType,ProductName,CarType,RegistryDate,VehicleCode,FullyMass,GeneralMass,DepartmentID,DepartmentName,DetectionUnit,DetectionUnit_Code,TestMark,State,State_Change_Info,LicenseNumber,SiteSafetyOfficer, SiteSafetyOfficerPost,SiteSafetyOfficer_TEL,SiteSafetyOfficer_TEL1,SiteContactPerson,SiteContactPersonPost,SiteContactPerson_TEL,SiteContactPerson_TEL1) values ('" & TextBox_SiteID.Text & "','" & TextBox_SiteName.Text & "','" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "','" & TextBox_SiteEntryPersonnel.Text & "','" & TextBox_UnitID.Text & "','" & Label_BRUnitname.Content & "','" & TextBox_IndustryID.Text & "','" & TextBox_industrytype.Text & "','" & TextBox_BranchTypeID.Text & "' ,'" & TextBox_BranchType.Text & "','" & TextBox_SiteBranchID.Text & "','" & TextBox_SiteBranchName.Text & "','" & TextBox_SiteTypeID.Text & "','" & TextBox_SiteType.Text & "','" & TextBox_DetectionCycle.Text & "','" & TextBox_SiteCity.Text & "','" & TextBox_SiteDis.Text & "','" & TextBox49.Text & "','" & TextBox_sitegpse.Text & "','" & TextBox_sitegpsn.Text & "','" & TextBox_sitegpsh.Text & "','" & TextBox_Environment.Text & "','" & TextBox53.Text & "','" & TextBox63.Text & "', " & hh2 & ",'" & CheckBox_SiteIsclosing.IsChecked.ToString & "'," & aqjy1 & ",'" & TextBox64.Text & "','" & TextBox65.Text & "','" & TextBox66.Text & "','" & TextBox_ljcs.Text & "','" & TextBox_ProtectionGrade.Text & "','" & TextBox_TotalFloor.Text & "','" & TextBox_thefloor.Text & "','" & TextBox_BrandType.Text & "','" & TextBox_ProductName.Text & "','" & TextBox_CarType.Text & "'," & zcrq1 & ",'" & TextBox_VehicleCode.Text & "','" & TextBox10.Text & "','" & TextBox11.Text & "','" & TextBox_siteDepartmentID.Text & "','" & TextBox_SiteDepartmentName.Text & "', '" & TextBox_SiteDetectionUnit.Text & "','" & TextBox_SiteDetectionCode.Text & "','" & TextBox_siteTestmark.Text & "','" & TextBox_SiteStateTag.Text & "','" & TextBox_Site_StateNotes.Text & "','" & LicenseNumber & "','" & TextBox_SiteSafetyOfficer.Text & "','" & TextBox_SiteSafetyOfficerPost.Text & "', '" & TextBox_SiteSafetyOfficer_TEL.Text & "','" & TextBox_SiteSafetyOfficer_TEL1.Text & "','" & TextBox_SiteContactPerson.Text & "', '" & TextBox_SiteContactPersonPost.Text & "','" & TextBox_SiteContactPerson_TEL.Text & "','" & TextBox_SiteContactPerson_TEL1.Text & "')"
+                            the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, True, Nothing, province_name, city_name, district_name, sp1, True)
+
+
+                        Case "Update"
+
+                            strSQL = "update FLDQJC_UnitsFile_Site set SiteID='" & TextBox_SiteID.Text & "',SiteName='" & TextBox_SiteName.Text & "',EntryPersonnel='" & TextBox_SiteEntryPersonnel.Text & "',UnitID='" & TextBox_UnitID.Text & "',UnitName='" & Label_BRUnitname.Content & "',IndustryID='" & TextBox_IndustryID.Text & "',IndustryType='" & TextBox_industrytype.Text & "',BranchTypeID='" & TextBox_BranchTypeID.Text & "',BranchType='" & TextBox_BranchType.Text & "',BranchID='" & TextBox_SiteBranchID.Text & "',BranchName='" & TextBox_SiteBranchName.Text & "',SiteTypeID='" & TextBox_SiteTypeID.Text & "',SiteType='" & TextBox_SiteType.Text & "',DetectionCycle='" & TextBox_DetectionCycle.Text & "',City='" & TextBox_SiteCity.Text & "',District='" & TextBox_SiteDis.Text & "',SiteAddress='" & TextBox49.Text & "',SiteGPS_E='" & TextBox_sitegpse.Text & "',SiteGPS_N='" & TextBox_sitegpsn.Text & "',SiteGPS_H='" & TextBox_sitegpsh.Text & "',Environment='" & TextBox_Environment.Text & "',Scale='" & TextBox53.Text & "',SiteOverview='" & TextBox63.Text & "', SiteBuildDate=" & hh2 & ",SiteIsClosing='" & CheckBox_SiteIsclosing.IsChecked.ToString & "',SiteClosingTime=" & aqjy1 & ",SiteProduct='" & TextBox64.Text & "',SiteDangerousSource='" & TextBox65.Text & "',LPSInstall='" & TextBox66.Text & "',LightningFrequency='" & TextBox_ljcs.Text & "',ProtectionGrade='" & TextBox_ProtectionGrade.Text & "',TotalFloor='" & TextBox_TotalFloor.Text & "',TheFloor='" & TextBox_thefloor.Text & "',BrandType='" & TextBox_BrandType.Text & "',ProductName='" & TextBox_ProductName.Text & "',CarType='" & TextBox_CarType.Text & "',RegistryDate=" & zcrq1 & ",VehicleCode='" & TextBox_VehicleCode.Text & "',FullyMass='" & TextBox10.Text & "',GeneralMass='" & TextBox11.Text & "',DepartmentID='" & TextBox_siteDepartmentID.Text & "',DepartmentName='" & TextBox_SiteDepartmentName.Text & "',DetectionUnit='" & TextBox_SiteDetectionUnit.Text & "',DetectionUnit_Code='" & TextBox_SiteDetectionCode.Text & "',TestMark='" & TextBox_siteTestmark.Text & "',State='" & TextBox_SiteStateTag.Text & "',State_Change_Info='" & TextBox_Site_StateNotes.Text & "', SiteSafetyOfficer='" & TextBox_SiteSafetyOfficer.Text & "',SiteSafetyOfficerPost='" & TextBox_SiteSafetyOfficerPost.Text & "',SiteSafetyOfficer_TEL='" & TextBox_SiteSafetyOfficer_TEL.Text & "',SiteSafetyOfficer_TEL1='" & TextBox_SiteSafetyOfficer_TEL1.Text & "',SiteContactPerson='" & TextBox_SiteContactPerson.Text & "', SiteContactPersonPost='" & TextBox_SiteContactPersonPost.Text & "',SiteContactPerson_TEL='" & TextBox_SiteContactPerson_TEL.Text & "',SiteContactPerson_TEL1='" & TextBox_SiteContactPerson_TEL1.Text & "' " & " where SiteID='" & TextBox_SiteID.Text & "'"
+
+
+                            the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, False, False, True, Nothing, province_name, city_name, district_name, sp1, True)
+
+                        Case "Delete"
+                            strSQL = "Update FLDQJC_UnitsFile_Site Set TestMark='-1' Where SiteID='" & TextBox_SiteID.Text & "'"
+                            the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, True, Nothing, province_name, city_name, district_name, sp1, True)
+
+                    End Select
+                Case "FLDQJC_BasicInformation"
+
+                    Select Case DataType
+                        Case "Select_View_PP"
+
+                            strSQL = "Select * From FLDQJC_BasicInformation Where TestMark>=1 and UnitID= '" & FLJC_UnitsFileDataGrid.SelectedItem("UnitID").ToString & "'"
+                            daSet = the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, sp, Nothing, province_name, city_name, district_name, sp1, True)
+
+                    End Select
+            End Select
+
+        Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
+        End Try
+
+    End Sub
+
+End Class

@@ -1,0 +1,5 @@
+Partial Public Class Page_FLSJSH_XJ
+
+    Inherits System.Windows.Controls.Page
+
+End Class

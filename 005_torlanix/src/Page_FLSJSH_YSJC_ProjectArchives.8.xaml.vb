@@ -1,0 +1,4 @@
+Partial Public Class Page_FLSJSH_YSJC_ProjectArchives
+    Inherits System.Windows.Controls.Page
+
+End Class

@@ -1,0 +1,151 @@
+Imports System.Windows.Resources
+Imports Microsoft.VisualBasic
+Imports System
+Imports System.Resources
+Imports System.Windows
+Imports System.Windows.Controls
+Imports System.Windows.Ink
+Imports System.Windows.Media.Animation
+Imports C1.WPF.Excel
+Imports C1.C1Excel
+Imports System.Data.OleDb
+
+Partial Public Class Page_FZBG_JGBM
+
+    Inherits Page
+    ''权限
+    Dim Limits_Addnew, Limits_Edit, Limits_Delete As Boolean
+    ''' <summary>
+    ''' Boolean fields default to False, so every right on this page starts denied. A right that is
+    ''' never assigned stays off rather than on.
+    ''' </summary>
+    Dim Limits_View, Limits_Print As Boolean
+    Dim Limits_Statistics As Boolean
+
+    ''' <summary>
+    ''' Starts True, unlike the right flags above, which start False.
+    ''' </summary>
+    Dim sp As Boolean = True   '判断客户端回复事件标志
+
+    ''' <summary>
+    ''' Given explicit starting values so that reading them before anything is assigned yields an
+    ''' empty message and zero rows rather than Nothing.
+    ''' </summary>
+    Private txtMsg As String = "" ''错误处理
+    Private txtAffectRows As Integer = 0 ''错误处理
+
+    ''' <summary>
+    ''' This field initializer runs before the constructor body. The service proxy therefore exists
+    ''' before InitializeComponent and before any control. One instance serves every call this page
+    ''' makes, and an error while constructing it surfaces when the page itself is created.
+    ''' </summary>
+    Dim the_svc As New SVC.Service1
+
+    ''' <summary>
+    ''' Only declared, never created here. It stays Nothing until the unit data is loaded, so code
+    ''' that reads it before that load throws NullReferenceException. The same holds for
+    ''' Department_Basic below.
+    ''' </summary>
+    Dim BasicInfo_Basic As DataSet '定义表头数据集 ：单位基础信息数据集
+    Dim Department_Basic As DataSet '定义表头数据集 ：单位内设机构基础信息数据集
+
+    ''' <summary>
+    ''' Empty means neither mode has been chosen. Per the comment, only "add" and "edit" mark a
+    ''' mode, and the comparison is by exact string, so any other spelling matches neither.
+    ''' </summary>
+    Dim IsAddOrEdit As String = "" '用于区分新增还是编辑 “add” or “edit”
+    ''' <summary>
+    ''' Both statement strings start as Nothing, not as an empty string. The &amp; operator treats
+    ''' Nothing as empty, but calling a String method on either before assignment throws.
+    ''' </summary>
+    Dim BasicInfo_Str As String  '用于本页面操作的SQL语句
+    Dim Department_Str As String  '用于本页面操作的SQL语句
+
+    ''' <summary>
+    ''' From here down, every field is assigned by InitializeComponent from the XAML element of the
+    ''' same name. WithEvents lets Handles clauses attach to these fields, and assigning a new
+    ''' control to one moves its handlers to that control.
+    ''' </summary>
+    Friend WithEvents Border_Main As System.Windows.Controls.Border
+    Friend WithEvents grid_main As System.Windows.Controls.Grid
+    Friend WithEvents Border1 As System.Windows.Controls.Border
+    Friend WithEvents TabControl1 As System.Windows.Controls.TabControl
+    Friend WithEvents TabItem_Unit As System.Windows.Controls.TabItem
+    ''' <summary>
+    ''' The column fields that follow only give code access by name. Display order is set by the
+    ''' XAML, not by the order of these declarations.
+    ''' </summary>
+    Friend WithEvents BasicInfo_UnitsDataGrid As System.Windows.Controls.DataGrid
+    Friend WithEvents DetectionUnitColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents DetectionUnit_CodeColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents TagColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents UnitSortColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents ProvinceColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents CityColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents DistrictColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents UnitAddressColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents SJ_UnitColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents ZG_UnitColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents TelColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents FaxColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents ZIPColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents QQColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents E_mailColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents MSNColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents DataBase_NameColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents GPS_NColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents GPS_EColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents GPS_HColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents Director1Column As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents Director1_telColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents Director2Column As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents Director2_telColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents SectionChief1Column As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents SectionChief1_telColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents SectionChief2Column As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents SectionChief2_telColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents TesterColumn As System.Windows.Controls.DataGridTextColumn
+    Friend WithEvents Tester_telColumn As System.Windows.Controls.DataGridTextColumn
+    ''' <summary>
+    ''' The toolbar's buttons act on the units tab. The Button_Dep_ fields further down are a
+    ''' separate set for the departments tab, so enabling or disabling one set leaves the other
+    ''' unchanged.
+    ''' </summary>
+    Friend WithEvents ToolBar1 As System.Windows.Controls.ToolBar
+    Friend WithEvents button_first As System.Windows.Controls.Button
+    Friend WithEvents imagen1 As System.Windows.Controls.Image
+    Friend WithEvents Button_previous As System.Windows.Controls.Button
+    Friend WithEvents imagen2 As System.Windows.Controls.Image
+    Friend WithEvents Border_Count As System.Windows.Controls.Border
+    Friend WithEvents wrapPanel30 As System.Windows.Controls.WrapPanel
+    Friend WithEvents TextBox_dq As System.Windows.Controls.TextBox
+    Friend WithEvents TextBlock_zong As System.Windows.Controls.TextBlock
+    Friend WithEvents button_next As System.Windows.Controls.Button
+    Friend WithEvents imagen3 As System.Windows.Controls.Image
+    Friend WithEvents button_last As System.Windows.Controls.Button
+    Friend WithEvents imagen4 As System.Windows.Controls.Image
+    Friend WithEvents BZ_Add As System.Windows.Controls.Button
+    Friend WithEvents Imagen5 As System.Windows.Controls.Image
+    Friend WithEvents BZ_Modify As System.Windows.Controls.Button
+    Friend WithEvents imagen6 As System.Windows.Controls.Image
+    Friend WithEvents BZ_Save As System.Windows.Controls.Button
+    Friend WithEvents imagen7 As System.Windows.Controls.Image
+    Friend WithEvents BZ_Cancel As System.Windows.Controls.Button
+    Friend WithEvents imagen8 As System.Windows.Controls.Image
+    Friend WithEvents BZ_Del As System.Windows.Controls.Button
+    Friend WithEvents imagen9 As System.Windows.Controls.Image
+    Friend WithEvents BZ_close As System.Windows.Controls.Button
+    Friend WithEvents imagen10 As System.Windows.Controls.Image
+    Friend WithEvents Border2 As System.Windows.Controls.Border
+    Friend WithEvents ScrollViewer1 As System.Windows.Controls.ScrollViewer
+    Friend WithEvents WrapPanel1 As System.Windows.Controls.WrapPanel
+
+    ''' <summary>
+    ''' Because this class declares its own constructor, this call is what builds the XAML tree and
+    ''' assigns every WithEvents control field. Without it those fields stay Nothing, and the first
+    ''' handler that touches one throws NullReferenceException.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+End Class

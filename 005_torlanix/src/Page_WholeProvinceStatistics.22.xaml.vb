@@ -1,0 +1,4 @@
+Partial Public Class Page_WholeProvinceStatistics
+    Inherits System.Windows.Controls.Page
+
+End Class

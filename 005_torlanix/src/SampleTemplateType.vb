@@ -1,0 +1,6 @@
+Public Enum SampleTemplateType
+    UNKNOWN
+    Invoice
+    ShippingLabel
+    PackingList
+End Enum

@@ -1,0 +1,4 @@
+Partial Public Class Window_FLDQJC_ReportManage
+    Inherits System.Windows.Window
+
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class Window_FLDQJC_UnitsFile_SiteSelected
+    Inherits System.Windows.Window
+
+End Class
