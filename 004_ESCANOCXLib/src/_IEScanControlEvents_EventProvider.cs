@@ -32,7 +32,6 @@ namespace ESCANOCXLib {
         /// Dispose method 
         /// </summary>
         public void Dispose() {
-            this.Finalize();
             // Keeps the finalizer from running on an already released object.
             global::System.GC.SuppressFinalize(this);
         }
