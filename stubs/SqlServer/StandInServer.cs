@@ -1,0 +1,110 @@
+// Stand-in for SQL Server: listens on 127.0.0.1 (a free port), speaks TDS to System.Data.SqlClient and runs the statements on one SQLite file (Mono.Data.Sqlite) that every catalog shares.
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Net;
+using System.Net.Sockets;
+using System.Threading;
+using Mono.Data.Sqlite;
+
+namespace SqlServerStandIn
+{
+    public sealed class StandInServer : IDisposable
+    {
+        private readonly TcpListener _listener;
+        private readonly Thread _acceptThread;
+        private readonly List<TdsSession> _sessions = new List<TdsSession>();
+        private readonly string _dbFile;
+        private long _nextTransaction;
+        private int _nextSpid = 51;
+        private volatile bool _stopping;
+
+        public StandInServer()
+        {
+            _dbFile = Path.Combine(Path.GetTempPath(), "sqlserver_standin_" + Guid.NewGuid().ToString("N") + ".db");
+            using (var c = OpenEngine())
+            using (var cmd = c.CreateCommand())
+            {
+                cmd.CommandText = "PRAGMA journal_mode=WAL";
+                cmd.ExecuteNonQuery();
+            }
+            _listener = new TcpListener(IPAddress.Loopback, 0);
+            _listener.Start();
+            Port = ((IPEndPoint)_listener.LocalEndpoint).Port;
+            _acceptThread = new Thread(AcceptLoop) { IsBackground = true, Name = "SqlServerStandIn accept" };
+            _acceptThread.Start();
+        }
+
+        public int Port { get; private set; }
+
+        public string ConnectionString(string database)
+        {
+            return "Data Source=127.0.0.1," + Port + ";Initial Catalog=" + database + ";User ID=sa;Password=sa";
+        }
+
+        /// <summary>Runs SQL straight on the engine (no T-SQL translation), for setting up tables and rows.</summary>
+        public void Execute(string sql)
+        {
+            using (var c = OpenEngine())
+            using (var cmd = c.CreateCommand())
+            {
+                cmd.CommandText = sql;
+                cmd.ExecuteNonQuery();
+            }
+        }
+
+        internal SqliteConnection OpenEngine()
+        {
+            SqlEngine.RegisterFunctions();
+            var c = new SqliteConnection("Data Source=" + _dbFile + ";Version=3;Default Timeout=10");
+            c.Open();
+            using (var cmd = c.CreateCommand())
+            {
+                cmd.CommandText = "PRAGMA busy_timeout=10000; PRAGMA synchronous=OFF";
+                cmd.ExecuteNonQuery();
+            }
+            return c;
+        }
+
+        internal byte[] NewTransactionDescriptor()
+        {
+            return BitConverter.GetBytes(Interlocked.Increment(ref _nextTransaction));
+        }
+
+        private void AcceptLoop()
+        {
+            while (!_stopping)
+            {
+                TcpClient client;
+                try { client = _listener.AcceptTcpClient(); }
+                catch { if (_stopping) return; continue; }
+                var session = new TdsSession(this, client, Interlocked.Increment(ref _nextSpid));
+                lock (_sessions) { _sessions.Add(session); }
+                var t = new Thread(() =>
+                {
+                    try { session.Run(); }
+                    finally { lock (_sessions) { _sessions.Remove(session); } }
+                }) { IsBackground = true, Name = "SqlServerStandIn session" };
+                t.Start();
+            }
+        }
+
+        public void Dispose()
+        {
+            if (_stopping) return;
+            _stopping = true;
+            try { _listener.Stop(); } catch { }
+            TdsSession[] open;
+            lock (_sessions) { open = _sessions.ToArray(); }
+            foreach (var s in open) s.Close();
+            _acceptThread.Join(2000);
+            SqliteConnection.ClearAllPools();
+            // The client's pooled connections to this port are dead now; a later server may get the same port.
+            System.Data.SqlClient.SqlConnection.ClearAllPools();
+            foreach (var f in new[] { _dbFile, _dbFile + "-wal", _dbFile + "-shm" })
+            {
+                try { File.Delete(f); } catch { }
+            }
+        }
+    }
+}
