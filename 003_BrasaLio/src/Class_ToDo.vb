@@ -8,7 +8,9 @@ Public Class Class_ToDo
     Dim Thread1 As Threading.Thread = Nothing
     Dim SYNC As New CSyncNavigatorControlCtrl
     Dim stops As Integer = 0
-    Public mwindow As MainWindow
+    ' The window that runs the monitor (MainWindow). Typed Object: nothing here reads it, and the
+    ' class then loads where WPF does not (the tests, under Mono).
+    Public mwindow As Object
     Public state1 As String = "检测中。。。"
     Public state2 As String = "检测中。。。"
     Public msg2 As String = "问题分析中。。。"
@@ -133,9 +135,9 @@ Public Class Class_ToDo
 
             '状态2 
 Line:
-            Dim db1 As New Class_DB_ISConnect("Data Source=203.0.113.10,24000;Initial Catalog=ExampleUploadDb;User ID=example_user;Password=YOUR_PASSWORD")
-            Dim db2 As New Class_DB_ISConnect("Data Source=203.0.113.20,24000;Initial Catalog=ExampleUploadDb;User ID=example_user;Password=YOUR_PASSWORD")
-            Dim db3 As New Class_DB_ISConnect("Data Source=127.0.0.1,24000;Initial Catalog=ExampleUploadDb;User ID=example_user;Password=YOUR_PASSWORD")
+            Dim db1 As New Class_DB_ISConnect(My.Settings.RemoteDB1)
+            Dim db2 As New Class_DB_ISConnect(My.Settings.RemoteDB2)
+            Dim db3 As New Class_DB_ISConnect(My.Settings.RemoteDB3)
             ' And, not AndAlso, so all three servers are always checked. The check fails only when
             ' none is reachable.
             If db1.ISServerConnect() = False And db2.ISServerConnect() = False And db3.ISServerConnect() = False Then

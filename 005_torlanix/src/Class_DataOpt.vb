@@ -179,7 +179,7 @@ Public Class Class_DataOpt
             Dim ms As New IO.MemoryStream()
             ' The bitmap is stored as JPEG whatever its source format. Save leaves the stream at
             ' its end, so Position must go back to 0 before Read.
-            imgBitmap.Save(ms, Drawing.Imaging.ImageFormat.Jpeg)
+            imgBitmap.Save(ms, System.Drawing.Imaging.ImageFormat.Jpeg)
             ms.Position = 0
             ReDim imgDataT(ms.Length)
             ms.Read(imgDataT, 0, System.Convert.ToInt32(ms.Length))

@@ -12,61 +12,6 @@ Imports System.Windows.Input
 Partial Public Class Page_LZDC_LZDC
     Inherits System.Windows.Controls.Page
 
-    Friend WithEvents Border1 As System.Windows.Controls.Border
-    Friend WithEvents Label1 As System.Windows.Controls.Label
-    Friend WithEvents TabControl1 As System.Windows.Controls.TabControl
-    Friend WithEvents kcjl As System.Windows.Controls.TabItem
-    Friend WithEvents Grid2 As System.Windows.Controls.Grid
-    Friend WithEvents ToolBar1 As System.Windows.Controls.ToolBar
-    Friend WithEvents button_first As System.Windows.Controls.Button
-    Friend WithEvents image1 As System.Windows.Controls.Image
-    Friend WithEvents Button_previous As System.Windows.Controls.Button
-    Friend WithEvents image2 As System.Windows.Controls.Image
-    Friend WithEvents TextBox_dq As System.Windows.Controls.TextBox
-    Friend WithEvents TextBlock94 As System.Windows.Controls.TextBlock
-    Friend WithEvents TextBlock_zong As System.Windows.Controls.TextBlock
-    Friend WithEvents button_next As System.Windows.Controls.Button
-    Friend WithEvents image3 As System.Windows.Controls.Image
-    Friend WithEvents button_last As System.Windows.Controls.Button
-    Friend WithEvents image4 As System.Windows.Controls.Image
-    Friend WithEvents button_AddNew As System.Windows.Controls.Button
-    Friend WithEvents image5 As System.Windows.Controls.StackPanel
-    Friend WithEvents Imagen5 As System.Windows.Controls.Image
-    Friend WithEvents button_edit As System.Windows.Controls.Button
-    Friend WithEvents image6 As System.Windows.Controls.Image
-    Friend WithEvents button_save As System.Windows.Controls.Button
-    Friend WithEvents image7 As System.Windows.Controls.Image
-    Friend WithEvents button_cancel As System.Windows.Controls.Button
-    Friend WithEvents image8 As System.Windows.Controls.Image
-    Friend WithEvents button_dele As System.Windows.Controls.Button
-    Friend WithEvents image9 As System.Windows.Controls.Image
-    Friend WithEvents button_windows As System.Windows.Controls.Button
-    Friend WithEvents image10 As System.Windows.Controls.Image
-    Friend WithEvents textblock01 As System.Windows.Controls.TextBlock
-    Friend WithEvents TabControl2 As System.Windows.Controls.TabControl
-    Friend WithEvents TabItem2 As System.Windows.Controls.TabItem
-    Friend WithEvents FL_LZDCDataGrid As System.Windows.Controls.DataGrid
-    Friend WithEvents Lightningstroke_UnitnameColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents windowsFormsHost1 As System.Windows.Forms.Integration.WindowsFormsHost
-    Friend WithEvents ReportViewer As Microsoft.Reporting.WinForms.ReportViewer
-    Friend WithEvents Border4 As System.Windows.Controls.Border
-    Friend WithEvents Grid3 As System.Windows.Controls.Grid
-    Friend WithEvents ScrollViewer2 As System.Windows.Controls.ScrollViewer
-    Friend WithEvents WrapPanel34 As System.Windows.Controls.WrapPanel
-    Friend WithEvents WrapPanel35 As System.Windows.Controls.WrapPanel
-    Friend WithEvents Border6 As System.Windows.Controls.Border
-    Friend WithEvents Label4 As System.Windows.Controls.Label
-    Friend WithEvents WrapPanel3 As System.Windows.Controls.WrapPanel
-    Friend WithEvents TextBlock87 As System.Windows.Controls.TextBlock
-    Friend WithEvents TextBox5 As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_Detection As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_DetectionCode As System.Windows.Controls.TextBox
-    Friend WithEvents WrapPanel4 As System.Windows.Controls.WrapPanel
-    Friend WithEvents TextBlock4 As System.Windows.Controls.TextBlock
-    Friend WithEvents TextBox8 As System.Windows.Controls.TextBox
-    Friend WithEvents Button_Maps1 As System.Windows.Controls.Button
-    Friend WithEvents TextBlock12 As System.Windows.Controls.TextBlock
-    Friend WithEvents ComboBox_gpsn As System.Windows.Controls.ComboBox
 
     ''' <summary>
     ''' Builds the report only while the preview tab (index 1) is selected; index 0 does nothing.

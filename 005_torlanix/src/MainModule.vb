@@ -1218,9 +1218,9 @@ Module MainModule
     ''' <param name="IsHelp_button">提供Sub_Help帮助事件的对象</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function CreateWindowTitleBar(ByRef Handle_Window, ByRef ParentContainer As Grid, ByRef Desktop_Grid As Grid, ByRef FrameControl, ByRef Title_Name As String,
+    Public Function CreateWindowTitleBar(ByRef Handle_Window As Object, ByRef ParentContainer As Grid, ByRef Desktop_Grid As Grid, ByRef FrameControl As Object, ByRef Title_Name As String,
                                            ByRef IcoTitle_Show As Int16, ByRef MinORMaxButton_show As Int16,
-                                         Optional ByVal Title_Height As Integer = 54, Optional ByVal ICO_Title_Name As String = "", Optional IsHelp_button = Nothing) As Boolean
+                                         Optional ByVal Title_Height As Integer = 54, Optional ByVal ICO_Title_Name As String = "", Optional IsHelp_button As Object = Nothing) As Boolean
 
         Try
             ' Any earlier title bar is removed and its name unregistered first. Registering
@@ -1414,9 +1414,9 @@ Module MainModule
     ''' <param name="IsHelp_button">提供Sub_Help帮助事件的对象</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function CreateWindowTitleBar_bak(ByRef Handle_Window, ByRef ParentContainer As Grid, ByRef Desktop_Grid As Grid, ByRef FrameControl, ByRef Title_Name As String,
+    Public Function CreateWindowTitleBar_bak(ByRef Handle_Window As Object, ByRef ParentContainer As Grid, ByRef Desktop_Grid As Grid, ByRef FrameControl As Object, ByRef Title_Name As String,
                                          ByRef IcoTitle_Show As Int16, ByRef MinORMaxButton_show As Int16, ByRef Rectangle_Image As System.Windows.Shapes.Rectangle, ByVal Rectangle_Name As System.Windows.Shapes.Rectangle, Optional ByVal BG_Parameters As String = "",
-                                        Optional ByVal Title_Height As Integer = 54, Optional ByVal ICO_Title_Name As String = "", Optional IsHelp_button = Nothing) As Boolean
+                                        Optional ByVal Title_Height As Integer = 54, Optional ByVal ICO_Title_Name As String = "", Optional IsHelp_button As Object = Nothing) As Boolean
 
         ' A variant of CreateWindowTitleBar that also fills the two rectangles. Its title text
         ' styling follows the Theme node of set.xml. Both rectangles must be non-null, because
@@ -1679,9 +1679,9 @@ Module MainModule
     ''' <param name="IsHelp_button">帮助按扭系统事件，未使用</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function CreateWindowTitleBar1(ByRef Handle_Window, ByRef ParentContainer As Grid, ByRef Desktop_Grid As Grid, ByRef FrameControl, ByRef Title_Name As String,
+    Public Function CreateWindowTitleBar1(ByRef Handle_Window As Object, ByRef ParentContainer As Grid, ByRef Desktop_Grid As Grid, ByRef FrameControl As Object, ByRef Title_Name As String,
                                       ByRef IcoTitle_Show As Int16, ByRef MinORMaxButton_show As Int16, ByRef Rectangle_Image As System.Windows.Shapes.Rectangle, ByVal Rectangle_Name As System.Windows.Shapes.Rectangle, Optional ByVal BG_Parameters As String = "",
-                                     Optional ByVal Title_Height As Integer = 100, Optional ByVal ICO_Title_Name As String = "", Optional IsHelp_button = Nothing, Optional ByVal register_type As String = "0") As Boolean
+                                     Optional ByVal Title_Height As Integer = 100, Optional ByVal ICO_Title_Name As String = "", Optional IsHelp_button As Object = Nothing, Optional ByVal register_type As String = "0") As Boolean
 
         ' The title bar used with theme and about buttons. The background image depends on the
         ' Theme node, BG_Parameters, the global RegisterType and register_type. The title text

@@ -9,7 +9,6 @@ Imports System.Windows.Media
 Imports System.Windows.Navigation
 
 
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class Window_Main
     Inherits System.Windows.Window
     Implements System.Windows.Markup.IComponentConnector
@@ -112,75 +111,6 @@ Partial Public Class Window_Main
     Dim the_style_of_registertype(9) As style_of_registertype
     Dim the_style_of_daset As DataSet = Nothing
 
-    Friend WithEvents WindowsMain As Window_Main
-    Friend WithEvents Border_Main As System.Windows.Controls.Border
-    Friend WithEvents Image_Menu_修复 As System.Windows.Controls.Image
-    Friend WithEvents Menu_FENBERIO_WEB As System.Windows.Controls.MenuItem
-    Friend WithEvents Image_Menu_减灾网 As System.Windows.Controls.Image
-    Friend WithEvents Menu_Change As System.Windows.Controls.MenuItem
-    Friend WithEvents Image_Menu_切换模式 As System.Windows.Controls.Image
-    Friend WithEvents Menu_SystemLock As System.Windows.Controls.MenuItem
-    Friend WithEvents Image_Menu_平台锁定 As System.Windows.Controls.Image
-    Friend WithEvents Menu_ToDoTasks As System.Windows.Controls.MenuItem
-    Friend WithEvents Image_Menu_待办任务 As System.Windows.Controls.Image
-    Friend WithEvents Menu_UserChange As System.Windows.Controls.MenuItem
-    Friend WithEvents Image_Menu_切换用户 As System.Windows.Controls.Image
-    Friend WithEvents Menu_Help As System.Windows.Controls.MenuItem
-    Friend WithEvents Image_Menu_帮助 As System.Windows.Controls.Image
-    Friend WithEvents Menu_Support As System.Windows.Controls.MenuItem
-    Friend WithEvents Image_Menu_技术支持 As System.Windows.Controls.Image
-    Friend WithEvents Menu_About As System.Windows.Controls.MenuItem
-    Friend WithEvents Image_Menu_关于 As System.Windows.Controls.Image
-    Friend WithEvents Menu_SystemClose As System.Windows.Controls.MenuItem
-    Friend WithEvents Image_Menu_退出平台 As System.Windows.Controls.Image
-    Friend WithEvents satusbaritem_unit As System.Windows.Controls.Primitives.StatusBarItem
-    Friend WithEvents Statusbaritem_unitname As System.Windows.Controls.Primitives.StatusBarItem
-    Friend WithEvents statusbaritem_user As System.Windows.Controls.Primitives.StatusBarItem
-    Friend WithEvents statusbaritem_userName As System.Windows.Controls.Primitives.StatusBarItem
-    Friend WithEvents statusbaritem_department As System.Windows.Controls.Primitives.StatusBarItem
-    Friend WithEvents statusbaritem_departmentname As System.Windows.Controls.Primitives.StatusBarItem
-    Friend WithEvents statusbaritem_Post As System.Windows.Controls.Primitives.StatusBarItem
-    Friend WithEvents Border_Server1State As System.Windows.Controls.Border
-    Friend WithEvents Border_Server2State As System.Windows.Controls.Border
-    Friend WithEvents Button_web As System.Windows.Controls.Button
-    Friend WithEvents Button_ProblemFeedback As System.Windows.Controls.Button
-    Friend WithEvents WrapPanel_待办 As System.Windows.Controls.WrapPanel
-    Friend WithEvents Border_Todo_Home As System.Windows.Controls.Border
-    Friend WithEvents Label_Todo_Home As System.Windows.Controls.Label
-    Friend WithEvents Border_SJPJ_DB As System.Windows.Controls.Border
-    Friend WithEvents Label_SJPJ_DB As System.Windows.Controls.Label
-    Friend WithEvents Border_YSJC_DB As System.Windows.Controls.Border
-    Friend WithEvents Label_YSJC_DB As System.Windows.Controls.Label
-    Friend WithEvents Border_DQJC_DB As System.Windows.Controls.Border
-    Friend WithEvents Label_dqjc_db As System.Windows.Controls.Label
-    Friend WithEvents Border_FXPG_DB As System.Windows.Controls.Border
-    Friend WithEvents Label_FXPG_DB As System.Windows.Controls.Label
-    Friend WithEvents Border_LZDC_DB As System.Windows.Controls.Border
-    Friend WithEvents Label_LZDC_DB As System.Windows.Controls.Label
-    Friend WithEvents Border_ZFJC_DB As System.Windows.Controls.Border
-    Friend WithEvents Label_ZFJC_DB As System.Windows.Controls.Label
-    Friend WithEvents Border_FZBG_DB As System.Windows.Controls.Border
-    Friend WithEvents Label_FZBG_DB As System.Windows.Controls.Label
-    Friend WithEvents Border_FLDQJC_Return As System.Windows.Controls.Border
-    Friend WithEvents StackPanel2 As System.Windows.Controls.StackPanel
-    Friend WithEvents Image_主页返回 As System.Windows.Controls.Image
-    Friend WithEvents TextBlock_Return As System.Windows.Controls.TextBlock
-    Friend WithEvents StackPanel_unit As System.Windows.Controls.StackPanel
-    Friend WithEvents TextBlock_Unit As System.Windows.Controls.TextBlock
-    Friend WithEvents Button_UnitExit As System.Windows.Controls.Button
-    Friend WithEvents Button2 As System.Windows.Controls.Button
-    Friend WithEvents TextBlock10 As System.Windows.Controls.TextBlock
-    Friend WithEvents RichTextBox_News As System.Windows.Controls.RichTextBox
-    Friend WithEvents Button_Date As System.Windows.Controls.Button
-    Friend WithEvents TextBlock_year As System.Windows.Controls.TextBlock
-    Friend WithEvents TextBlock_day As System.Windows.Controls.TextBlock
-    Friend WithEvents TextBlock_week As System.Windows.Controls.TextBlock
-    Friend WithEvents TextBlock_CNDate As System.Windows.Controls.TextBlock
-    Friend WithEvents TextBlock_time As System.Windows.Controls.TextBlock
-    Friend WithEvents Canvas_msg As System.Windows.Controls.Canvas
-    Friend WithEvents Grid_Title As System.Windows.Controls.Grid
-    Friend WithEvents Canvas_IM As System.Windows.Controls.Canvas
-    Friend WithEvents Canvas_scroll_msg As System.Windows.Controls.Canvas
 
     
     ''' <summary>

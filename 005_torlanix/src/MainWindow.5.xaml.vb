@@ -22,26 +22,6 @@ Partial Public Class Window_System_Limits
     Dim Limits_ActionGroupRelation_Data As DataSet
 #End Region
 
-    Friend WithEvents TabItem_User As System.Windows.Controls.TabItem
-    Friend WithEvents Button_uploadhead As System.Windows.Controls.Button
-    Friend WithEvents Limits_UserGroupRelationDataGrid As System.Windows.Controls.DataGrid
-    Friend WithEvents TextBlock_UserName As System.Windows.Controls.TextBlock
-    Friend WithEvents WrapPanel3 As System.Windows.Controls.WrapPanel
-    Friend WithEvents TextBox_ID As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_User_ID As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_GroupID As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_UserName As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_GroupName As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_GreatorName As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_GreateTime As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_GreaterID As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_Limits_GroupID As System.Windows.Controls.TextBox
-    Friend WithEvents TabItem_GroupLimitsManger As System.Windows.Controls.TabItem
-    Friend WithEvents Limits_ActionDataGrid As System.Windows.Controls.DataGrid
-    Friend WithEvents Limits_ActionGroupRelationDataGrid As System.Windows.Controls.DataGrid
-    Friend WithEvents TextBlock_Limits_ActionGroupName As System.Windows.Controls.TextBlock
-    Friend WithEvents WrapPanel4 As System.Windows.Controls.WrapPanel
-    Friend WithEvents Grid2 As System.Windows.Controls.Grid
 
     '----------------------------------------------------------------------------------------------------------------------------------系统维护●操作员管理●创建或管理组（暂时只能设置一个权限组）
     Private Sub Button_Manager_Click(sender As Object, e As RoutedEventArgs) Handles Button_Manager.Click

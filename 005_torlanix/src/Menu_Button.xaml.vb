@@ -26,4 +26,26 @@ Partial Public Class Menu_Button
         the_Border.RenderTransform = StrCoordinate_xy
     End Sub
 
+    ''' <summary>
+    ''' Image of the tile, given in XAML as a pack URI (ImagePath="/FLGL_DBMS2014;component/Images/Menu/SJSH.png").
+    ''' </summary>
+    Public Property ImagePath As String
+        Get
+            Return If(the_Image.Source Is Nothing, Nothing, the_Image.Source.ToString)
+        End Get
+        Set(ByVal value As String)
+            the_Image.Source = New System.Windows.Media.Imaging.BitmapImage(New Uri(value, UriKind.RelativeOrAbsolute))
+        End Set
+    End Property
+    ''' <summary>
+    ''' Caption of the tile.
+    ''' </summary>
+    Public Property MenuText As String
+        Get
+            Return the_name.Text
+        End Get
+        Set(ByVal value As String)
+            the_name.Text = value
+        End Set
+    End Property
 End Class

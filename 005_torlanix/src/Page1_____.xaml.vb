@@ -164,7 +164,7 @@ Partial Public Class Page_FZBG_JGBM
                 ' CDate parses with the current culture, and the result is always stored as
                 ' yyyy-MM-dd text. A parse failure goes to the catch, which asks for manual
                 ' entry.
-                TextBox10.Text = Format(CDate(DatePicker1.Text), "yyyy-MM-dd")
+                TextBox10.Text = Microsoft.VisualBasic.Format(CDate(DatePicker1.Text), "yyyy-MM-dd")
                 TextBox10.Focus()
             End If
         Catch ex As Exception

@@ -8,9 +8,9 @@ Imports System.Windows.Media
 ''' through arrays in MainModule.
 ''' </summary>
 Public Class Page_FLDQJC_IndustryType
-    Dim DD_Branch_Basic As Data.DataSet
-    Dim IndustryType_Basic As Data.DataSet
-    Dim SiteType_Basic As Data.DataSet
+    Dim DD_Branch_Basic As System.Data.DataSet
+    Dim IndustryType_Basic As System.Data.DataSet
+    Dim SiteType_Basic As System.Data.DataSet
     Dim the_svc As New SVC.Service1
     Dim isaddoredit As String
     Dim sp As Boolean = True

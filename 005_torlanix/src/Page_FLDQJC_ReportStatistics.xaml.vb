@@ -9,7 +9,6 @@ Imports System.Data.SqlClient
 Imports C1.WPF.FlexGrid
 Imports C1.WPF.Excel
 Imports C1.WPF.C1Chart
-Imports System.Windows.Input.StylusPointPropertyIds
 Imports torlanix.ChartSamples
 Imports Microsoft.Reporting.WinForms
 Imports C1.WPF.C1Chart.Extended
@@ -116,112 +115,6 @@ Partial Public Class Page_FLDQJC_ReportStatistics
     ''' WithEvents is what lets Handles clauses in this class bind to these controls. Assigning a
     ''' different object to one of these fields moves its handlers to that object.
     ''' </summary>
-    Friend WithEvents Border_Title As System.Windows.Controls.Border
-    Friend WithEvents Label_Title As System.Windows.Controls.Label
-    Friend WithEvents Grid2 As System.Windows.Controls.Grid
-    Friend WithEvents WrapPanel_Main As System.Windows.Controls.WrapPanel
-    Friend WithEvents Expander_Find As System.Windows.Controls.Expander
-    Friend WithEvents WrapPanel6 As System.Windows.Controls.WrapPanel
-    Friend WithEvents WrapPanel10 As System.Windows.Controls.WrapPanel
-    Friend WithEvents Label3 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_StartDate As System.Windows.Controls.TextBox
-    Friend WithEvents DatePicker_StartDate As System.Windows.Controls.DatePicker
-    Friend WithEvents Label1 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_StopDate As System.Windows.Controls.TextBox
-    Friend WithEvents DatePicker_StopDate As System.Windows.Controls.DatePicker
-    Friend WithEvents Label6 As System.Windows.Controls.Label
-    Friend WithEvents ComboBox_Filter1 As System.Windows.Controls.ComboBox
-    Friend WithEvents Label14 As System.Windows.Controls.Label
-    Friend WithEvents ComboBox_Filter2 As System.Windows.Controls.ComboBox
-    Friend WithEvents Label5 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_DetectionUnit As System.Windows.Controls.TextBox
-    Friend WithEvents ComboBox_reporttype As System.Windows.Controls.ComboBox
-    Friend WithEvents ComboBox_cyc As System.Windows.Controls.ComboBox
-    Friend WithEvents ComboBox_city As System.Windows.Controls.ComboBox
-    Friend WithEvents Label4 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_State As System.Windows.Controls.TextBox
-    Friend WithEvents Button_State As System.Windows.Controls.Button
-    Friend WithEvents Button_Filter As System.Windows.Controls.Button
-    Friend WithEvents WrapPanel_States1 As System.Windows.Controls.WrapPanel
-    Friend WithEvents Label2 As System.Windows.Controls.Label
-    Friend WithEvents RadioButton_SJZLZ As System.Windows.Controls.RadioButton
-    Friend WithEvents RadioButton_SHWTG As System.Windows.Controls.RadioButton
-    Friend WithEvents RadioButton_DDSH As System.Windows.Controls.RadioButton
-    Friend WithEvents RadioButton_PZWTG As System.Windows.Controls.RadioButton
-    Friend WithEvents RadioButton_DDPZ As System.Windows.Controls.RadioButton
-    Friend WithEvents RadioButton_PZYW As System.Windows.Controls.RadioButton
-    Friend WithEvents RadioButton_DDDY As System.Windows.Controls.RadioButton
-    Friend WithEvents RadioButton_DYYW As System.Windows.Controls.RadioButton
-    Friend WithEvents RadioButton_DDQZGZ As System.Windows.Controls.RadioButton
-    Friend WithEvents RadioButton_DDYHLQBG As System.Windows.Controls.RadioButton
-    Friend WithEvents RadioButton_YBJ As System.Windows.Controls.RadioButton
-    Friend WithEvents RadioButton_QB As System.Windows.Controls.RadioButton
-    Friend WithEvents Expander1 As System.Windows.Controls.Expander
-    Friend WithEvents WrapPanel2 As System.Windows.Controls.WrapPanel
-    Friend WithEvents Label_查询结果汇总 As System.Windows.Controls.Label
-    Friend WithEvents WrapPanel3 As System.Windows.Controls.WrapPanel
-    Friend WithEvents Button_SJZLZ As System.Windows.Controls.Button
-    Friend WithEvents TextBlock_SJZLZ As System.Windows.Controls.TextBlock
-    Friend WithEvents Button_SHWTG As System.Windows.Controls.Button
-    Friend WithEvents TextBlock_SHWTG As System.Windows.Controls.TextBlock
-    Friend WithEvents Button_DDSH As System.Windows.Controls.Button
-    Friend WithEvents TextBlock_DDSH As System.Windows.Controls.TextBlock
-    Friend WithEvents Button_PZWTG As System.Windows.Controls.Button
-    Friend WithEvents TextBlock_PZWTG As System.Windows.Controls.TextBlock
-    Friend WithEvents Button_DDPZ As System.Windows.Controls.Button
-    Friend WithEvents TextBlock_DDPZ As System.Windows.Controls.TextBlock
-    Friend WithEvents Button_PZYW As System.Windows.Controls.Button
-    Friend WithEvents TextBlock_PZYW As System.Windows.Controls.TextBlock
-    Friend WithEvents Button_DDDY As System.Windows.Controls.Button
-    Friend WithEvents TextBlock_DDDY As System.Windows.Controls.TextBlock
-    Friend WithEvents Button_DYYW As System.Windows.Controls.Button
-    Friend WithEvents TextBlock_DYYW As System.Windows.Controls.TextBlock
-    Friend WithEvents Button_DDQZGZ As System.Windows.Controls.Button
-    Friend WithEvents TextBlock_DDQZGZ As System.Windows.Controls.TextBlock
-    Friend WithEvents Button_DDYHLQ As System.Windows.Controls.Button
-    Friend WithEvents TextBlock_DDYHLQ As System.Windows.Controls.TextBlock
-    Friend WithEvents Button_YBJ As System.Windows.Controls.Button
-    Friend WithEvents TextBlock_YBJ As System.Windows.Controls.TextBlock
-    Friend WithEvents Label8 As System.Windows.Controls.Label
-    Friend WithEvents ScrollViewer1 As System.Windows.Controls.ScrollViewer
-    Friend WithEvents WrapPanel8 As System.Windows.Controls.WrapPanel
-    Friend WithEvents TabControl_UnitName As System.Windows.Controls.TabControl
-    Friend WithEvents TabItem1 As System.Windows.Controls.TabItem
-    Friend WithEvents FLDQJC_BasicInformationDataGrid As System.Windows.Controls.DataGrid
-    Friend WithEvents ContextMenu_Flow As System.Windows.Controls.MenuItem
-    Friend WithEvents ContextMenu_Export As System.Windows.Controls.MenuItem
-    Friend WithEvents View_PP_state1 As System.Windows.Controls.MenuItem
-    Friend WithEvents UnitNameColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents BranchNameColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents SiteNameColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents ProvinceColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents CityColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents DistrictColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents UnitIDColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents BranchIDColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents SiteIDColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents CurrentStatusColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents RemainingProgressColumn As System.Windows.Controls.DataGridTemplateColumn
-    Friend WithEvents TestPopedomColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents TestHeadColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents TestPersonColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents _OperatorColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents ReportTypeNameColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents ValidDateColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents CurrentStatusTagColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents TimeLimitColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents SerialNumberColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents Industry_TypeColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents Grid1 As System.Windows.Controls.Grid
-    Friend WithEvents chart As torlanix.ChartSamples.StyledChart
-    Friend WithEvents WrapPanel1 As System.Windows.Controls.WrapPanel
-    Friend WithEvents Expander_统计范围 As System.Windows.Controls.Expander
-    Friend WithEvents wrapPanel9 As System.Windows.Controls.WrapPanel
-    Friend WithEvents RadioButton_统计范围_全省 As System.Windows.Controls.RadioButton
-    Friend WithEvents RadioButton_统计范围_地区 As System.Windows.Controls.RadioButton
-    Friend WithEvents Label7 As System.Windows.Controls.Label
-    Friend WithEvents ComboBox1 As System.Windows.Controls.ComboBox
-    Friend WithEvents SJZL As System.Windows.Controls.CheckBox
 
     ''' <summary>
     ''' Field initializers such as dada_t, the_svc, daSet and daSet_for run before this body, so

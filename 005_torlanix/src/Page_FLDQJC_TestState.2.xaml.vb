@@ -46,7 +46,7 @@ Partial Public Class Page_FLDQJC_TestState
     End Sub
 
     ''执行查询
-    Private Sub Button_Find_Click(sender As Object, e As RoutedEventArgs) Handles Button_Find.Click
+    Private Sub Button_Find_Click(sender As Object, e As RoutedEventArgs) Handles Button_Find.Click, Button_检测统计.Click
 
         Try
             ' Both the success path and the Catch restore the arrow cursor, so a failed count

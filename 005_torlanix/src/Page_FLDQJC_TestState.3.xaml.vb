@@ -375,7 +375,7 @@ Partial Public Class Page_FLDQJC_TestState
                                             CA = 1
                                         End If
                                         Trace.Write("第" & time2.ToString & "次循环（共" & time2.ToString & "次循环）：" & time6.ToString & Chr(13))
-                                        If DateAdd(DateInterval.Day, TextBox_TimeLimits.Text, CDate(StrEndDate)) > ds2.Tables(0).Rows(0)("ValidDate").ToString Then
+                                        If DateAdd(DateInterval.Day, CDbl(TextBox_TimeLimits.Text), CDate(StrEndDate)) > ds2.Tables(0).Rows(0)("ValidDate").ToString Then
 
                                             time7 = time7 + 1
                                             If CA = 1 Then

@@ -1,4 +1,3 @@
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class Page_FLDQJC_TestState
     Inherits System.Windows.Controls.Page
 

@@ -5,43 +5,24 @@ Imports System.Windows.Input
 Partial Public Class Page_FLDQJC_UnitsFile
     Inherits System.Windows.Controls.Page
 
-    Friend WithEvents Border_Title As System.Windows.Controls.Border
 
-    Friend WithEvents Label_Title As System.Windows.Controls.Label
 
-    Friend WithEvents Grid_Main As System.Windows.Controls.Grid
 
-    Friend WithEvents Border_Right As System.Windows.Controls.Border
 
-    Friend WithEvents Grid5 As System.Windows.Controls.Grid
 
-    Friend WithEvents UnitNameColumn As System.Windows.Controls.DataGridTextColumn
 
-    Friend WithEvents UnitsFile_BranchMenu As System.Windows.Controls.ContextMenu
 
-    Friend WithEvents UnitsFile_BranchMenu_Add As System.Windows.Controls.MenuItem
 
-    Friend WithEvents UnitsFile_BranchMenu_Dele As System.Windows.Controls.MenuItem
 
-    Friend WithEvents View_PP_name1 As System.Windows.Controls.MenuItem
 
-    Friend WithEvents View_PP_name3 As System.Windows.Controls.MenuItem
 
-    Friend WithEvents dataGridTextColumn2 As System.Windows.Controls.DataGridTextColumn
 
-    Friend WithEvents dataGridTextColumn1 As System.Windows.Controls.DataGridTextColumn
 
-    Friend WithEvents brid As System.Windows.Controls.DataGridTextColumn
 
-    Friend WithEvents UnitsFile_SiteMenu As System.Windows.Controls.ContextMenu
 
-    Friend WithEvents UnitsFile_SiteMenu_Add As System.Windows.Controls.MenuItem
 
-    Friend WithEvents UnitsFile_SiteMenu_Dele As System.Windows.Controls.MenuItem
 
-    Friend WithEvents View_PP_name As System.Windows.Controls.MenuItem
 
-    Friend WithEvents Grid_UnitsFile As System.Windows.Controls.Grid
 
 
     ''' <summary>

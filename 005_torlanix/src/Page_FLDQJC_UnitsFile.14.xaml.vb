@@ -34,7 +34,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label84 As System.Windows.Controls.Label
     
     '''<summary>
     '''TextBox25 name字段。
@@ -43,7 +42,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents TextBox25 As System.Windows.Controls.TextBox
     
     '''<summary>
     '''WrapPanel_Branch06 name字段。
@@ -52,7 +50,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents WrapPanel_Branch06 As System.Windows.Controls.WrapPanel
     
     '''<summary>
     '''Label5552 name字段。
@@ -61,7 +58,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label5552 As System.Windows.Controls.Label
     
     '''<summary>
     '''Label162 name字段。
@@ -70,7 +66,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label162 As System.Windows.Controls.Label
     
     '''<summary>
     '''Label59 name字段。
@@ -79,7 +74,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label59 As System.Windows.Controls.Label
     
     '''<summary>
     '''TextBox_brCreatetime name字段。
@@ -88,7 +82,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents TextBox_brCreatetime As System.Windows.Controls.TextBox
     
     '''<summary>
     '''Label87 name字段。
@@ -97,7 +90,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label87 As System.Windows.Controls.Label
     
     '''<summary>
     '''DatePicker_BRClosingTime name字段。
@@ -106,7 +98,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents DatePicker_BRClosingTime As System.Windows.Controls.DatePicker
     
     '''<summary>
     '''WrapPanel_Branch06_1 name字段。
@@ -115,7 +106,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents WrapPanel_Branch06_1 As System.Windows.Controls.WrapPanel
     
     '''<summary>
     '''Label159 name字段。
@@ -124,7 +114,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label159 As System.Windows.Controls.Label
     
     '''<summary>
     '''WrapPanel_Branch07 name字段。
@@ -133,7 +122,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents WrapPanel_Branch07 As System.Windows.Controls.WrapPanel
     
     '''<summary>
     '''Label88 name字段。
@@ -142,7 +130,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label88 As System.Windows.Controls.Label
     
     '''<summary>
     '''TextBox29 name字段。
@@ -151,7 +138,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents TextBox29 As System.Windows.Controls.TextBox
     
     '''<summary>
     '''WrapPanel_Branch08 name字段。
@@ -160,7 +146,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents WrapPanel_Branch08 As System.Windows.Controls.WrapPanel
     
     '''<summary>
     '''Label89 name字段。
@@ -169,7 +154,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label89 As System.Windows.Controls.Label
     
     '''<summary>
     '''TextBox30 name字段。
@@ -178,7 +162,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents TextBox30 As System.Windows.Controls.TextBox
     
     '''<summary>
     '''Label90 name字段。
@@ -187,7 +170,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label90 As System.Windows.Controls.Label
     
     '''<summary>
     '''TextBox31 name字段。
@@ -196,7 +178,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents TextBox31 As System.Windows.Controls.TextBox
     
     '''<summary>
     '''WrapPanel_Branch09 name字段。
@@ -205,7 +186,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents WrapPanel_Branch09 As System.Windows.Controls.WrapPanel
     
     '''<summary>
     '''Label91 name字段。
@@ -214,7 +194,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label91 As System.Windows.Controls.Label
     
     '''<summary>
     '''Label146 name字段。
@@ -223,7 +202,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label146 As System.Windows.Controls.Label
     
     '''<summary>
     '''Label92 name字段。
@@ -232,7 +210,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label92 As System.Windows.Controls.Label
     
     '''<summary>
     '''Label147 name字段。
@@ -241,7 +218,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label147 As System.Windows.Controls.Label
     
     '''<summary>
     '''Label93 name字段。
@@ -250,7 +226,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label93 As System.Windows.Controls.Label
     
     '''<summary>
     '''Label150 name字段。
@@ -259,7 +234,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label150 As System.Windows.Controls.Label
     
     '''<summary>
     '''Label94 name字段。
@@ -268,7 +242,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label94 As System.Windows.Controls.Label
     
     '''<summary>
     '''Label148 name字段。
@@ -277,7 +250,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label148 As System.Windows.Controls.Label
     
     '''<summary>
     '''WrapPanel_Branch10 name字段。
@@ -286,7 +258,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents WrapPanel_Branch10 As System.Windows.Controls.WrapPanel
     
     '''<summary>
     '''Label95 name字段。
@@ -295,7 +266,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label95 As System.Windows.Controls.Label
     
     '''<summary>
     '''Label96 name字段。
@@ -304,7 +274,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label96 As System.Windows.Controls.Label
     
     '''<summary>
     '''Label97 name字段。
@@ -313,7 +282,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label97 As System.Windows.Controls.Label
     
     '''<summary>
     '''Label99 name字段。
@@ -322,7 +290,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label99 As System.Windows.Controls.Label
     
     '''<summary>
     '''Label98 name字段。
@@ -331,7 +298,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label98 As System.Windows.Controls.Label
     
     '''<summary>
     '''Label145 name字段。
@@ -340,7 +306,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label145 As System.Windows.Controls.Label
     
     '''<summary>
     '''Label100 name字段。
@@ -349,7 +314,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label100 As System.Windows.Controls.Label
     
     '''<summary>
     '''Label149 name字段。
@@ -358,7 +322,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label149 As System.Windows.Controls.Label
     
     '''<summary>
     '''WrapPanel_Branch11 name字段。
@@ -367,7 +330,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents WrapPanel_Branch11 As System.Windows.Controls.WrapPanel
     
     '''<summary>
     '''Label101 name字段。
@@ -376,7 +338,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label101 As System.Windows.Controls.Label
     
     '''<summary>
     '''TextBox39 name字段。
@@ -385,7 +346,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents TextBox39 As System.Windows.Controls.TextBox
     
     '''<summary>
     '''WrapPanel_Branch12 name字段。
@@ -394,7 +354,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents WrapPanel_Branch12 As System.Windows.Controls.WrapPanel
     
     '''<summary>
     '''Label102 name字段。
@@ -403,7 +362,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label102 As System.Windows.Controls.Label
     
     '''<summary>
     '''TextBox_SiteNumbers name字段。
@@ -412,7 +370,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents TextBox_SiteNumbers As System.Windows.Controls.TextBox
     
     '''<summary>
     '''Label103 name字段。
@@ -421,7 +378,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label103 As System.Windows.Controls.Label
     
     '''<summary>
     '''Label177 name字段。
@@ -430,7 +386,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Label177 As System.Windows.Controls.Label
     
     '''<summary>
     '''Button_BRDepartment name字段。
@@ -439,7 +394,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Button_BRDepartment As System.Windows.Controls.Button
     
     '''<summary>
     '''ToolBar2 name字段。
@@ -448,7 +402,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents ToolBar2 As System.Windows.Controls.ToolBar
     
     '''<summary>
     '''BR_button_first name字段。
@@ -457,7 +410,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents BR_button_first As System.Windows.Controls.Button
     
     '''<summary>
     '''imagen14 name字段。
@@ -466,7 +418,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents imagen14 As System.Windows.Controls.Image
     
     '''<summary>
     '''BR_Button_previous name字段。
@@ -475,7 +426,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents BR_Button_previous As System.Windows.Controls.Button
     
     '''<summary>
     '''imagen15 name字段。
@@ -484,7 +434,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents imagen15 As System.Windows.Controls.Image
     
     '''<summary>
     '''Border_Count1 name字段。
@@ -493,7 +442,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents Border_Count1 As System.Windows.Controls.Border
     
     '''<summary>
     '''wrapPanel301 name字段。
@@ -502,7 +450,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     '''自动生成的字段。
     '''要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
     '''</remarks>
-    Friend WithEvents wrapPanel301 As System.Windows.Controls.WrapPanel
     
     #End Region
 End Class

@@ -19,7 +19,7 @@ Partial Public Class Page_FLDQJC_UnitsFile
     Dim strStateTag As String
     Dim strStateName As String
     Dim BR_isclose As Boolean
-    Dim the_svc As SVC.Service1
+    Dim the_svc As New SVC.Service1
     Dim dada_Branch As DataSet
 
     Private sp As Boolean
@@ -30,38 +30,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     Public Shared district_name As String
 #End Region
 
-    Friend WithEvents FLJC_UnitsFile_BranchDataGrid As System.Windows.Controls.DataGrid
-    Friend WithEvents TextBox_contPerson_tel As System.Windows.Controls.TextBox
-    Friend WithEvents WrapPanel_UnitsFileBranch As System.Windows.Controls.WrapPanel
-    Friend WithEvents TextBox_BranchID As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_BranchTag As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_Branch_UploadTag As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_BRName As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_BranchType As System.Windows.Controls.TextBox
-    Friend WithEvents Button_BranchType As System.Windows.Controls.Button
-    Friend WithEvents TextBox_BranchCity As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_BranchDis As System.Windows.Controls.TextBox
-    Friend WithEvents BR_Button_Pro As System.Windows.Controls.Button
-    Friend WithEvents TextBox_BRAddress As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_BrGpsn As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_BrGpse As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_BrGpsh As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_BRState As System.Windows.Controls.TextBox
-    Friend WithEvents Combobox_BRState As System.Windows.Controls.ComboBox
-    Friend WithEvents CheckBox_BranchIsclosing As System.Windows.Controls.CheckBox
-    Friend WithEvents TextBox_BRClosingTime As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_BRStateTag As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_BR_StateNotes As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_BrSafetyOfficer As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_BrSafetyOfficer_part As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_BrSafetyOfficer_tel As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_BrSafetyOfficer_tel1 As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_contPersoncontPerson As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_BRcontPerson_part As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_BRcontPerson_tel As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_BRcontPerson_tel1 As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_DepartmentName As System.Windows.Controls.TextBox
-    Friend WithEvents Label_UnitsFileBranch As System.Windows.Controls.Label
 
 #Region "**********branch部分按钮事件************"
     ''' <summary>

@@ -8,28 +8,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
 
     Dim dada_Site As DataSet
 
-    Friend WithEvents FLJC_UnitsFile_SiteDataGrid As Global.System.Windows.Controls.DataGrid
-    Friend WithEvents TextBox_DepartmentID As Global.System.Windows.Controls.TextBox
-    Friend WithEvents Site_button_AddNew As Global.System.Windows.Controls.Button
-    Friend WithEvents TextBox_Site_UploadTag As Global.System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_SiteEntryPersonnel As Global.System.Windows.Controls.TextBox
-    Friend WithEvents Label_Branch As Global.System.Windows.Controls.Label
-    Friend WithEvents TextBox_SiteName As Global.System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_SiteState As Global.System.Windows.Controls.TextBox
-    Friend WithEvents CheckBox_SiteIsclosing As Global.System.Windows.Controls.CheckBox
-    Friend WithEvents TextBox_sitecreatetime As Global.System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_SiteStateTag As Global.System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_SiteCity As Global.System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_SiteDis As Global.System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_SiteSafetyOfficer As Global.System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_SiteSafetyOfficerPost As Global.System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_SiteSafetyOfficer_TEL As Global.System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_SiteSafetyOfficer_TEL1 As Global.System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_SiteContactPerson As Global.System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_SiteContactPersonPost As Global.System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_SiteContactPerson_TEL As Global.System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_SiteContactPerson_TEL1 As Global.System.Windows.Controls.TextBox
-    Friend WithEvents Label_UnitsFileSite As Global.System.Windows.Controls.Label
 
     ''' <summary>
     ''' Each state sets a numeric tag and the closing flag together: 受检 and 拒检 (tags 1, 2) leave the

@@ -45,64 +45,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     Dim Limits_Delete As Boolean
     Dim Limits_View As Boolean
 
-    Friend WithEvents FLJC_UnitsFileDataGrid As System.Windows.Controls.DataGrid
-    Friend WithEvents TabItem_UnitsFile As System.Windows.Controls.TabItem
-    Friend WithEvents TextBox_dq As System.Windows.Controls.TextBox
-    Friend WithEvents TabItem_UnitsFileBranch As System.Windows.Controls.TabItem
-    Friend WithEvents TabItem_UnitsFileSite As System.Windows.Controls.TabItem
-    Friend WithEvents Site_button_first As System.Windows.Controls.Button
-    Friend WithEvents Site_Button_previous As System.Windows.Controls.Button
-    Friend WithEvents Site_TextBox_dq As System.Windows.Controls.TextBox
-    Friend WithEvents Site_TextBlock_zong As System.Windows.Controls.TextBlock
-    Friend WithEvents Site_button_next As System.Windows.Controls.Button
-    Friend WithEvents Site_button_last As System.Windows.Controls.Button
-    Friend WithEvents Site_button_edit As System.Windows.Controls.Button
-    Friend WithEvents Site_button_save As System.Windows.Controls.Button
-    Friend WithEvents Site_button_cancel As System.Windows.Controls.Button
-    Friend WithEvents Site_button_dele As System.Windows.Controls.Button
-    Friend WithEvents button_SYNC_SiteType As System.Windows.Controls.Button
-    Friend WithEvents button_SiteLog As System.Windows.Controls.Button
-    Friend WithEvents Site_button_Find As System.Windows.Controls.Button
-    Friend WithEvents WrapPanel_UnitsFileSite As System.Windows.Controls.WrapPanel
-    Friend WithEvents WrapPanel_Site01 As System.Windows.Controls.WrapPanel
-    Friend WithEvents Label105 As System.Windows.Controls.Label
-    Friend WithEvents WrapPanel_Site02 As System.Windows.Controls.WrapPanel
-    Friend WithEvents WrapPanel_Site04 As System.Windows.Controls.WrapPanel
-    Friend WithEvents TextBox_SiteTypeID As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_SiteBuildDate As System.Windows.Controls.TextBox
-    Friend WithEvents DatePicker_SiteBuildDate As System.Windows.Controls.DatePicker
-    Friend WithEvents WrapPanel_Site05 As System.Windows.Controls.WrapPanel
-    Friend WithEvents TextBox_SiteType As System.Windows.Controls.TextBox
-    Friend WithEvents Button_SiteType As System.Windows.Controls.Button
-    Friend WithEvents WrapPanel_Site13 As System.Windows.Controls.WrapPanel
-    Friend WithEvents TextBox_SiteClosingTime As System.Windows.Controls.TextBox
-    Friend WithEvents DatePicker_SiteClosingTime As System.Windows.Controls.DatePicker
-    Friend WithEvents WrapPanel_Site06 As System.Windows.Controls.WrapPanel
-    Friend WithEvents TextBox_Environment As System.Windows.Controls.TextBox
-    Friend WithEvents ComboBox_Environment As System.Windows.Controls.ComboBox
-    Friend WithEvents TextBox_ProtectionGrade As System.Windows.Controls.TextBox
-    Friend WithEvents ComboBox_ProtectionGrade As System.Windows.Controls.ComboBox
-    Friend WithEvents TextBox_DetectionCycle As System.Windows.Controls.TextBox
-    Friend WithEvents WrapPanel_Site07 As System.Windows.Controls.WrapPanel
-    Friend WithEvents Site_Button_Pro As System.Windows.Controls.Button
-    Friend WithEvents TextBox49 As System.Windows.Controls.TextBox
-    Friend WithEvents WrapPanel_Site08 As System.Windows.Controls.WrapPanel
-    Friend WithEvents TextBox_sitegpsn As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_sitegpse As System.Windows.Controls.TextBox
-    Friend WithEvents Button_SiteMap As System.Windows.Controls.Button
-    Friend WithEvents WrapPanel_Site09 As System.Windows.Controls.WrapPanel
-    Friend WithEvents Label121 As System.Windows.Controls.Label
-    Friend WithEvents WrapPanel_Site10 As System.Windows.Controls.WrapPanel
-    Friend WithEvents WrapPanel_Site11 As System.Windows.Controls.WrapPanel
-    Friend WithEvents WrapPanel_Site12 As System.Windows.Controls.WrapPanel
-    Friend WithEvents WrapPanel_Site14 As System.Windows.Controls.WrapPanel
-    Friend WithEvents WrapPanel_Site15 As System.Windows.Controls.WrapPanel
-    Friend WithEvents WrapPanel_Site16 As System.Windows.Controls.WrapPanel
-    Friend WithEvents WrapPanel_Site17 As System.Windows.Controls.WrapPanel
-    Friend WithEvents TextBox_SiteDepartmentName As System.Windows.Controls.TextBox
-    Friend WithEvents Button_siteDepartment As System.Windows.Controls.Button
-    Friend WithEvents TextBox_siteDepartmentID As System.Windows.Controls.TextBox
-    Friend WithEvents TabItem_TJ As System.Windows.Controls.TabItem
 
 
     Private Sub FLJC_UnitsFile_SiteDataGrid_MouseLeftButtonUP(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles FLJC_UnitsFile_SiteDataGrid.MouseLeftButtonUp

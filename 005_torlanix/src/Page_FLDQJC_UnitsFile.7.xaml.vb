@@ -40,12 +40,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     Inherits System.Windows.Controls.Page
     Private siteid As Guid
 
-    Friend WithEvents TextBox_SiteID As System.Windows.Controls.TextBox
-    Friend WithEvents Combobox_SiteState As System.Windows.Controls.ComboBox
-    Friend WithEvents TextBox_sitegpsh As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_RegistryDate As System.Windows.Controls.TextBox
-    Friend WithEvents DatePicker_RegistryDate As System.Windows.Controls.DatePicker
-    Friend WithEvents DataGrid_Search As System.Windows.Controls.DataGrid
 
 
 #Region "UnitsFile"

@@ -13,10 +13,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     Dim SiteNumber As Int16
 
 
-    Friend WithEvents TabControl1 As Global.System.Windows.Controls.TabControl
-    Friend WithEvents TabControl_查询统计结果 As Global.System.Windows.Controls.TabControl
-    Friend WithEvents ReportViewer As Global.Microsoft.Reporting.WinForms.ReportViewer
-    Friend WithEvents WrapPanel_查询统计 As Global.System.Windows.Controls.WrapPanel
 
     Private Function IS_Exist(ByRef type As String, ByVal TableName As String, ByVal FildsName As String, ByVal QueryName As String) As Int16
         Try

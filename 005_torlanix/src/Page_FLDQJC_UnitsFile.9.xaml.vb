@@ -8,10 +8,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
     Dim Search_site As DataTable
     Dim current_cyc As String
 
-    Friend WithEvents TextBox_StartDate As System.Windows.Controls.TextBox
-    Friend WithEvents DatePicker_StartDate As System.Windows.Controls.DatePicker
-    Friend WithEvents TextBox_StopDate As System.Windows.Controls.TextBox
-    Friend WithEvents DatePicker_StopDate As System.Windows.Controls.DatePicker
 
     Private Sub Button_Filter_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_Filter.Click
         Try

@@ -389,7 +389,7 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
     End Sub
 
 
-    Private Sub Button_Find1_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles Button_Find1.Click
+    Private Sub Button_Find1_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles Button_Find1.Click, Button_检测统计.Click
         Try
             PopulateGrid(True)
         Catch ex As Exception

@@ -10,6 +10,9 @@ Partial Public Class Page_LZDC_LZDC
     Public sp As Boolean = True
     Private txtMsg As String = ""
     Private txtAffectRows As Integer = 0
+    Dim LZDC_Basic As DataSet          '雷灾调查记录数据集 (FL_LZDC)
+    Dim c_ds As DataSet                '报表数据集
+    Dim isaddoredit As String          '1 新增 / 2 编辑
 
     Public Sub New()
         InitializeComponent()

@@ -66,79 +66,15 @@ Partial Public Class Page_FZBG_JGBM
     ''' same name. WithEvents lets Handles clauses attach to these fields, and assigning a new
     ''' control to one moves its handlers to that control.
     ''' </summary>
-    Friend WithEvents Border_Main As System.Windows.Controls.Border
-    Friend WithEvents grid_main As System.Windows.Controls.Grid
-    Friend WithEvents Border1 As System.Windows.Controls.Border
-    Friend WithEvents TabControl1 As System.Windows.Controls.TabControl
-    Friend WithEvents TabItem_Unit As System.Windows.Controls.TabItem
     ''' <summary>
     ''' The column fields that follow only give code access by name. Display order is set by the
     ''' XAML, not by the order of these declarations.
     ''' </summary>
-    Friend WithEvents BasicInfo_UnitsDataGrid As System.Windows.Controls.DataGrid
-    Friend WithEvents DetectionUnitColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents DetectionUnit_CodeColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents TagColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents UnitSortColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents ProvinceColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents CityColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents DistrictColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents UnitAddressColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents SJ_UnitColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents ZG_UnitColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents TelColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents FaxColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents ZIPColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents QQColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents E_mailColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents MSNColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents DataBase_NameColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents GPS_NColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents GPS_EColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents GPS_HColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents Director1Column As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents Director1_telColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents Director2Column As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents Director2_telColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents SectionChief1Column As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents SectionChief1_telColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents SectionChief2Column As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents SectionChief2_telColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents TesterColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents Tester_telColumn As System.Windows.Controls.DataGridTextColumn
     ''' <summary>
     ''' The toolbar's buttons act on the units tab. The Button_Dep_ fields further down are a
     ''' separate set for the departments tab, so enabling or disabling one set leaves the other
     ''' unchanged.
     ''' </summary>
-    Friend WithEvents ToolBar1 As System.Windows.Controls.ToolBar
-    Friend WithEvents button_first As System.Windows.Controls.Button
-    Friend WithEvents imagen1 As System.Windows.Controls.Image
-    Friend WithEvents Button_previous As System.Windows.Controls.Button
-    Friend WithEvents imagen2 As System.Windows.Controls.Image
-    Friend WithEvents Border_Count As System.Windows.Controls.Border
-    Friend WithEvents wrapPanel30 As System.Windows.Controls.WrapPanel
-    Friend WithEvents TextBox_dq As System.Windows.Controls.TextBox
-    Friend WithEvents TextBlock_zong As System.Windows.Controls.TextBlock
-    Friend WithEvents button_next As System.Windows.Controls.Button
-    Friend WithEvents imagen3 As System.Windows.Controls.Image
-    Friend WithEvents button_last As System.Windows.Controls.Button
-    Friend WithEvents imagen4 As System.Windows.Controls.Image
-    Friend WithEvents BZ_Add As System.Windows.Controls.Button
-    Friend WithEvents Imagen5 As System.Windows.Controls.Image
-    Friend WithEvents BZ_Modify As System.Windows.Controls.Button
-    Friend WithEvents imagen6 As System.Windows.Controls.Image
-    Friend WithEvents BZ_Save As System.Windows.Controls.Button
-    Friend WithEvents imagen7 As System.Windows.Controls.Image
-    Friend WithEvents BZ_Cancel As System.Windows.Controls.Button
-    Friend WithEvents imagen8 As System.Windows.Controls.Image
-    Friend WithEvents BZ_Del As System.Windows.Controls.Button
-    Friend WithEvents imagen9 As System.Windows.Controls.Image
-    Friend WithEvents BZ_close As System.Windows.Controls.Button
-    Friend WithEvents imagen10 As System.Windows.Controls.Image
-    Friend WithEvents Border2 As System.Windows.Controls.Border
-    Friend WithEvents ScrollViewer1 As System.Windows.Controls.ScrollViewer
-    Friend WithEvents WrapPanel1 As System.Windows.Controls.WrapPanel
 
     ''' <summary>
     ''' Because this class declares its own constructor, this call is what builds the XAML tree and

@@ -7,24 +7,6 @@ Partial Public Class SystemDataSet
     Partial Public Class db_connectDataTable
         Inherits Global.System.Data.TypedTableBase(Of db_connectRow)
         
-        Private column编号 As Global.System.Data.DataColumn
-        
-        Private columnServerName As Global.System.Data.DataColumn
-        
-        Private columnDataBaseName As Global.System.Data.DataColumn
-        
-        Private columnUser As Global.System.Data.DataColumn
-        
-        Private columnPassword As Global.System.Data.DataColumn
-        
-        Private columnPasswordVerify As Global.System.Data.DataColumn
-        
-        Private columnPlatformType As Global.System.Data.DataColumn
-        
-        Private columnUnit As Global.System.Data.DataColumn
-        
-        Private columnUnit_Code As Global.System.Data.DataColumn
-        
         <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0")>  _
         Public Function FindBy编号(ByVal 编号 As Integer) As db_connectRow

@@ -408,20 +408,5 @@ Partial Public Class Window_CYVEVAN_Main
     Dim datasize As Integer = 0
     Dim times As Integer = 0
 
-    Friend WithEvents Label27 As System.Windows.Controls.Label
-    Friend WithEvents Button4 As System.Windows.Controls.Button
-    Friend WithEvents Button5 As System.Windows.Controls.Button
-    Friend WithEvents TextBox1 As System.Windows.Controls.TextBox
-    Friend WithEvents Button2 As System.Windows.Controls.Button
-    Friend WithEvents Button3 As System.Windows.Controls.Button
-    Friend WithEvents Grid1 As System.Windows.Controls.Grid
-    Friend WithEvents ProNameComboBox As System.Windows.Controls.ComboBox
-    Friend WithEvents Grid5 As System.Windows.Controls.Grid
-    Friend WithEvents DisNameComboBox As System.Windows.Controls.ComboBox
-    Friend WithEvents Search_ctiy As System.Windows.Controls.Button
-    Friend WithEvents Grid2 As System.Windows.Controls.Grid
-    Friend WithEvents CityNameComboBox As System.Windows.Controls.ComboBox
-    Friend WithEvents Border_Title As System.Windows.Controls.Border
-    Friend WithEvents Label_ReportTitle As System.Windows.Controls.Label
 
 End Class

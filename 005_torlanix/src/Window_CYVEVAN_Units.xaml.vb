@@ -29,7 +29,7 @@ Partial Public Class Window_CYVEVAN_Units
 
         UnitsFile_Basic = the_svc.EXE_SQL_CAL("",
                                             "SELECT * FROM FLDQJC_UnitsFile WHERE (DetectionUnit_Code ='" & Replace(DetectionUnit_Code, "'", "''") & "') AND (UnitName LIKE '%%') ORDER BY SortID DESC",
-                                            txtMsg, txtAffectRows, sp, False, True, , Province, DetectionUnit, LicenseNumber, sp1, True)
+                                            txtMsg, txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
 
         ' With no rows, the grid, the name dropdown and the default selection are all left unset.
         If UnitsFile_Basic.Tables(0).Rows.Count <> 0 Then

@@ -6,7 +6,6 @@ Imports System.Windows
 Partial Public Class Window_ErrorMessage
    Inherits System.Windows.Window
 
-   Private Label_Message As Object
 
     Private Sub Window_ErrorMessage_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
 

@@ -3,22 +3,16 @@ Imports TORLANIX.FZDWGL
 
 Partial Public Class Window_FZBG_WorkPlan
     Inherits System.Windows.Window
-    Implements System.Windows.Markup.IComponentConnector, System.Windows.Markup.IStyleConnector
+    Implements System.Windows.Markup.IComponentConnector
 
 
     '个人工作安排传过来的值
 
-    Friend WithEvents TabItem_CreatPW As System.Windows.Controls.TabItem
 
-    Friend WithEvents TextBox_UserName As System.Windows.Controls.TextBox
 
-    Friend WithEvents TabItem_ToDo As System.Windows.Controls.TabItem
 
-    Friend WithEvents TabItem_Done As System.Windows.Controls.TabItem
 
-    Friend WithEvents TabItem_CarriedOut As System.Windows.Controls.TabItem
 
-    Friend WithEvents TabItem_Assisting As System.Windows.Controls.TabItem
 
     Private Sub C_Time()
 

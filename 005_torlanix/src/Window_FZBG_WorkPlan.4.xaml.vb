@@ -75,6 +75,12 @@ Partial Public Class Window_FZBG_WorkPlan
         End Try
     End Sub
 
+    ' The XAML joins SelectionChanged too; the combo's Text is updated only after this event, so
+    ' the choice is read once the dispatcher has committed it.
+    Private Sub ComboBox_PlanType_SelectionChanged(ByVal sender As System.Object, ByVal e As System.Windows.Controls.SelectionChangedEventArgs)
+        Dispatcher.BeginInvoke(New Action(Sub() ComboBox_PlanType_DropDownClosed(sender, e)))
+    End Sub
+
     Private Sub Button_WPSave_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         Try
             ' Checks run in order. The first empty field gets focus and nothing is written.

@@ -6,45 +6,25 @@ Imports System.Windows.Input
 Partial Public Class Window_FZBG_WorkPlan
     Inherits System.Windows.Window
 
-    Friend WithEvents WrapPanel1 As System.Windows.Controls.WrapPanel
 
-    Friend WithEvents TextBox_WortkType As System.Windows.Controls.TextBox
 
-    Friend WithEvents ComboBox_WorkType As System.Windows.Controls.ComboBox
 
-    Friend WithEvents C1DateTimePicker_PlanStart1 As C1.WPF.DateTimeEditors.C1DateTimePicker
 
-    Friend WithEvents C1DateTimePicker_PlanEnd1 As C1.WPF.DateTimeEditors.C1DateTimePicker
 
-    Friend WithEvents DataGrid_DwTask_DB As System.Windows.Controls.DataGrid
 
-    Friend WithEvents DataGrid_DwTaskAP As System.Windows.Controls.DataGrid
 
-    Friend WithEvents DataGrid_DwTaskProgress As System.Windows.Controls.DataGrid
 
-    Friend WithEvents WrapPanel23 As System.Windows.Controls.WrapPanel
 
-    Friend WithEvents Slider_DTPProgress As System.Windows.Controls.Slider
 
-    Friend WithEvents TextBox_DW_ID As System.Windows.Controls.TextBox
 
-    Friend WithEvents WrapPanel29 As System.Windows.Controls.WrapPanel
 
-    Friend WithEvents RadioButton_TG As System.Windows.Controls.RadioButton
 
-    Friend WithEvents RadioButton_WTG As System.Windows.Controls.RadioButton
 
-    Friend WithEvents TextBox_Note As System.Windows.Controls.TextBox
 
-    Friend WithEvents WrapPanel25 As System.Windows.Controls.WrapPanel
 
-    Friend WithEvents Button_DTPAdd As System.Windows.Controls.Button
 
-    Friend WithEvents Button_DTPSave As System.Windows.Controls.Button
 
-    Friend WithEvents Button_DTPCancel As System.Windows.Controls.Button
 
-    Friend WithEvents Button_DTPmodify As System.Windows.Controls.Button
 
 #Region "工作计划进度"
     '保存工作计划进度
@@ -110,6 +90,24 @@ Partial Public Class Window_FZBG_WorkPlan
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
         End Try
+    End Sub
+
+    Private Sub ComboBox_WorkType_SelectionChanged(sender As Object, e As System.Windows.Controls.SelectionChangedEventArgs)
+        Dispatcher.BeginInvoke(New Action(Sub() ComboBox_WorkType_DropDownClosed(sender, e)))
+    End Sub
+
+    ' The two pickers bound the search of Button_Find; a new bound searches again once both are set.
+    Private Sub C1DateTimePicker_PlanStart1_ValueChanged(sender As Object, e As C1.WPF.DateTimeEditors.DateTimeChangedEventArgs)
+        If C1DateTimePicker_PlanStart1.DateTime.HasValue And C1DateTimePicker_PlanEnd1.DateTime.HasValue Then Button_Find_Click(sender, Nothing)
+    End Sub
+
+    Private Sub C1DateTimePicker_PlanEnd1_ValueChanged(sender As Object, e As C1.WPF.DateTimeEditors.DateTimeChangedEventArgs)
+        C1DateTimePicker_PlanStart1_ValueChanged(sender, e)
+    End Sub
+
+    ' The planned start is read when the task is saved (Button_WPSave_Click); nothing in the code
+    ' acts on its change.
+    Private Sub C1DateTimePicker_PlanStart_ValueChanged(sender As Object, e As C1.WPF.DateTimeEditors.DateTimeChangedEventArgs)
     End Sub
     Private Sub Button_Find_Click(sender As Object, e As System.Windows.RoutedEventArgs)
         Dim i As Integer
@@ -249,6 +247,10 @@ Partial Public Class Window_FZBG_WorkPlan
         Else
             MsgBox("没有相关记录!", vbInformation, "提示！")
         End If
+    End Sub
+
+    ' 出督办单 (supervision sheet): nothing in the code says what the sheet holds or where it goes.
+    Private Sub Button_WorkCK_Click(sender As Object, e As System.Windows.RoutedEventArgs)
     End Sub
 
     Private Sub RadioButton_WTG_Checked(sender As Object, e As System.Windows.RoutedEventArgs) Handles RadioButton_WTG.Checked

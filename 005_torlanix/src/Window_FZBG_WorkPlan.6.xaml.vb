@@ -16,87 +16,46 @@ Imports C1.WPF.C1Chart
 Partial Public Class Window_FZBG_WorkPlan
     Inherits System.Windows.Window
 
-    Friend WithEvents Grid_Main As System.Windows.Controls.Grid
 
-    Friend WithEvents Rectangle_Root As System.Windows.Shapes.Rectangle
 
-    Friend WithEvents bg_Img As System.Windows.Shapes.Rectangle
 
-    Friend WithEvents Grid_Name As System.Windows.Controls.Grid
 
-    Friend WithEvents TabControl1 As System.Windows.Controls.TabControl
 
-    Friend WithEvents Grid_CreatPW As System.Windows.Controls.Grid
 
-    Friend WithEvents WrapPanel4 As System.Windows.Controls.WrapPanel
 
-    Friend WithEvents Label2 As System.Windows.Controls.Label
 
-    Friend WithEvents TextBox_PlanTitle As System.Windows.Controls.TextBox
 
-    Friend WithEvents WrapPanel5 As System.Windows.Controls.WrapPanel
 
-    Friend WithEvents Label3 As System.Windows.Controls.Label
 
-    Friend WithEvents TextBox_PlanType As System.Windows.Controls.TextBox
 
-    Friend WithEvents ComboBox_PlanType As System.Windows.Controls.ComboBox
 
-    Friend WithEvents WrapPanel11 As System.Windows.Controls.WrapPanel
 
-    Friend WithEvents Label10 As System.Windows.Controls.Label
 
-    Friend WithEvents RadioButton_Importance1 As System.Windows.Controls.RadioButton
 
-    Friend WithEvents RadioButton_Importance2 As System.Windows.Controls.RadioButton
 
-    Friend WithEvents RadioButton_Importance3 As System.Windows.Controls.RadioButton
 
-    Friend WithEvents WrapPanel6 As System.Windows.Controls.WrapPanel
 
-    Friend WithEvents Label4 As System.Windows.Controls.Label
 
-    Friend WithEvents C1DateTimePicker_PlanStart As C1.WPF.DateTimeEditors.C1DateTimePicker
 
-    Friend WithEvents Label5 As System.Windows.Controls.Label
 
-    Friend WithEvents C1DateTimePicker_PlanEnd As C1.WPF.DateTimeEditors.C1DateTimePicker
 
-    Friend WithEvents WrapPanel7 As System.Windows.Controls.WrapPanel
 
-    Friend WithEvents Label6 As System.Windows.Controls.Label
 
-    Friend WithEvents TextBox_DepartmentName As System.Windows.Controls.TextBox
 
-    Friend WithEvents Button_Department As System.Windows.Controls.Button
 
-    Friend WithEvents TextBox_DepartmentID As System.Windows.Controls.TextBox
 
-    Friend WithEvents WrapPanel10 As System.Windows.Controls.WrapPanel
 
-    Friend WithEvents Label12 As System.Windows.Controls.Label
 
-    Friend WithEvents Button_Personnel As System.Windows.Controls.Button
 
-    Friend WithEvents TextBox_PersonnelID As System.Windows.Controls.TextBox
 
-    Friend WithEvents WrapPanel30 As System.Windows.Controls.WrapPanel
 
-    Friend WithEvents Label30 As System.Windows.Controls.Label
 
-    Friend WithEvents TextBox_XBRY As System.Windows.Controls.TextBox
 
-    Friend WithEvents Button_XBRY As System.Windows.Controls.Button
 
-    Friend WithEvents TextBox3 As System.Windows.Controls.TextBox
 
-    Friend WithEvents WrapPanel20 As System.Windows.Controls.WrapPanel
 
-    Friend WithEvents Label14 As System.Windows.Controls.Label
 
-    Friend WithEvents TextBox_PlanContent As System.Windows.Controls.TextBox
 
-    Friend WithEvents WrapPanel8 As System.Windows.Controls.WrapPanel
 
     Private Sub vvpp(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         MsgBox(DataGrid_DwTaskAP.SelectedItem("CompletionStatus").ToString)

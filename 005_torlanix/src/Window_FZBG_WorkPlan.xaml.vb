@@ -111,10 +111,6 @@ Partial Public Class Window_FZBG_WorkPlan
         End Try
     End Sub
 
-    ''' <summary>
-    ''' A System.Threading.Timer runs its callback on a thread-pool thread, not on the UI thread.
-    ''' </summary>
-    Private WithEvents WorkPlan1 As System.Threading.Timer '定义定时器
     Private Sub Help_WorkPlan(ByVal state As Object)
         ' WPF controls may only be touched on their own thread, so C_Time is queued on the
         ' dispatcher. BeginInvoke returns without waiting for it.

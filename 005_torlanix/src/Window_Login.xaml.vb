@@ -172,17 +172,17 @@ Partial Public Class Window_Login
         register_state = IsRegister(RegisterNumber)
         If register_state = "Fail" Then
             MsgBox("该防雷业务综合管理平台授权注册信息无效，请申请授权注册！", MsgBoxStyle.Exclamation, "提 示")
-            Dim a As New f
+            Dim a As New Window_Register
             a.ShowDialog()
             End
         ElseIf register_state = "False" Then
             MsgBox("该防雷业务综合管理平台没有进行授权注册，请申请授权注册！", MsgBoxStyle.Exclamation, "提 示")
-            Dim a As New f
+            Dim a As New Window_Register
             a.ShowDialog()
             End
         ElseIf register_state = "RunOver" Then
             MsgBox("授权期限已到，请重新申请授权注册！", MsgBoxStyle.Exclamation, "提 示")
-            Dim a As New f
+            Dim a As New Window_Register
             a.ShowDialog()
             End
         ElseIf register_state = "TimeError" Then
@@ -252,7 +252,7 @@ Partial Public Class Window_Login
                     MsgBox("单位信息未注册授权请提交注册信息！", MsgBoxStyle.Exclamation, SoftWare_Name)
                     pgs.Sstop()
                     pgs = Nothing
-                    Dim a As New f
+                    Dim a As New Window_Register
                     a.ShowDialog()
                     Log_Close = "1"
                     Me.Close()

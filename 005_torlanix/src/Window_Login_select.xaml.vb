@@ -176,7 +176,7 @@ Public Class Window_Login_select
             ' The registration dialog is shown, and the process ends whatever the dialog result. A
             ' new registration takes effect only on the next start.
             MsgBox("该防雷业务综合管理平台授权注册信息无效，请申请授权注册！", MsgBoxStyle.Exclamation, "提 示")
-            Dim win_reg As New Window_registration
+            Dim win_reg As New Window_Register
             win_reg.ShowDialog()
 
             End
@@ -184,14 +184,14 @@ Public Class Window_Login_select
             '确认授权终止的代码，授权注册文件不存在
         ElseIf reg_eist = "False" Then
             MsgBox("该防雷业务综合管理平台没有进行授权注册，请申请授权注册！", MsgBoxStyle.Exclamation, "提 示")
-            Dim win_reg As New Window_registration
+            Dim win_reg As New Window_Register
             win_reg.ShowDialog()
 
             End
 
         ElseIf reg_eist = "RunOver" Then
             MsgBox("授权期限已到，请重新申请授权注册！", MsgBoxStyle.Exclamation, "提 示")
-            Dim win_reg As New Window_registration
+            Dim win_reg As New Window_Register
             win_reg.ShowDialog()
 
             End

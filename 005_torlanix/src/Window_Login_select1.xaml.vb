@@ -138,17 +138,17 @@ Public Class Window_Login_select1
 
         If Registry_R = "Fail" Then
             MsgBox("该防雷业务综合管理平台授权注册信息无效，请申请授权注册！", MsgBoxStyle.Exclamation, "提 示")
-            Dim window_temp2 As New Window_LicenseRegister()
+            Dim window_temp2 As New Window_Register()
             window_temp2.ShowDialog()
             End
         ElseIf Registry_R = "False" Then
             MsgBox("该防雷业务综合管理平台没有进行授权注册，请申请授权注册！", MsgBoxStyle.Exclamation, "提 示")
-            Dim window_temp As New Window_LicenseRegister()
+            Dim window_temp As New Window_Register()
             window_temp.ShowDialog()
             End
         ElseIf Registry_R = "RunOver" Then
             MsgBox("授权期限已到，请重新申请授权注册！", MsgBoxStyle.Exclamation, "提 示")
-            Dim window_temp As New Window_LicenseRegister()
+            Dim window_temp As New Window_Register()
             window_temp.ShowDialog()
             End
         ElseIf Registry_R = "TimeError" Then

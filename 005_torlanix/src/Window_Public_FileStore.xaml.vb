@@ -140,7 +140,7 @@ Public Class Window_Public_FileStore
             ZT_Style(StyleValue)
 
             Me.Style = Me.FindResource("NoResize_Window")
-            CreateWindowTitleBar1(Me, Grid_Main, Nothing, Nothing, , , , , , 0, 35, "检测图片、CAD图电子档案管理", , "0")
+            CreateWindowTitleBar1(Me, Grid_Main, Nothing, Nothing, "", 0, 0, Nothing, Nothing, 0, 35, "检测图片、CAD图电子档案管理", , "0")
             Tabitem6.Visibility = Windows.Visibility.Collapsed
 
             If SYS_IsRegister.AuthorizeMode_Save = "A1" Then    '单机版

@@ -11,7 +11,7 @@ Public Class Window_Public_OperationLog
         Try
             StyleValue = Me
             ZT_Style(StyleValue)
-            Public_OperationLog = the_svc.EXE_SQL_CAL("", "Select * From Public_OperationLog Where ItemID='" & Replace(OperationLogID, "'", "''") & "' " & global_sql & " Order by SortID Desc", txtMsg, txtAffectRows, sp, False, sp, , Province, DetectionUnit, LicenseNumber, sp1, True)
+            Public_OperationLog = the_svc.EXE_SQL_CAL("", "Select * From Public_OperationLog Where ItemID='" & Replace(OperationLogID, "'", "''") & "' " & global_sql & " Order by SortID Desc", txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
             Public_OperationLogDataGrid.ItemsSource = Public_OperationLog.Tables(0).DefaultView
             Public_OperationLogDataGrid.SelectedIndex = 0
         Catch ex As Exception

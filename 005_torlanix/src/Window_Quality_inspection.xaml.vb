@@ -34,7 +34,7 @@ Public Class Window_Quality_inspection
             ' Read_The_Net_Type, which is passed to GetConnectionStrings.
             CommunicationLine()
 
-            CreateWindowTitleBar1(Me, grid_main, , , , , 2, , , 0, 35, "报告质量抽查", , "0")
+            CreateWindowTitleBar1(Me, grid_main, Nothing, Nothing, "", 0, 2, Nothing, Nothing, 0, 35, "报告质量抽查", , "0")
 
 
 

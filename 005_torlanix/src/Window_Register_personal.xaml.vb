@@ -142,7 +142,7 @@ Partial Public Class Window_Register_personal
                         If Not DaSet Is Nothing Then
                             If DaSet.Tables(0).Rows.Count >= 1 Then
                                 Label4.Content = DaSet.Tables(0).Rows(0)("Note").ToString()
-                                sql = "Update LicenseRegister_Order Set Auditstatus=null,Unitname='" & SqlText(the_unit_name) & "',name='" & SqlText(TextBox_Name.Text) & "',personal_id='" & SqlText(TextBox_personal_id.Text) & "',The_Net_Type='" & SqlText(combox_type.Text) & "',LicenseNumber='" & SqlText(the_LicenseNumber) & "',name_Phone='" & SqlText(TextBox_name3.Text) & "',personalID_Scanning=@imgDataT1,RegistrationType='2' Where ID='" & SqlText(DaSet.Tables(0).Rows(0)("ID").ToString) & "'"
+                                sql = "Update LicenseRegister_Order Set Auditstatus=null,Unitname='" & SqlText(Window_Register.the_unit_name) & "',name='" & SqlText(TextBox_Name.Text) & "',personal_id='" & SqlText(TextBox_personal_id.Text) & "',The_Net_Type='" & SqlText(combox_type.Text) & "',LicenseNumber='" & SqlText(Window_Register.the_LicenseNumber) & "',name_Phone='" & SqlText(TextBox_name3.Text) & "',personalID_Scanning=@imgDataT1,RegistrationType='2' Where ID='" & SqlText(DaSet.Tables(0).Rows(0)("ID").ToString) & "'"
 
 
                                 Dim msIO As New System.IO.MemoryStream
@@ -205,8 +205,8 @@ Partial Public Class Window_Register_personal
 
     Private Sub Button2_Click(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles Button2.Click
         ZC = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\LPMS\Preferences\UserData")
-        the_unit_name = ZC.GetValue("UnitName")
-        the_LicenseNumber = ZC.GetValue("LicenseNumber")
+        Window_Register.the_unit_name = ZC.GetValue("UnitName")
+        Window_Register.the_LicenseNumber = ZC.GetValue("LicenseNumber")
 
         If RegisterType = "3" Then
             LicenseNumber = "TY" & LicenseNumber
@@ -222,7 +222,7 @@ Partial Public Class Window_Register_personal
             Exit Sub
         End If
 
-        Dim sql As String = "SELECT * FROM LicenseRegister_personal where UnitName= '" & SqlText(the_unit_name) & "' and  personal_id='" & SqlText(TextBox_personal_id.Text) & "' and name='" & SqlText(TextBox_Name.Text) & "'"
+        Dim sql As String = "SELECT * FROM LicenseRegister_personal where UnitName= '" & SqlText(Window_Register.the_unit_name) & "' and  personal_id='" & SqlText(TextBox_personal_id.Text) & "' and name='" & SqlText(TextBox_Name.Text) & "'"
 
 
         DaSet = the_svc.SQL_UserRegister("", sql, txtMsg, txtReturnRecord, True, False, True, Nothing)
@@ -246,13 +246,13 @@ Partial Public Class Window_Register_personal
 
 
             Dim Data_Collective = the_svc.SQL_UserRegister("", Sql_C, txtMsg, txtReturnRecord, True, False, True, Nothing)
-            Dim tryget1 As DataSet = the_svc.EXE_SQL_CAL("", "Select * From Limits_User Where  Unit='" & SqlText(ZC.GetValue("UnitName")) & "' and Name='" & SqlText(DaSet.Tables(0).Rows(0)("Name")) & "'", txtMsg, txtReturnRecord, True, False, True, Nothing, Data_Collective.Tables(0).Rows(0)("province").ToString, the_unit_name, LicenseNumber, SP1, True)
+            Dim tryget1 As DataSet = the_svc.EXE_SQL_CAL("", "Select * From Limits_User Where  Unit='" & SqlText(ZC.GetValue("UnitName")) & "' and Name='" & SqlText(DaSet.Tables(0).Rows(0)("Name")) & "'", txtMsg, txtReturnRecord, True, False, True, Nothing, Data_Collective.Tables(0).Rows(0)("province").ToString, Window_Register.the_unit_name, LicenseNumber, SP1, True)
 
 
             If tryget1.Tables(0).Rows.Count >= 1 Then '增加防雷员编号
                 If IsDBNull(tryget1.Tables(0).Rows(0)("Personal_ID")) Or Len(Trim(tryget1.Tables(0).Rows(0)("Personal_ID").ToString())) < 3 Then
 
-                    Dim trysetLists As DataSet = the_svc.EXE_SQL_CAL("", "UPDATE  Limits_User SET  Personal_ID='" & SqlText(DaSet.Tables(0).Rows(0)("Personal_ID")) & "' Where name='" & SqlText(DaSet.Tables(0).Rows(0)("Name")) & "' and Unit='" & SqlText(DaSet.Tables(0).Rows(0)("UnitName")) & "'", txtMsg, txtReturnRecord, True, False, True, Nothing, Data_Collective.Tables(0).Rows(0)("province").ToString, the_unit_name, LicenseNumber, SP1, True)
+                    Dim trysetLists As DataSet = the_svc.EXE_SQL_CAL("", "UPDATE  Limits_User SET  Personal_ID='" & SqlText(DaSet.Tables(0).Rows(0)("Personal_ID")) & "' Where name='" & SqlText(DaSet.Tables(0).Rows(0)("Name")) & "' and Unit='" & SqlText(DaSet.Tables(0).Rows(0)("UnitName")) & "'", txtMsg, txtReturnRecord, True, False, True, Nothing, Data_Collective.Tables(0).Rows(0)("province").ToString, Window_Register.the_unit_name, LicenseNumber, SP1, True)
                 End If
 
             Else '增加用户 
@@ -260,11 +260,11 @@ Partial Public Class Window_Register_personal
                 Dim trysetLists As DataSet = the_svc.EXE_SQL_CAL("", "INSERT INTO Limits_User (UserID,Name,Unit,Password,CreatTime,Personal_ID,DetectionUnit,LicenseNumber)Select '" & uid & "','" & SqlText(DaSet.Tables(0).Rows(0)("Name")) & "'," & _
                                                              "'" & SqlText(DaSet.Tables(0).Rows(0)("UnitName")) & "'," & _
                                                              "'e10adc3949ba59abbe56e057f20f883e'," & _
-                                                             "'" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "','" & SqlText(DaSet.Tables(0).Rows(0)("Personal_ID")) & "','" & SqlText(DaSet.Tables(0).Rows(0)("UnitName")) & "','" & SqlText(the_LicenseNumber) & "'", txtMsg, txtReturnRecord, True, False, True, Nothing, Data_Collective.Tables(0).Rows(0)("province").ToString, the_unit_name, LicenseNumber, SP1, True)
+                                                             "'" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "','" & SqlText(DaSet.Tables(0).Rows(0)("Personal_ID")) & "','" & SqlText(DaSet.Tables(0).Rows(0)("UnitName")) & "','" & SqlText(Window_Register.the_LicenseNumber) & "'", txtMsg, txtReturnRecord, True, False, True, Nothing, Data_Collective.Tables(0).Rows(0)("province").ToString, Window_Register.the_unit_name, LicenseNumber, SP1, True)
 
                 '创建用户组赋给用户
                 Dim set_user_groups As Object = "Insert Into  Limits_UserGroupRelation (ID,UserID,UserName, GroupID, GroupName,GreatorID,GreatorName,CreateTime) VALUES ('" & Guid.NewGuid().ToString() & "','" & uid & "','" & SqlText(DaSet.Tables(0).Rows(0)("Name")) & "','27318419-52f3-4145-8efe-922da0044047','系统管理员','00000000-0000-0000-0000-000000000000','用户创建初始','" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "')"
-                trysetLists = the_svc.EXE_SQL_CAL("", "Insert Into  Limits_UserGroupRelation (ID,UserID,UserName, GroupID, GroupName,GreatorID,GreatorName,CreateTime) VALUES ('" & Guid.NewGuid().ToString() & "','" & uid & "','" & SqlText(DaSet.Tables(0).Rows(0)("Name")) & "','27318419-52f3-4145-8efe-922da0044047','系统管理员','00000000-0000-0000-0000-000000000000','用户创建初始','" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "')", txtMsg, txtReturnRecord, True, False, True, Nothing, Data_Collective.Tables(0).Rows(0)("province").ToString, the_unit_name, LicenseNumber, SP1, True)
+                trysetLists = the_svc.EXE_SQL_CAL("", "Insert Into  Limits_UserGroupRelation (ID,UserID,UserName, GroupID, GroupName,GreatorID,GreatorName,CreateTime) VALUES ('" & Guid.NewGuid().ToString() & "','" & uid & "','" & SqlText(DaSet.Tables(0).Rows(0)("Name")) & "','27318419-52f3-4145-8efe-922da0044047','系统管理员','00000000-0000-0000-0000-000000000000','用户创建初始','" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "')", txtMsg, txtReturnRecord, True, False, True, Nothing, Data_Collective.Tables(0).Rows(0)("province").ToString, Window_Register.the_unit_name, LicenseNumber, SP1, True)
 
                 If txtMsg = "执行成功！" Then '如果具检员还不存在，在为其自动创建一个帐号，登录密码123456，当所在单位代码输入以后系统添加。
                     MsgBox("注册密码为初始密码：123456，请尽快修改密码！", MsgBoxStyle.Exclamation, "提示")
@@ -276,7 +276,7 @@ Partial Public Class Window_Register_personal
             Reg_ReadCode = Microsoft.Win32.Registry.CurrentUser
             ZC.SetValue("personal_id", TextBox_personal_id.Text)
             ZC.SetValue("name", TextBox_Name.Text)
-            ZC.SetValue("UnitName", the_unit_name)
+            ZC.SetValue("UnitName", Window_Register.the_unit_name)
             MsgBox("验证通过，重新进入后生效！", MsgBoxStyle.Exclamation, "提示")
         Else
 

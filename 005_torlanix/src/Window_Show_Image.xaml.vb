@@ -25,17 +25,17 @@ Partial Public Class Window_Show_Image
             StyleValue = Me
             ZT_Style(StyleValue)
 
-            CreateWindowTitleBar1(Me, grid_main, Nothing, Nothing, "", 0, 2, Nothing, , 0, 35, "显示", Visibility.Collapsed, "0")    '创建标题栏
+            CreateWindowTitleBar1(Me, grid_main, Nothing, Nothing, "", 0, 2, Nothing, Nothing, 0, 35, "显示", Visibility.Collapsed, "0")    '创建标题栏
             Me.Cursor = System.Windows.Input.Cursors.Wait
             If (filetype = 1) Then
                 sql = "select * FROM Public_FileStore where ItemID='" & Replace(itemid, "'", "''") & "' and BusinessSubType1='检测委托书' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql
                 daSet = the_svc.EXE_SQL_CAL("", sql,
-                                                  txtMsg, txtAffectRows, sp, False, True, , Province, DetectionUnit, LicenseNumber, sp1, True)
+                                                  txtMsg, txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
             End If
             If (filetype = 2) Then
                 sql = "select * FROM Public_FileStore where ItemID='" & Replace(itemid, "'", "''") & "' and BusinessSubType1='意见反馈表' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql
                 daSet = the_svc.EXE_SQL_CAL("", sql,
-                                                  txtMsg, txtAffectRows, sp, False, True, , Province, DetectionUnit, LicenseNumber, sp1, True)
+                                                  txtMsg, txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
             End If
 
             ' Only the first matching row's image is shown.

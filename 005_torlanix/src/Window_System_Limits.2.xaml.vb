@@ -33,7 +33,7 @@ Partial Public Class Window_System_Limits
         Try
             StyleValue = Me
             ZT_Style(StyleValue)
-            CreateWindowTitleBar1(Me, grid_main, Nothing, Nothing, "", 0, 2, Nothing, , 0, 35, "操作员帐号及权限管理", , "0")
+            CreateWindowTitleBar1(Me, grid_main, Nothing, Nothing, "", 0, 2, Nothing, Nothing, 0, 35, "操作员帐号及权限管理", , "0")
             Border_Title.Visibility = Windows.Visibility.Collapsed
 
             Image1.Source = bitmap_test.returnbitmap("Images/添加.dat")

@@ -37,14 +37,14 @@ Public Class Window_System_UploadR1
             CreateWindowTitleBar1(Me, grid_main, Nothing, Nothing, "", 0, 2, Nothing, Nothing, 0, 35, "上传自定义头像", Visibility.Collapsed, "0")
 
             ''1头像，2系统背景照片1,3登记时头像
-            If the_type = 1 And the_image1 Is Nothing = False Then
-                Dim the_map As New System.Drawing.Bitmap(the_image1)
+            If the_type = 1 And Window_Register.the_image1 Is Nothing = False Then
+                Dim the_map As New System.Drawing.Bitmap(Window_Register.the_image1)
                 Dim the_phbmp As IntPtr = the_map.GetHbitmap
                 Dim the_image As ImageSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(the_phbmp, IntPtr.Zero, System.Windows.Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
                 Me.Image1.Source = the_image
             End If
-            If the_type = 2 And the_image2 Is Nothing = False Then
-                Dim the_map As New System.Drawing.Bitmap(the_image2)
+            If the_type = 2 And Window_Register.the_image2 Is Nothing = False Then
+                Dim the_map As New System.Drawing.Bitmap(Window_Register.the_image2)
                 Dim the_phbmp As IntPtr = the_map.GetHbitmap
                 Dim the_image As ImageSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(the_phbmp, IntPtr.Zero, System.Windows.Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
                 Me.Image1.Source = the_image
@@ -113,10 +113,10 @@ Public Class Window_System_UploadR1
         Try
             ''1头像，2系统背景照片1,3登记时头像
             If the_type = 1 Then
-                the_image1 = the_image
+                Window_Register.the_image1 = the_image
             End If
             If the_type = 2 Then
-                the_image2 = the_image
+                Window_Register.the_image2 = the_image
             End If
             If the_type = 3 Then
                 Window_Register_personal.the_image3 = the_image

@@ -92,290 +92,149 @@ ByVal hModule As Int32, ByVal dwFlags As Int32) As Int32
     ''' Button, ComboBox, CheckBox, RadioButton, DataGrid, ToolBar, TabControl and Image. A short
     ''' name here would be ambiguous and would not compile.
     ''' </summary>
-    Friend WithEvents grid_ad As System.Windows.Controls.Grid
     
-    Friend WithEvents Border1 As System.Windows.Controls.Border
     
-    Friend WithEvents Label1 As System.Windows.Controls.Label
     
-    Friend WithEvents TabControl1 As System.Windows.Controls.TabControl
     
-    Friend WithEvents TabItem1 As System.Windows.Controls.TabItem
     
-    Friend WithEvents EquipmentDataGrid As System.Windows.Controls.DataGrid
     
-    Friend WithEvents IdColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents NameColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents ModelColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents NumberColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents PurposeColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents ParameterColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents Buy_dateColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents Dumping_dateColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents VenderColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents LinkmanColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents TelColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents PriceColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DeployColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents AccessoryColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents AgentColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents Repair_recordColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn11 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn12 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn13 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn14 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn15 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn16 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn17 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn18 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridCheckBoxColumn1 As System.Windows.Controls.DataGridCheckBoxColumn
     
-    Friend WithEvents DataGridTextColumn19 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn20 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn21 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn22 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn23 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn24 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents Border4 As System.Windows.Controls.Border
     
-    Friend WithEvents Equipment_ManagementDataGrid As System.Windows.Controls.DataGrid
     
-    Friend WithEvents EquipmentNameColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents EquipmentNumberColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents EM_IDColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents Group_NOColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents StateGetPersonColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents OutPersonColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents InPersonColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents TestingPersonnelColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents EquipmentAdministratorColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents RemarksColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DetectionUnit_CodeColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DetectionUnitColumn As System.Windows.Controls.DataGridTextColumn
     
     ''' <summary>
     ''' Like the in-use column, this state column is a check box, so its source must be Boolean. The
     ''' in-state column next to it is plain text and takes any value.
     ''' </summary>
-    Friend WithEvents StateColumn As System.Windows.Controls.DataGridCheckBoxColumn
     
-    Friend WithEvents InStateColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents StateDescribeColumn As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents Border7 As System.Windows.Controls.Border
     
-    Friend WithEvents WrapPanel14 As System.Windows.Controls.WrapPanel
     
-    Friend WithEvents WrapPanel1 As System.Windows.Controls.WrapPanel
     
-    Friend WithEvents Label29 As System.Windows.Controls.Label
     
-    Friend WithEvents TextBox_DepartMent As System.Windows.Controls.TextBox
     
-    Friend WithEvents ComboBox_DepartMent As System.Windows.Controls.ComboBox
     
-    Friend WithEvents Label37 As System.Windows.Controls.Label
     
-    Friend WithEvents TextBox1 As System.Windows.Controls.TextBox
     
-    Friend WithEvents Label38 As System.Windows.Controls.Label
     
-    Friend WithEvents TextBox_OutPerson_ As System.Windows.Controls.TextBox
     
-    Friend WithEvents ComboBox_OutPerson_ As System.Windows.Controls.ComboBox
     
-    Friend WithEvents WrapPanel6 As System.Windows.Controls.WrapPanel
     
-    Friend WithEvents Label39 As System.Windows.Controls.Label
     
-    Friend WithEvents TextBox_UnitNameOrSiteName As System.Windows.Controls.TextBox
     
-    Friend WithEvents Button_GetSave As System.Windows.Controls.Button
     
-    Friend WithEvents imagen11 As System.Windows.Controls.Image
     
-    Friend WithEvents TextBox_GetID As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_GetEquipmentID As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_GetGroup As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_GetPerson As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_GetTime As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_GetEquipmentName As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_GetEquipmentNumber As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_GetDetectionUnit As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_GetDetectionUnit_Code As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_GetState As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_PanDuanID As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_GetOutPerson As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_Barcode As System.Windows.Controls.TextBox
     
-    Friend WithEvents TabItem3 As System.Windows.Controls.TabItem
     
-    Friend WithEvents Grid2 As System.Windows.Controls.Grid
     
-    Friend WithEvents Border6 As System.Windows.Controls.Border
     
-    Friend WithEvents Equipment_ManagementDataGrid1 As System.Windows.Controls.DataGrid
     
-    Friend WithEvents DataGridTextColumn49 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn50 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn51 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn52 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn53 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn54 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn55 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn60 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn61 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn62 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn63 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn64 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridCheckBoxColumn3 As System.Windows.Controls.DataGridCheckBoxColumn
     
-    Friend WithEvents DataGridTextColumn65 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn66 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents Border5 As System.Windows.Controls.Border
     
-    Friend WithEvents ScrollViewer2 As System.Windows.Controls.ScrollViewer
     
-    Friend WithEvents WrapPanel16 As System.Windows.Controls.WrapPanel
     
-    Friend WithEvents WrapPanel17 As System.Windows.Controls.WrapPanel
     
-    Friend WithEvents RadioButton_Out As System.Windows.Controls.RadioButton
     
-    Friend WithEvents RadioButton_In As System.Windows.Controls.RadioButton
     
-    Friend WithEvents Label30 As System.Windows.Controls.Label
     
-    Friend WithEvents TextBox_OutIn_DepartMent As System.Windows.Controls.TextBox
     
-    Friend WithEvents ComboBox_OutIn_DepartMent As System.Windows.Controls.ComboBox
     
-    Friend WithEvents CheckBox_All As System.Windows.Controls.CheckBox
     
-    Friend WithEvents TextBlock1 As System.Windows.Controls.TextBlock
     
-    Friend WithEvents TextBlock_State As System.Windows.Controls.TextBlock
     
-    Friend WithEvents WrapPanel_Out As System.Windows.Controls.WrapPanel
     
-    Friend WithEvents Label31 As System.Windows.Controls.Label
     
-    Friend WithEvents TextBox_OutPerson As System.Windows.Controls.TextBox
     
-    Friend WithEvents ComboBox_OutPerson As System.Windows.Controls.ComboBox
     
-    Friend WithEvents Label32 As System.Windows.Controls.Label
     
-    Friend WithEvents TextBox_OutPersonTime As System.Windows.Controls.TextBox
     
-    Friend WithEvents Label33 As System.Windows.Controls.Label
     
-    Friend WithEvents TextBox_OutAdministrator As System.Windows.Controls.TextBox
     
-    Friend WithEvents Button_Out_Seave As System.Windows.Controls.Button
     
-    Friend WithEvents imagen12 As System.Windows.Controls.Image
     
-    Friend WithEvents Label40 As System.Windows.Controls.Label
     
-    Friend WithEvents TextBox_OutBarCode As System.Windows.Controls.TextBox
     
-    Friend WithEvents WrapPanel_In As System.Windows.Controls.WrapPanel
     
-    Friend WithEvents Label34 As System.Windows.Controls.Label
     
-    Friend WithEvents TextBox_InPerson As System.Windows.Controls.TextBox
     
-    Friend WithEvents ComboBox_InPerson As System.Windows.Controls.ComboBox
     
-    Friend WithEvents Label35 As System.Windows.Controls.Label
     
-    Friend WithEvents TextBox_InPersonTime As System.Windows.Controls.TextBox
     
-    Friend WithEvents Label36 As System.Windows.Controls.Label
     
-    Friend WithEvents TextBox_InAdministrator As System.Windows.Controls.TextBox
     
-    Friend WithEvents Button_InSave As System.Windows.Controls.Button
     
-    Friend WithEvents imagen13 As System.Windows.Controls.Image
     
-    Friend WithEvents Label42 As System.Windows.Controls.Label
     
-    Friend WithEvents TextBox_IntBarCode As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_InPerson1 As System.Windows.Controls.TextBox
     
-    Friend WithEvents TabItem4 As System.Windows.Controls.TabItem
     
-    Friend WithEvents grid3 As System.Windows.Controls.Grid
 
 End Class

@@ -12,8 +12,6 @@ Imports torlanix.SVC
 Partial Public Class Window_CYVEVAN_Main
     Inherits System.Windows.Window
 
-    Friend WithEvents RadioButton_H As System.Windows.Controls.RadioButton
-    Friend WithEvents CheckBox1 As System.Windows.Controls.CheckBox
 
     Private SDYJ_TODO As Class_SDYJ
     Private SQL_Start_Time As String

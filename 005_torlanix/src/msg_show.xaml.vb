@@ -76,7 +76,7 @@ Public Class msg_show
     End Sub
 
     Private Sub lbTest_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles lbTest.MouseLeftButtonDown
-        Dim QQ As New The_News_Config2(current_msg_type)
+        Dim QQ As New The_News_Config(current_msg_type, 0)
         QQ.ShowDialog()
 
     End Sub

@@ -208,11 +208,11 @@ Partial Public Class Window_Main
             If SoftWare_Name = "示例省防雷业务综合管理平台" Or SoftWare_Name = "示例省防雷业务综合管理平台" Then
                 Button_web.Visibility = Windows.Visibility.Visible
                 Border_Web.IsEnabled = True
-                Menu_LNFL_WEB.Visibility = Windows.Visibility.Visible
+                Menu_FENBERIO_WEB.Visibility = Windows.Visibility.Visible
             Else
                 Button_web.Visibility = Windows.Visibility.Collapsed
                 Border_Web.IsEnabled = False
-                Menu_LNFL_WEB.Visibility = Windows.Visibility.Collapsed
+                Menu_FENBERIO_WEB.Visibility = Windows.Visibility.Collapsed
                 Menu_ToDoTasks.Visibility = Windows.Visibility.Collapsed
             End If
 
@@ -327,7 +327,7 @@ Partial Public Class Window_Main
                 the_earth_msg.main_window = Me
                 Canvas_msg.Children.Add(the_earth_msg)
                 Dim the_earth_msg_X As New earth_msg_X
-                the_earth_msg_X.HorizontalAlignment = HorizontalAlignment.Center
+                the_earth_msg_X.HorizontalAlignment = Windows.HorizontalAlignment.Center
                 Canvas_msg_X.Children.Add(the_earth_msg_X)
 
             End If

@@ -65,10 +65,10 @@ Public Class Class_Progress_Update
                     UpdatePassWord = ds_newdata.Tables(0).Rows(0)("ftppass").ToString   '获取password
                     If (src_ver < dst_ver) Then    '需要更新
                         Try   '连接远程服务器下载
-                            ftp1.FtpWeb("203.0.113.11", "/UpdateFiles", UpdateUserName, UpdatePassWord)   '连接远程ftp服服务器
+                            ftp1.FtpWeb(My.Settings.UpdateFtpServer1, "/UpdateFiles", UpdateUserName, UpdatePassWord)   '连接远程ftp服服务器
                         Catch ex As Exception   '尝试备用服务器
                             Try
-                                ftp1.FtpWeb("203.0.113.12", "/UpdateFiles", UpdateUserName, UpdatePassWord)
+                                ftp1.FtpWeb(My.Settings.UpdateFtpServer2, "/UpdateFiles", UpdateUserName, UpdatePassWord)
 
 
                             Catch ex1 As Exception     '尝试本地测试服务器

@@ -74,13 +74,13 @@ Public Class Class_Progress_Update
             If isnative = 0 Then
                 the_dataset_update_files = the_svc.EXE_SQL_CAL("", "select * from " & MainWindow.The_Update_File_DB_Name & " where ver >'" & src_ver.ToString & "' order by ver desc",
                                                                the_sql_message, rowscount, sp, False, sp, Nothing,
-                                                            "辽宁省", SYS_DBConnection.DetectionUnit, SYS_IsRegister.LicenseNumber, True, True)
+                                                            "辽宁省", SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, True, True)
             Else
 
 
                 the_dataset_update_files = the_svc.EXE_SQL_CAL("", "select * from SoftWareupdate_Ver_N where ver >'" & src_ver.ToString & "' order by ver desc",
                                                                the_sql_message, rowscount, sp, False, sp, Nothing,
-                                                            "辽宁省", SYS_DBConnection.DetectionUnit, SYS_IsRegister.LicenseNumber, True, True)
+                                                            "辽宁省", SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, True, True)
             End If
 
             If rowscount > 0 Then
@@ -155,7 +155,7 @@ Public Class Class_Progress_Update
 
                         the_dataset_update_files = the_svc.EXE_SQL_CAL("", "SELECT DISTINCT filename,filepath,name FROM " & MainWindow.The_Update_File_DB_Name & " where ver >'" & src_ver.ToString & "'",
                                                                the_sql_message, rowscount, sp, False, sp, Nothing,
-                                                            "辽宁省", SYS_DBConnection.DetectionUnit, SYS_IsRegister.LicenseNumber, True, True)
+                                                            "辽宁省", SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, True, True)
 
                         For the_update_file_number = 0 To rowscount - 1
                             the_ftp_sdk.GotoDirectory(MainWindow.The_Main_File_Path, True)
@@ -179,7 +179,7 @@ Public Class Class_Progress_Update
 
                         the_dataset_update_files = the_svc.EXE_SQL_CAL("", "SELECT DISTINCT filename,filepath,name FROM SoftWareupdate_Ver_N where ver >'" & src_ver.ToString & "'",
                                                               the_sql_message, rowscount, sp, False, sp, Nothing,
-                                                           "辽宁省", SYS_DBConnection.DetectionUnit, SYS_IsRegister.LicenseNumber, True, True)
+                                                           "辽宁省", SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, True, True)
 
                         For the_update_file_number = 0 To rowscount - 1
                             the_ftp_sdk.GotoDirectory("/UpdateFiles_bxfl", True)
@@ -219,10 +219,10 @@ Public Class Class_Progress_Update
                     myIPHostEntry = System.Net.Dns.GetHostByName(System.Net.Dns.GetHostName)
                     If isnative = 0 Then
                         the_svc.EXE_SQL_CAL("", "insert into SoftWareupdate_Record (UniteName,UniteCode,ComputerName,ComputeCode,Ver,UpdateTime) VALUES ('" & Replace(MainWindow.The_Unit_Name, "'", "''") & "','','" & myIPHostEntry.HostName.ToString & "','" & System.Runtime.InteropServices.Marshal.PtrToStringAnsi(ReturnID).ToUpper & "','" & dst_ver.ToString & "','" & Format(Now(), "yyyy-MM-dd hh:mm::ss") & "')", the_sql_message, rowscount, sp, False, sp, Nothing,
-                                                             "辽宁省", SYS_DBConnection.DetectionUnit, SYS_IsRegister.LicenseNumber, True, True)
+                                                             "辽宁省", SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, True, True)
                     Else
                         the_svc.EXE_SQL_CAL("", "insert into SoftWareupdate_Record_N (UniteName,UniteCode,ComputerName,ComputeCode,Ver,UpdateTime) VALUES ('" & Replace(unitname, "'", "''") & "','','" & myIPHostEntry.HostName.ToString & "','" & System.Runtime.InteropServices.Marshal.PtrToStringAnsi(ReturnID).ToUpper & "','" & dst_ver.ToString & "','" & Format(Now(), "yyyy-MM-dd hh:mm::ss") & "')", the_sql_message, rowscount, sp, False, sp, Nothing,
-                                                            "辽宁省", SYS_DBConnection.DetectionUnit, SYS_IsRegister.LicenseNumber, True, True)
+                                                            "辽宁省", SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, True, True)
                     End If
 
                     the_main_window.Dispatcher.Invoke(Sub()

@@ -205,11 +205,11 @@ Class MainWindow
                     If Class_Progress_Update.isnative = 1 Then
                         dr = (the_svc.EXE_SQL_CAL("", "SELECT DISTINCT filename,filepath,name FROM " _
                                                                    + "SoftWareupdate_Ver_N" _
-                                                                   + " where ver >'" + Class_Progress_Update.src_ver.ToString + "'", Registry_Pth, tmpdr, sp, False, sp, Nothing, "辽宁省", SYS_DBConnection.DetectionUnit, SYS_IsRegister.LicenseNumber, True, True))
+                                                                   + " where ver >'" + Class_Progress_Update.src_ver.ToString + "'", Registry_Pth, tmpdr, sp, False, sp, Nothing, "辽宁省", SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, True, True))
                     Else
                         dr = (the_svc.EXE_SQL_CAL("", "SELECT DISTINCT filename,filepath,name FROM " _
                                                                    + The_Update_File_DB_Name _
-                                                                   + " where ver >'" + Class_Progress_Update.src_ver.ToString + "'", Registry_Pth, tmpdr, sp, False, sp, Nothing, "辽宁省", SYS_DBConnection.DetectionUnit, SYS_IsRegister.LicenseNumber, True, True))
+                                                                   + " where ver >'" + Class_Progress_Update.src_ver.ToString + "'", Registry_Pth, tmpdr, sp, False, sp, Nothing, "辽宁省", SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, True, True))
                     End If
                     Dim flg_sql_updated As Boolean = True
                     Dim maxbarnumbers As Integer = tmpdr

@@ -350,7 +350,7 @@ Public Class Window_System_DBSet
         End If
         Dim xNod_configuration As Object = configdoc.SelectSingleNode("configuration")
         Dim xNod_ApplicationSettings As Object = xNod_configuration.SelectSingleNode("applicationSettings")
-        Dim xNod_MySettings As Object = xNod_ApplicationSettings.SelectSingleNode("BrameTix.MySettings")
+        Dim xNod_MySettings As Object = xNod_ApplicationSettings.SelectSingleNode("torlanix.MySettings")
         For Each xNod As XmlElement In xNod_MySettings.SelectSingleNode("setting").ChildNodes
             If xNod.Name = "value" Then
                 xNod.InnerText = str_path
