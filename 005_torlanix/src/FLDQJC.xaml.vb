@@ -209,7 +209,7 @@ Partial Public Class Page_FLDQJC_ReportManage
 
 
     Dim dot As New About_DataGrid.Refresh
-    Dim FileType As ComboBoxItem = Nothing
+    Public FileType As String = Nothing
     Dim FLDQJC_TestItem_Add1 As New MenuItem '打开单个模板检测项目添加从模板中添加
     Dim FLDQJC_TestItem_Add2 As New MenuItem '打开单个模板检测项目添加项目公用表中添加
     Dim FLDQJC_TestItem_Copy_Add1 As New MenuItem '打开单个模板检测项目复制从检测项目中添加
@@ -228,7 +228,7 @@ Partial Public Class Page_FLDQJC_ReportManage
 
 #Region "窗体加载事件"
 
-    Dim dt As DataSet = Nothing
+    Dim dt As DataTable = Nothing
     Dim strSQL_Select As String = ""
     Dim strSQL_Insert As String = ""
     Dim strSQL_Update As String = ""
@@ -284,7 +284,7 @@ Partial Public Class Page_FLDQJC_ReportManage
         windowsFormsHost1.Width = 1001
         windowsFormsHost1.HorizontalAlignment = Windows.HorizontalAlignment.Left
 
-        ReportViewer.BackColor = Drawing.Color.Black
+        ReportViewer.BackColor = System.Drawing.Color.Black
         ' ZoomPercent applies only while ZoomMode is Percent, so the mode is set before the 25
         ' percent zoom.
         ReportViewer.ZoomMode = Microsoft.Reporting.WinForms.ZoomMode.Percent
@@ -295,68 +295,36 @@ Partial Public Class Page_FLDQJC_ReportManage
     End Sub
 #End Region
 
-    Friend WithEvents Border1 As System.Windows.Controls.Border
 
-    Friend WithEvents Label_ReportTitle As System.Windows.Controls.Label
 
-    Friend WithEvents Grid1 As System.Windows.Controls.Grid
 
-    Friend WithEvents TabControl1 As System.Windows.Controls.TabControl
 
-    Friend WithEvents TabItem_BasicInfo As System.Windows.Controls.TabItem
 
-    Friend WithEvents Grid2 As System.Windows.Controls.Grid
 
-    Friend WithEvents Border_TestBasicInfoMain As System.Windows.Controls.Border
 
-    Friend WithEvents Grid4 As System.Windows.Controls.Grid
 
-    Friend WithEvents Border5 As System.Windows.Controls.Border
 
-    Friend WithEvents Grid5 As System.Windows.Controls.Grid
 
-    Friend WithEvents ScrollViewer1 As System.Windows.Controls.ScrollViewer
 
-    Friend WithEvents WrapPanel_BasicInfo_Main As System.Windows.Controls.WrapPanel
 
-    Friend WithEvents WrapPanel_State As System.Windows.Controls.WrapPanel
 
-    Friend WithEvents WrapPanel_State1 As System.Windows.Controls.WrapPanel
 
-    Friend WithEvents Label2 As System.Windows.Controls.Label
 
-    Friend WithEvents Label_Serialnumber As System.Windows.Controls.Label
 
-    Friend WithEvents MenuItem_RBarCode As System.Windows.Controls.MenuItem
 
-    Friend WithEvents TextBox_ReportState As System.Windows.Controls.TextBox
 
-    Friend WithEvents TextBox_ApprovalState As System.Windows.Controls.TextBox
 
-    Friend WithEvents TextBox_serinumber As System.Windows.Controls.TextBox
 
-    Friend WithEvents TextBox_SiteYearID As System.Windows.Controls.TextBox
 
-    Friend WithEvents TextBox_testmark As System.Windows.Controls.TextBox
 
-    Friend WithEvents TextBox_UploadTag As System.Windows.Controls.TextBox
 
-    Friend WithEvents TextBox_Choice As System.Windows.Controls.TextBox
 
-    Friend WithEvents Label4 As System.Windows.Controls.Label
 
-    Friend WithEvents Label5 As System.Windows.Controls.Label
 
-    Friend WithEvents Button_Submit As System.Windows.Controls.Button
 
-    Friend WithEvents ContexMenu_SyncFlowState As System.Windows.Controls.MenuItem
 
-    Friend WithEvents ContexMenu_ClearFlowState As System.Windows.Controls.MenuItem
 
-    Friend WithEvents Button_FlowView As System.Windows.Controls.Button
 
-    Friend WithEvents WrapPanel_State2 As System.Windows.Controls.WrapPanel
 
-    Friend WithEvents Label78 As System.Windows.Controls.Label
 
 End Class

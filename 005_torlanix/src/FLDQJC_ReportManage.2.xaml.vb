@@ -17,20 +17,7 @@ Partial Public Class Window_FLDQJC_ReportManage
     Dim DaSet As DataSet
     Dim Limits_Pz As Boolean
 
-    Friend WithEvents Label_Serialnumber As System.Windows.Controls.Label
-    Friend WithEvents TextBox_serinumber As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_SiteYearID As System.Windows.Controls.TextBox
-    Friend WithEvents Label5 As System.Windows.Controls.Label
-    Friend WithEvents Label77 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_UnitName As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_UnitID As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_CurrentStatusTag As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_CurrentStatus As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_Operator As System.Windows.Controls.TextBox
 
-    Private Shared Function SqlText(ByVal Value As Object) As String
-        Return Replace(CStr(Value), "'", "''")
-    End Function
 
     Private Sub Button_Submit_Click(sender As Object, e As RoutedEventArgs) Handles Button_Submit.Click
         Try

@@ -251,7 +251,7 @@ Partial Public Class Page_FLYSJC_XJZH
                 Next
 
                 '向数据库更新隐患数据
-                Dim CB_YH As SqlCommandBuilder = New SqlCommandBuilder(adapter_yh)
+                Dim CB_YH As OleDb.OleDbCommandBuilder = New OleDb.OleDbCommandBuilder(adapter_yh)
                 ' The builder creates the insert, update and delete commands from adapter_yh's
                 ' select command. This needs that query to return a key column.
                 CB_YH.GetUpdateCommand()

@@ -47,7 +47,7 @@ Public Class Hyperlink
         Me.listBoxTargets.Items.Clear()
 
         Try
-            Dim docTarget As DocumentTarget
+            Dim docTarget As TXTextControl.DocumentTarget
             For Each docTarget In tx.DocumentTargets
                 Me.listBoxTargets.Items.Add(docTarget.TargetName)
             Next docTarget
@@ -59,7 +59,7 @@ Public Class Hyperlink
     ''' Returns 0 when no target has that name. The first match wins when names repeat.
     ''' </summary>
     Private Function GetTargetID(ByVal tx As TextControl, ByVal targetName As String) As Integer
-        Dim docTarget As DocumentTarget
+        Dim docTarget As TXTextControl.DocumentTarget
         For Each docTarget In tx.DocumentTargets
             If (docTarget.TargetName = targetName) Then
                 Return docTarget.ID
@@ -72,7 +72,7 @@ Public Class Hyperlink
     ''' If reading the selected link throws, the message is shown and the dialog stays open.
     ''' </summary>
     Private Sub buttonOK_Click(ByVal sender As Object, ByVal e As RoutedEventArgs)
-        Dim myHyperlinkItem As HypertextLink = Nothing
+        Dim myHyperlinkItem As TXTextControl.HypertextLink = Nothing
         Try
             myHyperlinkItem = TextControlMain.HypertextLinks.GetItem
         Catch ex As Exception
@@ -93,11 +93,11 @@ Public Class Hyperlink
 
         If (myHyperlinkItem Is Nothing) Then
             If (bIsHyperlinkToDocumentTarget) Then
-                Dim hl As New HypertextLink(Me.textBoxLinkedText.Text, Me.textBoxLinkTarget.Text)
+                Dim hl As New TXTextControl.HypertextLink(Me.textBoxLinkedText.Text, Me.textBoxLinkTarget.Text)
                 TextControlMain.HypertextLinks.Add(hl)
             Else
                 Dim targetID As Integer = GetTargetID(TextControlMain, Me.textBoxLinkTarget.Text)
-                Dim targetLink As New DocumentLink(Me.textBoxLinkedText.Text, TextControlMain.DocumentTargets.GetItem(targetID))
+                Dim targetLink As New TXTextControl.DocumentLink(Me.textBoxLinkedText.Text, TextControlMain.DocumentTargets.GetItem(targetID))
                 TextControlMain.DocumentLinks.Add(targetLink)
             End If
         Else
@@ -121,8 +121,8 @@ Public Class Hyperlink
     End Sub
 
     Private Sub buttonChooseFile_Click(ByVal sender As Object, ByVal e As RoutedEventArgs)
-        Dim ls As New LoadSettings() With {.ApplicationFieldFormat = CType(7, ApplicationFieldFormat)}
-        Me.textControlHidden.Load(CType(4095, StreamType), ls)
+        Dim ls As New TXTextControl.LoadSettings() With {.ApplicationFieldFormat = CType(7, TXTextControl.ApplicationFieldFormat)}
+        Me.textControlHidden.Load(CType(4095, TXTextControl.StreamType), ls)
 
         Me.textBoxLinkTarget.Text = ls.LoadedFile
         Me.LoadedFile = ls.LoadedFile
@@ -143,8 +143,8 @@ Public Class Hyperlink
     ''' selected links are ignored.
     ''' </summary>
     Private Sub Window_Loaded(ByVal sender As Object, ByVal e As RoutedEventArgs)
-        Dim hl As HypertextLink = Nothing
-        Dim dl As DocumentLink = Nothing
+        Dim hl As TXTextControl.HypertextLink = Nothing
+        Dim dl As TXTextControl.DocumentLink = Nothing
 
         Try
             hl = TextControlMain.HypertextLinks.GetItem

@@ -23,41 +23,23 @@ Partial Public Class Page_FLDQJC_ReportManage
     Dim dada_item_yh As DataSet
 #End Region
 
-    Friend WithEvents WrapPanel10 As System.Windows.Controls.WrapPanel
 
-    Friend WithEvents RadioButton1 As System.Windows.Controls.RadioButton
 
-    Friend WithEvents ComboBox_Date As System.Windows.Controls.ComboBox
 
-    Friend WithEvents TabControl2 As System.Windows.Controls.TabControl
 
-    Friend WithEvents TabItem1 As System.Windows.Controls.TabItem
 
-    Friend WithEvents FLDQJC_TestHiddenDangerDataGrid As System.Windows.Controls.DataGrid
 
-    Friend WithEvents TabItem2 As System.Windows.Controls.TabItem
 
-    Friend WithEvents FLDQJC_TestHiddenDangerDataGrid_Last As System.Windows.Controls.DataGrid
 
-    Friend WithEvents TextBox_YHID_Last As System.Windows.Controls.TextBox
 
-    Friend WithEvents TextBox_YHItem_Last As System.Windows.Controls.TextBox
 
-    Friend WithEvents TextBox_YHFJDate_Last As System.Windows.Controls.TextBox
 
-    Friend WithEvents DatePicker_YHFJDate_Last As System.Windows.Controls.DatePicker
 
-    Friend WithEvents TextBox_YHValue_Last As System.Windows.Controls.TextBox
 
-    Friend WithEvents TextBox_YHResult_Last As System.Windows.Controls.TextBox
 
-    Friend WithEvents TextBox_YHSerialNumber_Last As System.Windows.Controls.TextBox
 
-    Friend WithEvents TextBox_HiddenDangerID_Last As System.Windows.Controls.TextBox
 
-    Friend WithEvents TextBox_serialnumber_yh_Last As System.Windows.Controls.TextBox
 
-    Friend WithEvents TextBox_greattime_Last As System.Windows.Controls.TextBox
 
 
     Private Sub RadioButton_TestHiddenDanger_Item_Click(sender As Object, e As RoutedEventArgs) Handles RadioButton_TestHiddenDanger_Item.Click

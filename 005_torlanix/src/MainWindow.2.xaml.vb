@@ -28,7 +28,7 @@ Imports MapInfo.Styles
 
 
 Partial Public Class MainWindow
-    Inherits Microsoft.Windows.Controls.Ribbon.RibbonWindow
+    Inherits System.Windows.Controls.Ribbon.RibbonWindow
 
 #Region "Insert Ribbon Event Handlers"
 

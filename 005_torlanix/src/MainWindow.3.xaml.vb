@@ -3,65 +3,8 @@ Imports System.Windows.Controls
 Imports TXTextControl
 
 Partial Public Class MainWindow
-    Inherits Microsoft.Windows.Controls.Ribbon.RibbonWindow
+    Inherits System.Windows.Controls.Ribbon.RibbonWindow
 
-    ''' <summary>
-    ''' The ribbon controls are declared WithEvents, so handlers can bind to them with Handles
-    ''' clauses.
-    ''' </summary>
-    Friend WithEvents _ribbon As Global.Microsoft.Windows.Controls.Ribbon.Ribbon
-    Friend WithEvents appMnuItmNew As Global.Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem
-    Friend WithEvents appMnuItmOpen As Global.Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem
-    Friend WithEvents appMnuItmOpenTmpl As Global.Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem
-    Friend WithEvents appMnuItmSave As Global.Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem
-    Friend WithEvents appMnuItmSaveAs As Global.Microsoft.Windows.Controls.Ribbon.RibbonApplicationSplitMenuItem
-    Friend WithEvents appSpltMnuItmPrint As Global.Microsoft.Windows.Controls.Ribbon.RibbonApplicationSplitMenuItem
-    Friend WithEvents rbtnHTMLOptions As Global.Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents rbtnPDFOptions As Global.Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents rgcRecentDocuments As Global.Microsoft.Windows.Controls.Ribbon.RibbonGalleryCategory
-    Friend WithEvents rbtnSave As Global.Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents rbtnOpen As Global.Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents rbtnNew As Global.Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents rbtnUndo As Global.Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents rbtnRedo As Global.Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents rbtnPrint As Global.Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents rtabHome As Global.Microsoft.Windows.Controls.Ribbon.RibbonTab
-    Friend WithEvents rcbFontNames As Global.Microsoft.Windows.Controls.Ribbon.RibbonComboBox
-    Friend WithEvents rgcFontNames As Global.Microsoft.Windows.Controls.Ribbon.RibbonGalleryCategory
-    Friend WithEvents rcbFontSizes As Global.Microsoft.Windows.Controls.Ribbon.RibbonComboBox
-    Friend WithEvents rgcFontSizes As Global.Microsoft.Windows.Controls.Ribbon.RibbonGalleryCategory
-    Friend WithEvents ButtonLineSpace1_0 As Global.Microsoft.Windows.Controls.Ribbon.RibbonMenuItem
-    Friend WithEvents ButtonLineSpace1_15 As Global.Microsoft.Windows.Controls.Ribbon.RibbonMenuItem
-    Friend WithEvents ButtonLineSpace1_5 As Global.Microsoft.Windows.Controls.Ribbon.RibbonMenuItem
-    Friend WithEvents ButtonLineSpace2_0 As Global.Microsoft.Windows.Controls.Ribbon.RibbonMenuItem
-    Friend WithEvents ButtonLineSpace2_5 As Global.Microsoft.Windows.Controls.Ribbon.RibbonMenuItem
-    Friend WithEvents ButtonLineSpace3_0 As Global.Microsoft.Windows.Controls.Ribbon.RibbonMenuItem
-    Friend WithEvents rtabInsert As Global.Microsoft.Windows.Controls.Ribbon.RibbonTab
-    Friend WithEvents rgcInsertTable As Global.Microsoft.Windows.Controls.Ribbon.RibbonGalleryCategory
-    Friend WithEvents InsertTblCellMnuItemContainer As Global.System.Windows.Controls.Canvas
-    Friend WithEvents ButtonBookmarkMarkers As Global.Microsoft.Windows.Controls.Ribbon.RibbonMenuItem
-    Friend WithEvents _rgSymbols As Global.Microsoft.Windows.Controls.Ribbon.RibbonGallery
-    Friend WithEvents rtabPageLayout As Global.Microsoft.Windows.Controls.Ribbon.RibbonTab
-    Friend WithEvents rgPageOrientation As Global.Microsoft.Windows.Controls.Ribbon.RibbonGallery
-    Friend WithEvents orientationPortrait As Global.Microsoft.Windows.Controls.Ribbon.RibbonGalleryItem
-    Friend WithEvents orientationLandscape As Global.Microsoft.Windows.Controls.Ribbon.RibbonGalleryItem
-    Friend WithEvents rgColumns As Global.Microsoft.Windows.Controls.Ribbon.RibbonGallery
-    Friend WithEvents columnsOne As Global.Microsoft.Windows.Controls.Ribbon.RibbonGalleryItem
-    Friend WithEvents columnsTwo As Global.Microsoft.Windows.Controls.Ribbon.RibbonGalleryItem
-    Friend WithEvents columnsThree As Global.Microsoft.Windows.Controls.Ribbon.RibbonGalleryItem
-    Friend WithEvents rgBreaks As Global.Microsoft.Windows.Controls.Ribbon.RibbonGallery
-    Friend WithEvents breaksPage As Global.Microsoft.Windows.Controls.Ribbon.RibbonGalleryItem
-    Friend WithEvents breaksColumn As Global.Microsoft.Windows.Controls.Ribbon.RibbonGalleryItem
-    Friend WithEvents breaksTextWrapping As Global.Microsoft.Windows.Controls.Ribbon.RibbonGalleryItem
-    Friend WithEvents breaksNextPage As Global.Microsoft.Windows.Controls.Ribbon.RibbonGalleryItem
-    Friend WithEvents breaksContinuous As Global.Microsoft.Windows.Controls.Ribbon.RibbonGalleryItem
-    Friend WithEvents rtabMailings As Global.Microsoft.Windows.Controls.Ribbon.RibbonTab
-    Friend WithEvents rgrpDataSrc As Global.Microsoft.Windows.Controls.Ribbon.RibbonGroup
-    Friend WithEvents rmbSelectTable As Global.Microsoft.Windows.Controls.Ribbon.RibbonMenuButton
-    Friend WithEvents rgcSelTblTables As Global.Microsoft.Windows.Controls.Ribbon.RibbonGalleryCategory
-    Friend WithEvents rgcSelTblViews As Global.Microsoft.Windows.Controls.Ribbon.RibbonGalleryCategory
-    Friend WithEvents rbtnEditDataRels As Global.Microsoft.Windows.Controls.Ribbon.RibbonButton
-    Friend WithEvents rmbConfigFile As Global.Microsoft.Windows.Controls.Ribbon.RibbonMenuButton
 
     ''' <summary>
     ''' Right-clicking the horizontal ruler opens the control's tab dialog.

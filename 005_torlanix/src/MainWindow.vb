@@ -17,7 +17,7 @@ Imports TorlaLia.SyncNavigator
 Imports System.Drawing.Printing
 
 Partial Public Class MainWindow
-    Inherits Microsoft.Windows.Controls.Ribbon.RibbonWindow
+    Inherits System.Windows.Controls.Ribbon.RibbonWindow
 
 #Region "'Merge Preview'-Methods"
 
@@ -77,10 +77,10 @@ Partial Public Class MainWindow
     End Sub
 
     Private Sub SelectTable_Click(ByVal sender As Object, ByVal e As RoutedEventArgs)
-        Dim oMi As Microsoft.Windows.Controls.Ribbon.RibbonMenuItem = TryCast(sender, Microsoft.Windows.Controls.Ribbon.RibbonMenuItem)
+        Dim oMi As System.Windows.Controls.Ribbon.RibbonMenuItem = TryCast(sender, System.Windows.Controls.Ribbon.RibbonMenuItem)
 
         If Not oMi Is Nothing Then
-            For Each oSubMi As Microsoft.Windows.Controls.Ribbon.RibbonMenuItem In rmbSelectTable.Items
+            For Each oSubMi As System.Windows.Controls.Ribbon.RibbonMenuItem In rmbSelectTable.Items
                 If oSubMi Is oMi Then
                     Continue For
                 End If
@@ -101,14 +101,14 @@ Partial Public Class MainWindow
         End If
     End Sub
     Private Sub SelectMergeFieldTable_Click(ByVal sender As Object, ByVal e As RoutedEventArgs)
-        Dim oMi As Microsoft.Windows.Controls.Ribbon.RibbonMenuItem = TryCast(sender, Microsoft.Windows.Controls.Ribbon.RibbonMenuItem)
+        Dim oMi As System.Windows.Controls.Ribbon.RibbonMenuItem = TryCast(sender, System.Windows.Controls.Ribbon.RibbonMenuItem)
 
         If Not oMi Is Nothing Then
             ShowMergeFieldSelectionDialog(TryCast(oMi.Header, String))
         End If
     End Sub
     Private Sub InsertMergeBlock_Click(ByVal sender As Object, ByVal e As RoutedEventArgs)
-        Dim oMi As Microsoft.Windows.Controls.Ribbon.RibbonMenuItem = TryCast(sender, Microsoft.Windows.Controls.Ribbon.RibbonMenuItem)
+        Dim oMi As System.Windows.Controls.Ribbon.RibbonMenuItem = TryCast(sender, System.Windows.Controls.Ribbon.RibbonMenuItem)
 
         If Not oMi Is Nothing Then
             InsertMergeBlock(DirectCast(oMi.Header, String))
@@ -230,7 +230,7 @@ Partial Public Class MainWindow
         lstEntries.AddRange(_dbCon.ViewNames)
 
         For Each sEntry As String In lstEntries
-            Dim oMi As New Microsoft.Windows.Controls.Ribbon.RibbonMenuItem
+            Dim oMi As New System.Windows.Controls.Ribbon.RibbonMenuItem
             oMi.Header = sEntry
             AddHandler oMi.Click, AddressOf InsertMergeBlock_Click
             rsbInsertMergeBlock.Items.Add(oMi)

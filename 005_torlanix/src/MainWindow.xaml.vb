@@ -7,7 +7,7 @@ Imports System.Windows.Controls
 Imports System.Windows.Input
 
 Imports Microsoft.Win32
-Imports Microsoft.Windows.Controls.Ribbon
+Imports System.Windows.Controls.Ribbon
 Imports TorlaLia.SyncNavigator.ThirdPartyLib
 
 Imports C1.WPF.FlexGrid
@@ -167,7 +167,7 @@ Partial Public Class MainWindow
 
 
     Private conn As New SqlConnection(SYS_DBConnection.ConntionString_SQL)
-    Private _ParentWindow As Window = Nothing
+    Friend _ParentWindow As Window = Nothing
     Private cdo As New Class_DataOpt(SYS_DBConnection.ConntionString_SQL)
     Public Sub New(dtype As String, access_sql As Boolean, msg As String)
 

@@ -8,7 +8,7 @@ Imports Microsoft.Win32
 Imports System.Printing
 
 Partial Public Class MainWindow
-    Inherits Microsoft.Windows.Controls.Ribbon.RibbonWindow
+    Inherits System.Windows.Controls.Ribbon.RibbonWindow
 
     ''' <summary>
     ''' Explicit values keep zero as showing field text, the default for an unset value.

@@ -172,4 +172,22 @@ Partial Public Class PDFOptions
         Me.Close()
     End Sub
 
+    ''' <summary>
+    ''' Shows the options FileHandler holds; the mapping follows buttonOK_Click.
+    ''' </summary>
+    Private Sub Window_Loaded(sender As Object, e As RoutedEventArgs)
+        Me.textBoxCertFile.Text = FileHandler.PDFCertFilePath
+        Me.passwdBoxCertFile.Password = FileHandler.PDFCertPasswd
+        Me.passwordBoxUserPassword.Password = FileHandler.PDFUserPassword
+        Me.checkBoxUserPassword.IsChecked = FileHandler.PDFUserPassword.Length > 0
+        Me.passwordBoxMasterPassword.Password = FileHandler.PDFMasterPassword
+        Me.checkBoxMasterPassword.IsChecked = FileHandler.PDFMasterPassword.Length > 0
+        Dim perm As DocumentAccessPermissions = FileHandler.PDFDocumentAccessPermissions
+        Me.comboBoxPrintingAllowed.SelectedIndex = If((perm And DocumentAccessPermissions.AllowLowLevelPrinting) <> 0, 2, If((perm And DocumentAccessPermissions.AllowHighLevelPrinting) <> 0, 1, 0))
+        Me.checkBoxAllowContentAccessibility.IsChecked = (perm And DocumentAccessPermissions.AllowContentAccessibility) <> 0
+        Me.checkBoxAllowExtractContents.IsChecked = (perm And DocumentAccessPermissions.AllowExtractContents) <> 0
+        Me.comboBoxImportOptions.SelectedIndex = If(FileHandler.PDFImportSettings = PDFImportSettings.GenerateLines, 0, If(FileHandler.PDFImportSettings = PDFImportSettings.GenerateTextFrames, 2, 1))
+        Me.checkBoxEnablePDFA.IsChecked = TextControl.FontSettings.EmbeddableFontsOnly
+    End Sub
+
 End Class

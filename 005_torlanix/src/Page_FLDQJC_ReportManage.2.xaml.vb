@@ -17,9 +17,7 @@ Partial Public Class Page_FLDQJC_ReportManage
     ''' <summary>
     ''' Each flag is False until Limits_Load finds a matching permission row for the current user.
     ''' </summary>
-    Dim ReportTitleName As String, Limits_Addnew As Boolean, Limits_Edit As Boolean, Limits_Delete As Boolean, Limits_View As Boolean, Limits_Print As Boolean,
-        Limits_Statistics As Boolean, Limits_sh As Boolean, Limits_QZ As Boolean, Limits_LQ As Boolean
-    Dim ConntionString_SQL$
+    Dim ReportTitleName As String
 
     ''' <summary>
     ''' Sets each Limits_ flag from its own query for one 定期检测\报告管理 action, nine service calls per
@@ -408,6 +406,4 @@ Partial Public Class Page_FLDQJC_ReportManage
         End Try
     End Sub
 
-    Dim txtMsg$
-    Dim txtAffectRows%
 End Class

@@ -13,8 +13,6 @@ Imports torlanix.Enumerate_CAL_AttributeFormat_Type
 Partial Public Class Page_FLDQJC_ReportManage
     Inherits Page
 
-    Public Declare Auto Function GetCursorPos Lib "user32.dll" _
-      (ByRef pt As POINT) As Boolean
 
 
     Private Sub Add_Flow_times()

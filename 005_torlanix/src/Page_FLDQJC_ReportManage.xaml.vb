@@ -4,7 +4,6 @@ Imports System.Runtime.InteropServices
 Imports System.Windows
 Imports System.Windows.Controls
 
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class Page_FLDQJC_ReportManage
     Inherits System.Windows.Controls.Page
 
@@ -84,7 +83,6 @@ Partial Public Class Page_FLDQJC_ReportManage
     Private dada_item As DataSet
     Private builder_yh As OleDbCommandBuilder
 
-    Private _contentLoaded As Boolean
 
     ''' <summary>
     ''' Win32 GetCursorPos writes the cursor position into the structure passed by reference and

@@ -25,7 +25,7 @@ Partial Public Class Page_FLSJSH_XJ
 
     Private Sub Button_SHSave_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_SHSave.Click
         Try
-            Dim dr1 As Data.SqlClient.SqlDataReader = Nothing
+            Dim dr1 As System.Data.SqlClient.SqlDataReader = Nothing
             Dim drv As DataRowView
 
             If MsgBox("请确定检测项目、数据输入完整，确认吗？", vbYesNo + vbQuestion, SoftWare_Name) = vbYes Then
@@ -151,7 +151,7 @@ Partial Public Class Page_FLSJSH_XJ
 
     Private Sub Button_SHDelete_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_SHDelete.Click
         Try
-            Dim drv As Data.DataRowView = Nothing
+            Dim drv As System.Data.DataRowView = Nothing
 
             If TextBox_TempLateTag.Text = "1" Then
                 MsgBox("该项目是规范要求必需审核的项目，不能删除！", vbInformation + vbOKOnly, "提示")

@@ -5,9 +5,6 @@ Imports System.Windows.Input
 Partial Public Class Page_FLSJSH_XJ
     Inherits System.Windows.Controls.Page
 
-    Private Shared Function SqlText(ByVal value As Object) As String
-        Return Replace(CStr(value), "'", "''")
-    End Function
 
     Private Sub Button_Submit_Click(sender As Object, e As RoutedEventArgs) Handles Button_Submit.Click
         Try

@@ -21,9 +21,9 @@ Partial Public Class Page_FLSJSH_XJ
                 ' From step 13 on, rows already marked processed also match, so resubmitting an
                 ' archived step re-stamps its record; below 13 only the open row (isprocess 0) is
                 ' read.
-                DaSet = the_svc.EXE_SQL_CAL("", "select * from Public_FlowRecord where CurrentStatusTag='" & StatusTag & "' and ReportNumber='" & Replace(StrReportNumber, "'", "''") & "' and (isprocess='0' or isprocess='1') and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp,, Province, DetectionUnit, LicenseNumber, sp1,True)
+                DaSet = the_svc.EXE_SQL_CAL("", "select * from Public_FlowRecord where CurrentStatusTag='" & StatusTag & "' and ReportNumber='" & Replace(StrReportNumber, "'", "''") & "' and (isprocess='0' or isprocess='1') and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1,True)
             Else
-                DaSet = the_svc.EXE_SQL_CAL("", "select * from Public_FlowRecord where CurrentStatusTag='" & StatusTag & "' and ReportNumber='" & Replace(StrReportNumber, "'", "''") & "' and isprocess='0' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp,, Province, DetectionUnit, LicenseNumber, sp1,True)
+                DaSet = the_svc.EXE_SQL_CAL("", "select * from Public_FlowRecord where CurrentStatusTag='" & StatusTag & "' and ReportNumber='" & Replace(StrReportNumber, "'", "''") & "' and isprocess='0' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1,True)
             End If
             dt = DaSet.Tables(0)
             ' With no matching row nothing is written and the method leaves after the message.
@@ -69,7 +69,7 @@ Partial Public Class Page_FLSJSH_XJ
             End If
             ' A failed update is only reported; it is not raised, so the caller goes on as if the
             ' step was submitted.
-            the_svc.EXE_SQL_CAL("", strSQL_Update, txtMsg, txtAffectRows, sp, False, False,, Province, DetectionUnit, LicenseNumber, sp1,True)
+            the_svc.EXE_SQL_CAL("", strSQL_Update, txtMsg, txtAffectRows, sp, False, False, Nothing, Province, DetectionUnit, LicenseNumber, sp1,True)
             If txtMsg <> "执行成功！" Then
                 MsgBox("在提交业务流程过程中更新流程状态出现错误！" & Chr(13) & "错误原因：" & txtMsg)
             End If
@@ -130,7 +130,7 @@ Partial Public Class Page_FLSJSH_XJ
             If MsgBox("该功能适用于因异常原因导致报告当前状态、办理人与业务流程审批不一致，流程无法提交的情况下使用，确定执行此操作吗？", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "提示") = MsgBoxResult.Yes Then
                 DaSet = New DataSet
                 ' All flow records of this report and unit are read, whether processed or not.
-                DaSet = the_svc.EXE_SQL_CAL("", "select * from Public_FlowRecord where reportnumber='" & Replace(TextBox_ItemNO.Text, "'", "''") & "' and UnitID='" & Replace(TextBox_SubItemID.Text, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp,, Province, DetectionUnit, LicenseNumber, sp1, True)
+                DaSet = the_svc.EXE_SQL_CAL("", "select * from Public_FlowRecord where reportnumber='" & Replace(TextBox_ItemNO.Text, "'", "''") & "' and UnitID='" & Replace(TextBox_SubItemID.Text, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                 dt = DaSet.Tables(0)
                 ' With no flow record the sub-item is reset to status tag 0, so the creator's next
                 ' submit starts the first workflow step.
@@ -141,13 +141,13 @@ Partial Public Class Page_FLSJSH_XJ
                     ExplicitUpdate(WrapPanel_SubFlowTime)
                     ' The update reads its values from the text boxes, so they must be set before
                     ' this call.
-                    the_svc.EXE_SQL_CAL("", "update SJSH_tblSubItem set SubmitTime='" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',CurrentStatusTag='" & Replace(TextBox_Sub_CurrentStatusTag.Text, "'", "''") & "',CurrentStatus='" & Replace(TextBox_Sub_CurrentStatus.Text, "'", "''") & "',Operator='" & Replace(TextBox_SOperator1.Text, "'", "''") & "' where SubItemID='" & Replace(TextBox_SubItemID.Text, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp,, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    the_svc.EXE_SQL_CAL("", "update SJSH_tblSubItem set SubmitTime='" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',CurrentStatusTag='" & Replace(TextBox_Sub_CurrentStatusTag.Text, "'", "''") & "',CurrentStatus='" & Replace(TextBox_Sub_CurrentStatus.Text, "'", "''") & "',Operator='" & Replace(TextBox_SOperator1.Text, "'", "''") & "' where SubItemID='" & Replace(TextBox_SubItemID.Text, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     MsgBox("发现错误已经修复，请以任务创建者身份进行登录，然后点击提交按钮，该任务将进入业务流程的第一个环节！", MsgBoxStyle.Information, "提示")
                     FUN_OperationLog.OperationLog(TextBox_ItemID.Text.ToString, TextBox_ItemName.Text, TextBox_SubItemID.Text.ToString, "SJSH_tblSubItem", "SJSH_tblSubItem", "设计评价", "报告管理", ReportType, "修复异常", "修复异常", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
                 Else
                     ' This query is the same as the first, so the no-record message further down
                     ' shows only if the records were removed in between.
-                    DaSet = the_svc.EXE_SQL_CAL("", "select * from Public_FlowRecord where reportnumber='" & Replace(TextBox_ItemNO.Text, "'", "''") & "' and UnitID='" & Replace(TextBox_SubItemID.Text, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp,, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", "select * from Public_FlowRecord where reportnumber='" & Replace(TextBox_ItemNO.Text, "'", "''") & "' and UnitID='" & Replace(TextBox_SubItemID.Text, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     dt = DaSet.Tables(0)
                     If dt.Rows.Count > 0 Then
                         ' More than one record cannot be matched to a single current state, so all
@@ -155,12 +155,12 @@ Partial Public Class Page_FLSJSH_XJ
                         If dt.Rows.Count > 1 Then
                             ' There is no isprocess filter here, so processed history rows for
                             ' this report and unit are deleted too.
-                            the_svc.EXE_SQL_CAL("", "delete from Public_FlowRecord where reportnumber='" & Replace(TextBox_ItemNO.Text, "'", "''") & "' and UnitID='" & Replace(TextBox_SubItemID.Text, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp,, Province, DetectionUnit, LicenseNumber, sp1, True)
+                            the_svc.EXE_SQL_CAL("", "delete from Public_FlowRecord where reportnumber='" & Replace(TextBox_ItemNO.Text, "'", "''") & "' and UnitID='" & Replace(TextBox_SubItemID.Text, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                             TextBox_Sub_CurrentStatus.Text = ""
                             TextBox_Sub_CurrentStatusTag.Text = "0"
                             TextBox_SOperator1.Text = ""
                             ExplicitUpdate(WrapPanel_SubFlowTime)
-                            the_svc.EXE_SQL_CAL("", "update SJSH_tblSubItem set SubmitTime='" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',CurrentStatusTag='" & Replace(TextBox_Sub_CurrentStatusTag.Text, "'", "''") & "',CurrentStatus='" & Replace(TextBox_Sub_CurrentStatus.Text, "'", "''") & "',Operator='" & Replace(TextBox_SOperator1.Text, "'", "''") & "' where SubItemID='" & Replace(TextBox_SubItemID.Text, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp,, Province, DetectionUnit, LicenseNumber, sp1, True)
+                            the_svc.EXE_SQL_CAL("", "update SJSH_tblSubItem set SubmitTime='" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',CurrentStatusTag='" & Replace(TextBox_Sub_CurrentStatusTag.Text, "'", "''") & "',CurrentStatus='" & Replace(TextBox_Sub_CurrentStatus.Text, "'", "''") & "',Operator='" & Replace(TextBox_SOperator1.Text, "'", "''") & "' where SubItemID='" & Replace(TextBox_SubItemID.Text, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                             MsgBox("发现错误已经修复，请以任务创建者身份进行登录，然后点击提交按钮，该任务将进入业务流程的第一个环节！", MsgBoxStyle.Information, "提示")
                             FUN_OperationLog.OperationLog(TextBox_ItemID.Text.ToString, TextBox_ItemName.Text, TextBox_SubItemID.Text.ToString, "SJSH_tblSubItem", "SJSH_tblSubItem", "设计评价", "报告管理", ReportTypeName, "修复异常", "删除未处理的流程", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
                         Else
@@ -170,7 +170,7 @@ Partial Public Class Page_FLSJSH_XJ
                             TextBox_Sub_CurrentStatusTag.Text = dt.Rows(0).Item("CurrentStatusTag")
                             TextBox_SOperator1.Text = dt.Rows(0).Item("Handler")
                             ExplicitUpdate(WrapPanel_SubFlowTime)
-                            the_svc.EXE_SQL_CAL("", "update SJSH_tblSubItem set SubmitTime='" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',CurrentStatusTag='" & Replace(TextBox_Sub_CurrentStatusTag.Text, "'", "''") & "',CurrentStatus='" & Replace(TextBox_Sub_CurrentStatus.Text, "'", "''") & "',Operator='" & Replace(TextBox_SOperator1.Text, "'", "''") & "' where SubItemID='" & Replace(TextBox_SubItemID.Text, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp,, Province, DetectionUnit, LicenseNumber, sp1, True)
+                            the_svc.EXE_SQL_CAL("", "update SJSH_tblSubItem set SubmitTime='" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',CurrentStatusTag='" & Replace(TextBox_Sub_CurrentStatusTag.Text, "'", "''") & "',CurrentStatus='" & Replace(TextBox_Sub_CurrentStatus.Text, "'", "''") & "',Operator='" & Replace(TextBox_SOperator1.Text, "'", "''") & "' where SubItemID='" & Replace(TextBox_SubItemID.Text, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                             MsgBox("异常流程状态修复成功！", MsgBoxStyle.Information, "提示")
                             FUN_OperationLog.OperationLog(TextBox_ItemID.Text.ToString, TextBox_ItemName.Text, TextBox_SubItemID.Text.ToString, "SJSH_tblSubItem", "SJSH_tblSubItem", "定期检测", "报告管理", ReportTypeName, "修复异常", "修复异常", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
                         End If
@@ -198,14 +198,14 @@ Partial Public Class Page_FLSJSH_XJ
                 DaSet = New DataSet
                 ' Only open rows (isprocess 0) are deleted, so the history of finished steps is
                 ' kept.
-                the_svc.EXE_SQL_CAL("", "delete from Public_FlowRecord where reportnumber='" & Replace(TextBox_ItemNO.Text, "'", "''") & "' and UnitID='" & Replace(TextBox_SubItemID.Text, "'", "''") & "' and isprocess='0' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp,, Province, DetectionUnit, LicenseNumber, sp1, True)
+                the_svc.EXE_SQL_CAL("", "delete from Public_FlowRecord where reportnumber='" & Replace(TextBox_ItemNO.Text, "'", "''") & "' and UnitID='" & Replace(TextBox_SubItemID.Text, "'", "''") & "' and isprocess='0' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                 TextBox_Sub_CurrentStatus.Text = ""
                 TextBox_Sub_CurrentStatusTag.Text = "0"
                 TextBox_SOperator1.Text = ""
                 ExplicitUpdate(WrapPanel_SubFlowTime)
                 ' The item is reset to tag 0 after the delete, so it re-enters the workflow at the
                 ' first step when next submitted.
-                the_svc.EXE_SQL_CAL("", "update SJSH_tblSubItem set SubmitTime='" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',CurrentStatusTag='" & Replace(TextBox_Sub_CurrentStatusTag.Text, "'", "''") & "',CurrentStatus='" & Replace(TextBox_Sub_CurrentStatus.Text, "'", "''") & "',Operator='" & Replace(TextBox_SOperator1.Text, "'", "''") & "' where SubItemID='" & Replace(TextBox_SubItemID.Text, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp,, Province, DetectionUnit, LicenseNumber, sp1, True)
+                the_svc.EXE_SQL_CAL("", "update SJSH_tblSubItem set SubmitTime='" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',CurrentStatusTag='" & Replace(TextBox_Sub_CurrentStatusTag.Text, "'", "''") & "',CurrentStatus='" & Replace(TextBox_Sub_CurrentStatus.Text, "'", "''") & "',Operator='" & Replace(TextBox_SOperator1.Text, "'", "''") & "' where SubItemID='" & Replace(TextBox_SubItemID.Text, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                 MsgBox("发现错误已经修复，请以任务创建者身份进行登录，然后点击提交按钮，该任务将进入业务流程的第一个环节！", MsgBoxStyle.Information, "提示")
                 FUN_OperationLog.OperationLog(TextBox_ItemID.Text.ToString, TextBox_ItemName.Text, TextBox_SubItemID.Text.ToString, "SJSH_tblSubItem", "SJSH_tblSubItem", "设计评价", "报告管理", ReportTypeName, "清除流程", "删除未处理的流程", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
             End If

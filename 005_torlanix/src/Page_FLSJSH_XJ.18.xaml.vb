@@ -19,14 +19,6 @@ Imports System.Xml
 Partial Public Class Page_FLSJSH_XJ
     Inherits System.Windows.Controls.Page
 
-    Friend WithEvents Border1 As System.Windows.Controls.Border
-    Friend WithEvents Label_SJSHReportTitle As System.Windows.Controls.Label
-    Friend WithEvents Grid1 As System.Windows.Controls.Grid
-    Friend WithEvents TabControl1 As System.Windows.Controls.TabControl
-    Friend WithEvents TabItem_tblItem As System.Windows.Controls.TabItem
-    Friend WithEvents Border3 As System.Windows.Controls.Border
-    Friend WithEvents ScrollViewer1 As System.Windows.Controls.ScrollViewer
-    Friend WithEvents WrapPanel_tblItem As System.Windows.Controls.WrapPanel
 
 #Region "审批"
 
@@ -158,10 +150,10 @@ Partial Public Class Page_FLSJSH_XJ
                 Exit Sub
             Else
                 the_svc.EXE_SQL_CAL("", "update SJSH_tblItem set BarCode='" + StrBarCode + "' where ItemNo='" + Label_ItemNo.Content.ToString + "' and LicenseNumber='" + LicenseNumber + "'" + global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, province, DetectionUnit, LicenseNumber, sp1, True)
-                Dim ImgBack As Drawing.Bitmap
+                Dim ImgBack As System.Drawing.Bitmap
                 ImgBack = code39.CreateBarCode(StrBarCode, StrBarCode, StrBarCode, 0, 0) '创建barcode
                 Dim memstream As New System.IO.MemoryStream()
-                ImgBack.Save(memstream, Drawing.Imaging.ImageFormat.Jpeg)
+                ImgBack.Save(memstream, System.Drawing.Imaging.ImageFormat.Jpeg)
                 memstream.Position = 0    'Position属性不等于0时赋值不完整
                 Dim imgData(memstream.Length) As Byte
                 memstream.Read(imgData, 0, Convert.ToInt32(memstream.Length))
@@ -248,7 +240,7 @@ Partial Public Class Page_FLSJSH_XJ
             End Select
             If ColumnIndex = 1 Then '类别
 
-                Dim pt As New POINT
+                Dim pt As New System.Drawing.Point
                 GetCursorPos(pt)
                 Dim my_fast As New Fast_window_SJSH(0)
                 my_fast.Title = e.Column.Header
@@ -262,7 +254,7 @@ Partial Public Class Page_FLSJSH_XJ
                 End If
             End If
             If ColumnIndex = 4 Then '评价结果
-                Dim pt As New POINT
+                Dim pt As New System.Drawing.Point
                 GetCursorPos(pt)
                 Dim my_fast As New Fast_window_SJSH(1)
                 my_fast.Title = e.Column.Header

@@ -141,14 +141,14 @@ Partial Public Class Page_FLSJSH_XJ
 
             ''这是一句SQL,加入了Operator字段，如果用名字查询则不会在其他用户端显示
             If PlatformType = "A1" Then '一体机
-                If is_me = True Then
+                If Page_FLSJSH_Main_sub.is_me = True Then
                     sql = "SELECT * FROM SJSH_tblItem" & _
                                  " WHERE (DetectionUnit_Code = '" & DetectionUnit_Code & "')" & _
                                  " AND (ProjctNature = '" & ReportTypeName & "')" & _
                                  " AND (Operator LIKE '%%' or Operator is null or len(Operator )<2) " & _
                                  " AND  CurrentStatusTag < '13'  and  (itemno LIKE '%" & Replace(SerialNumber, "'", "''") & "%') " & global_sql & _
                                  " ORDER BY FillInDate DESC"
-                    sjsh_bsic = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp,, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    sjsh_bsic = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     SerialNumber = ""
                 Else
                     sql = "SELECT * FROM SJSH_tblItem" & _
@@ -157,7 +157,7 @@ Partial Public Class Page_FLSJSH_XJ
                                  " AND (Operator LIKE '%" & Replace(LoginName, "'", "''") & "%' or Operator is null or len(Operator )<2) " & _
                                  " AND  CurrentStatusTag < '13'  and  (itemno LIKE '%%') " & global_sql & _
                                  " ORDER BY FillInDate DESC"
-                    sjsh_bsic = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp,, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    sjsh_bsic = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                 End If
             Else
                 sql = "SELECT  * FROM SJSH_tblItem  WHERE  (DetectionUnit_Code = '" & DetectionUnit_Code & "')" & _
@@ -165,7 +165,7 @@ Partial Public Class Page_FLSJSH_XJ
                              " AND (Operator LIKE '%" & Replace(LoginName, "'", "''") & "%' or Operator is null or len(Operator )<2) " & _
                              " AND  CurrentStatusTag < '13'  and  (itemno LIKE '%%') " & global_sql & _
                              " ORDER BY FillInDate desc"
-                sjsh_bsic = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp,, Province, DetectionUnit, LicenseNumber, sp1, True)
+                sjsh_bsic = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
 
             End If
             '如果是统计页面传回来的查询结果
@@ -174,7 +174,7 @@ Partial Public Class Page_FLSJSH_XJ
                                         " AND ProjctNature = '" & ReportTypeName & "' AND ItemDescribe='" & Replace(TJCX_Name(3), "'", "''") & "'" & _
                                          " and ItemName='" & Replace(TJCX_Name(2), "'", "''") & "' and ItemNo ='" & Replace(SerialNumber, "'", "''") & "' " & global_sql & _
                                          " ORDER BY FillInDate desc"
-                sjsh_bsic = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp,, Province, DetectionUnit, LicenseNumber, sp1, True)
+                sjsh_bsic = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                 TJCX_Name(1) = Nothing
             End If
 
@@ -195,7 +195,7 @@ Partial Public Class Page_FLSJSH_XJ
 
             ''提示模板
             sql = "SELECT *  FROM TempLate_SJPJ_XJ where LicenseNumber='" & LicenseNumber & "'" & global_sql
-            Dim ds_Template As DataSet = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp,, Province, DetectionUnit, LicenseNumber, sp1, True)
+            Dim ds_Template As DataSet = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
             TempLate_SJPJ_XJDataGrid.ItemsSource = ds_Template.Tables(0).DefaultView
 
             sql = "SELECT  * FROM SJSH_tblContent" & _
@@ -203,7 +203,7 @@ Partial Public Class Page_FLSJSH_XJ
                          " where 1=1 " & global_sql & _
                          " ORDER BY TempLateID"
 
-            Dim ds_Content As DataSet = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp,, Province, DetectionUnit, LicenseNumber, sp1, True)
+            Dim ds_Content As DataSet = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
 
             isaddoredit_1 = ""
             Me.Button_IsEnable1(True)

@@ -142,42 +142,20 @@ Partial Public Class Page_FLSJSH_XJ
     ''' match the native layout. A False result means the call failed and pt was not filled. The
     ''' function is Shared, so it needs no page instance.
     ''' </summary>
-    <DllImport("user32.dll", EntryPoint:="GetCursorPos", CharSet:=CharSet.Auto)> Public Shared Function GetCursorPos(ByRef pt As POINT) As Boolean
+    <DllImport("user32.dll", EntryPoint:="GetCursorPos", CharSet:=CharSet.Auto)> Public Shared Function GetCursorPos(ByRef pt As System.Drawing.Point) As Boolean
     End Function
 
     Dim builder As OleDb.OleDbCommandBuilder
 
-    ''' <summary>
-    ''' Keep these control types fully qualified. Besides WPF, this file imports System.Drawing, two
-    ''' chart libraries and several C1 namespaces. A short name such as Image that is declared in
-    ''' more than one imported namespace either fails as ambiguous or binds to a type from one of
-    ''' those libraries.
-    ''' </summary>
-    Friend WithEvents Border1 As System.Windows.Controls.Border
-    Friend WithEvents Label_SJSHReportTitle As System.Windows.Controls.Label
-    Friend WithEvents Grid1 As System.Windows.Controls.Grid
-    Friend WithEvents TabControl1 As System.Windows.Controls.TabControl
-    Friend WithEvents TabItem_tblItem As System.Windows.Controls.TabItem
     Friend WithEvents Border3 As System.Windows.Controls.Border
     Friend WithEvents ScrollViewer1 As System.Windows.Controls.ScrollViewer
-    Friend WithEvents WrapPanel_tblItem As System.Windows.Controls.WrapPanel
-    Friend WithEvents WrapPanel3 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label3 As System.Windows.Controls.Label
-    Friend WithEvents Label_ItemNo As System.Windows.Controls.Label
-    Friend WithEvents Menu_BarCodeRepair As System.Windows.Controls.MenuItem
     Friend WithEvents Label5 As System.Windows.Controls.Label
-    Friend WithEvents Label6 As System.Windows.Controls.Label
-    Friend WithEvents Button_Submit As System.Windows.Controls.Button
-    Friend WithEvents ContexMenu_SyncFlowState As System.Windows.Controls.MenuItem
-    Friend WithEvents ContexMenu_ClearFlowState As System.Windows.Controls.MenuItem
-    Friend WithEvents Button_FlowView As System.Windows.Controls.Button
-    Friend WithEvents WrapPanel77 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label21 As System.Windows.Controls.Label
     Friend WithEvents Label22 As System.Windows.Controls.Label
     Friend WithEvents Label23 As System.Windows.Controls.Label
     Friend WithEvents Label24 As System.Windows.Controls.Label
     Friend WithEvents Label25 As System.Windows.Controls.Label
-    Friend WithEvents Label26 As System.Windows.Controls.Label
     Friend WithEvents Label107 As System.Windows.Controls.Label
     Friend WithEvents Label7 As System.Windows.Controls.Label
     Friend WithEvents WrapPanel63 As System.Windows.Controls.WrapPanel
@@ -188,178 +166,99 @@ Partial Public Class Page_FLSJSH_XJ
     Friend WithEvents WrapPanel2 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_ItemName As System.Windows.Controls.Label
     Friend WithEvents label31 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_ItemName As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_ItemID As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_UseType As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_CreatTime As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_Department As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel4 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_ItemDescribe As System.Windows.Controls.Label
     Friend WithEvents label32 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_ItemDescribe As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel38 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_ItemAddress As System.Windows.Controls.Label
     Friend WithEvents label33 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_ItemAddress As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel36 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_ProjctNature As System.Windows.Controls.Label
     Friend WithEvents Label41 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_ProjctNature As System.Windows.Controls.TextBox
     Friend WithEvents Label_ItemStages As System.Windows.Controls.Label
     Friend WithEvents Label84 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_ItemStages As System.Windows.Controls.TextBox
-    Friend WithEvents ComboBox_ItemStages As System.Windows.Controls.ComboBox
     Friend WithEvents Label_AuditFee As System.Windows.Controls.Label
     Friend WithEvents Label85 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_AuditFee As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel33 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_DesignTime As System.Windows.Controls.Label
     Friend WithEvents Label42 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_DesignTime As System.Windows.Controls.TextBox
-    Friend WithEvents DatePicker_DesignTime As System.Windows.Controls.DatePicker
     Friend WithEvents Label_Structure As System.Windows.Controls.Label
     Friend WithEvents Label86 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_Structure As System.Windows.Controls.TextBox
     Friend WithEvents Label18 As System.Windows.Controls.Label
     Friend WithEvents Label87 As System.Windows.Controls.Label
     Friend WithEvents Grid6 As System.Windows.Controls.Grid
-    Friend WithEvents TextBox_EvaluationResult As System.Windows.Controls.TextBox
-    Friend WithEvents ComboBox_EvaluationResult As System.Windows.Controls.ComboBox
     Friend WithEvents WrapPanel50 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_GroundFloors As System.Windows.Controls.Label
     Friend WithEvents Label43 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_GroundFloors As System.Windows.Controls.TextBox
     Friend WithEvents Label70 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_Explain As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel37 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_EvaluationData As System.Windows.Controls.Label
     Friend WithEvents Label71 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_EvaluationData As System.Windows.Controls.TextBox
     Friend WithEvents TextBox_SJSH_tblMaterialItemID As System.Windows.Controls.TextBox
     Friend WithEvents TextBox_MataerialID As System.Windows.Controls.TextBox
-    Friend WithEvents Button_EvaluationData As System.Windows.Controls.Button
     Friend WithEvents WrapPanel35 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_Means As System.Windows.Controls.Label
     Friend WithEvents Label72 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_Means As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel59 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_WeatherConditions As System.Windows.Controls.Label
     Friend WithEvents Label73 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_WeatherConditions As System.Windows.Controls.TextBox
     Friend WithEvents TextBox17 As System.Windows.Controls.TextBox
     Friend WithEvents TextBox18 As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel60 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_LightningConditions As System.Windows.Controls.Label
     Friend WithEvents Label74 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_LightningConditions As System.Windows.Controls.TextBox
     Friend WithEvents TextBox20 As System.Windows.Controls.TextBox
     Friend WithEvents TextBox21 As System.Windows.Controls.TextBox
-    Friend WithEvents WrapPanel61 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_LightningRisk As System.Windows.Controls.Label
     Friend WithEvents Label75 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_LightningRisk As System.Windows.Controls.TextBox
     Friend WithEvents TextBox23 As System.Windows.Controls.TextBox
     Friend WithEvents TextBox24 As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel62 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_Environment As System.Windows.Controls.Label
     Friend WithEvents Label76 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_Environment As System.Windows.Controls.TextBox
     Friend WithEvents TextBox26 As System.Windows.Controls.TextBox
     Friend WithEvents TextBox27 As System.Windows.Controls.TextBox
-    Friend WithEvents WrapPanel9 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_GeneralComments As System.Windows.Controls.Label
     Friend WithEvents Labe77 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_GeneralComments As System.Windows.Controls.TextBox
-    Friend WithEvents ComboBox_GeneralComments As System.Windows.Controls.ComboBox
     Friend WithEvents WrapPanel69 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label2 As System.Windows.Controls.Label
     Friend WithEvents Label78 As System.Windows.Controls.Label
-    Friend WithEvents TextBox1 As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel44 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_Remarks As System.Windows.Controls.Label
     Friend WithEvents Label83 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_Remarks As System.Windows.Controls.TextBox
-    Friend WithEvents WrapPanel42 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_SerialNumber As System.Windows.Controls.Label
-    Friend WithEvents TextBox_ItemNO As System.Windows.Controls.TextBox
     Friend WithEvents Label_ItemDetectionUnit As System.Windows.Controls.Label
-    Friend WithEvents TextBox_ItemDetectionUnit As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_ItemDetectionUnit_Code As System.Windows.Controls.TextBox
-    Friend WithEvents WrapPanel51 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label81 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_ItemApprovalstatus As System.Windows.Controls.TextBox
     Friend WithEvents Label82 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_ItemNameReportStatus As System.Windows.Controls.TextBox
-    Friend WithEvents WrapPanel54 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label93 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_TheLastTime As System.Windows.Controls.TextBox
-    Friend WithEvents WrapPanel_FlowTime As System.Windows.Controls.WrapPanel
     Friend WithEvents WrapPanel_Flow As System.Windows.Controls.WrapPanel
     Friend WithEvents Label11 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubmitTime As System.Windows.Controls.TextBox
     Friend WithEvents Label12 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_CurrentStatusTag As System.Windows.Controls.TextBox
     Friend WithEvents Label13 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_CurrentStatus As System.Windows.Controls.TextBox
     Friend WithEvents Label14 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_tblItem As System.Windows.Controls.TextBox
     Friend WithEvents Label_CX As System.Windows.Controls.Label
-    Friend WithEvents ComboBox_QueryType As System.Windows.Controls.ComboBox
-    Friend WithEvents SJSH_tblItemDataGrid As System.Windows.Controls.DataGrid
     Friend WithEvents ItemNameColumn As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents SJSH_tblSubItemMenu As System.Windows.Controls.ContextMenu
     Friend WithEvents SJSH_tblSubItemMenu_Add As System.Windows.Controls.MenuItem
-    Friend WithEvents SJSH_tblSubItemDataGrid As System.Windows.Controls.DataGrid
     Friend WithEvents SubItemContentColumn As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents SUBItemAddressColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents TabItem_tblSubItem As System.Windows.Controls.TabItem
     Friend WithEvents Grid2 As System.Windows.Controls.Grid
     Friend WithEvents wrapPanel_SubMenu As System.Windows.Controls.WrapPanel
-    Friend WithEvents Button_SubFirst As System.Windows.Controls.Button
-    Friend WithEvents image15 As System.Windows.Controls.Image
-    Friend WithEvents Button_SubPrevious As System.Windows.Controls.Button
-    Friend WithEvents image16 As System.Windows.Controls.Image
     Friend WithEvents Border_Count1 As System.Windows.Controls.Border
     Friend WithEvents WrapPanel30 As System.Windows.Controls.WrapPanel
-    Friend WithEvents TextBox_dq1 As System.Windows.Controls.TextBox
     Friend WithEvents TextBlock3 As System.Windows.Controls.TextBlock
-    Friend WithEvents TextBlock_zong1 As System.Windows.Controls.TextBlock
-    Friend WithEvents Button_SubNext As System.Windows.Controls.Button
-    Friend WithEvents image17 As System.Windows.Controls.Image
-    Friend WithEvents Button_SubLast As System.Windows.Controls.Button
-    Friend WithEvents image18 As System.Windows.Controls.Image
-    Friend WithEvents Button_SubAddNew As System.Windows.Controls.Button
-    Friend WithEvents image19 As System.Windows.Controls.Image
-    Friend WithEvents Button_SubEdit As System.Windows.Controls.Button
-    Friend WithEvents image20 As System.Windows.Controls.Image
-    Friend WithEvents Button_SubSave As System.Windows.Controls.Button
-    Friend WithEvents image21 As System.Windows.Controls.Image
-    Friend WithEvents Button_SubCancel As System.Windows.Controls.Button
-    Friend WithEvents image22 As System.Windows.Controls.Image
-    Friend WithEvents Button_SubDel As System.Windows.Controls.Button
-    Friend WithEvents image23 As System.Windows.Controls.Image
-    Friend WithEvents Button_SubExit As System.Windows.Controls.Button
-    Friend WithEvents image24 As System.Windows.Controls.Image
     Friend WithEvents Border4 As System.Windows.Controls.Border
     Friend WithEvents ScrollViewer2 As System.Windows.Controls.ScrollViewer
-    Friend WithEvents WrapPanel_tblSubItem As System.Windows.Controls.WrapPanel
-    Friend WithEvents WrapPanel_tblSubItemJB As System.Windows.Controls.WrapPanel
     Friend WithEvents WrapPanel22 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label35 As System.Windows.Controls.Label
     Friend WithEvents Label36 As System.Windows.Controls.Label
     Friend WithEvents Label37 As System.Windows.Controls.Label
-    Friend WithEvents Label38 As System.Windows.Controls.Label
-    Friend WithEvents Button_Sub_Submit As System.Windows.Controls.Button
-    Friend WithEvents ContexMenu_SubSyncFlowState As System.Windows.Controls.MenuItem
-    Friend WithEvents ContexMenu_SubClearFlowState As System.Windows.Controls.MenuItem
     Friend WithEvents Button_Sub_FlowView As System.Windows.Controls.Button
     Friend WithEvents WrapPanel68 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label39 As System.Windows.Controls.Label
     Friend WithEvents Label40 As System.Windows.Controls.Label
     Friend WithEvents Label108 As System.Windows.Controls.Label
-    Friend WithEvents Label109 As System.Windows.Controls.Label
     Friend WithEvents Label110 As System.Windows.Controls.Label
-    Friend WithEvents Label112 As System.Windows.Controls.Label
     Friend WithEvents Label111 As System.Windows.Controls.Label
     Friend WithEvents Label113 As System.Windows.Controls.Label
     Friend WithEvents WrapPanel64 As System.Windows.Controls.WrapPanel
@@ -369,114 +268,63 @@ Partial Public Class Page_FLSJSH_XJ
     Friend WithEvents WrapPanel65 As System.Windows.Controls.WrapPanel
     Friend WithEvents WrapPanel21 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_SubItemName As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubItemName As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_SubItem_ItemID As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_SubItemID As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_Sub_Department As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_Sub_CreatTime As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel23 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_SubItemContent As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubItemContent As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel74 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_SubItemAddress As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubItemAddress As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel41 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_SubItemDescribe As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubItemDescribe As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel26 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_DrawingNum As System.Windows.Controls.Label
-    Friend WithEvents TextBox_DrawingNum As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel27 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_SubProjctNature As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubProjctNature As System.Windows.Controls.TextBox
     Friend WithEvents Label20 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_Sub_UseCategory As System.Windows.Controls.TextBox
-    Friend WithEvents Button_Sub_UseCategory As System.Windows.Controls.Button
-    Friend WithEvents TextBox_Sub_UseCategoryID As System.Windows.Controls.TextBox
     Friend WithEvents Label_UsingProperties As System.Windows.Controls.Label
-    Friend WithEvents TextBox_UsingProperties As System.Windows.Controls.TextBox
-    Friend WithEvents ComboBox_UsingProperties As System.Windows.Controls.ComboBox
     Friend WithEvents WrapPanel43 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_LWH As System.Windows.Controls.Label
-    Friend WithEvents TextBox_LWH As System.Windows.Controls.TextBox
     Friend WithEvents Label_Structrue As System.Windows.Controls.Label
-    Friend WithEvents TextBox_Structrue As System.Windows.Controls.TextBox
     Friend WithEvents Label_LightningType As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubItem_EvaluationResult As System.Windows.Controls.TextBox
-    Friend WithEvents ComboBox_SubItem_EvaluationResult As System.Windows.Controls.ComboBox
     Friend WithEvents WrapPanel28 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_BuiltUpArea As System.Windows.Controls.Label
-    Friend WithEvents TextBox_BuiltUpArea As System.Windows.Controls.TextBox
     Friend WithEvents Label_AreaCovered As System.Windows.Controls.Label
-    Friend WithEvents TextBox_AreaCovered As System.Windows.Controls.TextBox
     Friend WithEvents Label_UnitNumber As System.Windows.Controls.Label
-    Friend WithEvents TextBox_UnitNumber As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel45 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_FlorrUp As System.Windows.Controls.Label
-    Friend WithEvents TextBox_FlorrUp As System.Windows.Controls.TextBox
     Friend WithEvents Label_FloorDown As System.Windows.Controls.Label
-    Friend WithEvents TextBox_FloorDown As System.Windows.Controls.TextBox
     Friend WithEvents Label_BuildingNumber As System.Windows.Controls.Label
-    Friend WithEvents TextBox_BuildingNumber As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel320 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label101 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_HouseholdDistribution_No As System.Windows.Controls.TextBox
     Friend WithEvents Label103 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_PublicDistribution_No As System.Windows.Controls.TextBox
     Friend WithEvents Label102 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_DistributingSPD_No As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel15 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label104 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_LEB_No As System.Windows.Controls.TextBox
     Friend WithEvents Label105 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_WEB_No As System.Windows.Controls.TextBox
     Friend WithEvents Label106 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SignalSPD_No As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel29 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_SubItemStartDate As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubItemStartDate As System.Windows.Controls.TextBox
-    Friend WithEvents DatePicker_SubItemStartDate As System.Windows.Controls.DatePicker
     Friend WithEvents Label_SubItemEndDate As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubItemEndDate As System.Windows.Controls.TextBox
-    Friend WithEvents DatePicker_SubItemEndDate As System.Windows.Controls.DatePicker
     Friend WithEvents WrapPanel_Comments As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_Comments As System.Windows.Controls.Label
-    Friend WithEvents TextBox_Comments As System.Windows.Controls.TextBox
     Friend WithEvents TextBox_MCommentsID As System.Windows.Controls.TextBox
     Friend WithEvents TextBox_tblSubCommentsSubItemID As System.Windows.Controls.TextBox
-    Friend WithEvents ComboBox_Comments As System.Windows.Controls.ComboBox
     Friend WithEvents WrapPanel47 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_DesignModifySituation As System.Windows.Controls.Label
-    Friend WithEvents TextBox_DesgnModifySituaion As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel53 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_RepeatOpinion As System.Windows.Controls.Label
-    Friend WithEvents TextBox_RepeatOpinion As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel46 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_SubRemarks As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubRemarks As System.Windows.Controls.TextBox
-    Friend WithEvents WrapPanel48 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label79 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubItemNO As System.Windows.Controls.TextBox
     Friend WithEvents Label80 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubDetectionUnit As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_SubDetectionUnit_Code As System.Windows.Controls.TextBox
-    Friend WithEvents WrapPanel52 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label90 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubApprovalstatus As System.Windows.Controls.TextBox
     Friend WithEvents Label91 As System.Windows.Controls.Label
     Friend WithEvents TextBox_SubitemReportStatus As System.Windows.Controls.TextBox
     Friend WithEvents Label92 As System.Windows.Controls.Label
-    Friend WithEvents CheckBox2 As System.Windows.Controls.CheckBox
     Friend WithEvents WrapPanel19 As System.Windows.Controls.WrapPanel
     Friend WithEvents Button_SHXM As System.Windows.Controls.Button
     Friend WithEvents Button_tblComments As System.Windows.Controls.Button
-    Friend WithEvents WrapPanel1 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label77 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubOperator As System.Windows.Controls.TextBox
     Friend WithEvents Label9 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubItemStatus As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel5 As System.Windows.Controls.WrapPanel
-    Friend WithEvents TempLate_SJPJ_XJDataGrid As System.Windows.Controls.DataGrid
     Friend WithEvents IDColumn As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents SequenceNumberColumn As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents ReportTypeIDColumn As System.Windows.Controls.DataGridTextColumn
@@ -491,52 +339,28 @@ Partial Public Class Page_FLSJSH_XJ
     Friend WithEvents TemplateTagColumn As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents WrapPanel72 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_EvaluationAudit As System.Windows.Controls.Label
-    Friend WithEvents TextBox_EvaluationAudit As System.Windows.Controls.TextBox
     Friend WithEvents Label_EvaluationReview As System.Windows.Controls.Label
-    Friend WithEvents TextBox_EvaluationReview As System.Windows.Controls.TextBox
     Friend WithEvents Label_EvaluationApprovalDate As System.Windows.Controls.Label
-    Friend WithEvents TextBox_EvaluationApprovalDate As System.Windows.Controls.TextBox
-    Friend WithEvents DatePicker_EvaluationApprovalDate As System.Windows.Controls.DatePicker
     Friend WithEvents WrapPanel73 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_ReviewAudit As System.Windows.Controls.Label
-    Friend WithEvents TextBox_ReviewAudit As System.Windows.Controls.TextBox
     Friend WithEvents Label_ReviewReview As System.Windows.Controls.Label
-    Friend WithEvents TextBox_ReviewReview As System.Windows.Controls.TextBox
     Friend WithEvents Label_ReviewApprovalDate As System.Windows.Controls.Label
-    Friend WithEvents TextBox_ReviewApprovalDate As System.Windows.Controls.TextBox
-    Friend WithEvents DatePicker_ReviewApprovalDate As System.Windows.Controls.DatePicker
     Friend WithEvents WrapPanel66 As System.Windows.Controls.WrapPanel
-    Friend WithEvents WrapPanel_SubFlowTime As System.Windows.Controls.WrapPanel
     Friend WithEvents WrapPanel_SubFlow As System.Windows.Controls.WrapPanel
     Friend WithEvents Label11Sub As System.Windows.Controls.Label
-    Friend WithEvents TextBox_Sub_SubmitTime As System.Windows.Controls.TextBox
     Friend WithEvents Label12Sub As System.Windows.Controls.Label
-    Friend WithEvents TextBox_Sub_CurrentStatusTag As System.Windows.Controls.TextBox
     Friend WithEvents Label13Sub As System.Windows.Controls.Label
-    Friend WithEvents TextBox_Sub_CurrentStatus As System.Windows.Controls.TextBox
     Friend WithEvents Label14Sub As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SOperator1 As System.Windows.Controls.TextBox
     Friend WithEvents Label15Sub As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubFlowName As System.Windows.Controls.TextBox
     Friend WithEvents Label16Sub As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubTimeLimit As System.Windows.Controls.TextBox
     Friend WithEvents Label17Sub As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubRemainingProgress As System.Windows.Controls.TextBox
     Friend WithEvents Label114 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_Sub_ApprovalStateName As System.Windows.Controls.TextBox
-    Friend WithEvents WrapPanel_SubItemDataAddnew As System.Windows.Controls.WrapPanel
     Friend WithEvents Label_SubDataAddnew_Operator As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubDataAddnew_Operator As System.Windows.Controls.TextBox
     Friend WithEvents Label_SubDataAddnew_StartTime As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubDataAddnew_StartTime As System.Windows.Controls.TextBox
     Friend WithEvents Label_SubDataAddnew_StopTime As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubDataAddnew_StopTime As System.Windows.Controls.TextBox
     Friend WithEvents Label_SubDataAddnew_Computer As System.Windows.Controls.Label
-    Friend WithEvents TextBox_SubDataAddnew_Computer As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel_XM As System.Windows.Controls.WrapPanel
     Friend WithEvents TextBlock1 As System.Windows.Controls.TextBlock
-    Friend WithEvents WrapPanel_SH As System.Windows.Controls.WrapPanel
-    Friend WithEvents SJSH_tblContentDataGrid As System.Windows.Controls.DataGrid
     Friend WithEvents TempLateIDColumn As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents ItemCategory2Column1 As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents ApprovalItemColumn As System.Windows.Controls.DataGridTextColumn
@@ -561,49 +385,15 @@ Partial Public Class Page_FLSJSH_XJ
     Friend WithEvents ItemCategory1Column1 As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents SpecificationsColumn As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents WrapPanel25 As System.Windows.Controls.WrapPanel
-    Friend WithEvents TextBox_TempLateID As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_ItemCategory2 As System.Windows.Controls.TextBox
-    Friend WithEvents ComboBox_ItemCategory2 As System.Windows.Controls.ComboBox
-    Friend WithEvents TextBox_ApprovalItem As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_DesignS As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_Conclusion As System.Windows.Controls.TextBox
-    Friend WithEvents ComboBox_Conclusion As System.Windows.Controls.ComboBox
-    Friend WithEvents TextBox_ContentID As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_DetectionUnit_Code As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_GreatTime As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_DetectionUnit As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_ItemCategory1 As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_TempLateTag As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_CSubItemID As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_CSubItemNO As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_CItemID As System.Windows.Controls.TextBox
     Friend WithEvents WrapPanel67 As System.Windows.Controls.WrapPanel
-    Friend WithEvents Button_ViewComments As System.Windows.Controls.Button
-    Friend WithEvents Button_SHDelete As System.Windows.Controls.Button
-    Friend WithEvents Button_Inspection As System.Windows.Controls.Button
-    Friend WithEvents Button_SH_Cancel As System.Windows.Controls.Button
-    Friend WithEvents Button_SHSave As System.Windows.Controls.Button
-    Friend WithEvents Button_SH_Edit As System.Windows.Controls.Button
-    Friend WithEvents Button_SH_AddNew As System.Windows.Controls.Button
-    Friend WithEvents Button_TQAddNew As System.Windows.Controls.Button
-    Friend WithEvents Label_tblSubItem As System.Windows.Controls.Label
     Friend WithEvents Border6 As System.Windows.Controls.Border
     Friend WithEvents Grid5 As System.Windows.Controls.Grid
-    Friend WithEvents DataGrid_tblSubItem As System.Windows.Controls.DataGrid
     Friend WithEvents DataGridTextColumn2 As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents DataGridTextColumn3 As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents ContextMenu2 As System.Windows.Controls.ContextMenu
     Friend WithEvents MenuItem2 As System.Windows.Controls.MenuItem
     Friend WithEvents MenuItem3 As System.Windows.Controls.MenuItem
-    Friend WithEvents TabItem_ItemPrint As System.Windows.Controls.TabItem
     Friend WithEvents Grid3 As System.Windows.Controls.Grid
-    ''' <summary>
-    ''' ReportViewer is a Windows Forms control shown through WindowsFormsHost. It always draws
-    ''' above WPF content in the same screen area, so WPF popups or overlays placed there end up
-    ''' hidden behind it.
-    ''' </summary>
-    Friend WithEvents WindowsFormsHost3 As System.Windows.Forms.Integration.WindowsFormsHost
-    Friend WithEvents ReportViewer2 As Microsoft.Reporting.WinForms.ReportViewer
     Friend WithEvents TabItem_SJSH_Edit As System.Windows.Controls.TabItem
     Friend WithEvents Border5 As System.Windows.Controls.Border
     Friend WithEvents Grid4 As System.Windows.Controls.Grid
@@ -613,22 +403,14 @@ Partial Public Class Page_FLSJSH_XJ
     Friend WithEvents WrapPanel24 As System.Windows.Controls.WrapPanel
     Friend WithEvents WrapPanel71 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label4 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_State_DateTime As System.Windows.Controls.TextBox
-    Friend WithEvents DatePicker_State_DateTime As System.Windows.Controls.DatePicker
     Friend WithEvents WrapPanel75 As System.Windows.Controls.WrapPanel
     Friend WithEvents Label27 As System.Windows.Controls.Label
-    Friend WithEvents TextBox_End_DateTime As System.Windows.Controls.TextBox
-    Friend WithEvents DatePicker_End_DateTime As System.Windows.Controls.DatePicker
     Friend WithEvents Expander8 As System.Windows.Controls.Expander
     Friend WithEvents WrapPanel76 As System.Windows.Controls.WrapPanel
-    Friend WithEvents RadioButton_SJSH_BGTJ As System.Windows.Controls.RadioButton
-    Friend WithEvents RadioButton_SJSH_SHRY As System.Windows.Controls.RadioButton
-    Friend WithEvents RadioButton_SJSH_QSFL As System.Windows.Controls.RadioButton
     Friend WithEvents WrapPanel_SJSH_LB As System.Windows.Controls.WrapPanel
     Friend WithEvents Label28 As System.Windows.Controls.Label
     Friend WithEvents TextBox_SJSH_ReportTypeName As System.Windows.Controls.TextBox
     Friend WithEvents ComboBox_SJSH_ReportTypeName As System.Windows.Controls.ComboBox
-    Friend WithEvents RadioButton_SJSH_XZ As System.Windows.Controls.RadioButton
     Friend WithEvents WrapPanel_SJSH_XZ As System.Windows.Controls.WrapPanel
     Friend WithEvents Label29 As System.Windows.Controls.Label
     Friend WithEvents TextBox_SJSH_XZ As System.Windows.Controls.TextBox
@@ -641,19 +423,15 @@ Partial Public Class Page_FLSJSH_XJ
     Friend WithEvents WrapPanel78 As System.Windows.Controls.WrapPanel
     Friend WithEvents WrapPanel80 As System.Windows.Controls.WrapPanel
     Friend WithEvents RadioButton_SJSH_Table As System.Windows.Controls.RadioButton
-    Friend WithEvents RadioButton_SJSH_Histogram As System.Windows.Controls.RadioButton
     Friend WithEvents WrapPanel79 As System.Windows.Controls.WrapPanel
-    Friend WithEvents Button_SJPJ_Find As System.Windows.Controls.Button
     Friend WithEvents TextBlock_SH_FindStatus As System.Windows.Controls.TextBlock
     Friend WithEvents Border8 As System.Windows.Controls.Border
     Friend WithEvents TabControl4 As System.Windows.Controls.TabControl
-    Friend WithEvents TabItem1 As System.Windows.Controls.TabItem
     Friend WithEvents Grid10 As System.Windows.Controls.Grid
     ''' <summary>
     ''' Same overlap rule as WindowsFormsHost3.
     ''' </summary>
     Friend WithEvents WindowsFormsHost4 As System.Windows.Forms.Integration.WindowsFormsHost
-    Friend WithEvents ReportViewer3 As Microsoft.Reporting.WinForms.ReportViewer
     Friend WithEvents TabItem7 As System.Windows.Controls.TabItem
     Friend WithEvents Grid11 As System.Windows.Controls.Grid
     ''' <summary>

@@ -198,7 +198,7 @@ Public Class Page_FLYSJC_Main1
         End Try
     End Sub
 
-    Private Sub Border_SFGL_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs)
+    Private Sub Border_SFGL_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles Border_SFGL.MouseDown
         Try
             If e.ChangedButton = Input.MouseButton.Left And e.ClickCount = 1 Then
                 Me.Cursor = Cursors.Wait

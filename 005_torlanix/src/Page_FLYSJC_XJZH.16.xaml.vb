@@ -294,16 +294,16 @@ Partial Public Class Page_FLYSJC_XJZH
                     Dim curse1 As New POINT()
                     ' GetCursorPos gives screen coordinates, so the popup opens at the pointer.
                     GetCursorPos(curse1)
-                    Dim win1 As New b(ss)
+                    Dim win1 As New Fast_window(ss)
                     win1.Title = e.Column.Header
                     win1.Left = curse1.X
                     win1.Top = curse1.Y
                     win1.ShowDialog()
-                    If b.confire = 1 Then
-                        e.Row.Item(QH) = b.the_value
+                    If Fast_window.confire = 1 Then
+                        e.Row.Item(QH) = Fast_window.the_value
                         ' confire is shared across all b windows. It is reset so a later popup
                         ' closed without confirming isn't read as confirmed.
-                        b.confire = 0
+                        Fast_window.confire = 0
                     End If
                     Exit Sub
                 End If
@@ -311,14 +311,14 @@ Partial Public Class Page_FLYSJC_XJZH
                 If col = 3 Or col = 5 Then
                     Dim curse1 As New POINT()
                     GetCursorPos(curse1)
-                    Dim win1 As New b(ss)
+                    Dim win1 As New Fast_window(ss)
                     win1.Title = e.Column.Header
                     win1.Left = curse1.X
                     win1.Top = curse1.Y
                     win1.ShowDialog()
-                    If b.confire = 1 Then
-                        e.Row.Item(QH) = b.the_value
-                        b.confire = 0
+                    If Fast_window.confire = 1 Then
+                        e.Row.Item(QH) = Fast_window.the_value
+                        Fast_window.confire = 0
                     End If
 
                 End If

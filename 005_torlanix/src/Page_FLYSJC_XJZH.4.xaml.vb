@@ -8,6 +8,39 @@ Partial Public Class Page_FLYSJC_XJZH
 
 
     ''' <summary>
+    ''' 首条
+    ''' </summary>
+    Private Sub button_first_Click(sender As Object, e As RoutedEventArgs) Handles button_first.Click
+        Try
+            FLYSJC_BasicInformationDataGrid.SelectedIndex = 0
+        Catch ex As Exception
+            Me.Cursor = System.Windows.Input.Cursors.Arrow '还原鼠标指针为箭头
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' 上一条
+    ''' </summary>
+    Private Sub Button_previous_Click(sender As Object, e As RoutedEventArgs) Handles Button_previous.Click
+        Try
+            FLYSJC_BasicInformationDataGrid.SelectedIndex = FLYSJC_BasicInformationDataGrid.SelectedIndex - 1
+        Catch ex As Exception
+            Me.Cursor = System.Windows.Input.Cursors.Arrow '还原鼠标指针为箭头
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Clears the shared ReportType when the page unloads, so the acceptance menu (Page_FLYSJC_Main_sub)
+    ''' lets the next report window open, and disposes the local report with the page.
+    ''' </summary>
+    Private Sub Page_FLYSJC_XJZH_Unloaded(sender As Object, e As RoutedEventArgs) Handles Me.Unloaded
+        ReportType = Nothing
+        ReportViewer.LocalReport.Dispose()
+    End Sub
+
+    ''' <summary>
     ''' 下一条
     ''' </summary>
     ''' <param name="sender"></param>

@@ -246,14 +246,6 @@ Partial Public Class Page_Site_Type
 
     End Sub
     ''' <summary>
-    ''' Win32 call that fills pt with the cursor position in screen coordinates. The result is not
-    ''' checked, so a failed call leaves pt as created.
-    ''' </summary>
-    <System.Runtime.InteropServices.DllImport("user32.dll",
-       CharSet:=System.Runtime.InteropServices.CharSet.Auto)>
-    Public Shared Function GetCursorPos(ByRef pt As POINT) As Boolean
-    End Function
-    ''' <summary>
     ''' Moves the selected non-template row to a position the user enters. It copies the row's
     ''' fields, runs the delete handler, inserts a new row built from the copies at the target, then
     ''' renumbers the rows after it.

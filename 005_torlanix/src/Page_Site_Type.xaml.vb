@@ -34,10 +34,8 @@ Imports ToolBarUtility
 Imports System.Runtime.InteropServices.Marshal
 
 
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class Page_Site_Type
     Inherits System.Windows.Window
-    Implements System.Windows.Markup.IComponentConnector
 
     ''' <summary>
     ''' 图片赋值，此处声明，是为了公共调用
@@ -148,208 +146,112 @@ Partial Public Class Page_Site_Type
     ''' IComponentConnector.Connect, so code that runs before InitializeComponent cannot use them.
     ''' Reassigning a WithEvents field moves its Handles-clause handlers to the new instance.
     ''' </summary>
-    Friend WithEvents Border1 As System.Windows.Controls.Border
     
-    Friend WithEvents Label_ReportTitle As System.Windows.Controls.Label
     
-    Friend WithEvents Grid1 As System.Windows.Controls.Grid
     
-    Friend WithEvents TabControl1 As System.Windows.Controls.TabControl
     
     ''' <summary>
     ''' The controls come in three sets. Names with no suffix belong to the main list, names ending
     ''' in 2 belong to the private list, and names ending in 22 belong to the shared list.
     ''' </summary>
-    Friend WithEvents TabItem_TestItemEdit As System.Windows.Controls.TabItem
     
-    Friend WithEvents Border_TestItemEdit As System.Windows.Controls.Border
     
-    Friend WithEvents FLDQJC_TestItemDataGrid As System.Windows.Controls.DataGrid
     
-    Friend WithEvents DataGridTextColumn7 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn8 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn9 As System.Windows.Controls.DataGridTextColumn
     
     ''' <summary>
     ''' The context menu names use the spelling TestItme, so a search for TestItem finds the menu
     ''' items but not the menus.
     ''' </summary>
-    Friend WithEvents FLDQJC_TestItme1 As System.Windows.Controls.ContextMenu
     
-    Friend WithEvents FLDQJC_TestItem_Add1 As System.Windows.Controls.MenuItem
     
-    Friend WithEvents FLDQJC_TestItem_Add2 As System.Windows.Controls.MenuItem
     
-    Friend WithEvents FLDQJC_TestItem_Copy_Add1 As System.Windows.Controls.MenuItem
     
-    Friend WithEvents FLDQJC_TestItem_edit As System.Windows.Controls.MenuItem
     
-    Friend WithEvents FLDQJC_TestItem_moven As System.Windows.Controls.MenuItem
     
-    Friend WithEvents FLDQJC_TestItem_moveu As System.Windows.Controls.MenuItem
     
-    Friend WithEvents FLDQJC_TestItem_moved As System.Windows.Controls.MenuItem
     
-    Friend WithEvents FLDQJC_TestItem_Dele1 As System.Windows.Controls.MenuItem
     
-    Friend WithEvents WrapPanel_M As System.Windows.Controls.WrapPanel
     
-    Friend WithEvents WrapPanel3 As System.Windows.Controls.WrapPanel
     
-    Friend WithEvents TextBox_ItemId_M As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_ItemCategory2_M As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_TestItem_M As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_TestStandard_M As System.Windows.Controls.TextBox
     
-    Friend WithEvents ComboBox_TestStandard_M As System.Windows.Controls.ComboBox
     
-    Friend WithEvents TextBox_MeasureValue_M As System.Windows.Controls.TextBox
     
-    Friend WithEvents ComboBox_MeasureValue_M As System.Windows.Controls.ComboBox
     
-    Friend WithEvents TextBox_TestItemUnit_M As System.Windows.Controls.TextBox
     
-    Friend WithEvents ComboBox_TestItemUnit_M As System.Windows.Controls.ComboBox
     
-    Friend WithEvents TextBox_TestItemID_ADD As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_Serialnumber_add As System.Windows.Controls.TextBox
     
-    Friend WithEvents Button_TestItemEdit_Charge As System.Windows.Controls.Button
     
-    Friend WithEvents WrapPanel_Notes As System.Windows.Controls.WrapPanel
     
-    Friend WithEvents WrapPanel13 As System.Windows.Controls.WrapPanel
     
     ''' <summary>
     ''' The main panel declares only Save and delete buttons. The private and shared panels also
     ''' declare Cancel, Edit and Add buttons, so logic copied between panels must allow for the
     ''' extra buttons.
     ''' </summary>
-    Friend WithEvents Button_TestItemSave_M As System.Windows.Controls.Button
     
-    Friend WithEvents Button_TestItem_dele_M As System.Windows.Controls.Button
     
-    Friend WithEvents TextBox_TemplateTag_M As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_TestItemHight As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_IsCalculatedHeight As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_ItemEnvironment As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_IsCalculatedEnvironment As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_ChargeUnitPrice As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_ChargeUnit As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_ChargeStandard As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_ChargeStandardID As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_ChargeItem As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_ChargeTag As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_SiteYear_M As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_EntyPersonnel_M As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_CreatTime_M As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBlock1 As System.Windows.Controls.TextBlock
     
-    Friend WithEvents TabItem_TestItemEdit2 As System.Windows.Controls.TabItem
     
-    Friend WithEvents Border_TestItemEdit2 As System.Windows.Controls.Border
     
     ''' <summary>
     ''' DataGrid_private and the controls suffixed 2 form the private list's grid and edit panel,
     ''' paired with daset_private.
     ''' </summary>
-    Friend WithEvents DataGrid_private As System.Windows.Controls.DataGrid
     
-    Friend WithEvents DataGridTextColumn72 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn82 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn92 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn102 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn112 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents DataGridTextColumn122 As System.Windows.Controls.DataGridTextColumn
     
-    Friend WithEvents FLDQJC_TestItme12 As System.Windows.Controls.ContextMenu
     
-    Friend WithEvents FLDQJC_TestItem_Add22 As System.Windows.Controls.MenuItem
     
-    Friend WithEvents FLDQJC_TestItem_Copy_Add12 As System.Windows.Controls.MenuItem
     
-    Friend WithEvents FLDQJC_TestItem_edit2 As System.Windows.Controls.MenuItem
     
-    Friend WithEvents FLDQJC_TestItem_Dele12 As System.Windows.Controls.MenuItem
     
-    Friend WithEvents WrapPanel_M2 As System.Windows.Controls.WrapPanel
     
-    Friend WithEvents WrapPanel32 As System.Windows.Controls.WrapPanel
     
-    Friend WithEvents TextBox_ItemId_M2 As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_ItemCategory2_M2 As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_TestItem_M2 As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_TestStandard_M2 As System.Windows.Controls.TextBox
     
-    Friend WithEvents ComboBox_TestStandard_M2 As System.Windows.Controls.ComboBox
     
-    Friend WithEvents TextBox_MeasureValue_M2 As System.Windows.Controls.TextBox
     
-    Friend WithEvents ComboBox_MeasureValue_M2 As System.Windows.Controls.ComboBox
     
-    Friend WithEvents TextBox_TestItemUnit_M2 As System.Windows.Controls.TextBox
     
-    Friend WithEvents ComboBox_TestItemUnit_M2 As System.Windows.Controls.ComboBox
     
-    Friend WithEvents TextBox_TestItemID_ADD2 As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_Serialnumber_add2 As System.Windows.Controls.TextBox
     
-    Friend WithEvents Button_TestItemEdit_Charge2 As System.Windows.Controls.Button
     
-    Friend WithEvents WrapPanel_Notes2 As System.Windows.Controls.WrapPanel
     
-    Friend WithEvents WrapPanel132 As System.Windows.Controls.WrapPanel
     
-    Friend WithEvents Button_TestItemSave_M2 As System.Windows.Controls.Button
     
-    Friend WithEvents Button_TestItemCancel_M2 As System.Windows.Controls.Button
     
-    Friend WithEvents Button_TestItem_dele_M2 As System.Windows.Controls.Button
     
-    Friend WithEvents Button_TestItemEdit_M2 As System.Windows.Controls.Button
     
-    Friend WithEvents Button_TestItemAdd_M2 As System.Windows.Controls.Button
     
-    Friend WithEvents TextBox_TemplateTag_M2 As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_TestItemHight2 As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_IsCalculatedHeight2 As System.Windows.Controls.TextBox
     
-    Friend WithEvents TextBox_ItemEnvironment2 As System.Windows.Controls.TextBox
     
-    ''' <summary>
-    ''' In generated WPF code this flag stops InitializeComponent from loading the XAML a second
-    ''' time once it has run.
-    ''' </summary>
-    Private _contentLoaded As Boolean
 End Class

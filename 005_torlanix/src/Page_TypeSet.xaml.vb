@@ -79,7 +79,7 @@ Partial Public Class Page_TypeSet
             ' This must run before the Data_Information calls. Read_The_Net_Type is passed into
             ' GetConnectionStrings and is Nothing until this method sets it.
             CommunicationLine()
-            CreateWindowTitleBar(Me, grid_main, , , , , , 35, "数据字典维护")
+            CreateWindowTitleBar(Me, grid_main, Nothing, Nothing, "", 0, 2, 35, "数据字典维护")
 
             ' Focusing a TabItem selects it, so this is the tab shown first.
             Me.tabItem4.Focus()

@@ -20,6 +20,8 @@ Partial Public Class Page_WholeProvinceStatistics
     Structure cityfinaldata
         Dim cityId As Integer
         Dim cityName As String
+        Dim number, detectionunit_code, city_code, county_code, city, detectionunit, industrytype, industry_type, finddate As String
+        Dim f1, f2, f3, f4, f5, f6, f7, f8, f9, f10, f11, f12, f13, f14, f15, f16, f17, f18, f19, f20 As Integer
     End Structure
 
     ''' <summary>

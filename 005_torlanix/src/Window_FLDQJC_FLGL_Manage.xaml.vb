@@ -17,32 +17,6 @@ Partial Public Class Window_FLDQJC_ReportManage
     Dim Read_The_Net_Type As String
     Dim TestItem As String
 
-    Friend WithEvents TextBox_TestDate As Global.System.Windows.Controls.TextBox
-    Friend WithEvents IDColumn As Global.System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents ItemCategory2Column As Global.System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents TestItemColumn As Global.System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents TestStandardColumn As Global.System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents MeasureValueColumn As Global.System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents TestItemUnitColumn As Global.System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents FLDQJC_TestItemDataGrid As Global.System.Windows.Controls.DataGrid
-    Friend WithEvents DataGridTextColumn7 As Global.System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents DataGridTextColumn8 As Global.System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents DataGridTextColumn9 As Global.System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents DataGridTextColumn10 As Global.System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents DataGridTextColumn11 As Global.System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents DataGridTextColumn12 As Global.System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents WrapPanel_M As Global.System.Windows.Controls.WrapPanel
-    Friend WithEvents TextBox_ItemId_M As Global.System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_ItemCategory2_M As Global.System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_TestItem_M As Global.System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_TestStandard_M As Global.System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_MeasureValue_M As Global.System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_TestItemUnit_M As Global.System.Windows.Controls.TextBox
-    Friend WithEvents Button_TestItemSave_M As Global.System.Windows.Controls.Button
-    Friend WithEvents Button_TestItemCancel_M As Global.System.Windows.Controls.Button
-    Friend WithEvents Button_TestItemEdit_M As Global.System.Windows.Controls.Button
-    Friend WithEvents Button_TestItemAdd_M As Global.System.Windows.Controls.Button
-    Friend WithEvents TextBox_TemplateTag_M As Global.System.Windows.Controls.TextBox
 
 
 #Region "检测项目管理"

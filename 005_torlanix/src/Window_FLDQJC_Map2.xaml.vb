@@ -34,30 +34,6 @@ Partial Public Class Window_FLDQJC_Map2
     '定义虚拟数据集用于表现数据
     Dim DQJC_Map As DataSet
 
-    Friend WithEvents Label1 As System.Windows.Controls.Label
-    Friend WithEvents TabControl1 As System.Windows.Controls.TabControl
-    Friend WithEvents TabItem1 As System.Windows.Controls.TabItem
-    Friend WithEvents TextBox3 As System.Windows.Controls.TextBox
-    Friend WithEvents Button1 As System.Windows.Controls.Button
-    Friend WithEvents Image2 As System.Windows.Controls.Image
-    Friend WithEvents View_FLDQJC_SiteYearDataGrid As System.Windows.Controls.DataGrid
-    Friend WithEvents UnitNameColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents Label7 As System.Windows.Controls.Label
-    Friend WithEvents Label12 As System.Windows.Controls.Label
-    Friend WithEvents CheckBox3 As System.Windows.Controls.CheckBox
-    Friend WithEvents CheckBox4 As System.Windows.Controls.CheckBox
-    Friend WithEvents ComboBox1 As System.Windows.Controls.ComboBox
-    Friend WithEvents CheckBox5 As System.Windows.Controls.CheckBox
-    Friend WithEvents ComboBox2 As System.Windows.Controls.ComboBox
-    Friend WithEvents CheckBox6 As System.Windows.Controls.CheckBox
-    Friend WithEvents ComboBox3 As System.Windows.Controls.ComboBox
-    Friend WithEvents CheckBox7 As System.Windows.Controls.CheckBox
-    Friend WithEvents TextBox6 As System.Windows.Controls.TextBox
-    Friend WithEvents Label2 As System.Windows.Controls.Label
-    Friend WithEvents Label3 As System.Windows.Controls.Label
-    Friend WithEvents Image1 As System.Windows.Controls.Image
-    Friend WithEvents border1 As System.Windows.Controls.Border
-    Friend WithEvents WebBrowser1 As System.Windows.Controls.WebBrowser
 
     Public Sub New()
         InitializeComponent()

@@ -261,7 +261,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                     Dim sql As Boolean = True
                     Dim ds As DataSet = New DataSet '创建结果集
                     ds.Tables.Add(dd)  '将表添加进DataSet结果集
-                    Call the_svc.EXESQL_insert_items(ds, "", "", txtMsg, txtAffectRows, sql, ReportTypeID, Province, DetectionUnit, LicenseNumber, sp1)
+                    Call the_svc.EXESQL_insert_items(ds, "", "", txtMsg, txtAffectRows, sql, 1, Province, DetectionUnit, LicenseNumber, sp1, True)
                     If ReportType = "危险化学品运输车" Then
                         MsgBox("检测项目数据保存成功！", MsgBoxStyle.Information, "提示")
                         ' Both branches disable the "good" resource button; only the message
@@ -313,7 +313,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                         tabcontrol = TabControl2
                         tabcontrol.Margin = thickness
                     End If
-                    Dim OleConn As OleDbConnection = New OleDbConnection(Me.the_svc.GetConnectionStrings(1, True, Read_The_Net_Type, Province, DetectionUnit, LicenseNumber, sp1))
+                    Dim OleConn As OleDbConnection = New OleDbConnection(Me.the_svc.GetConnectionStrings(1, True, Read_The_Net_Type, Province, DetectionUnit, LicenseNumber, sp1, True))
                     OleConn.Open()
                     ' SerialNumber is passed as a parameter, but global_sql is spliced in as text.
                     ' It must therefore be empty or a condition fragment that begins with its own
@@ -422,7 +422,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                 If FLJC_BasicInformationDataGrid.SelectedItem("SiteID").ToString.Length > 0 Then
                     Dim iiii As Boolean
                     iiii = True
-                    Dim sqlyear As Data.DataSet = the_svc.EXE_SQL_CAL("", "SELECT   * FROM       FLDQJC_BasicInformation WHERE   SiteID='" & Replace(FLJC_BasicInformationDataGrid.SelectedItem("SiteID").ToString(), "'", "''") & "' and TestMark='1' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, iiii, False, iiii, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    Dim sqlyear As System.Data.DataSet = the_svc.EXE_SQL_CAL("", "SELECT   * FROM       FLDQJC_BasicInformation WHERE   SiteID='" & Replace(FLJC_BasicInformationDataGrid.SelectedItem("SiteID").ToString(), "'", "''") & "' and TestMark='1' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, iiii, False, iiii, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     ComboBox_TestDate.ItemsSource = sqlyear.Tables(0).DefaultView
                 End If
             End If
@@ -441,7 +441,7 @@ Partial Public Class Window_FLDQJC_ReportManage
             Else
                 ' Loads the chosen test's items by its SerialNumber, the key the save handler
                 ' writes to every row.
-                Dim FLJC_TestItemLastYearData As Data.DataSet = the_svc.EXE_SQL_CAL("", "SELECT * FROM FLDQJC_TestItem WHERE   SerialNumber='" & Replace(ComboBox_TestDate.SelectedItem("SerialNumber").ToString(), "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, iiii, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                Dim FLJC_TestItemLastYearData As System.Data.DataSet = the_svc.EXE_SQL_CAL("", "SELECT * FROM FLDQJC_TestItem WHERE   SerialNumber='" & Replace(ComboBox_TestDate.SelectedItem("SerialNumber").ToString(), "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, iiii, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                 '读取核心数据库将试验检测参数表中所有数据全部读出，一般会读出几十项。
                 FLDQJC_TestItemLastYearDataGrid.ItemsSource = FLJC_TestItemLastYearData.Tables(0).DefaultView
             End If

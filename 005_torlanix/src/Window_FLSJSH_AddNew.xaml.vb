@@ -170,7 +170,7 @@ Public Class Window_FLSJSH_AddNew
             Me.DialogResult = False
             Me.Close()
         Catch ex As Exception
-            Me.Cursor = Cursors.Arrow
+            Me.Cursor = Input.Cursors.Arrow
             MsgBox("错误：" & ex.Message, vbCritical, SoftWare_Name)
         End Try
     End Sub
@@ -190,7 +190,7 @@ Public Class Window_FLSJSH_AddNew
                 SJSH_tblSubItemDataGrid.SelectedIndex = 0
             End If
         Catch ex As Exception
-            Me.Cursor = Cursors.Arrow
+            Me.Cursor = Input.Cursors.Arrow
             MsgBox("错误：" & ex.Message, vbCritical, SoftWare_Name)
         End Try
 

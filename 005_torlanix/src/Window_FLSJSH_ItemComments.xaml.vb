@@ -6,7 +6,6 @@ Imports System.Web.Security
 Imports Microsoft.Win32
 Imports C1.WPF.FlexGrid
 
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class Window_FLSJSH_ItemComments
     Inherits System.Windows.Window
 
@@ -41,24 +40,12 @@ Partial Public Class Window_FLSJSH_ItemComments
     ''' </summary>
     Dim builder As OleDb.OleDbCommandBuilder
 
-    ''' <summary>
-    ''' Every control field from here down is declared WithEvents. Assigning a new object to one of
-    ''' them moves any Handles-clause handlers from the old object to the new one, and assigning
-    ''' Nothing detaches them. Renaming a field also means renaming the matching element in the XAML
-    ''' and every Handles clause that names it.
-    ''' </summary>
-    Friend WithEvents Border_Main As System.Windows.Controls.Border
-    Friend WithEvents grid_main As System.Windows.Controls.Grid
     Friend WithEvents sjj As System.Windows.Controls.Grid
-    Friend WithEvents TabControl1 As System.Windows.Controls.TabControl
-    Friend WithEvents TabItem_ItemComments As System.Windows.Controls.TabItem
     Friend WithEvents sj1 As System.Windows.Controls.Grid
     Friend WithEvents WrapPanel_Comments As System.Windows.Controls.WrapPanel
-    Friend WithEvents Border1 As System.Windows.Controls.Border
     Friend WithEvents WrapPanel1 As System.Windows.Controls.WrapPanel
     Friend WithEvents ScrollViewer1 As System.Windows.Controls.ScrollViewer
     Friend WithEvents WrapPanel2 As System.Windows.Controls.WrapPanel
-    Friend WithEvents SJSH_tblCommentsDataGrid As System.Windows.Controls.DataGrid
     Friend WithEvents SequenceNumberColumn As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents SubItemContentColumn As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents CDrawingNumberColumn As System.Windows.Controls.DataGridTextColumn
@@ -72,13 +59,6 @@ Partial Public Class Window_FLSJSH_ItemComments
     Friend WithEvents Upload_machineColumn As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents ItemNameColumn As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents DesignPersonColumn As System.Windows.Controls.DataGridTextColumn
-    ''' <summary>
-    ''' This is a template column, unlike the text columns around it, so it has no Binding property.
-    ''' Code that walks the grid's columns and casts them to DataGridTextColumn has to skip it, or
-    ''' the cast fails. The same holds for every column declared as DataGridTemplateColumn in this
-    ''' class.
-    ''' </summary>
-    Friend WithEvents GreatTimeColumn As System.Windows.Controls.DataGridTemplateColumn
     Friend WithEvents ItemNOColumn As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents _OperatorColumn As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents VerifierColumn As System.Windows.Controls.DataGridTextColumn
@@ -96,24 +76,12 @@ Partial Public Class Window_FLSJSH_ItemComments
     Friend WithEvents SubItemIDColumn As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents ReviewOpinionsColumn As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents WrapPanel3 As System.Windows.Controls.WrapPanel
-    Friend WithEvents TextBox_SequenceNumber As System.Windows.Controls.TextBox
     Friend WithEvents TextBox_SubItemContent As System.Windows.Controls.TextBox
     Friend WithEvents TextBox_CDrawingNumber As System.Windows.Controls.TextBox
     Friend WithEvents TextBox_Comments As System.Windows.Controls.TextBox
     Friend WithEvents TextBox_MComments As System.Windows.Controls.TextBox
-    ''' <summary>
-    ''' The comment date has both a TextBox and a DatePicker. They are separate controls, so setting
-    ''' one does not change the other.
-    ''' </summary>
-    Friend WithEvents TextBox_CommentsDate As System.Windows.Controls.TextBox
-    Friend WithEvents DatePicker_CommentsDate As System.Windows.Controls.DatePicker
-    Friend WithEvents TextBox_ModifyDate As System.Windows.Controls.TextBox
-    Friend WithEvents DatePicker_ModifyDate As System.Windows.Controls.DatePicker
     Friend WithEvents TextBox_Result As System.Windows.Controls.TextBox
-    Friend WithEvents TextBox_CommentsID As System.Windows.Controls.TextBox
-    Friend WithEvents Border2 As System.Windows.Controls.Border
     Friend WithEvents WrapPanel7 As System.Windows.Controls.WrapPanel
-    Friend WithEvents View_SubItemContentDataGrid As System.Windows.Controls.DataGrid
     Friend WithEvents SubItemContentColumn1 As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents ItemCategory2Column1 As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents ApprovalItemColumn1 As System.Windows.Controls.DataGridTextColumn
@@ -138,10 +106,6 @@ Partial Public Class Window_FLSJSH_ItemComments
     Friend WithEvents GreatTimeColumn4 As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents ItemCategory1Column1 As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents WrapPanel11 As System.Windows.Controls.WrapPanel
-    Friend WithEvents Button_Add As System.Windows.Controls.Button
-    Friend WithEvents Button_Check As System.Windows.Controls.Button
-    Friend WithEvents Button_Del As System.Windows.Controls.Button
-    Friend WithEvents Button_Save As System.Windows.Controls.Button
     Friend WithEvents TabItem_EditItemComments As System.Windows.Controls.TabItem
     Friend WithEvents Grid4 As System.Windows.Controls.Grid
     Friend WithEvents Border3 As System.Windows.Controls.Border
@@ -193,34 +157,5 @@ Partial Public Class Window_FLSJSH_ItemComments
     Friend WithEvents DataGridTextColumn24 As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents DataGridTextColumn6 As System.Windows.Controls.DataGridTextColumn
     Friend WithEvents DataGridTextColumn7 As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents TabItem_Edit As System.Windows.Controls.TabItem
-    Friend WithEvents Grid3 As System.Windows.Controls.Grid
-    Friend WithEvents SJSH_tblContentDataGrid As System.Windows.Controls.DataGrid
-    Friend WithEvents ContentIDColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents IDColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents SubItemIDColumn1 As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents SubItemNOColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents GreatTimeColumn3 As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents ItemCategory1Column As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents ItemCategory2Column As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents ApprovalItemColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents TempLateIDColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents TempLateTagColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents SpecificationsColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents DesignSColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents ConclusionColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents EvaluationColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents VerifierColumn1 As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents ApprovedByColumn1 As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents ApprovalDateColumn As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents UploadTagColumn2 As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents UploadTimeColumn3 As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents UploadStateColumn2 As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents UploadUserColumn2 As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents DetectionUnit_CodeColumn2 As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents DetectionUnitColumn2 As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents Upload_machineColumn2 As System.Windows.Controls.DataGridTextColumn
-    Friend WithEvents ItemIDColumn2 As System.Windows.Controls.DataGridTextColumn
 
-    Private _contentLoaded As Boolean
 End Class

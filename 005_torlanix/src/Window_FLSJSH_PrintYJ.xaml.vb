@@ -13,12 +13,12 @@ Partial Public Class Window_FLSJSH_PrintYJ
             StyleValue = Me : ZT_Style(StyleValue)
             Border_Main.CornerRadius = New CornerRadius(3) : Border_Main.Margin = New Thickness(1) : Border_Main.BorderThickness = New Thickness(1)
             Border_Main.Effect = New System.Windows.Media.Effects.DropShadowEffect() With {.BlurRadius = "5", .Color = Color.FromArgb(255, 255, 255, 255), .Direction = "0", .ShadowDepth = "1"}
-            CreateWindowTitleBar1(Me, grid_main, , , , , , , , 0, 35, "防雷装置设计总体技术评价意见") : WindowStyle = Windows.WindowStyle.None
+            CreateWindowTitleBar1(Me, grid_main, Nothing, Nothing, "", 0, 2, Nothing, Nothing, 0, 35, "防雷装置设计总体技术评价意见") : WindowStyle = Windows.WindowStyle.None
             Background = Brushes.Transparent : BorderThickness = New Thickness(2)
             BorderBrush = New SolidColorBrush(Color.FromArgb(80, 97, 121, 150))
             Effect = New System.Windows.Media.Effects.DropShadowEffect() With {.BlurRadius = "6", .Color = Color.FromArgb(255, 255, 255, 255), .Direction = "270", .Opacity = "0.75", .ShadowDepth = "1"} : ResizeMode = Windows.ResizeMode.NoResize
 
-            c_ds = the_svc.EXE_SQL_CAL("", "Select * From View_SJSH_tblCommment Where ItemID= '" & ItemID_HZ.ToString & "' and Result <>'符合要求' and LicenseNumber='" + LicenseNumber + "'" + global_sql, txtMsg, txtAffectRows, sp, False, True, , Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
+            c_ds = the_svc.EXE_SQL_CAL("", "Select * From View_SJSH_tblCommment Where ItemID= '" & ItemID_HZ.ToString & "' and Result <>'符合要求' and LicenseNumber='" + LicenseNumber + "'" + global_sql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
             ReportViewer2.LocalReport.ReportPath = "Report/Report_FLSJPJ_PJYJ_ALL.rdlc"
             ReportViewer2.SetDisplayMode(Microsoft.Reporting.WinForms.DisplayMode.PrintLayout) : ReportViewer2.LocalReport.DataSources.Clear()
             ReportViewer2.ShowExportButton = False

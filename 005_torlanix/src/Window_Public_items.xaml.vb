@@ -17,7 +17,7 @@ Public Class Window_Public_items
     Private Sub Window1_Loaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles MyBase.Loaded
         StyleValue = Me
         ZT_Style(StyleValue)
-        CreateWindowTitleBar1(Me, Grid_Main, , , , , , , , 0, 35, "导入检测CAD示意图历史档案", , "0")
+        CreateWindowTitleBar1(Me, Grid_Main, Nothing, Nothing, "", 0, 2, Nothing, Nothing, 0, 35, "导入检测CAD示意图历史档案", , "0")
         WindowStyle = Windows.WindowStyle.None ' Remove Default WindowStyle
 
         Border_Main.Opacity = 1
@@ -34,7 +34,7 @@ Public Class Window_Public_items
         myDropShadowEffect.ShadowDepth = CDbl("1")
         Border_Main.Effect = myDropShadowEffect
         Dim ds As DataSet
-        ds = the_svc.EXE_SQL_CAL("", "Select * From DD_ReportType_TestItem_public where groupid='" & Replace(s, "'", "''") & "' " & global_sql & "   order by SequenceNumber", txtMsg, txtAffectRows, sp, False, sp, , Province, DetectionUnit, LicenseNumber, sp1, True)
+        ds = the_svc.EXE_SQL_CAL("", "Select * From DD_ReportType_TestItem_public where groupid='" & Replace(s, "'", "''") & "' " & global_sql & "   order by SequenceNumber", txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
         If txtAffectRows > 0 Then
             FLJC_UnitsFile_BranchDataGrid.ItemsSource = ds.Tables(0).DefaultView
         End If

@@ -31,9 +31,9 @@ Public Class Window_System_ElectronicSignature
             StyleValue = Me
             ZT_Style(StyleValue)
             Me.Style = Me.FindResource("NoResize_Window")
-            CreateWindowTitleBar1(Me, grid_main, Nothing, Nothing, , 0, 2, , , 0, 35, "电子签名设置")
+            CreateWindowTitleBar1(Me, grid_main, Nothing, Nothing, "", 0, 2, Nothing, Nothing, 0, 35, "电子签名设置")
 
-            DaSet = the_svc.EXE_SQL_CAL("", "select * from DD_ElectronicSignature where name='" + SqlText(LoginName) + "' and LicenseNumber='" + SqlText(LicenseNumber) + "'" + global_sql, txtMsg, txtReturnRecord, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1)
+            DaSet = the_svc.EXE_SQL_CAL("", "select * from DD_ElectronicSignature where name='" + SqlText(LoginName) + "' and LicenseNumber='" + SqlText(LicenseNumber) + "'" + global_sql, txtMsg, txtReturnRecord, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
             If txtMsg <> "执行成功！" Then
                 MsgBox("读取DD_ElectronicSignature时出现错误，原因：" + txtMsg.ToString, MsgBoxStyle.Critical, "错误")
             Else
@@ -157,7 +157,7 @@ Public Class Window_System_ElectronicSignature
                 Dim bmp As New BitmapImage(strImgURI)
                 Dim img As System.Drawing.Image = System.Drawing.Image.FromFile(strDIR)
                 Dim inStream As IO.MemoryStream = New System.IO.MemoryStream
-                img.Save(inStream, Drawing.Imaging.ImageFormat.Png)
+                img.Save(inStream, System.Drawing.Imaging.ImageFormat.Png)
                 inStream.Position = 0
                 Select Case _idcode
                     Case 1
@@ -223,9 +223,9 @@ Public Class Window_System_ElectronicSignature
                 Else
                     MyExePath = "Insert into DD_ElectronicSignature(id,CreateTime,Name,IDcard_Number,ElectronicSignature_IDcode" + addcount.ToString + ",ElectronicSignature_Image" + addcount.ToString + ",IsEnable,LicenseNumber)" + " values(" + "'" + System.Guid.NewGuid.ToString + "','" + Format(Now, "yyyy-MM-dd HH:mm:ss") + "','" + SqlText(LoginName) + "','" + SqlText(TextBox_IDcard_Number.Text) + "','" + _ElectronicSignature_IDcode(addcount) + "'," + "@imgDataT" + ",'" & CheckBox1.IsChecked & "','" + SqlText(LicenseNumber) + "')"
                 End If
-                DaSet = the_svc.EXE_SQL_CAL("", MyExePath, txtMsg, txtReturnRecord, sp, True, True, _ElectronicSignature_Image(addcount), Province, DetectionUnit, LicenseNumber, sp1)
+                DaSet = the_svc.EXE_SQL_CAL("", MyExePath, txtMsg, txtReturnRecord, sp, True, True, _ElectronicSignature_Image(addcount), Province, DetectionUnit, LicenseNumber, sp1, True)
 
-                DaSet = the_svc.EXE_SQL_CAL("", "select * from DD_ElectronicSignature where name='" + SqlText(LoginName) + "'" + global_sql, txtMsg, txtReturnRecord, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1)
+                DaSet = the_svc.EXE_SQL_CAL("", "select * from DD_ElectronicSignature where name='" + SqlText(LoginName) + "'" + global_sql, txtMsg, txtReturnRecord, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                 If txtMsg <> "执行成功！" Then
                     MsgBox("读取DD_ElectronicSignature时出现错误，原因：" + txtMsg.ToString, MsgBoxStyle.Critical, "错误")
                     Exit Sub

@@ -43,7 +43,7 @@ Partial Public Class Window_System_Electronicofficial_seal
             '检索DataSet数据集中的参数信息
             DaSet = the_svc.EXE_SQL_CAL("", "select * from DD_Electronic_official_seal where LicenseNumber='" & LicenseNumber & _
                                         "' or ID='" & DetectionUnit_GUID & "' and LicenseNumber='" & LicenseNumber & "'" & global_sql, txtMsg, txtReturnRecord, sp,
-                                        False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1)
+                                        False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
 
             If txtMsg <> "执行成功！" Then
                 MsgBox("读取DD_Electronic_official_seal时出现错误，原因：" & txtMsg.ToString, MsgBoxStyle.Critical, "错误")

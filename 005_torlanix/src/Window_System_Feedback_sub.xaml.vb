@@ -93,13 +93,13 @@ Public Class Window_System_Feedback_sub
             ' boxes are sized here rather than in the constructor.
             rich1.Width = WindowsFormsHost1.ActualWidth
             rich1.Height = WindowsFormsHost1.ActualHeight
-            rich1.BackColor = Drawing.Color.White
+            rich1.BackColor = System.Drawing.Color.White
             WindowsFormsHost1.Child = rich1
             rich1.Cursor = System.Windows.Forms.Cursors.Arrow
             rich1.Show()
             rich2.Width = WindowsFormsHost2.ActualWidth
             rich2.Height = WindowsFormsHost2.ActualHeight
-            rich2.BackColor = Drawing.Color.White
+            rich2.BackColor = System.Drawing.Color.White
             WindowsFormsHost2.Child = rich2
             rich2.Cursor = System.Windows.Forms.Cursors.Arrow
             rich2.Show()
@@ -239,11 +239,11 @@ Public Class Window_System_Feedback_sub
             Dim binary_data(oinventory_stream.Length) As Byte
             oinventory_stream.Read(binary_data, 0, oinventory_stream.Length)
             oinventory_stream.Flush()
-            Dim image1 As Drawing.Bitmap
+            Dim image1 As System.Drawing.Bitmap
             Dim width1 As Double
             width1 = 0.3 '图片宽度
             image1 = New System.Drawing.Bitmap(New System.IO.MemoryStream(binary_data))
-            Dim bmp As New System.Drawing.Bitmap(image1.Width * width1, image1.Height * width1)
+            Dim bmp As New System.Drawing.Bitmap(CInt(image1.Width * width1), CInt(image1.Height * width1))
             Dim gr As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmp)
             gr.DrawImage(image1, 0, 0, bmp.Width + 1, bmp.Height + 1)
             ' This overwrites whatever the user had on the clipboard. Paste below inserts that
@@ -270,11 +270,11 @@ Public Class Window_System_Feedback_sub
             Dim binary_data(oinventory_stream.Length) As Byte
             oinventory_stream.Read(binary_data, 0, oinventory_stream.Length)
             oinventory_stream.Flush()
-            Dim image1 As Drawing.Bitmap
+            Dim image1 As System.Drawing.Bitmap
             Dim width1 As Double
             width1 = 0.3 '图片宽度
             image1 = New System.Drawing.Bitmap(New System.IO.MemoryStream(binary_data))
-            Dim bmp As New System.Drawing.Bitmap(image1.Width * width1, image1.Height * width1)
+            Dim bmp As New System.Drawing.Bitmap(CInt(image1.Width * width1), CInt(image1.Height * width1))
             Dim gr As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmp)
             gr.DrawImage(image1, 0, 0, bmp.Width + 1, bmp.Height + 1)
             System.Windows.Forms.Clipboard.Clear()

@@ -3,10 +3,12 @@ Imports System.Windows
 ''' <summary>
 ''' 修改密码: the operator who is logged in changes his own password in Limits_User. The old
 ''' password is checked the way Window_Login checks it (a 32-character value is an MD5 hash); the
-''' new one is stored as its MD5 hash, as Window_System_Limits stores it.
+''' new one is stored as its MD5 hash, as Window_System_Limits stores it, through a parameterised command
+''' on the connection the central service hands out (as the pages' OleDb adapters do).
 ''' </summary>
 Public Class Window_System_PasswordSet
     Dim the_svc As New torlanix.SVC.Service1
+    Dim Read_The_Net_Type As String
 
     Private Sub Button_OK_Click(sender As Object, e As RoutedEventArgs) Handles Button_OK.Click
         Dim old_input As String = PasswordBox_Old.Password
@@ -23,7 +25,13 @@ Public Class Window_System_PasswordSet
             Dim new_password As String = getMd5Hash(PasswordBox_New.Password)
             Dim txtMsg As String = ""
             Dim rows As Integer = 0
-            the_svc.EXE_SQL_CAL("", "Update Limits_User Set Password='" & new_password & "' Where UserID='" & Replace(UserID, "'", "''") & "'" & global_sql, txtMsg, rows, True, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+            Using conn As New OleDb.OleDbConnection(the_svc.GetConnectionStrings(1, True, Read_The_Net_Type, Province, DetectionUnit, LicenseNumber, sp1, True))
+                Dim cmd As New OleDb.OleDbCommand("Update Limits_User Set Password=? Where UserID=?" & global_sql, conn)
+                cmd.Parameters.AddWithValue("@Password", new_password)
+                cmd.Parameters.AddWithValue("@UserID", UserID)
+                conn.Open()
+                rows = cmd.ExecuteNonQuery()
+            End Using
             If rows > 0 Then
                 LoginPassword = new_password
                 MsgBox("密码修改成功！", MsgBoxStyle.Information, "提示")
