@@ -48,7 +48,7 @@ Public Class Class_Progress_Update
                 Window_Main_Update.state = "连接成功"
                 Dim dst_Class_DataOpt As New Class_DataOpt(SYS_DBConnection.ConntionString_CenterServer)
 
-                Dim r_dataset As Data.DataSet = Nothing
+                Dim r_dataset As System.Data.DataSet = Nothing
                 Dim ftpuser As String = ""
                 Dim ftppass As String = ""
                 Dim ErrorMessage As String = ""

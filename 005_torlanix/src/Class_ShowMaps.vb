@@ -1,7 +1,7 @@
 Imports MapInfo
 
 Public Class Class_ShowMaps
-    Public WithEvents AxMap1 As MapInfo.Windows.Controls.MapControl = New MapInfo.Windows.Controls.MapControl
+    Public WithEvents AxMap1 As MapInfo.Forms.MapControl = New MapInfo.Forms.MapControl
     Public DisplayWindow_CYVEVAN_Main As Window_CYVEVAN_Main
     Public DisplayWindow_TestState_maps As Page_FLDQJC_TestState_maps
     Dim m_x, m_y As Double
