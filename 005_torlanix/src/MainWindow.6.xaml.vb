@@ -147,8 +147,8 @@ Partial Public Class MainWindow
     End Function
 
     Private Sub SetDefaultFieldProperties()
-        ' The stand-in editor shows a field as its «name» text; it has no shading to switch.
-        _textControl.SelectionBrush = If(_bHighlightFields, System.Windows.SystemColors.HighlightBrush, System.Windows.Media.Brushes.Gray)
+        ' The fields' shading follows _bHighlightFields; the stand-in editor shows a field only as its
+        ' «name» text and has no shading to set.
     End Sub
 
     Private Sub ListTablesAndViews()

@@ -167,7 +167,7 @@ Partial Public Class MainWindow
 
 
     Private conn As New SqlConnection(SYS_DBConnection.ConntionString_SQL)
-    Friend _ParentWindow As Window = Nothing
+    Friend _ParentWindow As FrameworkElement = Nothing
     Private cdo As New Class_DataOpt(SYS_DBConnection.ConntionString_SQL)
     Public Sub New(dtype As String, access_sql As Boolean, msg As String)
 

@@ -23,7 +23,7 @@ Partial Public Class Page_FLYSJC_XJZH
             column_name = "RecheckDate"
             If column_index = 3 Then
                 ' The picker opens at the mouse cursor in screen coordinates.
-                Dim the_point As New POINT
+                Dim the_point As New System.Drawing.Point
                 GetCursorPos(the_point)
                 Dim searchWindow = New Fast_window_SJSH(2)
                 searchWindow.Title = e.Column.Header

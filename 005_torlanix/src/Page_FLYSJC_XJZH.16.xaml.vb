@@ -291,7 +291,7 @@ Partial Public Class Page_FLYSJC_XJZH
                 If col = 3 Then
 
 
-                    Dim curse1 As New POINT()
+                    Dim curse1 As New System.Drawing.Point()
                     ' GetCursorPos gives screen coordinates, so the popup opens at the pointer.
                     GetCursorPos(curse1)
                     Dim win1 As New Fast_window(ss)
@@ -309,7 +309,7 @@ Partial Public Class Page_FLYSJC_XJZH
                 End If
             Else
                 If col = 3 Or col = 5 Then
-                    Dim curse1 As New POINT()
+                    Dim curse1 As New System.Drawing.Point()
                     GetCursorPos(curse1)
                     Dim win1 As New Fast_window(ss)
                     win1.Title = e.Column.Header

@@ -124,7 +124,7 @@ Partial Public Class Page_FLYSJC_XJZH
     ''' POINT must be two 32-bit integers, x then y, in sequential layout to match the Win32
     ''' structure. A False return means pt was not filled.
     ''' </summary>
-    Declare Auto Function GetCursorPos Lib "user32.dll" (ByRef pt As POINT) As Boolean
+    Declare Auto Function GetCursorPos Lib "user32.dll" (ByRef pt As System.Drawing.Point) As Boolean
 
 #End Region
 
