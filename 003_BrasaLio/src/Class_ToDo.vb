@@ -8,9 +8,7 @@ Public Class Class_ToDo
     Dim Thread1 As Threading.Thread = Nothing
     Dim SYNC As New CSyncNavigatorControlCtrl
     Dim stops As Integer = 0
-    ' The window that runs the monitor (MainWindow). Typed Object: nothing here reads it, and the
-    ' class then loads where WPF does not (the tests, under Mono).
-    Public mwindow As Object
+    Public mwindow As MainWindow
     Public state1 As String = "检测中。。。"
     Public state2 As String = "检测中。。。"
     Public msg2 As String = "问题分析中。。。"

@@ -8,7 +8,6 @@ Namespace My
     ''' records the states in, and the three remote databases it checks. The defaults are the
     ''' addresses the code named; the config file points them at this machine.
     ''' </summary>
-    <Global.System.Configuration.SettingsGroupNameAttribute("BrasaLio.MySettings")> _
     Partial Friend NotInheritable Class MySettings
         Inherits Global.System.Configuration.ApplicationSettingsBase
 
