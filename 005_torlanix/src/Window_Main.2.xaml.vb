@@ -157,7 +157,7 @@ Partial Public Class Window_Main
         End Try
     End Sub
 #Region "菜单栏按钮单击事件"
-    Private Sub Border_SJSH_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles Menu_Button_SJSH.MouseLeftButtonDown, Border_SJPJ_DB.MouseDown
+    Private Sub Border_SJSH_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles Menu_Button_SJSH.MouseLeftButtonDown
         Try
             Dim fuc_name As String = the_fuc_of_registertype_is_on("Border_SJSH")
             If fuc_name = "" Then
@@ -178,7 +178,7 @@ Partial Public Class Window_Main
         End Try
     End Sub
     '入口验收按钮
-    Private Sub Border_JGYS_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles Menu_Button_YSJC.MouseLeftButtonDown, Border_YSJC_DB.MouseDown
+    Private Sub Border_JGYS_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles Menu_Button_YSJC.MouseLeftButtonDown
         Dim fuc_name As String = the_fuc_of_registertype_is_on("Border_JGYS")
         If fuc_name = "" Then
         Else
@@ -193,7 +193,7 @@ Partial Public Class Window_Main
         Frame1.Source = New Uri("page_flYSjc_main.xaml", UriKind.RelativeOrAbsolute)
     End Sub
     '定期检测按钮
-    Private Sub Border_NDJC_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles Menu_Button_DQJC.MouseLeftButtonDown, Border_DQJC_DB.MouseDown
+    Private Sub Border_NDJC_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles Menu_Button_DQJC.MouseLeftButtonDown
         Dim fuc_name As String = the_fuc_of_registertype_is_on("Border_NDJC")
         If fuc_name = "" Then
         Else

@@ -4,207 +4,10 @@ Imports System.Windows.Media
 Imports System.Windows.Media.Animation
 Imports System.Windows.Navigation
 
-Partial Public Class Window_Main_china
+Partial Public Class Window_Main
     Inherits System.Windows.Window
 
 #Region "导航栏点击事件"
-    Private Sub Border_JGYS_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Border_JGYS.MouseLeftButtonDown
-        ' Navigation is refused only while both the unit name and the unit code still hold their
-        ' placeholder values.
-        If DetectionUnit = "待选择" And DetectionUnit_Code = "000000" Then
-            MsgBox("请点击窗口左上角或最下方状态栏中的单位选择按钮，选择防雷技术服务单位！", MsgBoxStyle.Information, "提示")
-        Else
-            ' Fram_UP is pointed at this frame before navigating. In this class only the
-            ' acceptance and periodic-inspection entries assign it.
-            Fram_UP = Frame1
-            Frame1.Source = New System.Uri("page_flYSjc_main.xaml", UriKind.RelativeOrAbsolute)
-            ' The old highlight is cleared before Border_Clicked is reassigned. Reversing these
-            ' steps would leave the previous entry highlighted.
-            Border_Clicked.Style = Me.FindResource("shortcutItemStyleDYN")
-            Border_JGYS.Style = Me.FindResource("BordClickedStyle")
-            Border_Clicked = Border_JGYS
-        End If
-    End Sub
-
-    Private Sub Border_NDJC_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Border_NDJC.MouseLeftButtonDown
-        If DetectionUnit = "待选择" And DetectionUnit_Code = "000000" Then
-            MsgBox("请点击窗口左上角或最下方状态栏中的单位选择按钮，选择防雷技术服务单位！", MsgBoxStyle.Information, "提示")
-        Else
-            Fram_UP = Frame1
-            Frame1.Source = New System.Uri("page_fldqjc_main.xaml", UriKind.RelativeOrAbsolute)
-            Border_Clicked.Style = Me.FindResource("shortcutItemStyleDYN")
-            Border_NDJC.Style = Me.FindResource("BordClickedStyle")
-            Border_Clicked = Border_NDJC
-        End If
-    End Sub
-
-    Private Sub Border_FXPG_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs)
-        If DetectionUnit = "待选择" And DetectionUnit_Code = "000000" Then
-            MsgBox("请点击窗口左上角或最下方状态栏中的单位选择按钮，选择防雷技术服务单位！", MsgBoxStyle.Information, "提示")
-        Else
-            Frame1.Source = New System.Uri("page_FXPG_main.xaml", UriKind.RelativeOrAbsolute)
-            Border_Clicked.Style = Me.FindResource("shortcutItemStyleDYN")
-        End If
-    End Sub
-
-    Private Sub Border_LZDC_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Border_LZDC.MouseLeftButtonDown
-        If DetectionUnit = "待选择" And DetectionUnit_Code = "000000" Then
-            MsgBox("请点击窗口左上角或最下方状态栏中的单位选择按钮，选择防雷技术服务单位！", MsgBoxStyle.Information, "提示")
-        Else
-            Frame1.Source = New System.Uri("page_lzdc_main.xaml", UriKind.RelativeOrAbsolute)
-            Border_Clicked.Style = Me.FindResource("shortcutItemStyleDYN")
-            Border_LZDC.Style = Me.FindResource("BordClickedStyle")
-            Border_Clicked = Border_LZDC
-        End If
-    End Sub
-
-    Private Sub Border_JCYJ_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Border_JCYJ.MouseLeftButtonDown
-        If DetectionUnit = "待选择" And DetectionUnit_Code = "000000" Then
-            MsgBox("请点击窗口左上角或最下方状态栏中的单位选择按钮，选择防雷技术服务单位！", MsgBoxStyle.Information, "提示")
-        Else
-            MsgBox("该功能正在建设中！", MsgBoxStyle.Information, "提示")
-        End If
-    End Sub
-
-    Private Sub Border_CYVEVAN_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Border_CYVEVAN.MouseLeftButtonDown
-        If DetectionUnit = "待选择" And DetectionUnit_Code = "000000" Then
-            MsgBox("请点击窗口左上角或最下方状态栏中的单位选择按钮，选择防雷技术服务单位！", MsgBoxStyle.Information, "提示")
-        Else
-            ' The module opens only for these two exact unit names. Any other selected unit gets
-            ' the installation notice instead.
-            If DetectionUnit = "本溪市防雷中心" Or DetectionUnit = "辽宁省气象局" Then
-                Frame1.Source = New System.Uri("page_cyvevan_main.xaml", UriKind.RelativeOrAbsolute)
-                Border_Clicked.Style = Me.FindResource("shortcutItemStyleDYN")
-                Border_CYVEVAN.Style = Me.FindResource("BordClickedStyle")
-                Border_Clicked = Border_CYVEVAN
-            Else
-                MsgBox("该功能模块的运行文件大小约为5G，需要单独配置安装，如需使用请联系技术支持！", MsgBoxStyle.Information, SoftWare_Name)
-            End If
-        End If
-
-    End Sub
-    Private Sub Border_Web_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs)
-        System.Diagnostics.Process.Start("http://www.lightning-center.example/")
-    End Sub
-    Private Sub Border_FZBG_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Border_FZBG.MouseLeftButtonDown
-        If DetectionUnit = "待选择" And DetectionUnit_Code = "000000" Then
-            MsgBox("请点击窗口左上角或最下方状态栏中的单位选择按钮，选择防雷技术服务单位！", MsgBoxStyle.Information, "提示")
-        Else
-            Frame1.Source = New System.Uri("page_FZBG_main.xaml", UriKind.RelativeOrAbsolute)
-            Border_Clicked.Style = Me.FindResource("shortcutItemStyleDYN")
-            Border_FZBG.Style = Me.FindResource("BordClickedStyle")
-            Border_Clicked = Border_FZBG
-        End If
-    End Sub
-
-    ''' <summary>
-    ''' Not gated on unit selection, unlike the inspection and report entries. Statistics, settings
-    ''' and home open even before a unit is chosen.
-    ''' </summary>
-    Private Sub Border_TJ_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Border_TJ.MouseLeftButtonDown
-
-        Try
-            Frame1.Source = New System.Uri("page_ZHTJ_main.xaml", UriKind.RelativeOrAbsolute)
-            Border_Clicked.Style = Me.FindResource("shortcutItemStyleDYN")
-            Border_TJ.Style = Me.FindResource("BordClickedStyle")
-            Border_Clicked = Border_TJ
-            Cursor = System.Windows.Input.Cursors.Arrow
-        Catch ex As Exception
-            Cursor = System.Windows.Input.Cursors.Arrow
-            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)   '打印错误信息
-        End Try
-    End Sub
-    Private Sub Border_Statistic_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Border_Statistic.MouseLeftButtonDown
-        Try
-            ' Acts only on the first press of a left click. The second press of a double click has
-            ' ClickCount 2 and is ignored.
-            If e.ChangedButton = System.Windows.Input.MouseButton.Left And e.ClickCount = 1 Then
-                ' "C3" opens the province-wide statistics window and "B2" the region-wide one.
-                ' "A1" and any other value open nothing.
-                Select Case AuthorizeMode
-                    Case "C3"
-                        Dim window5 As New NavigationWindow
-                        window5.WindowStyle = System.Windows.WindowStyle.None            '窗体边框无
-                        window5.Background = System.Windows.Media.Brushes.Transparent    '窗体背景透明
-                        window5.BorderThickness = New Thickness(2)                      '窗体边框宽度
-                        window5.BorderBrush = New SolidColorBrush(System.Windows.Media.Color.FromArgb(80, 97, 121, 150))    '窗体边框颜色
-                        ' 窗体阴影
-                        window5.Effect = New System.Windows.Media.Effects.DropShadowEffect With {.BlurRadius = "6", .Color = System.Windows.Media.Color.FromArgb(255, 255, 255, 255), .Direction = "270", .Opacity = "0.75", .ShadowDepth = "1"}
-                        window5.ResizeMode = System.Windows.ResizeMode.NoResize
-                        window5.MinHeight = 720
-                        window5.MinWidth = 1050
-                        ' Caps the height only in the C3 branch. The B2 window gets no such limit.
-                        window5.MaxHeight = SystemParameters.WorkArea.Height ' 避免最大化的时候挡住了任务栏的问题
-                        window5.Name = "abc"
-                        window5.WindowStartupLocation = System.Windows.WindowStartupLocation.CenterScreen
-                        window5.ShowsNavigationUI = False           '是否显示导航窗体默认的地址栏and工具栏 
-                        window5.Title = "全省防雷业务工作综合统计与分析"
-                        window5.Source = New System.Uri("windows\Page_WholeProvinceStatistics.xaml", UriKind.Relative)
-                        ' Every opening overwrites the "abc" entry, so lookups by this key only
-                        ' find the latest statistics window.
-                        Application.Current.Properties("abc") = window5                                '定义公共属性名，以至于以后可以找到该窗体，并进行引用
-                        ' As an owned window it is minimised and closed together with the main
-                        ' login window.
-                        window5.Owner = Window_Login.windows_main
-                        Page_Close = window5
-                        window5.Show()
-                        window5.Activate()
-                        window5.Focus()
-                    Case "A1"
-                        Exit Sub
-                    Case "B2"
-                        Dim window6 As New NavigationWindow
-                        window6.WindowStyle = System.Windows.WindowStyle.None            '窗体边框无
-                        window6.Background = System.Windows.Media.Brushes.Transparent    '窗体背景透明
-                        window6.BorderThickness = New Thickness(2)                      '窗体边框宽度
-                        window6.BorderBrush = New SolidColorBrush(System.Windows.Media.Color.FromArgb(80, 97, 121, 150))    '窗体边框颜色
-                        ' 窗体阴影
-                        window6.Effect = New System.Windows.Media.Effects.DropShadowEffect With {.BlurRadius = "6", .Color = System.Windows.Media.Color.FromArgb(255, 255, 255, 255), .Direction = "270", .Opacity = "0.75", .ShadowDepth = "1"}
-                        window6.ResizeMode = System.Windows.ResizeMode.NoResize
-                        window6.MinHeight = 700
-                        window6.MinWidth = 1050
-
-                        window6.Name = "abc"
-                        ' Replaces the transparent background set above, so this window is drawn
-                        ' on black.
-                        window6.Background = System.Windows.Media.Brushes.Black
-                        window6.Source = New System.Uri("windows\Page_WholeProvinceStatistics.xaml", UriKind.Relative)
-                        Application.Current.Properties("abc") = window6                                '定义公共属性名，以至于以后可以找到该窗体，并进行引用
-                        window6.Owner = Window_Login.windows_main
-                        Page_Close = window6
-                        window6.WindowStartupLocation = System.Windows.WindowStartupLocation.CenterScreen
-                        window6.ShowsNavigationUI = False           '是否显示导航窗体默认的地址栏and工具栏 
-                        window6.Title = "全地区防雷业务工作综合统计与分析"
-
-                        ' Placed at the screen origin with a requested size of 1000×600. MinWidth
-                        ' 1050 and MinHeight 700 still apply when it is rendered.
-                        window6.Left = 0
-                        window6.Top = 0
-                        window6.Width = 1000
-                        window6.Height = 600
-                        ' RC_Normal receives the requested bounds, here (0, 0, 1000, 600), taken
-                        ' from the property values rather than the rendered size.
-                        Dim rc As Rect = New Rect(window6.Left, window6.Top, window6.Width, window6.Height)
-                        RC_Normal = rc
-                        window6.Show()
-                        window6.Activate()
-                        window6.Focus()
-                End Select
-                Cursor = System.Windows.Input.Cursors.Arrow
-            End If
-        Catch ex As Exception
-            Cursor = System.Windows.Input.Cursors.Arrow
-            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)   '打印错误信息
-        End Try
-
-    End Sub
-    Private Sub Border_SystemSet_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Border_SystemSet.MouseLeftButtonDown
-        Frame1.Source = New System.Uri("page_systemset_main.xaml", UriKind.RelativeOrAbsolute)
-        Border_Clicked.Style = Me.FindResource("shortcutItemStyleDYN")
-        Border_SystemSet.Style = Me.FindResource("BordClickedStyle")
-        Border_Clicked = Border_SystemSet
-    End Sub
-
     Private Sub Border_Home_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Border_Home.MouseLeftButtonDown
         Frame1.Source = New System.Uri("page_home.xaml", UriKind.RelativeOrAbsolute)
         Border_Clicked.Style = Me.FindResource("shortcutItemStyleDYN")
@@ -215,6 +18,8 @@ Partial Public Class Window_Main_china
 
 
     Private Sub Grid_桌面_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Grid_桌面.MouseLeftButtonDown
+        ' The tiles and Frame1 lie inside this grid: their clicks bubble up here and are left to them.
+        If e.OriginalSource IsNot Grid_桌面 Then Exit Sub
         Frame1.Source = New System.Uri("page_home.xaml", UriKind.RelativeOrAbsolute)
         Border_Clicked.Style = Me.FindResource("shortcutItemStyleDYN")
         Border_Home.Style = Me.FindResource("BordClickedStyle")
@@ -226,7 +31,7 @@ Partial Public Class Window_Main_china
     ''' Unit selection dialog. On OK the chosen name and code become the global unit, the banner is
     ''' shown, and the frame returns home.
     ''' </summary>
-    Private Sub Border_XXSJ_MouseLeftButtonDown(sender As System.Object, e As System.Windows.Input.MouseButtonEventArgs)
+    Private Sub Border_XXSJ_MouseLeftButtonDown(sender As System.Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Border_XXSJ.MouseLeftButtonDown
         Try
             Dim W As New Window_System_DetectionSelect
             W.ShowDialog()
@@ -257,7 +62,7 @@ Partial Public Class Window_Main_china
         End Try
     End Sub
 
-    Private Sub Border_Exit_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Border_Exit.MouseLeftButtonDown
+    Private Sub Border_Exit_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Menu_Button10.MouseLeftButtonDown
         Me.Close()
     End Sub
 #End Region
@@ -308,7 +113,7 @@ Partial Public Class Window_Main_china
 
     Private Sub Menu_Register_Click(sender As Object, e As RoutedEventArgs) Handles Menu_Register.Click
 
-        Dim W As New f
+        Dim W As New Window_Register
         W.ShowDialog()
     End Sub
 
@@ -363,9 +168,6 @@ Partial Public Class Window_Main_china
         Me.Close()
 
 
-    End Sub
-
-    Private Sub Menu_UserStates_Click(sender As Object, e As RoutedEventArgs) Handles Menu_UserStates.Click
     End Sub
 
     Private Sub Menu_ToDoTasks_Click(sender As Object, e As RoutedEventArgs) Handles Menu_ToDoTasks.Click

@@ -6,7 +6,7 @@ Imports System.Windows.Xps.Packaging
 Imports System.Windows.Media.Animation
 Imports torlanix.SQLOperateClass
 
-Partial Public Class Window_Main_china
+Partial Public Class Window_Main
     Inherits Window
 
 #Region "处理功能按钮集合"
@@ -37,9 +37,9 @@ Partial Public Class Window_Main_china
                     ' Tables(0) is read without checking the DataSet, so a call that returns no
                     ' table ends in the Catch below, which disables every tile.
                     If dt1.Rows.Count > 0 Then
-                        Border_SJSH.IsEnabled = True
+                        Menu_Button_SJSH.IsEnabled = True
                     Else
-                        Border_SJSH.IsEnabled = False
+                        Menu_Button_SJSH.IsEnabled = False
                     End If
                     dss = Nothing
                     dt1 = Nothing
@@ -48,9 +48,9 @@ Partial Public Class Window_Main_china
                     dss = the_svc.EXE_SQL_CAL("", Sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                     dt1 = dss.Tables(0)
                     If dt1.Rows.Count > 0 Then
-                        Border_NDJC.IsEnabled = True
+                        Menu_Button_DQJC.IsEnabled = True
                     Else
-                        Border_NDJC.IsEnabled = False
+                        Menu_Button_DQJC.IsEnabled = False
                     End If
                     dss = Nothing
                     dt1 = Nothing
@@ -59,9 +59,9 @@ Partial Public Class Window_Main_china
                     dss = the_svc.EXE_SQL_CAL("", Sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                     dt1 = dss.Tables(0)
                     If dt1.Rows.Count > 0 Then
-                        Border_JGYS.IsEnabled = True
+                        Menu_Button_YSJC.IsEnabled = True
                     Else
-                        Border_JGYS.IsEnabled = False
+                        Menu_Button_YSJC.IsEnabled = False
                     End If
                     dss = Nothing
                     dt1 = Nothing
@@ -76,9 +76,9 @@ Partial Public Class Window_Main_china
                     dss = the_svc.EXE_SQL_CAL("", Sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                     dt1 = dss.Tables(0)
                     If dt1.Rows.Count > 0 Then
-                        Border_LZDC.IsEnabled = True
+                        Menu_Button_LZDC.IsEnabled = True
                     Else
-                        Border_LZDC.IsEnabled = False
+                        Menu_Button_LZDC.IsEnabled = False
                     End If
                     dss = Nothing
                     dt1 = Nothing
@@ -87,9 +87,9 @@ Partial Public Class Window_Main_china
                     dss = the_svc.EXE_SQL_CAL("", Sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                     dt1 = dss.Tables(0)
                     If dt1.Rows.Count > 0 Then
-                        Border_CYVEVAN.IsEnabled = True
+                        Menu_Button_CYVEVAN.IsEnabled = True
                     Else
-                        Border_CYVEVAN.IsEnabled = False
+                        Menu_Button_CYVEVAN.IsEnabled = False
                     End If
                     dss = Nothing
                     dt1 = Nothing
@@ -98,9 +98,9 @@ Partial Public Class Window_Main_china
                     dss = the_svc.EXE_SQL_CAL("", Sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                     dt1 = dss.Tables(0)
                     If dt1.Rows.Count > 0 Then
-                        Border_FZBG.IsEnabled = True
+                        Menu_Button_FZBG.IsEnabled = True
                     Else
-                        Border_FZBG.IsEnabled = False
+                        Menu_Button_FZBG.IsEnabled = False
                     End If
                     dss = Nothing
                     dt1 = Nothing
@@ -109,26 +109,26 @@ Partial Public Class Window_Main_china
                     dss = the_svc.EXE_SQL_CAL("", Sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                     dt1 = dss.Tables(0)
                     If dt1.Rows.Count > 0 Then
-                        Border_SystemSet.IsEnabled = True
+                        Menu_Button_SET.IsEnabled = True
                     Else
-                        Border_SystemSet.IsEnabled = False
+                        Menu_Button_SET.IsEnabled = False
                     End If
                 ' Under C3 and B2, only design evaluation, acceptance and periodic inspection are
                 ' on, plus system settings. Border_TJ is off here, and the A1 branch never sets it
                 ' at all.
                 Case "C3"
                     '企业版发放权限
-                    Border_SJSH.IsEnabled = True
-                    Border_NDJC.IsEnabled = True
-                    Border_JGYS.IsEnabled = True
-                    Border_LZDC.IsEnabled = False
-                    Border_CYVEVAN.IsEnabled = False
-                    Border_FZBG.IsEnabled = False
-                    Border_TJ.IsEnabled = False
+                    Menu_Button_SJSH.IsEnabled = True
+                    Menu_Button_DQJC.IsEnabled = True
+                    Menu_Button_YSJC.IsEnabled = True
+                    Menu_Button_LZDC.IsEnabled = False
+                    Menu_Button_CYVEVAN.IsEnabled = False
+                    Menu_Button_FZBG.IsEnabled = False
+                    Menu_Button_TJ.IsEnabled = False
                     If SYS_DBConnection.DetectionUnit_OrganizationCode = "110000" Then
-                        Border_SystemSet.IsEnabled = True
+                        Menu_Button_SET.IsEnabled = True
                     Else
-                        Border_SystemSet.IsEnabled = True
+                        Menu_Button_SET.IsEnabled = True
                     End If
                     ' "待选择" and "000000" together mark that no unit is selected.
                     ' Button_UnitExit_Click writes the same pair, so the unit panel stays hidden
@@ -139,14 +139,14 @@ Partial Public Class Window_Main_china
 
                 Case "B2"
                     '专家版发放权限
-                    Border_SJSH.IsEnabled = True
-                    Border_NDJC.IsEnabled = True
-                    Border_JGYS.IsEnabled = True
-                    Border_LZDC.IsEnabled = False
-                    Border_CYVEVAN.IsEnabled = False
-                    Border_FZBG.IsEnabled = False
-                    Border_TJ.IsEnabled = False
-                    Border_SystemSet.IsEnabled = True
+                    Menu_Button_SJSH.IsEnabled = True
+                    Menu_Button_DQJC.IsEnabled = True
+                    Menu_Button_YSJC.IsEnabled = True
+                    Menu_Button_LZDC.IsEnabled = False
+                    Menu_Button_CYVEVAN.IsEnabled = False
+                    Menu_Button_FZBG.IsEnabled = False
+                    Menu_Button_TJ.IsEnabled = False
+                    Menu_Button_SET.IsEnabled = True
                     If SYS_DBConnection.DetectionUnit = "待选择" Or SYS_DBConnection.DetectionUnit_Code = "000000" Then
                         StackPanel_unit.Visibility = Windows.Visibility.Collapsed
                     End If
@@ -157,14 +157,14 @@ Partial Public Class Window_Main_china
             MsgBox("权限加载时出现错误！" + Chr(13) + "错误原因：" + ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, SYS_IsRegister.SoftWare_Name)
             ' On any failure every tile is disabled, so a partial load cannot leave modules open
             ' that the user's rights were never confirmed for.
-            Border_SJSH.IsEnabled = False
-            Border_NDJC.IsEnabled = False
-            Border_JGYS.IsEnabled = False
-            Border_LZDC.IsEnabled = False
-            Border_CYVEVAN.IsEnabled = False
-            Border_FZBG.IsEnabled = False
-            Border_TJ.IsEnabled = False
-            Border_SystemSet.IsEnabled = False
+            Menu_Button_SJSH.IsEnabled = False
+            Menu_Button_DQJC.IsEnabled = False
+            Menu_Button_YSJC.IsEnabled = False
+            Menu_Button_LZDC.IsEnabled = False
+            Menu_Button_CYVEVAN.IsEnabled = False
+            Menu_Button_FZBG.IsEnabled = False
+            Menu_Button_TJ.IsEnabled = False
+            Menu_Button_SET.IsEnabled = False
         End Try
     End Sub
 
@@ -206,7 +206,7 @@ Partial Public Class Window_Main_china
 
             ' A badge shows only when there is pending work and the module is usable. Otherwise it
             ' is Hidden, not Collapsed, so the tile layout does not shift.
-            If FLSJSH_todonumber > 0 And Border_SJSH.IsEnabled = True Then
+            If FLSJSH_todonumber > 0 And Menu_Button_SJSH.IsEnabled = True Then
                 Label_SJPJ_DB.Content = "待办"
                 Border_SJPJ_DB.Visibility = Windows.Visibility.Visible
             Else
@@ -214,14 +214,14 @@ Partial Public Class Window_Main_china
             End If
 
 
-            If FLYSJC_todonumber > 0 And Border_JGYS.IsEnabled = True Then
+            If FLYSJC_todonumber > 0 And Menu_Button_YSJC.IsEnabled = True Then
                 Label_YSJC_DB.Content = "待办"
                 Border_YSJC_DB.Visibility = Windows.Visibility.Visible
             Else
                 Border_YSJC_DB.Visibility = Windows.Visibility.Hidden
             End If
 
-            If FLDQJC_todonumber > 0 And Border_NDJC.IsEnabled = True Then
+            If FLDQJC_todonumber > 0 And Menu_Button_DQJC.IsEnabled = True Then
                 Label_dqjc_db.Content = "待办"
                 Border_DQJC_DB.Visibility = Windows.Visibility.Visible
             Else
@@ -397,132 +397,6 @@ Partial Public Class Window_Main_china
         StrCoordinate_xy.CenterX = Image_桌面_平台首面.Width / 2
         StrCoordinate_xy.CenterY = Image_桌面_平台首面.Height / 2
         Border_Home.RenderTransform = StrCoordinate_xy
-    End Sub
-
-    Private Sub Image_桌面_设计评价_MouseEnter(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Image_桌面_设计评价.MouseEnter
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1.15, .ScaleY = 1.15}
-        StrCoordinate_xy.CenterX = Image_桌面_设计评价.Width / 2
-        StrCoordinate_xy.CenterY = Image_桌面_设计评价.Height / 2
-        Border_SJSH.RenderTransform = StrCoordinate_xy
-    End Sub
-
-    Private Sub Image_桌面_设计评价_MouseLeave(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Image_桌面_设计评价.MouseLeave
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1, .ScaleY = 1}
-        StrCoordinate_xy.CenterX = Image_桌面_设计评价.Width / 2
-        StrCoordinate_xy.CenterY = Image_桌面_设计评价.Height / 2
-        Border_SJSH.RenderTransform = StrCoordinate_xy
-    End Sub
-
-    Private Sub Image_桌面_验收检测_MouseEnter(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Image_桌面_验收检测.MouseEnter
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1.15, .ScaleY = 1.15}
-        StrCoordinate_xy.CenterX = Image_桌面_验收检测.Width / 2
-        StrCoordinate_xy.CenterY = Image_桌面_验收检测.Height / 2
-        Border_JGYS.RenderTransform = StrCoordinate_xy
-    End Sub
-
-    Private Sub Image_桌面_验收检测_MouseLeave(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Image_桌面_验收检测.MouseLeave
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1, .ScaleY = 1}
-        StrCoordinate_xy.CenterX = Image_桌面_验收检测.Width / 2
-        StrCoordinate_xy.CenterY = Image_桌面_验收检测.Height / 2
-        Border_JGYS.RenderTransform = StrCoordinate_xy
-    End Sub
-
-    Private Sub Image_桌面_定期检测_MouseEnter(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Image_桌面_定期检测.MouseEnter
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1.15, .ScaleY = 1.15}
-        StrCoordinate_xy.CenterX = Image_桌面_定期检测.Width / 2
-        StrCoordinate_xy.CenterY = Image_桌面_定期检测.Height / 2
-        Border_NDJC.RenderTransform = StrCoordinate_xy
-    End Sub
-
-    Private Sub Image_桌面_定期检测_MouseLeave(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Image_桌面_定期检测.MouseLeave
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1, .ScaleY = 1}
-        StrCoordinate_xy.CenterX = Image_桌面_定期检测.Width / 2
-        StrCoordinate_xy.CenterY = Image_桌面_定期检测.Height / 2
-        Border_NDJC.RenderTransform = StrCoordinate_xy
-    End Sub
-
-    Private Sub Image_桌面_雷灾调查_MouseEnter(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Image_桌面_雷灾调查.MouseEnter
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1.15, .ScaleY = 1.15}
-        StrCoordinate_xy.CenterX = Image_桌面_雷灾调查.Width / 2
-        StrCoordinate_xy.CenterY = Image_桌面_雷灾调查.Height / 2
-        Border_LZDC.RenderTransform = StrCoordinate_xy
-    End Sub
-
-    Private Sub Image_桌面_雷灾调查_MouseLeave(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Image_桌面_雷灾调查.MouseLeave
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1, .ScaleY = 1}
-        StrCoordinate_xy.CenterX = Image_桌面_雷灾调查.Width / 2
-        StrCoordinate_xy.CenterY = Image_桌面_雷灾调查.Height / 2
-        Border_LZDC.RenderTransform = StrCoordinate_xy
-    End Sub
-
-    Private Sub Image_桌面_闪电定位_MouseEnter(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Image_桌面_闪电定位.MouseEnter
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1.15, .ScaleY = 1.15}
-        StrCoordinate_xy.CenterX = Image_桌面_闪电定位.Width / 2
-        StrCoordinate_xy.CenterY = Image_桌面_闪电定位.Height / 2
-        Border_CYVEVAN.RenderTransform = StrCoordinate_xy
-    End Sub
-
-    Private Sub Image_桌面_闪电定位_MouseLeave(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Image_桌面_闪电定位.MouseLeave
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1, .ScaleY = 1}
-        StrCoordinate_xy.CenterX = Image_桌面_闪电定位.Width / 2
-        StrCoordinate_xy.CenterY = Image_桌面_闪电定位.Height / 2
-        Border_CYVEVAN.RenderTransform = StrCoordinate_xy
-    End Sub
-
-    Private Sub Image_桌面_辅助办公_MouseEnter(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Image_桌面_辅助办公.MouseEnter
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1.15, .ScaleY = 1.15}
-        StrCoordinate_xy.CenterX = Image_桌面_辅助办公.Width / 2
-        StrCoordinate_xy.CenterY = Image_桌面_辅助办公.Height / 2
-        Border_FZBG.RenderTransform = StrCoordinate_xy
-    End Sub
-
-    Private Sub Image_桌面_辅助办公_MouseLeave(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Image_桌面_辅助办公.MouseLeave
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1, .ScaleY = 1}
-        StrCoordinate_xy.CenterX = Image_桌面_辅助办公.Width / 2
-        StrCoordinate_xy.CenterY = Image_桌面_辅助办公.Height / 2
-        Border_FZBG.RenderTransform = StrCoordinate_xy
-    End Sub
-
-    Private Sub Image_桌面_综合统计_MouseEnter(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Image_桌面_综合统计.MouseEnter
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1.15, .ScaleY = 1.15}
-        StrCoordinate_xy.CenterX = Image_桌面_综合统计.Width / 2
-        StrCoordinate_xy.CenterY = Image_桌面_综合统计.Height / 2
-        Border_TJ.RenderTransform = StrCoordinate_xy
-    End Sub
-
-    Private Sub Image_桌面_综合统计_MouseLeave(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Image_桌面_综合统计.MouseLeave
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1, .ScaleY = 1}
-        StrCoordinate_xy.CenterX = Image_桌面_综合统计.Width / 2
-        StrCoordinate_xy.CenterY = Image_桌面_综合统计.Height / 2
-        Border_TJ.RenderTransform = StrCoordinate_xy
-    End Sub
-
-    Private Sub Image_桌面_系统管理_MouseEnter(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Image_桌面_系统管理.MouseEnter
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1.15, .ScaleY = 1.15}
-        StrCoordinate_xy.CenterX = Image_桌面_系统管理.Width / 2
-        StrCoordinate_xy.CenterY = Image_桌面_系统管理.Height / 2
-        Border_SystemSet.RenderTransform = StrCoordinate_xy
-    End Sub
-
-    Private Sub Image_桌面_系统管理_MouseLeave(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Image_桌面_系统管理.MouseLeave
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1, .ScaleY = 1}
-        StrCoordinate_xy.CenterX = Image_桌面_系统管理.Width / 2
-        StrCoordinate_xy.CenterY = Image_桌面_系统管理.Height / 2
-        Border_SystemSet.RenderTransform = StrCoordinate_xy
-    End Sub
-
-    Private Sub Image_桌面_退出_MouseEnter(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Image_桌面_退出.MouseEnter
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1.15, .ScaleY = 1.15}
-        StrCoordinate_xy.CenterX = Image_桌面_退出.Width / 2
-        StrCoordinate_xy.CenterY = Image_桌面_退出.Height / 2
-        Border_Exit.RenderTransform = StrCoordinate_xy
-    End Sub
-
-    Private Sub Image_桌面_退出_MouseLeave(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Image_桌面_退出.MouseLeave
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1, .ScaleY = 1}
-        StrCoordinate_xy.CenterX = Image_桌面_退出.Width / 2
-        StrCoordinate_xy.CenterY = Image_桌面_退出.Height / 2
-        Border_Exit.RenderTransform = StrCoordinate_xy
     End Sub
 
     Private Sub Border_Statistic_MouseEnter(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles Border_Statistic.MouseEnter

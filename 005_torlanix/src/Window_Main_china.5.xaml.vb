@@ -1,6 +1,6 @@
 Imports C1.WPF
 
-Partial Public Class Window_Main_china
+Partial Public Class Window_Main
     Inherits Window
 
 

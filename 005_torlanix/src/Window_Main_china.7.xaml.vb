@@ -4,7 +4,7 @@ Imports System.Windows.Controls.Primitives
 Imports Microsoft.Win32
 Imports System.Windows.Media.Animation
 
-Partial Public Class Window_Main_china
+Partial Public Class Window_Main
     Inherits System.Windows.Window
 
     Private _contentLoaded As Boolean
