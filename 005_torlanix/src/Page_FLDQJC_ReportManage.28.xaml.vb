@@ -1,8 +1,6 @@
-Imports System.Xml
-Imports System.Data.SqlClient
-
 ' The page's load and unload: the same steps as its window twin Window_FLDQJC_ReportManage (which
-' carries them under Window_Loaded and Page_FLDQJC_ReportManage_Unloaded), without the window's frame.
+' carries them under Window_Loaded and Page_FLDQJC_ReportManage_Unloaded), without the window's frame;
+' the twin's shared LoadReport_Title and CommunicationLine serve both.
 Partial Public Class Page_FLDQJC_ReportManage
     Inherits System.Windows.Controls.Page
 
@@ -127,7 +125,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             ' LoadReport_Title reads Rows(0). If no report type matches, the resulting
             ' IndexOutOfRangeException is not a SqlException, so it reaches the catch of this
             ' method and the rest of loading is skipped.
-            Call LoadReport_Title()
+            Call Window_FLDQJC_ReportManage.LoadReport_Title(the_svc, txtMsg, txtAffectRows, sp, ReportTitleName)
             Call LoadReportTemplate() '加载检测报告模板
             ' When TJCX_Name(4) is 1, the list is replaced by an exact match on unit name, site,
             ' serial number and license, and every panel and the grid are rebound to it.
@@ -213,7 +211,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             polling_pg1.Sstop()
             polling_pg1 = Nothing
 
-            CommunicationLine()
+            Window_FLDQJC_ReportManage.CommunicationLine(Read_The_Net_Type)
             ' dada_item starts empty each time the window loads.
             dada_item = New DataSet
         Catch ex As Exception
@@ -223,45 +221,6 @@ Partial Public Class Page_FLDQJC_ReportManage
             polling_pg1 = Nothing
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, 16, SoftWare_Name)
-        End Try
-    End Sub
-#Region "确定通信线路"
-    Private Sub CommunicationLine()  '设置一个隐藏的窗体显示当前所处的通信线路
-        Dim xml As New XmlDocument
-        Dim node As XmlElement
-        ' The relative path resolves against the current working directory, not the executable's
-        ' folder.
-        xml.Load("FLGL_DBMS2014.exe.config")
-        Dim WebRead As String = ""
-        ' Only the first "setting" element under torlanix.MySettings is read, and if it has
-        ' several "value" children, the last one decides Read_The_Net_Type. A missing element
-        ' throws NullReferenceException, which the Window_Loaded catch handles.
-        For Each node In xml.SelectSingleNode("configuration").SelectSingleNode("applicationSettings").SelectSingleNode("torlanix.MySettings").SelectSingleNode("setting").ChildNodes
-            If node.Name = "value" Then
-
-                If node.InnerText.Substring(7, 3) = "www" Then
-
-                    Read_The_Net_Type = "联通线路"
-                Else
-
-                    Read_The_Net_Type = "电信线路"
-                End If
-            End If
-        Next
-
-    End Sub
-#End Region
-    Private Sub LoadReport_Title()
-        Dim cmd As New SqlCommand
-        Try
-            ''==========获取报告名字============================
-            Dim dada_t As DataSet = the_svc.EXE_SQL_CAL("", "SELECT * FROM dd_reporttype where reporttypename='" & Replace(ReportType, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" + global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
-            ' Only the first matching report type row is used when several share the same name and
-            ' license.
-            ReportTitleName = dada_t.Tables(0).Rows(0)("ReportTitleName")
-            ReportType_Tag = dada_t.Tables(0).Rows(0)("ReportType_Tag")
-        Catch ex As SqlException
-            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>

@@ -3,16 +3,24 @@ Imports System.Windows.Input
 Partial Public Class Window_FLDQJC_ReportManage
     Inherits System.Windows.Window
 
+    ''' <summary>
+    ''' The window's own controls and fields, handed to the shared FLDQJC_Account below, which the page
+    ''' calls with its own.
+    ''' </summary>
     Private Sub FLDQJC_Account(ByVal warning As Boolean)
+        FLDQJC_Account(warning, Me, Label_Serialnumber, TextBox_TestDate, FLDQJC_TestItemDataGrid, TextBox_UnitID, TextBox_SiteYearID, TextBox_Account, AddressOf TestItemNumber, the_svc, DaSet, dt, txtMsg, txtAffectRows)
+    End Sub
+
+    Friend Shared Sub FLDQJC_Account(ByVal warning As Boolean, owner As FrameworkElement, Label_Serialnumber As Label, TextBox_TestDate As TextBox, FLDQJC_TestItemDataGrid As DataGrid, TextBox_UnitID As TextBox, TextBox_SiteYearID As TextBox, TextBox_Account As TextBox, TestItemNumber As Func(Of String, String, Short), the_svc As SVC.Service1, ByRef DaSet As DataSet, ByRef dt As DataTable, ByRef txtMsg As String, ByRef txtAffectRows As Integer)
         Dim ChargeSum As String
         Try
-            Me.Cursor = Cursors.Wait
+            owner.Cursor = Cursors.Wait
             Dim objReader As SqlClient.SqlDataReader = Nothing
             Dim updatereceipts As Boolean = True
             DaSet = the_svc.EXE_SQL_CAL("", "select * from FLDQJC_Account where SerialNumber='" + Label_Serialnumber.Content + "' and testdate='" + CDate(TextBox_TestDate.Text) + "' and LicenseNumber='" + LicenseNumber + "'" + global_sql, txtMsg, txtAffectRows, updatereceipts, False, updatereceipts, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
             If txtMsg <> "执行成功！" Then
                 MsgBox("在过程FLDQJC_Account中判断核算单是否存在时发生错误：" & txtMsg, MsgBoxStyle.Information, "提示")
-                Me.Cursor = Cursors.Arrow
+                owner.Cursor = Cursors.Arrow
                 Exit Sub
             End If
             dt = DaSet.Tables(0)
@@ -21,7 +29,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                     If MsgBox("该项目核算单已经存在，修改检测项目或数据将重新生成核算单，已经核算的检测费用可能会发生变化，重新核算吗？", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "提示") = MsgBoxResult.Yes Then
                         the_svc.EXE_SQL_CAL("", "delete  from FLDQJC_Account where SerialNumber='" + Label_Serialnumber.Content + "' and testdate='" + CDate(TextBox_TestDate.Text) + "' and LicenseNumber='" + LicenseNumber + "'" + global_sql, txtMsg, txtAffectRows, updatereceipts, False, updatereceipts, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     Else
-                        Me.Cursor = Cursors.Arrow
+                        owner.Cursor = Cursors.Arrow
                         Exit Sub
                     End If
                 Else
@@ -173,9 +181,9 @@ Partial Public Class Window_FLDQJC_ReportManage
             sql = "update FLDQJC_BasicInformation Set TestCost_Account=" + TextBox_Account.Text + " Where SerialNumber ='" + Label_Serialnumber.Content + " and LicenseNumber='" + LicenseNumber + "'" + global_sql
             the_svc.EXE_SQL_CAL("", "update FLDQJC_BasicInformation Set TestCost_Account=" & TextBox_Account.Text & " Where SerialNumber ='" & Label_Serialnumber.Content & "' and LicenseNumber='" & LicenseNumber & "'" & global_sql, txtMsg, txtAffectRows, updatereceipts, False, updatereceipts, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
 
-            Me.Cursor = Cursors.Arrow
+            owner.Cursor = Cursors.Arrow
         Catch ex As Exception
-            Me.Cursor = Cursors.Arrow
+            owner.Cursor = Cursors.Arrow
             MsgBox("错误FLDQJC_Account：" & ex.Message, MsgBoxStyle.Critical, "提示")
         End Try
 

@@ -147,7 +147,7 @@ Partial Public Class Window_FLDQJC_ReportManage
             ' LoadReport_Title reads Rows(0). If no report type matches, the resulting
             ' IndexOutOfRangeException is not a SqlException, so it reaches the catch of this
             ' method and the rest of loading is skipped.
-            Call LoadReport_Title()
+            Call LoadReport_Title(the_svc, txtMsg, txtAffectRows, sp, ReportTitleName)
             Call LoadReportTemplate() '加载检测报告模板
             ' When TJCX_Name(4) is 1, the list is replaced by an exact match on unit name, site,
             ' serial number and license, and every panel and the grid are rebound to it.
@@ -233,7 +233,7 @@ Partial Public Class Window_FLDQJC_ReportManage
             polling_pg1.Sstop()
             polling_pg1 = Nothing
 
-            CommunicationLine()
+            CommunicationLine(Read_The_Net_Type)
             ' dada_item starts empty each time the window loads.
             dada_item = New DataSet
         Catch ex As Exception
@@ -246,7 +246,7 @@ Partial Public Class Window_FLDQJC_ReportManage
         End Try
     End Sub
 #Region "确定通信线路"
-    Private Sub CommunicationLine()  '设置一个隐藏的窗体显示当前所处的通信线路
+    Friend Shared Sub CommunicationLine(ByRef Read_The_Net_Type As String)  '设置一个隐藏的窗体显示当前所处的通信线路
         Dim xml As New XmlDocument
         Dim node As XmlElement
         ' The relative path resolves against the current working directory, not the executable's
@@ -271,7 +271,7 @@ Partial Public Class Window_FLDQJC_ReportManage
 
     End Sub
 #End Region
-    Private Sub LoadReport_Title()
+    Friend Shared Sub LoadReport_Title(the_svc As SVC.Service1, ByRef txtMsg As String, ByRef txtAffectRows As Integer, ByRef sp As Boolean, ByRef ReportTitleName As String)
         Dim cmd As New SqlCommand
         Try
             ''==========获取报告名字============================
