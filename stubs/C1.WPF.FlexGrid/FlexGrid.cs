@@ -1,4 +1,4 @@
-// Stand-in for ComponentOne's C1.WPF.FlexGrid: C1FlexGrid (and the C1DataGrid one view looks up here) over the WPF DataGrid, with column-header rows.
+// Stand-in for ComponentOne's C1.WPF.FlexGrid: C1FlexGrid over the WPF DataGrid, with column-header rows.
 using System.Collections;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
@@ -12,12 +12,9 @@ namespace C1.WPF.FlexGrid
     public enum AllowMerging { None, Cells, ColumnHeaders, RowHeaders, AllHeaders, All }
 
     /// <summary>A WPF DataGrid whose columns are made at once when ItemsSource is set (callers index them right away).</summary>
-    public class C1DataGrid : System.Windows.Controls.DataGrid
+    public class ColumnsAtOnceGrid : System.Windows.Controls.DataGrid
     {
         private List<DataGridColumn> generated;
-
-        /// <summary>The grouping of the rows (XAML property element).</summary>
-        public ObservableCollection<GroupDescription> GroupBy { get { return Items.GroupDescriptions; } }
 
         protected override void OnItemsSourceChanged(IEnumerable oldValue, IEnumerable newValue)
         {
@@ -43,7 +40,7 @@ namespace C1.WPF.FlexGrid
     }
 
     /// <summary>The grid; its ColumnHeaders rows give each column's header text (one line per header row).</summary>
-    public class C1FlexGrid : C1DataGrid
+    public class C1FlexGrid : ColumnsAtOnceGrid
     {
         public C1FlexGrid()
         {

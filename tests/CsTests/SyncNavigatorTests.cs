@@ -6,57 +6,51 @@ namespace CsTests
 {
     // Part 008's client against the sync-service stand-in. The client takes its endpoint from the config file,
     // which Mono reads once per process, so App.config names a fixed port and the stand-in listens there.
-    public class SyncNavigatorTests
+    public class SyncNavigatorTests : IClassFixture<SyncNavigatorTests.Service>
     {
         const string Address = "127.0.0.1:19001";
 
-        static SyncService StartService()
+        // One listener on the config's port for the whole class: rebinding the port between tests could fail.
+        public sealed class Service : System.IDisposable
         {
-            var svc = new SyncService(19001);
-            svc.AddUser("monitor", "secret");
-            svc.Start();
-            return svc;
+            public readonly SyncService Svc = new SyncService(19001);
+            public Service() { Svc.AddUser("monitor", "secret"); Svc.Start(); }
+            public void Dispose() { Svc.Dispose(); }
         }
+
+        readonly SyncService svc;
+        public SyncNavigatorTests(Service service) { svc = service.Svc; }
 
         [Fact]
         public void Connect_answers_0_only_for_an_accepted_user_and_password()
         {
-            using (StartService())
-            {
-                Assert.Equal(0, new CSyncNavigatorControlCtrl().Connect("monitor", "secret", Address));
-                Assert.NotEqual(0, new CSyncNavigatorControlCtrl().Connect("monitor", "wrong", Address));
-            }
+            Assert.Equal(0, new CSyncNavigatorControlCtrl().Connect("monitor", "secret", Address));
+            Assert.NotEqual(0, new CSyncNavigatorControlCtrl().Connect("monitor", "wrong", Address));
         }
 
         [Fact]
         public void A_project_found_by_name_and_started_shows_running()
         {
-            using (var svc = StartService())
-            {
-                svc.AddProject("other");
-                long uid = svc.AddProject("upload");
-                var sync = new CSyncNavigatorControlCtrl();
-                sync.Connect("monitor", "secret", Address);
-                Assert.Equal(uid, sync.DBSYNC_FindUIDByName("upload"));
-                Assert.False(sync.DBSYNC_IsProjectRunning(uid));
-                Assert.Equal(0, sync.DBSYNC_StartProject(uid));
-                Assert.Equal(1, sync.DBSYNC_GetProjectState(uid));
-                Assert.True(sync.DBSYNC_IsProjectRunning(uid));
-            }
+            svc.AddProject("other");
+            long uid = svc.AddProject("upload");
+            var sync = new CSyncNavigatorControlCtrl();
+            sync.Connect("monitor", "secret", Address);
+            Assert.Equal(uid, sync.DBSYNC_FindUIDByName("upload"));
+            Assert.False(sync.DBSYNC_IsProjectRunning(uid));
+            Assert.Equal(0, sync.DBSYNC_StartProject(uid));
+            Assert.Equal(1, sync.DBSYNC_GetProjectState(uid));
+            Assert.True(sync.DBSYNC_IsProjectRunning(uid));
         }
 
         [Fact]
         public void ParseDBLogMessage_gives_the_service_text_of_a_returned_code()
         {
-            using (var svc = StartService())
-            {
-                var sync = new CSyncNavigatorControlCtrl();
-                sync.Connect("monitor", "secret", Address);
-                long uid = svc.AddProject("upload");
-                sync.DBSYNC_StartProject(uid);
-                long code = sync.DBSYNC_StartProject(uid);
-                Assert.Equal("Project is already running", sync.DBSYNC_ParseDBLogMessage(code, ""));
-            }
+            var sync = new CSyncNavigatorControlCtrl();
+            sync.Connect("monitor", "secret", Address);
+            long uid = svc.AddProject("backup");
+            sync.DBSYNC_StartProject(uid);
+            long code = sync.DBSYNC_StartProject(uid);
+            Assert.Equal("Project is already running", sync.DBSYNC_ParseDBLogMessage(code, ""));
         }
     }
 }
