@@ -123,8 +123,8 @@ Partial Public Class Page_FLDQJC_ReportManage
                     Dim p As POINT
                     GetCursorPos(p)
                     ' This local the_value is the dialog and hides the Integer field of the same
-                    ' name; the picked value is read from the shared value_setting.the_value.
-                    Dim the_value As New value_setting(kind)
+                    ' name; the picked value is read from the shared Fast_window.the_value.
+                    Dim the_value As New Fast_window(kind)
                     the_value.Title = e.Column.Header
                     the_value.Left = p.X
                     the_value.Top = p.Y
@@ -132,22 +132,22 @@ Partial Public Class Page_FLDQJC_ReportManage
                     ' confire is shared, so it is reset after a confirmed pick to keep the next
                     ' dialog from reusing it. The cell's own edit still goes ahead afterwards,
                     ' since the event is not cancelled.
-                    If value_setting.confire = 1 Then
-                        e.Row.Item(kk) = value_setting.the_value
-                        value_setting.confire = 0
+                    If Fast_window.confire = 1 Then
+                        e.Row.Item(kk) = Fast_window.the_value
+                        Fast_window.confire = 0
                     End If
                 End If
             ElseIf col = 4 Or col = 6 Then
                 Dim p As POINT
                 GetCursorPos(p)
-                Dim the_value As New value_setting(kind)
+                Dim the_value As New Fast_window(kind)
                 the_value.Title = e.Column.Header
                 the_value.Left = p.X
                 the_value.Top = p.Y
                 the_value.ShowDialog()
-                If value_setting.confire = 1 Then
-                    e.Row.Item(kk) = value_setting.the_value
-                    value_setting.confire = 0
+                If Fast_window.confire = 1 Then
+                    e.Row.Item(kk) = Fast_window.the_value
+                    Fast_window.confire = 0
                 End If
             End If
         Catch ex As Exception
@@ -253,27 +253,27 @@ Partial Public Class Page_FLDQJC_ReportManage
                 If col = 3 Then '标准要求
                     Dim p As POINT
                     GetCursorPos(p)
-                    Dim the_value As New value_setting(kind)
+                    Dim the_value As New Fast_window(kind)
                     the_value.Title = e.Column.Header
                     the_value.Left = p.X
                     the_value.Top = p.Y
                     the_value.ShowDialog()
-                    If value_setting.confire = 1 Then
-                        e.Row.Item(kk) = value_setting.the_value
-                        value_setting.confire = 0
+                    If Fast_window.confire = 1 Then
+                        e.Row.Item(kk) = Fast_window.the_value
+                        Fast_window.confire = 0
                     End If
                 End If
             ElseIf col = 3 Or col = 5 Then
                 Dim p As POINT
                 GetCursorPos(p)
-                Dim the_value As New value_setting(kind)
+                Dim the_value As New Fast_window(kind)
                 the_value.Title = e.Column.Header
                 the_value.Left = p.X
                 the_value.Top = p.Y
                 the_value.ShowDialog()
-                If value_setting.confire = 1 Then
-                    e.Row.Item(kk) = value_setting.the_value
-                    value_setting.confire = 0
+                If Fast_window.confire = 1 Then
+                    e.Row.Item(kk) = Fast_window.the_value
+                    Fast_window.confire = 0
                 End If
             End If
 
@@ -397,18 +397,18 @@ Partial Public Class Page_FLDQJC_ReportManage
             If Not IsDBNull(row1("UploadTag")) Then UploadTag = CStr(row1("UploadTag"))
             row1.EndEdit()
 
-            Dim numberWindow As New SelectNumber
+            Dim numberWindow As New Fast_Window2
             numberWindow.ShowDialog()
             Dim moveto As Integer = 0
-            ' have_number and the_number are shared on SelectNumber, so the flag is cleared after
+            ' have_number and the_number are shared on Fast_Window2, so the flag is cleared after
             ' use; on cancel the method leaves before anything is deleted.
-            If SelectNumber.have_number Then
+            If Fast_Window2.have_number Then
 
                 ' The picked number is 1-based and moveto is the 0-based row index: picking 2
                 ' inserts at index 1 with SequenceNumber "2". The number must be at least 1, since
                 ' InsertAt rejects a negative position.
-                moveto = SelectNumber.the_number - 1
-                SelectNumber.have_number = False
+                moveto = Fast_Window2.the_number - 1
+                Fast_Window2.have_number = False
             Else
                 Exit Sub
             End If

@@ -111,10 +111,6 @@ Partial Public Class Page_FLDQJC_ReportStatistics
     Dim daSet As New DataSet ''定义一个数据集,用于存储图形和表格中经常出现的数据
     Dim daSet_for As New DataSet ''定义一个数据集,用于存储图形和表格中经常出现的健康类型
 
-    ''' <summary>
-    ''' WithEvents is what lets Handles clauses in this class bind to these controls. Assigning a
-    ''' different object to one of these fields moves its handlers to that object.
-    ''' </summary>
 
     ''' <summary>
     ''' Field initializers such as dada_t, the_svc, daSet and daSet_for run before this body, so

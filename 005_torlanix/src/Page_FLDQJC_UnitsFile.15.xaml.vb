@@ -17,11 +17,6 @@ Imports TXTextControl.DocumentServer
 Partial Public Class Page_FLDQJC_UnitsFile
     Inherits System.Windows.Controls.Page
 
-    ''' <summary>
-    ''' Each WithEvents field works as a property: a Handles clause on it attaches to whatever
-    ''' control the field holds, so assigning another control moves those handlers and assigning
-    ''' Nothing drops them. Friend lets any code in the assembly do that.
-    ''' </summary>
 
 
 
@@ -58,11 +53,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
 
 
 
-    ''' <summary>
-    ''' This delete entry is a MenuItem, not a Button, so a handler written for
-    ''' Site_button_dele.Click does not fire for it unless this field is also listed in that Handles
-    ''' clause.
-    ''' </summary>
 
 
 

@@ -99,13 +99,6 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
     ''' the new object, and setting it to Nothing detaches them.
     ''' </summary>
     Friend WithEvents Page1 As Page_FLDQJC_UnitsFile_Charge
-    ''' <summary>
-    ''' Identifiers with Chinese characters are valid VB names. Handles clauses bind by field name,
-    ''' so renaming one means renaming every reference to it as well.
-    ''' </summary>
 
-    ''' <summary>
-    ''' Starts False. It is private, so only code inside this class can change it.
-    ''' </summary>
 
 End Class

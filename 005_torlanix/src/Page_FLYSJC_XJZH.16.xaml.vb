@@ -270,7 +270,7 @@ Partial Public Class Page_FLYSJC_XJZH
                     QH = "TestItemUnit"
             End Select
             ' ss is 0 to 3 for the four named categories, and 4 for anything else. It is passed to
-            ' b.
+            ' Fast_window.
             Select Case FLYSJC_TestItemDataGrid.SelectedItem("ItemCategory2").ToString
                 Case "接闪器"
                     ss = 0
@@ -301,7 +301,7 @@ Partial Public Class Page_FLYSJC_XJZH
                     win1.ShowDialog()
                     If Fast_window.confire = 1 Then
                         e.Row.Item(QH) = Fast_window.the_value
-                        ' confire is shared across all b windows. It is reset so a later popup
+                        ' confire is shared by all Fast_window dialogs. It is reset so a later popup
                         ' closed without confirming isn't read as confirmed.
                         Fast_window.confire = 0
                     End If

@@ -4,8 +4,8 @@ Imports System.Windows
 Imports System.Windows.Controls
 
 ''' <summary>
-''' Members the acceptance report page calls that no piece of it held: the network-line reading,
-''' the permission flags, the test-item template of the current report type, the tester menu and
+''' Members the acceptance report page calls that no piece of it held: the permission flags,
+''' the test-item template of the current report type, the tester menu and
 ''' the application folder for the help files. They follow the same members of the design-review
 ''' page (Page_FLSJSH_XJ) and the periodic-inspection report page (Page_FLDQJC_ReportManage).
 ''' </summary>
@@ -16,34 +16,6 @@ Partial Public Class Page_FLYSJC_XJZH
     ''' The program's folder; the help PDFs lie under its file\FLYS_TEMPLATE.
     ''' </summary>
     Private app_path As String = AppDomain.CurrentDomain.BaseDirectory
-
-    ''加载通迅线路
-    Private Sub CommunicationLine()
-
-        Try
-            Dim xmlDoc As Xml.XmlDocument = New Xml.XmlDocument
-            xmlDoc.Load("FLGL_DBMS2014.exe.config")
-            Dim root As Object = xmlDoc.SelectSingleNode("configuration")
-
-            Dim NetADSLNode As Xml.XmlNodeList
-            Dim Root_AppSettings As Object = root.SelectSingleNode("applicationSettings")
-            Dim NetNode_netsettings As Object = Root_AppSettings.SelectSingleNode("torlanix.MySettings")
-            NetADSLNode = NetNode_netsettings.SelectSingleNode("setting").ChildNodes
-            For Each XN As Xml.XmlElement In NetADSLNode
-                If XN.Name = "value" Then
-                    If XN.InnerText.Substring(7, 3) = "www" Then
-                        Read_The_Net_Type = "联通线路"
-                    Else
-                        Read_The_Net_Type = "电信线路"
-                    End If
-                End If
-            Next
-
-        Catch ex As Exception
-            Me.Cursor = Input.Cursors.Arrow
-            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, SoftWare_Name)
-        End Try
-    End Sub
 
     ''' <summary>
     ''' Sets the permission flags from View_Limits: a right is granted when the user holds an action

@@ -35,7 +35,7 @@ Partial Public Class Page_FLYSJC_XJZH
 
             Dim tab1 As TabControl
 
-            CommunicationLine()
+            Window_FLDQJC_ReportManage.CommunicationLine(Read_The_Net_Type)
 
             Dim tb1 As New Thickness(0)
 

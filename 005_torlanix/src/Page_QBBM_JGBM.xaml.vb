@@ -61,20 +61,6 @@ Partial Public Class Page_FZBG_JGBM
     Dim BasicInfo_Str As String  '用于本页面操作的SQL语句
     Dim Department_Str As String  '用于本页面操作的SQL语句
 
-    ''' <summary>
-    ''' From here down, every field is assigned by InitializeComponent from the XAML element of the
-    ''' same name. WithEvents lets Handles clauses attach to these fields, and assigning a new
-    ''' control to one moves its handlers to that control.
-    ''' </summary>
-    ''' <summary>
-    ''' The column fields that follow only give code access by name. Display order is set by the
-    ''' XAML, not by the order of these declarations.
-    ''' </summary>
-    ''' <summary>
-    ''' The toolbar's buttons act on the units tab. The Button_Dep_ fields further down are a
-    ''' separate set for the departments tab, so enabling or disabling one set leaves the other
-    ''' unchanged.
-    ''' </summary>
 
     ''' <summary>
     ''' Because this class declares its own constructor, this call is what builds the XAML tree and

@@ -29,9 +29,9 @@ Partial Public Class Page_Site_Type
         Dim col_name As String
         Dim item_environment_value As Integer = 0
         Dim the_cursor_pos As POINT
-        Dim the_item_value_window As SiteTemplate_Item_Value
+        Dim the_item_value_window As Fast_window
 
-        Dim the_item_value_window1 As SiteTemplate_Item_Value
+        Dim the_item_value_window1 As Fast_window
         Dim the_cursor_pos1 As POINT
         Dim the_temp_row_index = FLDQJC_TestItemDataGrid.SelectedIndex
         ' DisplayIndex is the column's on-screen position, so reordering columns changes which
@@ -71,7 +71,7 @@ Partial Public Class Page_Site_Type
                 ' GetCursorPos gives screen coordinates, so the picker opens at the mouse rather
                 ' than relative to this window.
                 GetCursorPos(the_cursor_pos)
-                the_item_value_window = New SiteTemplate_Item_Value(item_environment_value)
+                the_item_value_window = New Fast_window(item_environment_value)
                 the_item_value_window.Title = CStr(e.Column.Header)
                 the_item_value_window.Left = the_cursor_pos.X
                 the_item_value_window.Top = the_cursor_pos.Y
@@ -79,9 +79,9 @@ Partial Public Class Page_Site_Type
                 ' confire and the_value are shared (Shared) on the picker class. confire is reset
                 ' to 0 after use so the next picker starts unconfirmed and a cancelled dialog
                 ' writes nothing.
-                If SiteTemplate_Item_Value.confire = 1 Then
-                    e.Row.Item(col_name) = SiteTemplate_Item_Value.the_value
-                    SiteTemplate_Item_Value.confire = 0
+                If Fast_window.confire = 1 Then
+                    e.Row.Item(col_name) = Fast_window.the_value
+                    Fast_window.confire = 0
                 End If
 
             End If
@@ -90,14 +90,14 @@ Partial Public Class Page_Site_Type
 
             the_cursor_pos1 = New POINT
             GetCursorPos(the_cursor_pos1)
-            the_item_value_window1 = New SiteTemplate_Item_Value(item_environment_value)
+            the_item_value_window1 = New Fast_window(item_environment_value)
             the_item_value_window1.Title = CStr(e.Column.Header)
             the_item_value_window1.Left = the_cursor_pos1.X
             the_item_value_window1.Top = the_cursor_pos1.Y
             the_item_value_window1.ShowDialog()
-            If SiteTemplate_Item_Value.confire = 1 Then
-                e.Row.Item(col_name) = SiteTemplate_Item_Value.the_value
-                SiteTemplate_Item_Value.confire = 0
+            If Fast_window.confire = 1 Then
+                e.Row.Item(col_name) = Fast_window.the_value
+                Fast_window.confire = 0
             End If
 
         End If
@@ -307,7 +307,7 @@ Partial Public Class Page_Site_Type
             ' must match grid positions. A non-numeric value throws into the catch.
             Dim the_select_row_index As Integer = Integer.Parse(FLDQJC_TestItemDataGrid.SelectedItem("SequenceNumber").ToString)
             Dim the_to_row_index As Integer
-            Dim the_window As TestItem_Move
+            Dim the_window As Fast_Window2
             Dim i As Integer
 
             the_to_DATAROWVIEW = CType(FLDQJC_TestItemDataGrid.Items(the_select_row_index - 1), DataRowView)
@@ -357,14 +357,14 @@ Partial Public Class Page_Site_Type
 
             ' Cancelling the dialog leaves have_number False. The method then exits before the
             ' delete handler runs, so the table is unchanged.
-            the_window = New TestItem_Move()
+            the_window = New Fast_Window2()
             the_window.ShowDialog()
             the_to_row_index = 0
-            If TestItem_Move.have_number = True Then
+            If Fast_Window2.have_number = True Then
                 ' the_number is 1-based and the_to_row_index is 0-based. For example, entering 2
                 ' inserts at index 1 and writes SequenceNumber "2".
-                the_to_row_index = TestItem_Move.the_number - 1
-                TestItem_Move.have_number = False
+                the_to_row_index = Fast_Window2.the_number - 1
+                Fast_Window2.have_number = False
             Else
                 Exit Sub
             End If

@@ -141,29 +141,6 @@ Partial Public Class Page_Site_Type
     ''' </summary>
     Private Shared isis As Integer = 0
 
-    ''' <summary>
-    ''' Every WithEvents field below is Nothing until the XAML loader assigns it through
-    ''' IComponentConnector.Connect, so code that runs before InitializeComponent cannot use them.
-    ''' Reassigning a WithEvents field moves its Handles-clause handlers to the new instance.
-    ''' </summary>
-    
-    
-    
-    
-    ''' <summary>
-    ''' The controls come in three sets. Names with no suffix belong to the main list, names ending
-    ''' in 2 belong to the private list, and names ending in 22 belong to the shared list.
-    ''' </summary>
-    
-    
-    
-    
-    
-    
-    ''' <summary>
-    ''' The context menu names use the spelling TestItme, so a search for TestItem finds the menu
-    ''' items but not the menus.
-    ''' </summary>
     
     
     
@@ -189,11 +166,6 @@ Partial Public Class Page_Site_Type
     
     
     
-    ''' <summary>
-    ''' The main panel declares only Save and delete buttons. The private and shared panels also
-    ''' declare Cancel, Edit and Add buttons, so logic copied between panels must allow for the
-    ''' extra buttons.
-    ''' </summary>
     
     
     
@@ -213,10 +185,16 @@ Partial Public Class Page_Site_Type
     
     
     
-    ''' <summary>
-    ''' DataGrid_private and the controls suffixed 2 form the private list's grid and edit panel,
-    ''' paired with daset_private.
-    ''' </summary>
+    
+    
+    
+    
+    
+    
+    
+    
+    
+    
     
     
     

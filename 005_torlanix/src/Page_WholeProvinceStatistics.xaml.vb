@@ -138,11 +138,6 @@ Partial Public Class Page_WholeProvinceStatistics
 
     Dim The_News_Table As DataTable                                                   '公告表格
 
-    ''' <summary>
-    ''' For a WithEvents field, assigning a new object detaches the Handles-clause handlers from the
-    ''' old object and attaches them to the new one. While the field is Nothing those handlers never
-    ''' run.
-    ''' </summary>
 
 
 
@@ -155,15 +150,7 @@ Partial Public Class Page_WholeProvinceStatistics
 
 
 
-    ''' <summary>
-    ''' A WindowsFormsHost lets a Windows Forms control sit inside this WPF page. The ReportViewer
-    ''' fields are Windows Forms controls and cannot be placed in the WPF tree without such a host.
-    ''' </summary>
 
-    ''' <summary>
-    ''' This field has the same name as its type, so inside the class the plain name means the
-    ''' field. The type has to be written with its namespace, as in this declaration.
-    ''' </summary>
 
 
 

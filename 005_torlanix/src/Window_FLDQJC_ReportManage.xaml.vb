@@ -134,12 +134,6 @@ Partial Public Class Window_FLDQJC_ReportManage
     ''' </summary>
     Dim col, row As Integer
 
-    ''' <summary>
-    ''' Controls are declared with full namespaces because System.Windows.Forms is also imported, so
-    ''' an unqualified TextBox, Label, Button or ComboBox would mean the Windows Forms type.
-    ''' WithEvents lets handlers attach through Handles clauses, and assigning a new control to such
-    ''' a field moves those handlers to the new instance.
-    ''' </summary>
     
     
     
@@ -488,10 +482,6 @@ Partial Public Class Window_FLDQJC_ReportManage
     
     
     
-    ''' <summary>
-    ''' This is the Windows Forms viewer type, not a WPF control, so it can appear in the window
-    ''' only through the host above.
-    ''' </summary>
     
     
     
@@ -516,14 +506,7 @@ Partial Public Class Window_FLDQJC_ReportManage
     
     
     
-    ''' <summary>
-    ''' A template column has no Binding of its own. Sorting on it needs SortMemberPath, and copying
-    ''' needs ClipboardContentBinding, unlike the text columns around it.
-    ''' </summary>
     
-    ''' <summary>
-    ''' The same rule applies here as for the start-time column.
-    ''' </summary>
     
     
     

@@ -137,24 +137,6 @@ Partial Public Class Window_FLDQJC_UnitsFile_SiteSelected
 
 #End Region
 
-    ''' <summary>
-    ''' Every control type below is written out with System.Windows.Controls because
-    ''' System.Windows.Forms is imported too. Names such as Button, TextBox, Label, ComboBox and
-    ''' DataGrid exist in both namespaces, so an unqualified name would be ambiguous and would not
-    ''' compile. None of these fields has an initializer, so each stays Nothing until the markup
-    ''' connection assigns it, and code that runs before that must not use them. WithEvents lets
-    ''' methods in other parts of this partial class attach through Handles clauses. Assigning a new
-    ''' object to one of these fields moves those handlers to the new object.
-    ''' </summary>
-    ''' <summary>
-    ''' Each grid has its own set of column objects. That is why the same column names recur with 1,
-    ''' 2, no ending or _Site. WPF lets a column belong to only one DataGrid and throws if the same
-    ''' column object is added to a second one.
-    ''' </summary>
 
-    ''' <summary>
-    ''' Per instance, unlike the Shared fields at the top. As a Boolean it starts False in every new
-    ''' window.
-    ''' </summary>
 
 End Class

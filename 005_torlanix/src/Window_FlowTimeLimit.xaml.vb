@@ -20,7 +20,7 @@ Partial Public Class Window_FlowTimeLimit
         Try
             StyleValue = Me
             ZT_Style(StyleValue)
-            CommunicationLine()
+            Window_FLDQJC_ReportManage.CommunicationLine(Read_The_Net_Type)
             CreateWindowTitleBar1(Me, Me.grid_main, Nothing, Nothing, "", 0, 2, Nothing, Nothing, 0, 35, "业务流程时限配置", Nothing, "0")
             FlowStatus_Basic = New DataSet
             Dim MyConnection As New OleDbConnection(the_svc.GetConnectionStrings(1, True, Read_The_Net_Type, Province, DetectionUnit, LicenseNumber, sp1, True))
@@ -46,27 +46,6 @@ Partial Public Class Window_FlowTimeLimit
             builder_FlowStatus_Basic.GetUpdateCommand()
             adapter_FlowStatus_Basic.Update(FlowStatus_Basic)
             MsgBox("数据保存成功！", MsgBoxStyle.Information, "提示")
-        Catch ex As Exception
-            Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
-        End Try
-    End Sub
-
-    '获取通讯线路配置信息（联通还是电信）
-    Private Sub CommunicationLine()
-        Try
-            Dim xmldoc As New System.Xml.XmlDocument()
-            xmldoc.Load("FLGL_DBMS2014.exe.config")
-            Dim xmlnode3 As Object = xmldoc.SelectSingleNode("configuration").SelectSingleNode("applicationSettings").SelectSingleNode("torlanix.MySettings")
-            For Each xElem As System.Xml.XmlElement In xmlnode3.SelectSingleNode("setting").ChildNodes
-                If xElem.Name = "value" Then
-                    If xElem.InnerText.Substring(7, 3) = "www" Then
-                        Read_The_Net_Type = "联通线路"
-                    Else
-                        Read_The_Net_Type = "电信线路"
-                    End If
-                End If
-            Next
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)

@@ -18,8 +18,6 @@ Partial Public Class Window_Main
 
 
     Private Sub Grid_桌面_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Grid_桌面.MouseLeftButtonDown
-        ' The tiles and Frame1 lie inside this grid: their clicks bubble up here and are left to them.
-        If e.OriginalSource IsNot Grid_桌面 Then Exit Sub
         Frame1.Source = New System.Uri("page_home.xaml", UriKind.RelativeOrAbsolute)
         Border_Clicked.Style = Me.FindResource("shortcutItemStyleDYN")
         Border_Home.Style = Me.FindResource("BordClickedStyle")

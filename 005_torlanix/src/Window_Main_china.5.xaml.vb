@@ -1,6 +1,6 @@
 Imports C1.WPF
 
-Partial Public Class Window_Main
+Partial Public Class Window_Main_china
     Inherits Window
 
 

@@ -10,7 +10,7 @@ Imports System.Drawing.Printing
 Imports System.Management
 Imports C1.WPF.Pdf
 
-Partial Public Class Window_Main
+Partial Public Class Window_Main_china
     Inherits System.Windows.Window
 
 #Region "主页-左侧-我的待办"

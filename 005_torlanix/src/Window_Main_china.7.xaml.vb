@@ -4,7 +4,7 @@ Imports System.Windows.Controls.Primitives
 Imports Microsoft.Win32
 Imports System.Windows.Media.Animation
 
-Partial Public Class Window_Main
+Partial Public Class Window_Main_china
     Inherits System.Windows.Window
 
     Private _contentLoaded As Boolean

@@ -4,7 +4,7 @@ Imports System.Windows.Input
 Imports System.Windows.Media
 Imports System.Windows.Media.Animation
 Imports System.Windows.Threading
-Partial Public Class Window_Main
+Partial Public Class Window_Main_china
     Inherits Window
 
     ''' <summary>

@@ -16,7 +16,7 @@ Imports C1.WPF.C1Chart
 Imports System.Windows.Threading
 Imports C1.WPF.FlexGrid
 
-Partial Public Class Window_Main
+Partial Public Class Window_Main_china
     Inherits System.Windows.Window
 
     '定义类的公用变量

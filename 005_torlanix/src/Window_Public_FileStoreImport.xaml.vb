@@ -36,7 +36,7 @@ Partial Public Class Window_Public_FileStoreImport
         Try
             StyleValue = Me
             ZT_Style(StyleValue)
-            CommunicationLine()
+            Window_FLDQJC_ReportManage.CommunicationLine(Read_The_Net_Type)
             CreateWindowTitleBar1(Me, Me.grid_main, Nothing, Nothing, "", 0, 2, Nothing, Nothing, 0, 35, "导入" & sBusinessSubType1, Nothing, "0")
         Catch ex As Exception
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, "提示")
@@ -107,27 +107,6 @@ Partial Public Class Window_Public_FileStoreImport
     Private Sub Button_Close_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_Close.Click
         Me.DialogResult = False
         Me.Close()
-    End Sub
-
-    '获取通讯线路配置信息（联通还是电信）
-    Private Sub CommunicationLine()
-        Try
-            Dim xmldoc As New System.Xml.XmlDocument()
-            xmldoc.Load("FLGL_DBMS2014.exe.config")
-            Dim xmlnode3 As Object = xmldoc.SelectSingleNode("configuration").SelectSingleNode("applicationSettings").SelectSingleNode("torlanix.MySettings")
-            For Each xElem As System.Xml.XmlElement In xmlnode3.SelectSingleNode("setting").ChildNodes
-                If xElem.Name = "value" Then
-                    If xElem.InnerText.Substring(7, 3) = "www" Then
-                        Read_The_Net_Type = "联通线路"
-                    Else
-                        Read_The_Net_Type = "电信线路"
-                    End If
-                End If
-            Next
-        Catch ex As Exception
-            Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
-        End Try
     End Sub
 
 End Class

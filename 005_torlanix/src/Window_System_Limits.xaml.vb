@@ -23,14 +23,5 @@ Partial Public Class Window_System_Limits
     Dim SQL_Str As String
 #End Region
 
-    ''' <summary>
-    ''' Because these are WithEvents, any Handles clause on one of them attaches when the field is
-    ''' assigned, follows the new object if the field is reassigned, and detaches when it is set to
-    ''' Nothing.
-    ''' </summary>
-    ''' <summary>
-    ''' Same as the other template column: sorting on it needs SortMemberPath, since the cell
-    ''' content comes from the template.
-    ''' </summary>
 
 End Class

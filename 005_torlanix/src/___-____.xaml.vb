@@ -86,12 +86,6 @@ ByVal hModule As Int32, ByVal dwFlags As Int32) As Int32
     Dim daset_sl As DataSet
     Dim builder_yq As OleDbCommandBuilder
 
-    ''' <summary>
-    ''' Every control field spells out System.Windows.Controls because the System.Windows.Forms and
-    ''' System.Drawing imports bring in types with the same short names, such as TextBox, Label,
-    ''' Button, ComboBox, CheckBox, RadioButton, DataGrid, ToolBar, TabControl and Image. A short
-    ''' name here would be ambiguous and would not compile.
-    ''' </summary>
     
     
     
@@ -143,10 +137,6 @@ ByVal hModule As Int32, ByVal dwFlags As Int32) As Int32
     
     
     
-    ''' <summary>
-    ''' Like the in-use column, this state column is a check box, so its source must be Boolean. The
-    ''' in-state column next to it is plain text and takes any value.
-    ''' </summary>
     
     
     
