@@ -44,7 +44,7 @@ Partial Public Class Window_Login
 
     Private Sub Window_Loaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
         Dim webreq As System.Net.WebRequest
-        webreq = System.Net.WebRequest.Create("http://www.lightning-portal.example")
+        webreq = System.Net.WebRequest.Create(My.Settings.Portal_Url)
         webreq.Credentials = System.Net.CredentialCache.DefaultCredentials
         Dim resp As System.Net.HttpWebResponse
         Dim sr As System.IO.StreamReader

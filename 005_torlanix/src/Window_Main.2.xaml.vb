@@ -129,7 +129,7 @@ Partial Public Class Window_Main
         End Try
     End Sub
     Sub DateTime_Timer_Login()
-        Dim mytest As WebRequest = WebRequest.Create("http://www.lightning-center.example")
+        Dim mytest As WebRequest = WebRequest.Create(My.Settings.Center_Url)
         mytest.Credentials = CredentialCache.DefaultCredentials
         Try
             Dim myhttp As HttpWebResponse = CType(mytest.GetResponse(), HttpWebResponse)

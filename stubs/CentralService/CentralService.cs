@@ -73,6 +73,9 @@ namespace CentralServiceStandIn
         {
             int status = 200;
             byte[] reply;
+            // A plain GET (a browser, the programs' connectivity checks) gets a page, as a web service answers with its help page.
+            if (ctx.Request.HttpMethod == "GET") reply = Encoding.UTF8.GetBytes("<html><body>Service1: send SOAP 1.1 requests by POST.</body></html>");
+            else
             try
             {
                 var request = new XmlDocument();

@@ -4,8 +4,9 @@ Option Explicit On
 Namespace My
 
     ''' <summary>
-    ''' The program's settings: the service address and connection string (application scope, read
-    ''' from FLGL_DBMS2014.exe.config) and the main window's layout (user scope).
+    ''' The program's settings: the service address, connection string and the addresses the login and
+    ''' main windows check (application scope, read from FLGL_DBMS2014.exe.config) and the main
+    ''' window's layout (user scope).
     ''' </summary>
     Partial Friend NotInheritable Class MySettings
         Inherits Global.System.Configuration.ApplicationSettingsBase
@@ -39,6 +40,22 @@ Namespace My
         Public ReadOnly Property FLGL_DB_210500ConnectionString() As String
             Get
                 Return CType(Me("FLGL_DB_210500ConnectionString"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1/Service1.svc")> _
+        Public ReadOnly Property Portal_Url() As String
+            Get
+                Return CType(Me("Portal_Url"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1/Service1.svc")> _
+        Public ReadOnly Property Center_Url() As String
+            Get
+                Return CType(Me("Center_Url"), String)
             End Get
         End Property
 
