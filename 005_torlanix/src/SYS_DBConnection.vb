@@ -34,7 +34,7 @@ Module SYS_DBConnection
         Dim tmp_number As Integer = Nothing
 
         Key_UnitName = Microsoft.Win32.Registry.GetValue(Registry_D, "UnitName", 0)
-        Key_LicenseCode = Microsoft.Win32.Registry.GetValue(Registry_D, "UnitName", 0)
+        Key_LicenseCode = Microsoft.Win32.Registry.GetValue(Registry_D, "LicenseCode", 0)
 
         Try
             Dim Reznew As Boolean = True
@@ -42,6 +42,8 @@ Module SYS_DBConnection
             DaSet = the_svc.EXE_SQL_CAL("", "SELECT * FROM licenseregister where UnitName= '" & Replace(Key_UnitName, "'", "''") & "' and LicenseCode='" & Replace(Key_LicenseCode, "'", "''") & "'", tmp_string, tmp_number, Reznew, False, Reznew, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
             If IsDBNull(DaSet.Tables(0).Rows(0).Item("unit")) Then GoTo exit_here
             If DaSet.Tables(0).Rows(0).Item("unit") <> Key_UnitName Then GoTo exit_here
+            DetectionUnit_Name = Key_UnitName
+            DetectionUnit_OrganizationCode = Microsoft.Win32.Registry.GetValue(Registry_D, "Organization_code", "")
             ServerName = CType(DaSet.Tables(0).Rows(0).Item("servername"), String)
             Database = CType(DaSet.Tables(0).Rows(0).Item("databasename"), String)
             User = CType(DaSet.Tables(0).Rows(0).Item("DB_user_name"), String)

@@ -645,6 +645,13 @@ Partial Public Class Window_Login
                     w_select.Style = TryCast(Me.FindResource("NoResize_Window"), Style)
                     w_select.Show()
                 Else
+                    If Not DatabaseConnection(AuthorizeMode) Then
+                        MsgBox("SQL 数据库服务器不可用，请检查服务器名称或地址是否正确！", MsgBoxStyle.Exclamation, SoftWare_Name)
+                        Dim WD As New Window_System_DBSet
+                        WD.Show()
+                        Me.Close()
+                        Exit Sub
+                    End If
                     windows_main = New Window_Main
                     windows_main.Show()
                 End If
