@@ -302,7 +302,7 @@ Public Class Window_Login_select
             ' A row matches on either name or code, and only the first row is read. With no rows,
             ' Rows(0) throws, the message below is shown, and startup continues with the global
             ' unit fields left as they were.
-            basicinfo_Basic = the_svc.EXE_SQL_CAL("", "SELECT * FROM BasicInfo_Units WHERE DetectionUnit LIKE '%" & Replace(DetectionUnit_Name, "'", "''") & "%' OR DetectionUnit_Code LIKE '%" & Replace(DetectionUnit_OrganizationCode, "'", "''") & "%')", txtMsg, txtAffectRows, sp, False, True, Nothing, Province_Str, DetectionUnit, DetectionUnit_Code, True, True)
+            basicinfo_Basic = the_svc.EXE_SQL_CAL("", "SELECT * FROM BasicInfo_Units WHERE DetectionUnit LIKE '%" & Replace(DetectionUnit_Name, "'", "''") & "%' OR DetectionUnit_Code LIKE '%" & Replace(DetectionUnit_OrganizationCode, "'", "''") & "%'", txtMsg, txtAffectRows, sp, False, True, Nothing, Province_Str, DetectionUnit, DetectionUnit_Code, True, True)
 
 
             Try
