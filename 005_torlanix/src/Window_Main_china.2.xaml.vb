@@ -18,6 +18,7 @@ Partial Public Class Window_Main
 
 
     Private Sub Grid_桌面_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Grid_桌面.MouseLeftButtonDown
+        If e.OriginalSource IsNot Grid_桌面 Then Exit Sub
         Frame1.Source = New System.Uri("page_home.xaml", UriKind.RelativeOrAbsolute)
         Border_Clicked.Style = Me.FindResource("shortcutItemStyleDYN")
         Border_Home.Style = Me.FindResource("BordClickedStyle")
@@ -255,7 +256,7 @@ Partial Public Class Window_Main
     Private Sub Border_DQJC_DB_MouseDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Border_DQJC_DB.MouseDown
 
         Try
-
+            Border_NDJC_MouseLeftButtonDown(sender, e)
         Catch ex As Exception
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, "错误")
         End Try
@@ -264,7 +265,7 @@ Partial Public Class Window_Main
     Private Sub Border_YSJC_DB_MouseDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Border_YSJC_DB.MouseDown
 
         Try
-
+            Border_JGYS_MouseLeftButtonDown(sender, e)
         Catch ex As Exception
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, "错误")
         End Try
@@ -273,7 +274,7 @@ Partial Public Class Window_Main
     Private Sub Border_SJPJ_DB_MouseDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Border_SJPJ_DB.MouseDown
 
         Try
-
+            Border_SJSH_MouseLeftButtonDown(sender, e)
         Catch ex As Exception
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, "错误")
         End Try
