@@ -239,6 +239,20 @@ namespace SqlServerStandIn
                 else if (Is(t, "ISNULL") && next == "(") toks[sig[k]] = new Tok { Text = "ifnull" };   // ISNULL is an operator in SQLite
                 else if (Is(t, "@@IDENTITY")) toks[sig[k]] = new Tok { Text = "last_insert_rowid()" };
                 else if (Is(t, "SCOPE_IDENTITY")) toks[sig[k]] = new Tok { Text = "last_insert_rowid" };
+                else if (first == "CREATE" && Is(t, "IDENTITY") && next == "(")
+                {
+                    // int IDENTITY(1,1) -> INTEGER: SQLite numbers the rows of an INTEGER PRIMARY KEY itself.
+                    if (k > 0 && Is(toks[sig[k - 1]], "INT")) toks[sig[k - 1]] = new Tok { Text = "INTEGER", Sig = true, Word = true };
+                    int end = k;
+                    while (end + 1 < sig.Count && toks[sig[end]].Text != ")") end++;
+                    for (int e = k; e <= end; e++) toks[sig[e]] = new Tok { Text = "" };
+                    k = end;
+                }
+                else if (first == "CREATE" && Is(t, "MAX") && k > 0 && toks[sig[k - 1]].Text == "(" && next == ")")
+                {
+                    // nvarchar(max), varbinary(max): SQLite takes the type name without a size.
+                    toks[sig[k - 1]] = toks[sig[k]] = toks[sig[k + 1]] = new Tok { Text = "" };
+                }
             }
 
             var sb = new StringBuilder();

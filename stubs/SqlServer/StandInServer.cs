@@ -1,4 +1,4 @@
-// Stand-in for SQL Server: listens on 127.0.0.1 (a free port), speaks TDS to System.Data.SqlClient and runs the statements on one SQLite file (Mono.Data.Sqlite) that every catalog shares.
+// Stand-in for SQL Server: listens on 127.0.0.1 (a free port, or the one given), speaks TDS to System.Data.SqlClient and runs the statements on one SQLite file (Mono.Data.Sqlite) that every catalog shares.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -19,7 +19,10 @@ namespace SqlServerStandIn
         private int _nextSpid = 51;
         private volatile bool _stopping;
 
-        public StandInServer()
+        public StandInServer() : this(0) { }
+
+        /// <summary>Listens on 127.0.0.1:port (0 = a free port).</summary>
+        public StandInServer(int port)
         {
             _dbFile = Path.Combine(Path.GetTempPath(), "sqlserver_standin_" + Guid.NewGuid().ToString("N") + ".db");
             using (var c = OpenEngine())
@@ -28,7 +31,7 @@ namespace SqlServerStandIn
                 cmd.CommandText = "PRAGMA journal_mode=WAL";
                 cmd.ExecuteNonQuery();
             }
-            _listener = new TcpListener(IPAddress.Loopback, 0);
+            _listener = new TcpListener(IPAddress.Loopback, port);
             _listener.Start();
             Port = ((IPEndPoint)_listener.LocalEndpoint).Port;
             _acceptThread = new Thread(AcceptLoop) { IsBackground = true, Name = "SqlServerStandIn accept" };
