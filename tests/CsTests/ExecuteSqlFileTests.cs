@@ -7,9 +7,14 @@ using Xunit;
 
 namespace CsTests
 {
-    // DBAccess keeps one connection for the process, so one stand-in server serves every case here.
+    // DBAccess keeps one connection for the process, so one stand-in server serves every case here and in SchemaTests.
+    [CollectionDefinition(SqlServerFixture.Name)]
+    public sealed class SqlServerCollection : ICollectionFixture<SqlServerFixture> { }
+
     public sealed class SqlServerFixture : IDisposable
     {
+        public const string Name = "SQL Server stand-in";
+
         public readonly StandInServer Server = new StandInServer();
 
         public SqlServerFixture()
@@ -21,7 +26,8 @@ namespace CsTests
         public void Dispose() { Server.Dispose(); }
     }
 
-    public class ExecuteSqlFileTests : IClassFixture<SqlServerFixture>
+    [Collection(SqlServerFixture.Name)]
+    public class ExecuteSqlFileTests
     {
         private readonly SqlServerFixture _db;
 
