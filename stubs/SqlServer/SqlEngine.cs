@@ -1,4 +1,4 @@
-// Stand-in for SQL Server: cuts a T-SQL batch into statements, turns the few T-SQL forms the callers use into SQLite (INSERT without INTO, TOP n, dbo. prefixes, isnull, getdate() and friends) and runs them on SQLite.
+// Stand-in for SQL Server: cuts a T-SQL batch into statements, turns the few T-SQL forms the callers use into SQLite (INSERT without INTO, TOP n, dbo. prefixes, isnull, getdate() and friends, int IDENTITY and (max) sizes in CREATE TABLE) and runs them on SQLite.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
