@@ -87,30 +87,89 @@ Partial Public Class MainWindow
             Case System.Windows.Input.Key.S
                 If (System.Windows.Input.Keyboard.Modifiers And System.Windows.Input.ModifierKeys.Control) <> 0 Then
                     If (System.Windows.Input.Keyboard.Modifiers And (System.Windows.Input.ModifierKeys.Shift Or System.Windows.Input.ModifierKeys.Alt)) = 0 Then
-                        ' A failed save is reported in a message box, so the exception does not
-                        ' leave the key handler.
-                        Try
-                            _fileHandler.FileSave()
-                        Catch ex As Exception
-                            System.Windows.MessageBox.Show(ex.Message, "Error saving document", System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Error)
-                        End Try
+                        FileSave_Click(sender, e)
                     End If
                 End If
             Case System.Windows.Input.Key.O
                 If (System.Windows.Input.Keyboard.Modifiers And System.Windows.Input.ModifierKeys.Control) <> 0 Then
                     If (System.Windows.Input.Keyboard.Modifiers And (System.Windows.Input.ModifierKeys.Shift Or System.Windows.Input.ModifierKeys.Alt)) = 0 Then
-                        ' If the document has unsaved changes, the user is asked first. A False
-                        ' answer leaves the Select, so the file name is kept and nothing is
-                        ' opened.
-                        If _fileHandler.DocumentDirty Then
-                            If FileSaveQuestion() = False Then Exit Select
-                        End If
-                        ' The stored file name is cleared on every Ctrl+O, before FileOpen runs.
-                        _fileHandler.DocumentFileName = String.Empty
-                        _fileHandler.FileOpen()
+                        FileOpen_Click(sender, e)
                     End If
                 End If
         End Select
+    End Sub
+
+    ''' <summary>
+    ''' Ctrl+S and the Save items. A failed save is reported in a message box, so the exception
+    ''' does not leave the handler.
+    ''' </summary>
+    Private Sub FileSave_Click(ByVal sender As Object, ByVal e As RoutedEventArgs)
+        Try
+            _fileHandler.FileSave()
+        Catch ex As Exception
+            System.Windows.MessageBox.Show(ex.Message, "Error saving document", System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Error)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Ctrl+O and the Open items. If the document has unsaved changes, the user is asked first; a
+    ''' cancelled answer keeps the file name and opens nothing.
+    ''' </summary>
+    Private Sub FileOpen_Click(ByVal sender As Object, ByVal e As RoutedEventArgs)
+        If _fileHandler.DocumentDirty Then
+            If FileSaveQuestion() = False Then Return
+        End If
+        ' The stored file name is cleared on every open, before FileOpen runs.
+        _fileHandler.DocumentFileName = String.Empty
+        _fileHandler.FileOpen()
+    End Sub
+
+    ''' <summary>
+    ''' Opens a document as a template: it stays untitled, so saving asks for a new name. When the
+    ''' save question was cancelled the document is still dirty and keeps its name.
+    ''' </summary>
+    Private Sub FileOpenTemplate_Click(ByVal sender As Object, ByVal e As RoutedEventArgs)
+        FileOpen_Click(sender, e)
+        If Not _fileHandler.DocumentDirty Then _fileHandler.DocumentFileName = String.Empty
+    End Sub
+
+    ''' <summary>
+    ''' Saves under a name the user picks; cancelling keeps the old name.
+    ''' </summary>
+    Private Sub FileSaveAs_Click(ByVal sender As Object, ByVal e As RoutedEventArgs)
+        Dim oldName As String = _fileHandler.DocumentFileName
+        _fileHandler.DocumentFileName = String.Empty
+        FileSave_Click(sender, e)
+        If _fileHandler.DocumentFileName.Length = 0 Then _fileHandler.DocumentFileName = oldName
+    End Sub
+
+    ''' <summary>
+    ''' Starts an empty untitled document, asking first whether to save unsaved changes.
+    ''' </summary>
+    Private Sub FileNew_Click(ByVal sender As Object, ByVal e As RoutedEventArgs)
+        If _fileHandler.DocumentDirty Then
+            If FileSaveQuestion() = False Then Return
+        End If
+        _textControl.Text = String.Empty
+        _fileHandler.DocumentFileName = String.Empty
+        _fileHandler.DocumentDirty = False
+    End Sub
+
+    Private Sub FilePrint_Click(ByVal sender As Object, ByVal e As RoutedEventArgs)
+        PrintTexts(Function() New List(Of String) From {_textControl.Text})
+    End Sub
+
+    ''' <summary>
+    ''' The option dialogs write the export settings into the editor's FileHandler.
+    ''' </summary>
+    Private Sub rbtnHTMLOptions_Click(ByVal sender As Object, ByVal e As RoutedEventArgs)
+        Dim dlg As New HTMLOptions With {.FileHandler = _fileHandler, .Owner = Me, .FlowDirection = Me.FlowDirection}
+        dlg.ShowDialog()
+    End Sub
+
+    Private Sub rbtnPDFOptions_Click(ByVal sender As Object, ByVal e As RoutedEventArgs)
+        Dim dlg As New PDFOptions(_textControl) With {.FileHandler = _fileHandler, .Owner = Me, .FlowDirection = Me.FlowDirection}
+        dlg.ShowDialog()
     End Sub
 
     Private Sub TextControl_TextContextMenuOpening(ByVal sender As Object, ByVal e As TXTextControl.WPF.TextContextMenuEventArgs)

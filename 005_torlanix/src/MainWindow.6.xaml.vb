@@ -296,10 +296,17 @@ Partial Public Class MainWindow
 
     Private Sub MergePrint()
         If Not MergePossible() Then Return
+        PrintTexts(AddressOf MergeAll)
+    End Sub
+
+    ''' <summary>
+    ''' Asks for a printer, then prints the texts, each starting on a new page.
+    ''' </summary>
+    Private Sub PrintTexts(ByVal texts As Func(Of List(Of String)))
         Dim dlg As New PrintDialog
         If dlg.ShowDialog() <> True Then Return
         Dim doc As New FlowDocument
-        For Each d As String In MergeAll()
+        For Each d As String In texts()
             doc.Blocks.Add(New System.Windows.Documents.Paragraph(New Run(d)) With {.BreakPageBefore = doc.Blocks.Count > 0})
         Next
         dlg.PrintDocument(DirectCast(doc, IDocumentPaginatorSource).DocumentPaginator, ProductName)

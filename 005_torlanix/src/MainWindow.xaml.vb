@@ -251,7 +251,7 @@ Partial Public Class MainWindow
                         If _nn > 0 Then
                             _str0 = "UPDATE Public_FileStore SET DocumentFile = @DOC where Itemid=@ItemID and BusinessType='新建项目档案管理' and Businesssubtype='验收检测' and filetype='合同文件'"
                         Else
-                            _str0 = "Insert into Public_FileStore(imagesid,Itemid,BusinessType,BusinessSubType,BusinessSubType1,DocumentFile,FileName,FileType) values('" & System.Guid.NewGuid().ToString() & "','未知','新建项目档案管理','验收检测','',@DOC,'数据流','合同文件')"
+                            _str0 = "Insert into Public_FileStore(imagesid,Itemid,BusinessType,BusinessSubType,BusinessSubType1,DocumentFile,FileName,FileType) values('" & System.Guid.NewGuid().ToString() & "',@ItemID,'新建项目档案管理','验收检测','',@DOC,'数据流','合同文件')"
                         End If
 
                         Dim _sqlComm As New SqlCommand
@@ -262,7 +262,7 @@ Partial Public Class MainWindow
                         ' Parameters(0).
                         _sqlComm.Parameters.Add("@DOC", SqlDbType.Image)
                         _sqlComm.Parameters(0).Value = the_word
-                        ' Only the UPDATE text references @ItemID; the INSERT text ignores it.
+                        ' Both texts store the contract under the item's @ItemID, which Loaded selects by.
                         _sqlComm.Parameters.AddWithValue("@ItemID", DirectCast(_ParentWindow, Page_FLSJSH_YSJC_ProjectArchives).TextBox_ItemID.Text)
                         ' conn is a shared field also used by Window_Loaded, so it is opened only
                         ' around the command and closed right after.
