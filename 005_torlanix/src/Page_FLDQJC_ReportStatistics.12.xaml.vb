@@ -53,4 +53,48 @@ Partial Public Class Page_FLDQJC_ReportStatistics
         End If
     End Sub
 
+    ''' <summary>
+    ''' Lists in C1FlexGrid1 the reports tested between the dates of TextBox_Find1 and TextBox_Find2
+    ''' (or those picked beside them) for the department in ComboBox_Filter_3, "全部" meaning every
+    ''' department, as the charge page's Button_Find1 lists its charges.
+    ''' </summary>
+    Private Sub Button_Find1_Click(sender As Object, e As RoutedEventArgs) Handles Button_Find1.Click
+        Try
+            Dim net_type As String = ""
+            Window_FLDQJC_ReportManage.CommunicationLine(net_type)
+            Dim found As New DataTable("t1")
+            Using conn As New OleDb.OleDbConnection(the_svc.GetConnectionStrings(1, True, net_type, Province, DetectionUnit, LicenseNumber, sp1, True))
+                Dim ada As New OleDb.OleDbDataAdapter("SELECT TestPopedom,TestDate,UnitName,BranchName,SiteName,ReportTypeName,SerialNumber,CurrentStatus,TestResult FROM FLDQJC_BasicInformation WHERE DetectionUnit_Code=? AND TestDate>=? AND TestDate<=? AND (?='全部' OR TestPopedom=?)" & global_sql & " ORDER BY TestPopedom,TestDate", conn)
+                For Each value In {DetectionUnit_Code, Format(If(DatePicker_Find1.SelectedDate, CDate(TextBox_Find1.Text)), "yyyy-MM-dd"), Format(If(DatePicker_Find2.SelectedDate, CDate(TextBox_Find2.Text)), "yyyy-MM-dd"), ComboBox_Filter_3.Text, ComboBox_Filter_3.Text}
+                    ada.SelectCommand.Parameters.AddWithValue("?", value)
+                Next
+                ada.Fill(found)
+            End Using
+            C1FlexGrid1.ItemsSource = found.DefaultView
+        Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' 检测统计: for each department of ComboBox_Filter_3, the loaded reports in each ticked status,
+    ''' as a table or a histogram in the chart as RadioButton_Table / RadioButton_Histogram choose.
+    ''' </summary>
+    Private Sub Button_检测统计_Click(sender As Object, e As RoutedEventArgs) Handles Button_检测统计.Click
+        Try
+            If Get_Total_Number() = 0 Then
+                MsgBox("请选择要统计的办理状态！", MsgBoxStyle.Information, "提示")
+                Exit Sub
+            End If
+            Dim boxes() As CheckBox = {SJZL, SPWTG, DDSH, PZWTG, DDPZ, PZYW, DDDY, DYYW, DDGZ, DDLQ, YBJ}
+            Dim states() As String = {"数据整理中", "审核未通过", "等待审核", "批准未通过", "等待批准", "批准有误", "等待打印", "打印有误", "等待签字盖章", "等待用户领取报告", "已办结"}
+            chart.Show_Statistics("部门", ComboBox_Filter_3.Items.Cast(Of String)().Skip(1), states.Where(Function(s, i) boxes(i).IsChecked = True).ToList(),
+                                  Function(dep, state) Get_Requred_Number(dep, state, ""), RadioButton_Histogram.IsChecked = True)
+        Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
+        End Try
+    End Sub
+
 End Class

@@ -46,7 +46,7 @@ Partial Public Class Page_FLDQJC_TestState
     End Sub
 
     ''执行查询
-    Private Sub Button_Find_Click(sender As Object, e As RoutedEventArgs) Handles Button_Find.Click, Button_检测统计.Click
+    Private Sub Button_Find_Click(sender As Object, e As RoutedEventArgs) Handles Button_Find.Click
 
         Try
             ' Both the success path and the Catch restore the arrow cursor, so a failed count
@@ -73,5 +73,22 @@ Partial Public Class Page_FLDQJC_TestState
         End Try
     End Sub
 
+    ' 检测统计: for each business department, the units of the last query in each ticked state, as a
+    ' table or a histogram in the chart as RadioButton_Table / RadioButton_Histogram choose.
+    Private Sub Button_检测统计_Click(sender As Object, e As RoutedEventArgs) Handles Button_检测统计.Click
+        Try
+            If Get_Total_Number() = 0 Then
+                MsgBox("请选择要统计的检测状态！", MsgBoxStyle.Information, "提示")
+                Exit Sub
+            End If
+            Dim boxes() As CheckBox = {CWJC, BNDWJC, CQ, JJDQ, YXQN}
+            Dim states() As String = {"从未检测", "本年度未检测", "超期", "即将到期", "有效期内"}
+            chart.Show_Statistics("部门", depart_daset.Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) r("DepartmentName").ToString), states.Where(Function(s, i) boxes(i).IsChecked = True).ToList(),
+                                  Function(dep, state) Get_Requred_Number(dep, state, ""), RadioButton_Histogram.IsChecked = True)
+        Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
+        End Try
+    End Sub
 
 End Class

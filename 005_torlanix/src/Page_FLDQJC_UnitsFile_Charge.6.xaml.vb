@@ -389,9 +389,27 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
     End Sub
 
 
-    Private Sub Button_Find1_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles Button_Find1.Click, Button_检测统计.Click
+    Private Sub Button_Find1_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles Button_Find1.Click
         Try
             PopulateGrid(True)
+        Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
+        End Try
+    End Sub
+
+    '检测统计: each business department's receipts in each ticked month of TextBox_Year, as a table or a
+    'histogram in the chart (which Button_6 saves and Button5 prints) as RadioButton_Table / RadioButton_Histogram choose.
+    Private Sub Button_检测统计_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles Button_检测统计.Click
+        Try
+            If Get_Total_Number() = 0 Then
+                MsgBox("请选择要统计的月份！", MsgBoxStyle.Information, "提示")
+                Exit Sub
+            End If
+            Dim months() As CheckBox = {Mon1, Mon2, Mon3, Mon4, Mon5, Mon6, Mon7, Mon8, Mon9, Mon10, Mon11, Mon12}
+            chart.Show_Statistics("部门", Basic_Department.Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) r("DepartmentName").ToString),
+                                  Enumerable.Range(1, 12).Where(Function(m) months(m - 1).IsChecked = True).Select(Function(m) m & "月").ToList(),
+                                  Function(dep, month) Get_Requred_Number(dep, TextBox_Year.Text, month.TrimEnd("月"c)), RadioButton_Histogram.IsChecked = True)
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
