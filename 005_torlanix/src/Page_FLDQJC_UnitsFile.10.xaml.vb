@@ -302,7 +302,7 @@ Partial Public Class Page_FLDQJC_UnitsFile
     End Sub
 
     Private Sub UnitsFile_BranchMenu_Dele_Click(sender As Object, e As RoutedEventArgs) Handles UnitsFile_BranchMenu_Dele.Click
-
+        BR_button_dele_Click(sender, e)
     End Sub
 
 

@@ -35,10 +35,34 @@ Partial Public Class Page_FLDQJC_UnitsFile
                     End If
                 Next
             End If
+            Limits_Load()
         Catch ex As Exception
             Me.Cursor = System.Windows.Input.Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Sets the add, edit, delete, find and export rights that the unit, branch and site buttons
+    ''' need (Button_IsEnable1 to 3) from View_Limits, under the actions the report manager reads.
+    ''' </summary>
+    Private Sub Limits_Load()
+        Dim net_type As String = ""
+        Window_FLDQJC_ReportManage.CommunicationLine(net_type)
+        Using conn As New OleDb.OleDbConnection(the_svc.GetConnectionStrings(1, True, net_type, Province, DetectionUnit, LicenseNumber, sp1, True))
+            conn.Open()
+            Dim has_right = Function(action As String)
+                                Dim cmd As New OleDb.OleDbCommand("SELECT COUNT(*) FROM View_Limits WHERE userID=? AND actionName LIKE ?" & global_sql, conn)
+                                cmd.Parameters.AddWithValue("@UserID", UserID)
+                                cmd.Parameters.AddWithValue("@Action", "%定期检测\报告管理\" & action & "%")
+                                Return CInt(cmd.ExecuteScalar()) > 0
+                            End Function
+            Limits_Addnew = has_right("添加")
+            Limits_Edit = has_right("修改")
+            Limits_Delete = has_right("删除")
+            Limits_View = has_right("查询")
+            Limits_Print = has_right("打印")
+        End Using
     End Sub
 
 #Region "**********单位部分按钮事件************"

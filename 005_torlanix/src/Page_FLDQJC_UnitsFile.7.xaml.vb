@@ -104,7 +104,7 @@ Partial Public Class Page_FLDQJC_UnitsFile
 
 #Region "Site"
     Private Sub Menu_Site_button_dele_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Menu_Site_button_dele.Click
-
+        Site_button_dele_Click(sender, e)
     End Sub
     ''' <summary>
     ''' The event is raised by TextBox_SiteType, but the layout is chosen from TextBox_SiteTypeID.
