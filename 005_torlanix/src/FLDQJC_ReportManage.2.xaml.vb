@@ -15,7 +15,7 @@ Partial Public Class Window_FLDQJC_ReportManage
     Dim txtAffectRows As Integer
     Dim dt As DataTable
     Dim DaSet As DataSet
-    Dim Limits_Pz As Boolean
+    Friend Limits_Pz As Boolean
 
 
 

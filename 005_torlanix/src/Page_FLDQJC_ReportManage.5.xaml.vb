@@ -36,18 +36,26 @@ Partial Public Class Page_FLDQJC_ReportManage
 #Region "结算"
 
     Private Sub Button_Account_Click(sender As Object, e As RoutedEventArgs) Handles Button_Account.Click
+        Open_Account(Me, TextBox_TestDate.Text, Label_Serialnumber.Content, TextBox_UnitName.Text, TextBox_BranchName.Text, TextBox_SiteName.Text, ComboBox_account.Text)
+    End Sub
+
+    ''' <summary>
+    ''' Opens the fee sheet for the report on owner, this page or its window twin Window_FLDQJC_ReportManage,
+    ''' whose public *_Str fields hand the sheet the report's keys.
+    ''' </summary>
+    Friend Shared Sub Open_Account(owner As Object, TestDate As String, SerialNumber As String, UnitName As String, BranchName As String, SiteName As String, account As String)
         Try
 
-            TestDate_Str = TextBox_TestDate.Text
-            SerialNumber_Str = Label_Serialnumber.Content
-            UnitName_Str = TextBox_UnitName.Text
-            BranchName_Str = TextBox_BranchName.Text
-            SiteName_Str = TextBox_SiteName.Text
-            ReportType_Str = ReportType
+            owner.TestDate_Str = TestDate
+            owner.SerialNumber_Str = SerialNumber
+            owner.UnitName_Str = UnitName
+            owner.BranchName_Str = BranchName
+            owner.SiteName_Str = SiteName
+            owner.ReportType_Str = ReportType
 
             Dim Window_Account As New Window_FLDQJC_Account
-            Window_Account.FLDQJC_ReportManage_Page = Me
-            If ComboBox_account.Text = "自动结算" Then
+            Window_Account.FLDQJC_ReportManage_Page = owner
+            If account = "自动结算" Then
                 Window_Account.the_report_type = 1
             Else
                 Window_Account.the_report_type = 2
@@ -55,7 +63,7 @@ Partial Public Class Page_FLDQJC_ReportManage
 
             Window_Account.Show()
         Catch ex As Exception
-            Me.Cursor = Cursors.Arrow
+            owner.Cursor = Cursors.Arrow
 
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
         End Try

@@ -12,7 +12,11 @@ Public Class Window_FLDQJC_Account
     Dim command1 As SqlCommand
     Dim ada1 As SqlDataAdapter
 
-    Public FLDQJC_ReportManage_Page As Page_FLDQJC_ReportManage = Nothing
+    ''' <summary>
+    ''' The report manager page or its window twin; the sheet reads the report's keys from their
+    ''' public *_Str fields.
+    ''' </summary>
+    Public FLDQJC_ReportManage_Page As Object = Nothing
 
     Public the_report_type As String = "1"
     Dim the_svc As New SVC.Service1

@@ -129,6 +129,18 @@ Partial Public Class Window_FLDQJC_ReportManage
         Window_Public_CAD1.Show()
     End Sub
 #End Region
+#Region "事件:现场照片、原始记录和结算"
+    Private Sub Button_image_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_image.Click, Button_Originalrecords.Click
+        FileType = If(sender Is Button_image, "照片文件", "原始记录")
+        Dim Window_Public_FileStore1 As New Window_Public_FileStore
+        Window_Public_FileStore1.Window_FLDQJC_ReportManage_Page = Me
+        Window_Public_FileStore1.ShowDialog()
+    End Sub
+
+    Private Sub Button_Account_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_Account.Click
+        Page_FLDQJC_ReportManage.Open_Account(Me, TextBox_TestDate.Text, Label_Serialnumber.Content, TextBox_UnitName.Text, TextBox_BranchName.Text, TextBox_SiteName.Text, "自动结算")
+    End Sub
+#End Region
 #Region "事件:鼠标左键单击"
     Private Sub FLJC_BasicInformationDataGrid_MouseLeftButtonUp(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles FLJC_BasicInformationDataGrid.MouseLeftButtonUp
         '按钮状态权限调节函数

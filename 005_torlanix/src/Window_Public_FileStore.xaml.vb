@@ -21,6 +21,7 @@ Public Class Window_Public_FileStore
     Dim FileName As String
 
     Public FLDQJC_ReportManage_Page As Page_FLDQJC_ReportManage = Nothing
+    Public Window_FLDQJC_ReportManage_Page As Window_FLDQJC_ReportManage = Nothing
     Public FLYSJC_XJZH_Page As Page_FLYSJC_XJZH = Nothing
     Public FLSJPJ_Page As Page_FLSJSH_XJ = Nothing
 
@@ -68,12 +69,14 @@ Public Class Window_Public_FileStore
     Public Shared is_scan As Boolean = False
 
     ''' <summary>
-    ''' Clears FileType on the page that opened this window, and the shared is_scan flag, so the
-    ''' next open starts with no preset type. An unknown ReportType clears ReportType instead.
+    ''' Clears FileType on the page or report window that opened this window, and the shared is_scan
+    ''' flag, so the next open starts with no preset type. An unknown ReportType clears ReportType
+    ''' instead.
     ''' </summary>
     Private Sub Window_Public_FileStore_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
         sSerialnumber = ""
         is_scan = False
+        If Window_FLDQJC_ReportManage_Page IsNot Nothing Then Window_FLDQJC_ReportManage_Page.FileType = "" : Exit Sub
 
         Select Case ReportType
             Case "新建工程综合验收"
@@ -175,8 +178,13 @@ Public Class Window_Public_FileStore
                     sBusinessType = "验收检测"
                     sBusinessSubType1 = ReportType
                 Case "建（构）筑物", "电子信息系统", "汽车加油站", "汽车加气站", "汽车油气合建站", "贮气站", "风力发电站", "通信基站", "银行营业网点", "石油库罐区", "石油库装卸区", "其它场所", "危险化学品运输车", "其它场所2", "通用类"
-                    sFileType = FLDQJC_ReportManage_Page.FileType
-                    sSerialnumber = FLDQJC_ReportManage_Page.Label_Serialnumber.Content
+                    If Window_FLDQJC_ReportManage_Page Is Nothing Then
+                        sFileType = FLDQJC_ReportManage_Page.FileType
+                        sSerialnumber = FLDQJC_ReportManage_Page.Label_Serialnumber.Content
+                    Else
+                        sFileType = Window_FLDQJC_ReportManage_Page.FileType
+                        sSerialnumber = Window_FLDQJC_ReportManage_Page.Label_Serialnumber.Content
+                    End If
                     sBusinessType = "定期检测"
                     sBusinessSubType1 = ReportType
                 Case "新、改、扩建项目", "专项防雷工程"
@@ -900,7 +908,12 @@ Public Class Window_Public_FileStore
     End Sub
 
     Private Sub Button_notes_p_Click(sender As Object, e As RoutedEventArgs) Handles Button_notes_p.Click
-        Dim Dialog_Pz As Window_Record_P = New Window_Record_P(FLDQJC_ReportManage_Page.Label_Serialnumber.Content, FLDQJC_ReportManage_Page.Label5.Content, FLDQJC_ReportManage_Page.Limits_Pz)
+        Dim Dialog_Pz As Window_Record_P
+        If Window_FLDQJC_ReportManage_Page Is Nothing Then
+            Dialog_Pz = New Window_Record_P(FLDQJC_ReportManage_Page.Label_Serialnumber.Content, FLDQJC_ReportManage_Page.Label5.Content, FLDQJC_ReportManage_Page.Limits_Pz)
+        Else
+            Dialog_Pz = New Window_Record_P(Window_FLDQJC_ReportManage_Page.Label_Serialnumber.Content, Window_FLDQJC_ReportManage_Page.Label5.Content, Window_FLDQJC_ReportManage_Page.Limits_Pz)
+        End If
 
         Dialog_Pz.ShowDialog()
     End Sub
