@@ -51,6 +51,8 @@ Partial Public Class Page_FLSJSH_Main1
                 Case "Page_FLSJSH_ReportStatistics.xaml"
                     Set_Button_color("0000100")
             End Select
+            ' Used: the next module window that reads loadpage must not open this page too.
+            loadpage = ""
 
             Limits_Load()
             Me.Cursor = Cursors.Arrow
