@@ -53,11 +53,11 @@ Partial Public Class Page_LZDC_LZDC
         Call ExplicitUpdate(WrapPanel34)
 
         If isaddoredit = 1 Then
-            Data_Information("FL_FLFG", "Insert_kcjl")
+            Data_Information("FL_LZDC", "Insert_kcjl")
         End If
 
         If isaddoredit = 2 Then
-            Data_Information("FL_FLFG", "Update_kcjl")
+            Data_Information("FL_LZDC", "Updatet_kcjl")
         End If
 
         ' Clearing the mode ends the add or edit; a second save with the mode cleared matches
