@@ -68,16 +68,16 @@ Public Class Window_FXPG_Tool
         NC = 5.8 * 10 ^ (-1.5) / C
 
         '*****入户设施
-        If l1.Text = "" Then l1.Text = "0.0" Else Ae11 = (2000 * l1.Text * 0.000001#)
+        If l1.Text = "" Then l1.Text = "0.0" : Ae11 = 0 Else Ae11 = (2000 * l1.Text * 0.000001#)
         ' Line areas in km²: overhead lines use fixed widths of 2000 m or 500 m, buried lines use
         ' ds. Example: 100 m of low-voltage overhead cable gives 2000*100*0.000001 = 0.2 km².
         ' Writing "0.0" back raises the TextChanged handler, and zf accepts it because the text
         ' ends in a digit.
-        If l2.Text = "" Then l2.Text = "0.0" Else Ae2 = (500 * l2.Text * 0.000001#)
-        If l3.Text = "" Then l3.Text = "0.0" Else Ae3 = (2 * ds33 * l3.Text * 0.000001#)
-        If l4.Text = "" Then l4.Text = "0.0" Else Ae4 = (0.1 * ds44 * l4.Text * 0.000001#)
-        If l5.Text = "" Then l5.Text = "0.0" Else Ae5 = (2000 * l5.Text * 0.000001#)
-        If l6.Text = "" Then l6.Text = "0.0" Else Ae6 = (2 * ds66 * l6.Text * 0.000001#)
+        If l2.Text = "" Then l2.Text = "0.0" : Ae2 = 0 Else Ae2 = (500 * l2.Text * 0.000001#)
+        If l3.Text = "" Then l3.Text = "0.0" : Ae3 = 0 Else Ae3 = (2 * ds33 * l3.Text * 0.000001#)
+        If l4.Text = "" Then l4.Text = "0.0" : Ae4 = 0 Else Ae4 = (0.1 * ds44 * l4.Text * 0.000001#)
+        If l5.Text = "" Then l5.Text = "0.0" : Ae5 = 0 Else Ae5 = (2000 * l5.Text * 0.000001#)
+        If l6.Text = "" Then l6.Text = "0.0" : Ae6 = 0 Else Ae6 = (2 * ds66 * l6.Text * 0.000001#)
 
         ' Same density as Ng, so Td=40 with 0.2 km² gives about 0.58.
         n2 = 0.024 * (Math.Pow(tt, 1.3)) * (Ae11 + Ae2 + Ae3 + Ae4 + Ae5 + Ae6)
