@@ -158,7 +158,7 @@ Partial Public Class Page_FLSJSH_XJ
                 Dim imgData(memstream.Length) As Byte
                 memstream.Read(imgData, 0, Convert.ToInt32(memstream.Length))
                 memstream.Flush()
-                the_svc.EXE_SQL_CAL("", "update SJSH_tblItem set BarCodeImage=@imgDataT where LicenseNumber='" + LicenseNumber + "'" + global_sql, txtMsg, txtAffectRows, sp, True, sp, Nothing, province, DetectionUnit, LicenseNumber, sp, False)
+                the_svc.EXE_SQL_CAL("", "update SJSH_tblItem set BarCodeImage=@imgDataT where ItemNo='" + Label_ItemNo.Content.ToString + "' and LicenseNumber='" + LicenseNumber + "'" + global_sql, txtMsg, txtAffectRows, sp, True, sp, imgData, province, DetectionUnit, LicenseNumber, sp, False)
             End If
             Me.Cursor = System.Windows.Input.Cursors.Arrow
             If Len(isaddoredit_1) = 0 Then MsgBox("条码修复成功！", vbInformation, "提示")
