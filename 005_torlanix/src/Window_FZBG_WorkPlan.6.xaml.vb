@@ -173,7 +173,7 @@ GuiTemponse:
     End Sub
 #End Region
     '将设置任务提醒时间读出
-    Private Sub CheckBox1_Checked(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
+    Private Sub CheckBox1_Checked(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles CheckBox1.Checked
         Dim doc As New Xml.XmlDocument()
         ' With no resolver, the settings file cannot pull in external DTDs or entities.
         doc.XmlResolver = Nothing
@@ -191,7 +191,7 @@ GuiTemponse:
         Next
     End Sub
     '选择信息发送方式
-    Private Sub CheckBox1_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
+    Private Sub CheckBox1_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles CheckBox1.Click
         ' IsChecked is a nullable Boolean; in the indeterminate state neither block runs and
         ' visibility stays as it was.
         If CheckBox1.IsChecked = True Then
@@ -206,7 +206,7 @@ GuiTemponse:
         End If
     End Sub
     '任务提醒时间设置
-    Private Sub Button_Time_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
+    Private Sub Button_Time_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_Time.Click
         Dim num As Integer
         Dim mum As Xml.XmlDocument
         ' TryParse also accepts zero, negative numbers and surrounding whitespace, and the raw box

@@ -288,7 +288,7 @@ Partial Public Class Window_CYVEVAN_Main
     ''' <summary>
     ''' Each click replaces SDYJ_TODO, and the unload handler stops only the instance held last.
     ''' </summary>
-    Private Sub Button2_Click(sender As Object, e As RoutedEventArgs)
+    Private Sub Button2_Click(sender As Object, e As RoutedEventArgs) Handles Button2.Click
         Try
 
 
