@@ -330,6 +330,15 @@ Partial Public Class Page_SystemSet_Main
             MsgBox(the_pass, MsgBoxStyle.Information, "提示")
             Exit Sub
         End If
+        Dim name_ As New Navigation.NavigationWindow
+        name_.Style = FindResource("NoResize_Window")
+        name_.Source = New Uri("windows\Page_FZBG_SFBZ.xaml", UriKind.Relative)
+        name_.Title = "收费标准管理"
+        name_.ShowsNavigationUI = False
+        name_.Width = 1030
+        name_.Height = 700
+        name_.WindowStartupLocation = WindowStartupLocation.CenterScreen
+        name_.ShowDialog()
     End Sub
 
     Private Sub Border_电子签名_MouseDown(sender As System.Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Menu_Button9.MouseDown

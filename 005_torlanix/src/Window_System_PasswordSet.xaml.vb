@@ -25,6 +25,7 @@ Public Class Window_System_PasswordSet
             Dim new_password As String = getMd5Hash(PasswordBox_New.Password)
             Dim txtMsg As String = ""
             Dim rows As Integer = 0
+            Window_FLDQJC_ReportManage.CommunicationLine(Read_The_Net_Type)
             Using conn As New OleDb.OleDbConnection(the_svc.GetConnectionStrings(1, True, Read_The_Net_Type, Province, DetectionUnit, LicenseNumber, sp1, True))
                 Dim cmd As New OleDb.OleDbCommand("Update Limits_User Set Password=? Where UserID=?" & global_sql, conn)
                 cmd.Parameters.AddWithValue("@Password", new_password)
