@@ -1,8 +1,8 @@
-// Stand-in for SQL Server Compact's ADO.NET classes: the SQL runs on an SQLite file (Mono.Data.Sqlite) named by the connection string.
+// Stand-in for SQL Server Compact's ADO.NET classes: the SQL runs on an SQLite file (Microsoft.Data.Sqlite) named by the connection string.
 using System.ComponentModel;
 using System.Data.Common;
 using System.IO;
-using Mono.Data.Sqlite;
+using Microsoft.Data.Sqlite;
 
 namespace System.Data.SqlServerCe
 {
