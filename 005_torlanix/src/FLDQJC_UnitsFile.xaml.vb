@@ -39,12 +39,6 @@ Partial Public Class Page_FLDQJC_UnitsFile
                 newpath = saveDlg.FileName
                 '--------------------------------------------------------------------------
                 m_conn = CreateObject("Excel.Application")
-                Const CREATEGUID As String = "00024500-0000-0000-C000-000000000046"
-                Dim dd As New Guid(CREATEGUID)
-                Dim testType As Type = Type.GetTypeFromCLSID(dd)
-                ' The instance built from this CLSID is cast to the Excel interop Application. If
-                ' creation or the cast fails, the Catch shows the full exception text.
-                m_conn = CType(Activator.CreateInstance(testType), Microsoft.Office.Interop.Excel.Application)
 
                 '如打开excel文件只想隐藏可以把trUE变成false
                 m_conn.DisplayAlerts = False

@@ -1,9 +1,10 @@
-// Stand-in for Excel's automation object (ProgId Excel.Application): the callers drive it late-bound; cells go into a real workbook written by ClosedXML.
+// Stand-in for Excel's automation object (ProgId Excel.Application): the callers drive it late-bound; cells go into a real workbook written by ClosedXML (.xlsx) or NPOI (.xls).
 using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Runtime.InteropServices;
 using ClosedXML.Excel;
+using NPOI.HSSF.UserModel;
 
 namespace Microsoft.Office.Interop.Excel
 {
@@ -55,9 +56,23 @@ namespace Microsoft.Office.Interop.Excel
 
             public Workbook() { Sheet = book.AddWorksheet("Sheet1"); }
 
-            /// <summary>Writes the workbook (Open XML content, whatever the file name's extension).</summary>
+            /// <summary>Writes the workbook in the format its file name asks for: BIFF8 (NPOI) for .xls, else Open XML.</summary>
             public void SaveCopyAs(string fileName)
             {
+                if (string.Equals(Path.GetExtension(fileName), ".xls", StringComparison.OrdinalIgnoreCase))
+                {
+                    var biff = new HSSFWorkbook();
+                    var target = biff.CreateSheet(Sheet.Name);
+                    foreach (var cell in Sheet.CellsUsed())
+                    {
+                        var row = target.GetRow(cell.Address.RowNumber - 1) ?? target.CreateRow(cell.Address.RowNumber - 1);
+                        var value = cell.Value;
+                        if (value is double) row.CreateCell(cell.Address.ColumnNumber - 1).SetCellValue((double)value);
+                        else row.CreateCell(cell.Address.ColumnNumber - 1).SetCellValue(Convert.ToString(value));
+                    }
+                    using (var fs = File.Create(fileName)) biff.Write(fs);
+                    return;
+                }
                 using (var ms = new MemoryStream())
                 {
                     book.SaveAs(ms);
