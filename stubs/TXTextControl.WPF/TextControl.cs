@@ -115,8 +115,50 @@ namespace TXTextControl.WPF
         public void Paste(object format) { Paste(); }
         public new void Undo() { base.Undo(); }
         public new void Redo() { base.Redo(); }
-        public void Find() { }
-        public void Replace() { }
+        /// <summary>Asks for a text and selects its next occurrence after the selection, from the start again when none follows.</summary>
+        public void Find()
+        {
+            var answer = Ask("查找", "查找内容:");
+            if (answer == null || answer[0].Length == 0) return;
+            int at = Text.IndexOf(answer[0], SelectionStart + SelectionLength, StringComparison.Ordinal);
+            if (at < 0) at = Text.IndexOf(answer[0], StringComparison.Ordinal);
+            if (at < 0) { MessageBox.Show("找不到 \"" + answer[0] + "\"。", "查找"); return; }
+            Focus();
+            Select(at, answer[0].Length);
+        }
+
+        /// <summary>Asks for a text and its replacement and replaces every occurrence in the text.</summary>
+        public void Replace()
+        {
+            var answer = Ask("替换", "查找内容:", "替换为:");
+            if (answer == null || answer[0].Length == 0) return;
+            if (Text.IndexOf(answer[0], StringComparison.Ordinal) < 0) { MessageBox.Show("找不到 \"" + answer[0] + "\"。", "替换"); return; }
+            Text = Text.Replace(answer[0], answer[1]);
+        }
+
+        /// <summary>A small modal dialog, one text box for each label; the texts entered, or null when cancelled.</summary>
+        private string[] Ask(string title, params string[] labels)
+        {
+            var panel = new StackPanel { Margin = new Thickness(10) };
+            var boxes = new TextBox[labels.Length];
+            for (int i = 0; i < labels.Length; i++)
+            {
+                panel.Children.Add(new Label { Content = labels[i] });
+                panel.Children.Add(boxes[i] = new TextBox { Width = 260 });
+            }
+            var ok = new Button { Content = "确定", IsDefault = true, Width = 75, Margin = new Thickness(0, 10, 10, 0) };
+            var cancel = new Button { Content = "取消", IsCancel = true, Width = 75, Margin = new Thickness(0, 10, 0, 0) };
+            var buttons = new StackPanel { Orientation = Orientation.Horizontal, HorizontalAlignment = System.Windows.HorizontalAlignment.Right };
+            buttons.Children.Add(ok);
+            buttons.Children.Add(cancel);
+            panel.Children.Add(buttons);
+            var dialog = new Window { Title = title, Content = panel, SizeToContent = SizeToContent.WidthAndHeight, ResizeMode = ResizeMode.NoResize, Owner = Window.GetWindow(this), WindowStartupLocation = WindowStartupLocation.CenterOwner };
+            ok.Click += (sender, e) => dialog.DialogResult = true;
+            boxes[0].Text = SelectedText;
+            if (dialog.ShowDialog() != true) return null;
+            return Array.ConvertAll(boxes, b => b.Text);
+        }
+
         public void TabDialog() { }
         public void LanguageDialog() { }
         public void TableFormatDialog() { }
