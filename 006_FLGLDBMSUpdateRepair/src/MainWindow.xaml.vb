@@ -93,6 +93,9 @@ Class MainWindow
                     ImageB.Source = Nothing
                     Label_UpdateInfo.Content = "与服务器连接失败，请检查网络连接。"
                     timer.Stop()
+                Case "无需更新"
+                    Label_UpdateInfo.Content = "您的平台已经是最新版本，无需更新！"
+                    timer.Stop()
                 Case "连接成功"
                     Label_UpdateInfo.Content = "与服务器连接成功，正在进行修复中，请稍后..."
 
