@@ -3,7 +3,8 @@ using System;
 using System.Collections.Generic;
 using System.Globalization;
 using System.Text;
-using Mono.Data.Sqlite;
+using Microsoft.Data.Sqlite;
+using SQLitePCL;
 
 namespace SqlServerStandIn
 {
@@ -277,23 +278,22 @@ namespace SqlServerStandIn
                         foreach (var p in parameters)
                             if (st.Sql.IndexOf(p.Key, StringComparison.OrdinalIgnoreCase) >= 0)
                                 cmd.Parameters.Add(new SqliteParameter(p.Key, p.Value ?? DBNull.Value));
-                    using (var r = cmd.ExecuteReader(keyInfo ? System.Data.CommandBehavior.KeyInfo : System.Data.CommandBehavior.Default))
+                    using (var r = cmd.ExecuteReader())
                     {
                         ResultSet rs = null;
                         if (r.FieldCount > 0)
                         {
                             rs = new ResultSet { Names = new string[r.FieldCount], Types = new ColType[r.FieldCount] };
-                            var declared = new string[r.FieldCount];
+                            var declared = DeclaredTypes(conn, st.Sql, r.FieldCount);
                             for (int i = 0; i < r.FieldCount; i++)
                             {
                                 rs.Names[i] = r.GetName(i);
-                                declared[i] = (r.GetDataTypeName(i) ?? "").ToUpperInvariant();
                             }
-                            if (keyInfo) BrowseInfo(r, rs);
+                            if (keyInfo) BrowseInfo(conn, r, rs, ref declared);
                             while (withRows && r.Read())
                             {
-                                var row = new object[r.FieldCount];
-                                for (int i = 0; i < row.Length; i++) row[i] = Cell(r, i, declared[i]);
+                                var row = new object[rs.Names.Length];
+                                for (int i = 0; i < r.FieldCount; i++) row[i] = Cell(r, i, declared[i]);
                                 rs.Rows.Add(row);
                             }
                             for (int i = 0; i < rs.Types.Length; i++) rs.Types[i] = TypeOf(rs, i, declared[i]);
@@ -313,7 +313,20 @@ namespace SqlServerStandIn
             }
         }
 
-        private static void BrowseInfo(SqliteDataReader r, ResultSet rs)
+        // The declared type of each column, upper case ("" for an expression); the reader's GetDataTypeName names the value's own type where none is declared.
+        private static string[] DeclaredTypes(SqliteConnection conn, string sql, int n)
+        {
+            var declared = new string[n];
+            sqlite3_stmt stmt;
+            string tail;
+            if (raw.sqlite3_prepare_v2(conn.Handle, sql, out stmt, out tail) != raw.SQLITE_OK) stmt = null;
+            for (int i = 0; i < n; i++)
+                declared[i] = (stmt == null ? "" : raw.sqlite3_column_decltype(stmt, i).utf8_to_string() ?? "").ToUpperInvariant();
+            if (stmt != null) stmt.Dispose();
+            return declared;
+        }
+
+        private static void BrowseInfo(SqliteConnection conn, SqliteDataReader r, ResultSet rs, ref string[] declared)
         {
             int n = rs.Names.Length;
             rs.Tables = new List<string>();
@@ -336,12 +349,35 @@ namespace SqlServerStandIn
                 if (schema.Columns.Contains("IsHidden") && true.Equals(row["IsHidden"])) rs.Status[i] |= 0x10;
                 if (!string.Equals(column, rs.Names[i], StringComparison.Ordinal)) rs.Status[i] |= 0x20;
             }
+            // The key columns of those tables that the statement leaves out follow as hidden columns (without values), as in SQL Server's browse mode.
+            for (int t = 0; t < rs.Tables.Count; t++)
+                using (var cmd = conn.CreateCommand())
+                {
+                    cmd.CommandText = "SELECT name, type FROM pragma_table_info(@table) WHERE pk > 0 ORDER BY pk";
+                    cmd.Parameters.AddWithValue("@table", rs.Tables[t]);
+                    using (var k = cmd.ExecuteReader())
+                        while (k.Read())
+                        {
+                            string column = k.GetString(0);
+                            bool selected = false;
+                            for (int i = 0; i < n; i++) selected |= rs.TableNum[i] == t + 1 && string.Equals(rs.BaseNames[i], column, StringComparison.OrdinalIgnoreCase);
+                            if (selected) continue;
+                            n++;
+                            Array.Resize(ref rs.Names, n); Array.Resize(ref declared, n);
+                            Array.Resize(ref rs.TableNum, n); Array.Resize(ref rs.Status, n); Array.Resize(ref rs.BaseNames, n);
+                            rs.Names[n - 1] = rs.BaseNames[n - 1] = column;
+                            declared[n - 1] = k.GetString(1).ToUpperInvariant();
+                            rs.TableNum[n - 1] = t + 1;
+                            rs.Status[n - 1] = 0x08 | 0x10;
+                        }
+                }
+            Array.Resize(ref rs.Types, n);
         }
 
         private static object Cell(SqliteDataReader r, int i, string declared)
         {
             if (r.IsDBNull(i)) return null;
-            try { return r.GetValue(i); } catch { }
+            try { return Typed(r, i, declared); } catch { }
             try
             {
                 // A date column may hold dates written as text in another form (VB's Now, say).
@@ -359,6 +395,20 @@ namespace SqlServerStandIn
             var b = new byte[n];
             r.GetBytes(i, 0, b, 0, (int)n);
             return b;
+        }
+
+        // The reader gives SQLite's own types (long, double, string, byte[]); the value takes the type its column declares, a date only from text.
+        private static object Typed(SqliteDataReader r, int i, string declared)
+        {
+            object v = r.GetValue(i);
+            if (declared.Contains("INT")) return r.GetInt64(i);
+            if (declared.Contains("BIT") || declared.Contains("BOOL")) return r.GetBoolean(i);
+            if (declared.Contains("REAL") || declared.Contains("FLOA") || declared.Contains("DOUB")) return r.GetDouble(i);
+            if (declared.Contains("DEC") || declared.Contains("NUMERIC") || declared.Contains("MONEY")) return (decimal)r.GetDouble(i);
+            if ((declared.Contains("DATE") || declared.Contains("TIME")) && v is string) return r.GetDateTime(i);
+            if (declared.Contains("BLOB") || declared.Contains("BINARY") || declared.Contains("IMAGE")) return r.GetFieldValue<byte[]>(i);
+            if (declared.Contains("UNIQUEIDENTIFIER") || declared.Contains("GUID")) return r.GetGuid(i);
+            return v;
         }
 
         // SQLite gives each value its own type; a TDS column needs one, chosen from the values and the declared type.
@@ -427,8 +477,9 @@ namespace SqlServerStandIn
         private static SqlError Translate(SqliteException e)
         {
             string msg = e.Message;
-            int nl = msg.IndexOf('\n');
-            if (nl >= 0) msg = msg.Substring(nl + 1).Trim();
+            // "SQLite Error 1: 'no such table: T'.": the engine's own words are between the quotes.
+            int q = msg.IndexOf(": '", StringComparison.Ordinal);
+            if (q >= 0 && msg.EndsWith("'.", StringComparison.Ordinal)) msg = msg.Substring(q + 3, msg.Length - q - 5);
             if (msg.StartsWith("no such table: ")) return new SqlError(208, "Invalid object name '" + msg.Substring(15) + "'.");
             if (msg.StartsWith("no such column: ")) return new SqlError(207, "Invalid column name '" + msg.Substring(16) + "'.");
             if (msg.Contains("syntax error") || msg.StartsWith("incomplete input")) return new SqlError(102, "Incorrect syntax: " + msg);
@@ -442,17 +493,15 @@ namespace SqlServerStandIn
 
         // ---- T-SQL functions the callers use, added to SQLite ----
 
-        private static bool _registered;
-
-        public static void RegisterFunctions()
+        /// <summary>Adds getdate, len, year, month, day and newid to an opened connection.</summary>
+        public static void RegisterFunctions(SqliteConnection conn)
         {
-            lock (typeof(SqlEngine))
-            {
-                if (_registered) return;
-                _registered = true;
-                foreach (var t in new[] { typeof(GetDate), typeof(Len), typeof(Year), typeof(Month), typeof(Day), typeof(NewId) })
-                    SqliteFunction.RegisterFunction(t);
-            }
+            conn.CreateFunction("getdate", () => DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture));
+            conn.CreateFunction("len", (object v) => v == null || v is DBNull ? DBNull.Value : (object)(long)AsText(v).TrimEnd(' ').Length);
+            conn.CreateFunction("year", (object v) => { var d = ToDate(v); return d.HasValue ? (object)(long)d.Value.Year : DBNull.Value; });
+            conn.CreateFunction("month", (object v) => { var d = ToDate(v); return d.HasValue ? (object)(long)d.Value.Month : DBNull.Value; });
+            conn.CreateFunction("day", (object v) => { var d = ToDate(v); return d.HasValue ? (object)(long)d.Value.Day : DBNull.Value; });
+            conn.CreateFunction("newid", () => Guid.NewGuid().ToString().ToUpperInvariant());
         }
 
         internal static DateTime? ToDate(object v)
@@ -461,46 +510,6 @@ namespace SqlServerStandIn
             DateTime d;
             if (v is string && DateTime.TryParse((string)v, CultureInfo.InvariantCulture, DateTimeStyles.None, out d)) return d;
             return null;
-        }
-
-        [SqliteFunction(Name = "getdate", Arguments = 0, FuncType = FunctionType.Scalar)]
-        private sealed class GetDate : SqliteFunction
-        {
-            public override object Invoke(object[] args) { return DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture); }
-        }
-
-        [SqliteFunction(Name = "len", Arguments = 1, FuncType = FunctionType.Scalar)]
-        private sealed class Len : SqliteFunction
-        {
-            public override object Invoke(object[] args)
-            {
-                if (args[0] == null || args[0] is DBNull) return DBNull.Value;
-                return (long)AsText(args[0]).TrimEnd(' ').Length;
-            }
-        }
-
-        [SqliteFunction(Name = "year", Arguments = 1, FuncType = FunctionType.Scalar)]
-        private sealed class Year : SqliteFunction
-        {
-            public override object Invoke(object[] args) { var d = ToDate(args[0]); return d.HasValue ? (object)(long)d.Value.Year : DBNull.Value; }
-        }
-
-        [SqliteFunction(Name = "month", Arguments = 1, FuncType = FunctionType.Scalar)]
-        private sealed class Month : SqliteFunction
-        {
-            public override object Invoke(object[] args) { var d = ToDate(args[0]); return d.HasValue ? (object)(long)d.Value.Month : DBNull.Value; }
-        }
-
-        [SqliteFunction(Name = "day", Arguments = 1, FuncType = FunctionType.Scalar)]
-        private sealed class Day : SqliteFunction
-        {
-            public override object Invoke(object[] args) { var d = ToDate(args[0]); return d.HasValue ? (object)(long)d.Value.Day : DBNull.Value; }
-        }
-
-        [SqliteFunction(Name = "newid", Arguments = 0, FuncType = FunctionType.Scalar)]
-        private sealed class NewId : SqliteFunction
-        {
-            public override object Invoke(object[] args) { return Guid.NewGuid().ToString().ToUpperInvariant(); }
         }
     }
 }

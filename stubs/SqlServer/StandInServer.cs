@@ -1,11 +1,11 @@
-// Stand-in for SQL Server: listens on 127.0.0.1 (a free port, or the one given), speaks TDS to System.Data.SqlClient and runs the statements on one SQLite file (Mono.Data.Sqlite) that every catalog shares.
+// Stand-in for SQL Server: listens on 127.0.0.1 (a free port, or the one given), speaks TDS to System.Data.SqlClient and runs the statements on one SQLite file (Microsoft.Data.Sqlite) that every catalog shares.
 using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Net;
 using System.Net.Sockets;
 using System.Threading;
-using Mono.Data.Sqlite;
+using Microsoft.Data.Sqlite;
 
 namespace SqlServerStandIn
 {
@@ -58,9 +58,9 @@ namespace SqlServerStandIn
 
         internal SqliteConnection OpenEngine()
         {
-            SqlEngine.RegisterFunctions();
-            var c = new SqliteConnection("Data Source=" + _dbFile + ";Version=3;Default Timeout=10");
+            var c = new SqliteConnection("Data Source=" + _dbFile + ";Default Timeout=10");
             c.Open();
+            SqlEngine.RegisterFunctions(c);
             using (var cmd = c.CreateCommand())
             {
                 cmd.CommandText = "PRAGMA busy_timeout=10000; PRAGMA synchronous=OFF";

@@ -5,7 +5,7 @@ using System.Globalization;
 using System.IO;
 using System.Net.Sockets;
 using System.Text;
-using Mono.Data.Sqlite;
+using Microsoft.Data.Sqlite;
 
 namespace SqlServerStandIn
 {
@@ -43,7 +43,7 @@ namespace SqlServerStandIn
         private void Interrupt()
         {
             var cmd = _running;
-            if (cmd != null) try { cmd.Cancel(); } catch { }
+            if (cmd != null) try { SQLitePCL.raw.sqlite3_interrupt(cmd.Connection.Handle); } catch { }   // SqliteCommand.Cancel does nothing
         }
 
         // While a statement runs nobody reads the socket: an Attention packet waiting there interrupts it.

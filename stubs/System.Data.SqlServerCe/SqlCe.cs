@@ -2,7 +2,6 @@
 using System.ComponentModel;
 using System.Data.Common;
 using System.IO;
-using System.Runtime.InteropServices;
 using Microsoft.Data.Sqlite;
 
 namespace System.Data.SqlServerCe
@@ -22,22 +21,6 @@ namespace System.Data.SqlServerCe
 
         public SqlCeConnection() { }
         public SqlCeConnection(string connectionString) { ConnectionString = connectionString; }
-
-        /// <summary>
-        /// Under Mono on Linux another SQLite (the system one, Mono.Data.Sqlite's) may already be loaded with global
-        /// symbols, to which the packaged library's own calls would bind; it is loaded first with its calls bound to itself.
-        /// </summary>
-        static SqlCeConnection()
-        {
-            if (Environment.OSVersion.Platform != PlatformID.Unix) return;
-            var rid = RuntimeInformation.ProcessArchitecture == Architecture.Arm64 ? "linux-arm64" : "linux-x64";
-            var lib = Path.Combine(Path.GetDirectoryName(typeof(SqliteConnection).Assembly.Location), "runtimes", rid, "native", "libe_sqlite3.so");
-            if (File.Exists(lib)) dlopen(lib, RTLD_NOW | RTLD_DEEPBIND);
-        }
-
-        private const int RTLD_NOW = 2, RTLD_DEEPBIND = 8;
-        [DllImport("libdl.so.2")]
-        private static extern IntPtr dlopen(string file, int mode);
 
         public override string ConnectionString
         {
