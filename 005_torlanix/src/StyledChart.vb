@@ -19,7 +19,7 @@ Namespace ChartSamples
         ''' each item, shown in the chart as a table or, with histogram set, as bars grouped by name (one
         ''' colour per item, named in the legend), so that saving or printing c1chart takes it along.
         ''' </summary>
-        Public Function Show_Statistics(ByVal title As String, ByVal names As IEnumerable(Of String), ByVal items As IList(Of String), ByVal count As Func(Of String, String, Integer), ByVal histogram As Boolean) As DataTable
+        Public Sub Show_Statistics(ByVal title As String, ByVal names As IEnumerable(Of String), ByVal items As IList(Of String), ByVal count As Func(Of String, String, Integer), ByVal histogram As Boolean)
             Dim table As New DataTable("t1")
             table.Columns.Add(title)
             For Each item In items
@@ -35,7 +35,7 @@ Namespace ChartSamples
             Next
             If Not histogram Then
                 c1chart.Content = New DataGrid With {.ItemsSource = table.DefaultView, .IsReadOnly = True}
-                Return table
+                Return
             End If
             Dim colours() As Brush = {Brushes.SteelBlue, Brushes.IndianRed, Brushes.SeaGreen, Brushes.Goldenrod, Brushes.MediumPurple, Brushes.Chocolate}
             Dim max As Integer = 1
@@ -63,7 +63,6 @@ Namespace ChartSamples
             panel.Children.Add(legend)
             panel.Children.Add(bars)
             c1chart.Content = panel
-            Return table
-        End Function
+        End Sub
     End Class
 End Namespace
