@@ -1,4 +1,4 @@
-// Stand-in for SQL Server: cuts a T-SQL batch into statements, turns the few T-SQL forms the callers use into SQLite (INSERT without INTO, TOP n, dbo. prefixes, isnull, getdate() and friends, int IDENTITY and (max) sizes in CREATE TABLE) and runs them on SQLite.
+// Stand-in for SQL Server: cuts a T-SQL batch into statements, turns the few T-SQL forms the callers use into SQLite (INSERT without INTO, TOP n, dbo. prefixes, isnull, getdate() and friends, UPDATE a SET a.col = ... FROM T a, ..., int IDENTITY and (max) sizes in CREATE TABLE) and runs them on SQLite.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -256,11 +256,59 @@ namespace SqlServerStandIn
                 }
             }
 
+            if (st.Kind == StmtKind.Update) UpdateFrom(toks);
+
             var sb = new StringBuilder();
             foreach (var t in toks) sb.Append(t.Text);
             if (limit != null) sb.Append(" LIMIT ").Append(limit);
             st.Sql = sb.ToString().Trim();
             result.Add(st);
+        }
+
+        // UPDATE a SET a.col = ... FROM T a, T2 b WHERE ... -> UPDATE T AS a SET col = ... FROM T2 b WHERE ...:
+        // SQLite takes no qualified SET target, and the table it updates may not stand in its FROM as well.
+        private static void UpdateFrom(List<Tok> toks)
+        {
+            var s = new List<int>();
+            for (int i = 0; i < toks.Count; i++) if (toks[i].Sig) s.Add(i);
+            Func<int, string> T = k => k < s.Count ? toks[s[k]].Text : "";
+            Action<int> Blank = k => toks[s[k]] = new Tok { Text = "" };
+            int set = -1, from = -1, where = s.Count, depth = 0;
+            for (int k = 1; k < s.Count && where == s.Count; k++)
+            {
+                if (T(k) == "(") depth++;
+                else if (T(k) == ")") depth--;
+                else if (depth != 0) continue;
+                else if (set < 0) { if (Is(toks[s[k]], "SET")) set = k; }
+                else if (from < 0 && Is(toks[s[k]], "FROM")) from = k;
+                else if (Is(toks[s[k]], "WHERE")) where = k;
+            }
+            if (set < 0) return;
+            depth = 0;
+            for (int k = set + 1; k < (from < 0 ? where : from); k++)
+            {
+                if (T(k) == "(") depth++;
+                else if (T(k) == ")") depth--;
+                else if (depth == 0 && (k == set + 1 || T(k - 1) == ",") && T(k + 1) == "." && T(k + 3) == "=") { Blank(k); Blank(k + 1); }
+            }
+            if (from < 0 || set != 2) return;
+            string target = T(1).Trim('[', ']');
+            for (int a = from + 1; a < where; )
+            {
+                int b = a;
+                for (depth = 0; b < where && (depth > 0 || T(b) != ","); b++) depth += T(b) == "(" ? 1 : T(b) == ")" ? -1 : 0;
+                string table = T(a), alias = b - a == 2 ? T(a + 1) : b - a == 3 && Is(toks[s[a + 1]], "AS") ? T(a + 2) : b - a == 1 ? null : "";
+                if (alias != "" && string.Equals((alias ?? table).Trim('[', ']'), target, StringComparison.OrdinalIgnoreCase))
+                {
+                    if (alias != null) toks[s[1]] = new Tok { Text = table + " AS " + alias, Sig = true, Word = true };
+                    for (int k = a; k < b; k++) Blank(k);
+                    if (b < where) Blank(b);
+                    else if (a - 1 > from) Blank(a - 1);
+                    else Blank(from);
+                    return;
+                }
+                a = b + 1;
+            }
         }
 
         // ---- running ----
