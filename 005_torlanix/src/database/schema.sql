@@ -332,12 +332,37 @@ CREATE TABLE [DwTaskProgress] (
 )
 GO
 CREATE TABLE [Equipment] (
+    [EquipmentID] nvarchar(255) NOT NULL PRIMARY KEY,
+    [unit_code] nvarchar(255) NULL,
     [name] nvarchar(255) NULL,
     [unit] nvarchar(255) NULL,
     [type] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
     [ID] nvarchar(255) NULL,
-    [department] nvarchar(255) NULL
+    [department] nvarchar(255) NULL,
+    [BarCode] nvarchar(255) NULL,
+    [Type1] nvarchar(255) NULL,
+    [model] nvarchar(255) NULL,
+    [number] nvarchar(255) NULL,
+    [purpose] nvarchar(255) NULL,
+    [parameter] nvarchar(255) NULL,
+    [vender] nvarchar(255) NULL,
+    [linkman] nvarchar(255) NULL,
+    [tel] nvarchar(255) NULL,
+    [price] nvarchar(255) NULL,
+    [deploy] nvarchar(255) NULL,
+    [accessory] nvarchar(255) NULL,
+    [agent] nvarchar(255) NULL,
+    [repair_record] nvarchar(max) NULL,
+    [is_use] bit NULL,
+    [buy_date] nvarchar(255) NULL,
+    [leave_date] nvarchar(255) NULL,
+    [accept_date] nvarchar(255) NULL,
+    [user_date] nvarchar(255) NULL,
+    [termofservice] nvarchar(255) NULL,
+    [dumping_date] nvarchar(255) NULL,
+    [made_vender] nvarchar(255) NULL,
+    [notes] nvarchar(max) NULL
 )
 GO
 CREATE TABLE [Equipment_Management] (
@@ -390,7 +415,7 @@ CREATE TABLE [FL_FZDC] (
     [LightningReason] nvarchar(max) NULL,
     [SurveyAndAnalysis] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
-    [SerialNumber] nvarchar(255) NULL
+    [SerialNumber] int IDENTITY(1,1) NOT NULL PRIMARY KEY
 )
 GO
 CREATE TABLE [FL_GFBZ] (
@@ -406,7 +431,7 @@ GO
 CREATE TABLE [FL_LZDC] (
     [DetectionUnit_Code] nvarchar(255) NULL,
     [lightningstroke_Unitname] nvarchar(255) NULL,
-    [SerialNumber] nvarchar(255) NULL,
+    [SerialNumber] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [LicenseNumber] nvarchar(255) NULL,
     [location_Address] nvarchar(255) NULL,
     [GPS_E] nvarchar(255) NULL,
@@ -932,7 +957,7 @@ CREATE TABLE [FLDQJC_UnitsFile_Charge] (
     [AdjustCost] nvarchar(255) NULL,
     [ContactPerson] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
-    [ReceiptsCost] decimal(18, 2) NULL,
+    [ReceiptsCost] int NULL,
     [testdate] datetime NULL,
     [GPS_E] nvarchar(255) NULL,
     [SiteName] nvarchar(255) NULL,
@@ -1572,6 +1597,8 @@ CREATE TABLE [Sever_State] (
     [Center_state] nvarchar(255) NULL
 )
 GO
+INSERT INTO [Sever_State] ([Is_alive], [Sync_state], [Center_state]) VALUES (NULL, '0', '0')
+GO
 CREATE TABLE [sin] (
     [ID] nvarchar(255) NULL
 )
@@ -1986,7 +2013,7 @@ CREATE TABLE [SoftWareupdate_Record] (
     [ComputerName] nvarchar(255) NULL,
     [ComputeCode] nvarchar(255) NULL,
     [ver] nvarchar(255) NULL,
-    [UpdateTime] datetime NULL
+    [UpdateTime] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [SoftWareupdate_Record_N] (
@@ -1995,7 +2022,7 @@ CREATE TABLE [SoftWareupdate_Record_N] (
     [ComputerName] nvarchar(255) NULL,
     [ComputeCode] nvarchar(255) NULL,
     [ver] nvarchar(255) NULL,
-    [UpdateTime] datetime NULL
+    [UpdateTime] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [SoftWareupdate_Ver] (
