@@ -210,14 +210,10 @@ Partial Public Class Page_FLDQJC_ReportManage
 
     Dim dot As New About_DataGrid.Refresh
     Public FileType As String = Nothing
-    Dim FLDQJC_TestItem_Add1 As New MenuItem '打开单个模板检测项目添加从模板中添加
-    Dim FLDQJC_TestItem_Add2 As New MenuItem '打开单个模板检测项目添加项目公用表中添加
-    Dim FLDQJC_TestItem_Copy_Add1 As New MenuItem '打开单个模板检测项目复制从检测项目中添加
     Dim FLDQJC_TestItem_edit As New MenuItem '打开单个模板检测项目右键菜单-修改编辑
     Dim FLDQJC_TestItem_moven As New MenuItem '打开单个模板检测项目右键菜单-下移
     Dim FLDQJC_TestItem_moveu As New MenuItem '打开单个模板检测项目右键菜单-上移
     Dim FLDQJC_TestItem_moved As New MenuItem '打开单个模板检测项目右键菜单-置底
-    Dim FLDQJC_TestItem_Dele1 As New MenuItem '打开单个模板检测项目删除右键菜单
     Dim FLDQJC_TestItem_insert As New MenuItem  '插入项目
 
 #End Region
