@@ -374,7 +374,9 @@ Class Window_Register
 
                 End If
                 ZC = Registry.CurrentUser.CreateSubKey("Software\LPMS\Preferences\UserData")
+                ZC.SetValue("Organization_code", the_UnitCode)
                 ZC.SetValue("UnitName", the_unit_name)
+                ZC.SetValue("Province", the_Province)
                 ZC.SetValue("LicenseCode", the_LicenseNumber)
                 MsgBox("该公司已经注册，重新启动后进入登录界面！", MsgBoxStyle.Exclamation, "提示")
                 Exit Sub
