@@ -64,40 +64,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             dada_t = the_svc.EXE_SQL_CAL("", "SELECT * FROM FLDQJC_BasicInformation WHERE (DetectionUnit LIKE '%" + Replace(DetectionUnit, "'", "''") + "%' or DetectionUnit_code LIKE '%" + Replace(DetectionUnit_Code, "'", "''") + "%') AND (ReportTypeName LIKE '%" + Replace(ReportType, "'", "''") + "%') AND (SerialNumber LIKE '%" + Replace(SerialNumber, "'", "''") + "%')  AND (TestMark = '1' OR  TestMark ='1' OR TestMark = '1') and (currentstatustag<='15' or currentstatustag is null) and (Operator LIKE '%%'  or  len(operator)<2 or operator is null) " + global_sql + " ORDER BY TestDate DESC, SortID DESC", txtMsg, txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
             ' All panels below get the same DefaultView, so they follow the same current row as
             ' the grid.
-            WrapPanel_State.DataContext = dada_t.Tables(0).DefaultView
-
-            WrapPanel_BasicInfo_1.DataContext = dada_t.Tables(0).DefaultView      ' WrapPanel_BasicInfo_1     Excel_Worksheet   <sheet name="基本信息" sheetId="1" r:id="rId1"/>
-            WrapPanel02.DataContext = dada_t.Tables(0).DefaultView
-            WrapPanel01.DataContext = dada_t.Tables(0).DefaultView
-            WrapPanel03.DataContext = dada_t.Tables(0).DefaultView
-            WrapPanel04.DataContext = dada_t.Tables(0).DefaultView
-            WrapPanel05.DataContext = dada_t.Tables(0).DefaultView
-            WrapPanel06.DataContext = dada_t.Tables(0).DefaultView
-            WrapPanel07.DataContext = dada_t.Tables(0).DefaultView
-            WrapPanel08.DataContext = dada_t.Tables(0).DefaultView
-            WrapPanel09.DataContext = dada_t.Tables(0).DefaultView
-
-            WrapPanel_BasicInfo_2.DataContext = dada_t.Tables(0).DefaultView      ' WrapPanel_BasicInfo_2     Excel_Worksheet    <sheet name="基本信息" sheetId="2" r:id="rId2"/>
-
-            WrapPanel11.DataContext = dada_t.Tables(0).DefaultView
-            WrapPanel9.DataContext = dada_t.Tables(0).DefaultView
-            WrapPanel15.DataContext = dada_t.Tables(0).DefaultView
-            WrapPanel14.DataContext = dada_t.Tables(0).DefaultView
-            WrapPanel16.DataContext = dada_t.Tables(0).DefaultView
-            WrapPanel17.DataContext = dada_t.Tables(0).DefaultView
-            WrapPanel18.DataContext = dada_t.Tables(0).DefaultView
-            WrapPanel19.DataContext = dada_t.Tables(0).DefaultView
-            WrapPanel20.DataContext = dada_t.Tables(0).DefaultView
-            WrapPanel21.DataContext = dada_t.Tables(0).DefaultView
-
-            WrapPanel_Flow.DataContext = dada_t.Tables(0).DefaultView        'WrapPanel_Flow     <sheet name="流程信息" sheetId="3" r:id="rId3"/>
-
-            WrapPanel25.DataContext = dada_t.Tables(0).DefaultView
-            WrapPanel10.DataContext = dada_t.Tables(0).DefaultView
-            Grid_BasinInfo_Right.DataContext = dada_t.Tables(0).DefaultView
-
-            ''=========绑定FLJC_BasicInformationDataGrid================
-            FLJC_BasicInformationDataGrid.ItemsSource = dada_t.Tables(0).DefaultView     'dg_details     <sheet name="检测结果信息" sheetId="5" r:id="rId5"/>
+            Bind_Panels()
             ' dt keeps the table from this first query.
             dt = dada_t.Tables(0)
             ' Selecting row 0 fills the detail panels at once. It is skipped when the list is
@@ -133,40 +100,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             If TJCX_Name(4) = 1 Then
                 dada_t = the_svc.EXE_SQL_CAL("", "Select * From FLDQJC_BasicInformation Where DetectionUnit Like '%" & Replace(DetectionUnit, "'", "''") & "%' and ReportTypeName='" & Replace(ReportType, "'", "''") & "' and TestMark='1' and UnitName='" & Replace(TJCX_Name(5), "'", "''") & "' and SiteName='" & Replace(TJCX_Name(6), "'", "''") & "' and SerialNumber='" & Replace(SerialNumber, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" + global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
 
-                WrapPanel_State.DataContext = dada_t.Tables(0).DefaultView
-
-                WrapPanel_BasicInfo_1.DataContext = dada_t.Tables(0).DefaultView      ' WrapPanel_BasicInfo_1     Excel_Worksheet   <sheet name="基本信息" sheetId="1" r:id="rId1"/>
-                WrapPanel02.DataContext = dada_t.Tables(0).DefaultView
-                WrapPanel01.DataContext = dada_t.Tables(0).DefaultView
-                WrapPanel03.DataContext = dada_t.Tables(0).DefaultView
-                WrapPanel04.DataContext = dada_t.Tables(0).DefaultView
-                WrapPanel05.DataContext = dada_t.Tables(0).DefaultView
-                WrapPanel06.DataContext = dada_t.Tables(0).DefaultView
-                WrapPanel07.DataContext = dada_t.Tables(0).DefaultView
-                WrapPanel08.DataContext = dada_t.Tables(0).DefaultView
-                WrapPanel09.DataContext = dada_t.Tables(0).DefaultView
-
-                WrapPanel_BasicInfo_2.DataContext = dada_t.Tables(0).DefaultView      ' WrapPanel_BasicInfo_2     Excel_Worksheet    <sheet name="基本信息" sheetId="2" r:id="rId2"/>
-
-                WrapPanel11.DataContext = dada_t.Tables(0).DefaultView
-                WrapPanel9.DataContext = dada_t.Tables(0).DefaultView
-                WrapPanel15.DataContext = dada_t.Tables(0).DefaultView
-                WrapPanel14.DataContext = dada_t.Tables(0).DefaultView
-                WrapPanel16.DataContext = dada_t.Tables(0).DefaultView
-                WrapPanel17.DataContext = dada_t.Tables(0).DefaultView
-                WrapPanel18.DataContext = dada_t.Tables(0).DefaultView
-                WrapPanel19.DataContext = dada_t.Tables(0).DefaultView
-                WrapPanel20.DataContext = dada_t.Tables(0).DefaultView
-                WrapPanel21.DataContext = dada_t.Tables(0).DefaultView
-
-                WrapPanel_Flow.DataContext = dada_t.Tables(0).DefaultView        'WrapPanel_Flow     <sheet name="流程信息" sheetId="3" r:id="rId3"/>
-
-                WrapPanel25.DataContext = dada_t.Tables(0).DefaultView
-                WrapPanel10.DataContext = dada_t.Tables(0).DefaultView
-                Grid_BasinInfo_Right.DataContext = dada_t.Tables(0).DefaultView
-
-                ''=========绑定FLJC_BasicInformationDataGrid================
-                FLJC_BasicInformationDataGrid.ItemsSource = dada_t.Tables(0).DefaultView     'dg_details     <sheet name="检测结果信息" sheetId="5" r:id="rId5"/>
+                Bind_Panels()
             End If
 
             ' The window opens in browse mode: panels read-only, save and cancel disabled, the
@@ -222,6 +156,43 @@ Partial Public Class Page_FLDQJC_ReportManage
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, 16, SoftWare_Name)
         End Try
+    End Sub
+    ' The detail panels and the grid all follow dada_t's first table, after each of the load's queries.
+    Private Sub Bind_Panels()
+        WrapPanel_State.DataContext = dada_t.Tables(0).DefaultView
+
+        WrapPanel_BasicInfo_1.DataContext = dada_t.Tables(0).DefaultView      ' WrapPanel_BasicInfo_1     Excel_Worksheet   <sheet name="基本信息" sheetId="1" r:id="rId1"/>
+        WrapPanel02.DataContext = dada_t.Tables(0).DefaultView
+        WrapPanel01.DataContext = dada_t.Tables(0).DefaultView
+        WrapPanel03.DataContext = dada_t.Tables(0).DefaultView
+        WrapPanel04.DataContext = dada_t.Tables(0).DefaultView
+        WrapPanel05.DataContext = dada_t.Tables(0).DefaultView
+        WrapPanel06.DataContext = dada_t.Tables(0).DefaultView
+        WrapPanel07.DataContext = dada_t.Tables(0).DefaultView
+        WrapPanel08.DataContext = dada_t.Tables(0).DefaultView
+        WrapPanel09.DataContext = dada_t.Tables(0).DefaultView
+
+        WrapPanel_BasicInfo_2.DataContext = dada_t.Tables(0).DefaultView      ' WrapPanel_BasicInfo_2     Excel_Worksheet    <sheet name="基本信息" sheetId="2" r:id="rId2"/>
+
+        WrapPanel11.DataContext = dada_t.Tables(0).DefaultView
+        WrapPanel9.DataContext = dada_t.Tables(0).DefaultView
+        WrapPanel15.DataContext = dada_t.Tables(0).DefaultView
+        WrapPanel14.DataContext = dada_t.Tables(0).DefaultView
+        WrapPanel16.DataContext = dada_t.Tables(0).DefaultView
+        WrapPanel17.DataContext = dada_t.Tables(0).DefaultView
+        WrapPanel18.DataContext = dada_t.Tables(0).DefaultView
+        WrapPanel19.DataContext = dada_t.Tables(0).DefaultView
+        WrapPanel20.DataContext = dada_t.Tables(0).DefaultView
+        WrapPanel21.DataContext = dada_t.Tables(0).DefaultView
+
+        WrapPanel_Flow.DataContext = dada_t.Tables(0).DefaultView        'WrapPanel_Flow     <sheet name="流程信息" sheetId="3" r:id="rId3"/>
+
+        WrapPanel25.DataContext = dada_t.Tables(0).DefaultView
+        WrapPanel10.DataContext = dada_t.Tables(0).DefaultView
+        Grid_BasinInfo_Right.DataContext = dada_t.Tables(0).DefaultView
+
+        ''=========绑定FLJC_BasicInformationDataGrid================
+        FLJC_BasicInformationDataGrid.ItemsSource = dada_t.Tables(0).DefaultView     'dg_details     <sheet name="检测结果信息" sheetId="5" r:id="rId5"/>
     End Sub
     ''' <summary>
     ''' The shared TJCX_Name(4) and ReportType are cleared so another window does not inherit this
