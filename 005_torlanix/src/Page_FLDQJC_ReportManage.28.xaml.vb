@@ -59,6 +59,17 @@ Partial Public Class Page_FLDQJC_ReportManage
             ' The Limits_* flags are filled here so they are set before ButtonEdit_Limits runs
             ' further down.
             Limits_Load()
+            ' FLDQJC_TestItem_Add2 gets one sub-item per category of the public template items. A
+            ' sub-item's Click bubbles to Add2's own Click (Button_TestItemAdd_insert_block, joined in
+            ' the XAML), which takes the category from the sub-item's header; the sub-items get no
+            ' handler of their own, or the block would be added twice.
+            Dim dada_category As DataSet = the_svc.EXE_SQL_CAL("", "SELECT DISTINCT ItemCategory2 FROM DD_ReportType_TestItem_public WHERE ItemCategory2<>'' " & global_sql & " ORDER BY ItemCategory2", txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+            FLDQJC_TestItem_Add2.Items.Clear()
+            If txtMsg = "执行成功！" And txtAffectRows > 0 Then
+                For i As Int32 = 0 To txtAffectRows - 1
+                    FLDQJC_TestItem_Add2.Items.Add(New MenuItem With {.Header = dada_category.Tables(0).Rows(i).Item(0).ToString})
+                Next i
+            End If
             ' Every quote in the embedded values is doubled before concatenation. Results are
             ' newest first by TestDate, then SortID.
             dada_t = the_svc.EXE_SQL_CAL("", "SELECT * FROM FLDQJC_BasicInformation WHERE (DetectionUnit LIKE '%" + Replace(DetectionUnit, "'", "''") + "%' or DetectionUnit_code LIKE '%" + Replace(DetectionUnit_Code, "'", "''") + "%') AND (ReportTypeName LIKE '%" + Replace(ReportType, "'", "''") + "%') AND (SerialNumber LIKE '%" + Replace(SerialNumber, "'", "''") + "%')  AND (TestMark = '1' OR  TestMark ='1' OR TestMark = '1') and (currentstatustag<='15' or currentstatustag is null) and (Operator LIKE '%%'  or  len(operator)<2 or operator is null) " + global_sql + " ORDER BY TestDate DESC, SortID DESC", txtMsg, txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
