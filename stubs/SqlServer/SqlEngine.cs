@@ -1,4 +1,5 @@
-// Stand-in for SQL Server: cuts a T-SQL batch into statements, turns the few T-SQL forms the callers use into SQLite (INSERT without INTO, TOP n, dbo. prefixes, isnull, getdate() and friends, UPDATE a SET a.col = ... FROM T a, ..., int IDENTITY and (max) sizes in CREATE TABLE) and runs them on SQLite.
+// Stand-in for SQL Server: cuts a T-SQL batch into statements, turns the few T-SQL forms the callers use into SQLite (INSERT without INTO, TOP n, dbo. prefixes, isnull, getdate() and friends, UPDATE a SET a.col = ... FROM T a, ..., int IDENTITY and (max) sizes in CREATE TABLE,
+// select items written alias = expression, CONVERT(float, x), DATENAME(hh, x)) and runs them on SQLite.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -237,6 +238,9 @@ namespace SqlServerStandIn
                         toks[sig[k - 2]] = new Tok { Text = "" };
                     }
                 }
+                // CONVERT(float, x), DATENAME(hh, x): the type or date part goes to the function as text.
+                else if ((Is(t, "CONVERT") || Is(t, "DATENAME")) && next == "(" && S(k + 2).Word && S(k + 3).Text == ",")
+                    toks[sig[k + 2]] = new Tok { Text = "'" + S(k + 2).Text + "'", Sig = true };
                 else if (Is(t, "ISNULL") && next == "(") toks[sig[k]] = new Tok { Text = "ifnull" };   // ISNULL is an operator in SQLite
                 else if (Is(t, "@@IDENTITY")) toks[sig[k]] = new Tok { Text = "last_insert_rowid()" };
                 else if (Is(t, "SCOPE_IDENTITY")) toks[sig[k]] = new Tok { Text = "last_insert_rowid" };
@@ -257,6 +261,7 @@ namespace SqlServerStandIn
             }
 
             if (st.Kind == StmtKind.Update) UpdateFrom(toks);
+            SelectAliases(toks);
 
             var sb = new StringBuilder();
             foreach (var t in toks) sb.Append(t.Text);
@@ -308,6 +313,33 @@ namespace SqlServerStandIn
                     return;
                 }
                 a = b + 1;
+            }
+        }
+
+        // SELECT alias = expression, ... -> SELECT expression AS alias, ... (a name starting with @ is a variable being set, not an alias).
+        private static void SelectAliases(List<Tok> toks)
+        {
+            var s = new List<int>();
+            for (int i = 0; i < toks.Count; i++) if (toks[i].Sig) s.Add(i);
+            for (int k = 0; k < s.Count; k++)
+            {
+                if (!Is(toks[s[k]], "SELECT")) continue;
+                int item = k + 1 < s.Count && (Is(toks[s[k + 1]], "DISTINCT") || Is(toks[s[k + 1]], "ALL")) ? k + 2 : k + 1;
+                for (int e = item, depth = 0; e <= s.Count; e++)
+                {
+                    string t = e < s.Count ? toks[s[e]].Text : "";
+                    depth += t == "(" ? 1 : t == ")" ? -1 : 0;
+                    bool end = e == s.Count || depth < 0 || (depth == 0 && " FROM INTO WHERE GROUP HAVING ORDER UNION EXCEPT INTERSECT ".Contains(" " + t.ToUpperInvariant() + " "));
+                    if (!end && (depth != 0 || t != ",")) continue;
+                    if (e - item >= 3 && toks[s[item]].Word && !toks[s[item]].Text.StartsWith("@") && toks[s[item + 1]].Text == "=")
+                    {
+                        string alias = toks[s[item]].Text;
+                        toks[s[item]] = toks[s[item + 1]] = new Tok { Text = "" };
+                        toks[s[e - 1]] = new Tok { Text = toks[s[e - 1]].Text + " AS " + alias, Sig = true };
+                    }
+                    if (end) break;
+                    item = e + 1;
+                }
             }
         }
 
@@ -541,7 +573,7 @@ namespace SqlServerStandIn
 
         // ---- T-SQL functions the callers use, added to SQLite ----
 
-        /// <summary>Adds getdate, len, year, month, day and newid to an opened connection.</summary>
+        /// <summary>Adds getdate, len, year, month, day, newid, convert (to float) and datename (hh) to an opened connection.</summary>
         public static void RegisterFunctions(SqliteConnection conn)
         {
             conn.CreateFunction("getdate", () => DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture));
@@ -550,6 +582,10 @@ namespace SqlServerStandIn
             conn.CreateFunction("month", (object v) => { var d = ToDate(v); return d.HasValue ? (object)(long)d.Value.Month : DBNull.Value; });
             conn.CreateFunction("day", (object v) => { var d = ToDate(v); return d.HasValue ? (object)(long)d.Value.Day : DBNull.Value; });
             conn.CreateFunction("newid", () => Guid.NewGuid().ToString().ToUpperInvariant());
+            conn.CreateFunction("convert", (string type, object v) => !type.Equals("float", StringComparison.OrdinalIgnoreCase) ? throw new NotSupportedException("CONVERT to " + type)
+                : v == null || v is DBNull ? DBNull.Value : (object)Convert.ToDouble(v, CultureInfo.InvariantCulture));
+            conn.CreateFunction("datename", (string part, object v) => !part.Equals("hh", StringComparison.OrdinalIgnoreCase) ? throw new NotSupportedException("DATENAME " + part)
+                : ToDate(v).HasValue ? (object)ToDate(v).Value.Hour.ToString(CultureInfo.InvariantCulture) : DBNull.Value);
         }
 
         internal static DateTime? ToDate(object v)
