@@ -1,5 +1,5 @@
 // Stand-in for SQL Server: cuts a T-SQL batch into statements, turns the few T-SQL forms the callers use into SQLite (INSERT without INTO, TOP n, dbo. prefixes, isnull, getdate() and friends, UPDATE a SET a.col = ... FROM T a, ..., int IDENTITY and (max) sizes in CREATE TABLE,
-// select items written alias = expression, CONVERT(float, x), DATENAME(hh, x)) and runs them on SQLite.
+// select items written alias = expression, CONVERT(float, x), DATENAME(hh, x), master..sysprocesses with db_id(name), BACKUP DATABASE, RESTORE DATABASE and KILL) and runs them on SQLite.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -36,13 +36,13 @@ namespace SqlServerStandIn
         public SqlError(int number, string message) : base(message) { Number = number; }
     }
 
-    internal enum StmtKind { Select, Insert, Update, Delete, BeginTran, CommitTran, RollbackTran, SetOption, Use, Other }
+    internal enum StmtKind { Select, Insert, Update, Delete, BeginTran, CommitTran, RollbackTran, SetOption, Use, Backup, Restore, Kill, Other }
 
     internal sealed class Statement
     {
         public StmtKind Kind;
         public string Sql;          // the SQLite text
-        public string Option;       // SET option name, upper case; USE database name
+        public string Option;       // SET option name, upper case; USE database name; BACKUP/RESTORE file (a parameter or a literal); KILL process id
         public bool OptionOn;
         public int CurCmd
         {
@@ -160,7 +160,7 @@ namespace SqlServerStandIn
                     return !(first == "INSERT" && !hasValues);
                 case "BEGIN": case "COMMIT": case "ROLLBACK":
                     return prev != "OR" && prev != "CONFLICT";
-                case "CREATE": case "DROP": case "ALTER": case "DECLARE": case "EXEC": case "EXECUTE": case "USE":
+                case "CREATE": case "DROP": case "ALTER": case "DECLARE": case "EXEC": case "EXECUTE": case "USE": case "RESTORE":
                     return true;
                 default: return false;
             }
@@ -188,6 +188,13 @@ namespace SqlServerStandIn
                 case "ROLLBACK": st.Kind = StmtKind.RollbackTran; break;
                 case "USE":
                     if (sig.Count == 2) { st.Kind = StmtKind.Use; st.Option = S(1).Text.Trim('[', ']', '"'); }
+                    break;
+                case "BACKUP":
+                case "RESTORE":   // BACKUP DATABASE db TO DISK = file, RESTORE DATABASE db FROM DISK = file
+                    if (sig.Count == 7 && Is(S(1), "DATABASE") && Is(S(4), "DISK") && S(5).Text == "=") { st.Kind = first == "BACKUP" ? StmtKind.Backup : StmtKind.Restore; st.Option = S(6).Text; }
+                    break;
+                case "KILL":
+                    if (sig.Count == 2) { st.Kind = StmtKind.Kill; st.Option = S(1).Text; }
                     break;
                 case "SET":
                     if (sig.Count >= 2 && !S(1).Text.StartsWith("@"))
@@ -238,6 +245,12 @@ namespace SqlServerStandIn
                         toks[sig[k - 2]] = new Tok { Text = "" };
                     }
                 }
+                else if (t.Text == "." && next == "." && k > 0 && toks[sig[k - 1]].Word && S(k + 2).Word)
+                {
+                    // db..name -> name
+                    toks[sig[k - 1]] = toks[sig[k]] = toks[sig[k + 1]] = new Tok { Text = "" };
+                }
+                else if (Is(t, "sysprocesses")) toks[sig[k]] = new Tok { Text = "(SELECT value ->> 'spid' AS spid, value ->> 'dbid' AS dbid FROM json_each(sysprocesses()))" };
                 // CONVERT(float, x), DATENAME(hh, x): the type or date part goes to the function as text.
                 else if ((Is(t, "CONVERT") || Is(t, "DATENAME")) && next == "(" && S(k + 2).Word && S(k + 3).Text == ",")
                     toks[sig[k + 2]] = new Tok { Text = "'" + S(k + 2).Text + "'", Sig = true };

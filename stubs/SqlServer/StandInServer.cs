@@ -1,7 +1,9 @@
-// Stand-in for SQL Server: listens on 127.0.0.1 (a free port, or the one given), speaks TDS to System.Data.SqlClient and runs the statements on one SQLite file (Microsoft.Data.Sqlite) that every catalog shares.
+// Stand-in for SQL Server: listens on 127.0.0.1 (a free port, or the one given), speaks TDS to System.Data.SqlClient and runs the statements on one SQLite file (Microsoft.Data.Sqlite) that every catalog shares;
+// it numbers the catalogs for db_id, lists its sessions as master..sysprocesses and ends one on KILL.
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Linq;
 using System.Net;
 using System.Net.Sockets;
 using System.Threading;
@@ -14,6 +16,7 @@ namespace SqlServerStandIn
         private readonly TcpListener _listener;
         private readonly Thread _acceptThread;
         private readonly List<TdsSession> _sessions = new List<TdsSession>();
+        private readonly List<string> _databases = new List<string> { "master" };   // a catalog's id is its place here, 1-based
         private readonly string _dbFile;
         private long _nextTransaction;
         private int _nextSpid = 51;
@@ -61,12 +64,33 @@ namespace SqlServerStandIn
             var c = new SqliteConnection("Data Source=" + _dbFile + ";Default Timeout=10");
             c.Open();
             SqlEngine.RegisterFunctions(c);
+            c.CreateFunction("db_id", (string name) => (long)DatabaseId(name));
+            c.CreateFunction("sysprocesses", () => { lock (_sessions) return "[" + string.Join(",", _sessions.Select(s => "{\"spid\":" + s.Spid + ",\"dbid\":" + DatabaseId(s.Database) + "}")) + "]"; });
             using (var cmd = c.CreateCommand())
             {
                 cmd.CommandText = "PRAGMA busy_timeout=10000; PRAGMA synchronous=OFF";
                 cmd.ExecuteNonQuery();
             }
             return c;
+        }
+
+        private int DatabaseId(string name)
+        {
+            lock (_databases)
+            {
+                int i = _databases.FindIndex(d => string.Equals(d, name, StringComparison.OrdinalIgnoreCase));
+                if (i < 0) { _databases.Add(name); i = _databases.Count - 1; }
+                return i + 1;
+            }
+        }
+
+        /// <summary>Ends the session with that id (closes its connection); answers whether there was one.</summary>
+        internal bool Kill(int spid)
+        {
+            TdsSession session;
+            lock (_sessions) { session = _sessions.Find(s => s.Spid == spid); }
+            if (session != null) session.Close();
+            return session != null;
         }
 
         internal byte[] NewTransactionDescriptor()

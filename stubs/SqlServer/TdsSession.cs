@@ -1,4 +1,5 @@
-// Stand-in for SQL Server: one client connection speaking TDS 7.x (pre-login without encryption, LOGIN7, SQL batches, sp_executesql calls, transaction manager requests, attention).
+// Stand-in for SQL Server: one client connection speaking TDS 7.x (pre-login without encryption, LOGIN7, SQL batches, sp_executesql calls, transaction manager requests, attention);
+// BACKUP DATABASE and RESTORE DATABASE copy the live SQLite database to and from the file named (SQLite's online backup), and KILL ends another session.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -32,6 +33,9 @@ namespace SqlServerStandIn
             _stream = client.GetStream();
             _spid = spid;
         }
+
+        internal int Spid { get { return _spid; } }
+        internal string Database { get { return _database; } }
 
         public void Close()
         {
@@ -281,6 +285,32 @@ namespace SqlServerStandIn
                 case StmtKind.Use:   // every catalog shares the one engine; only the name changes
                     w.EnvChange(1, st.Option, _database);
                     _database = st.Option;
+                    return false;
+                case StmtKind.Backup:
+                case StmtKind.Restore:   // SQLite's online backup: the live database into the file, or the file's content back into it
+                    string file = st.Option.Trim('\'');
+                    if (parameters != null) foreach (var p in parameters) if (p.Key.Equals(st.Option, StringComparison.OrdinalIgnoreCase)) file = Convert.ToString(p.Value);
+                    if (file.StartsWith("@")) throw new SqlError(137, "Must declare the scalar variable \"" + file + "\".");
+                    try
+                    {
+                        using (var disk = new SqliteConnection("Data Source=" + file + ";Pooling=False;Mode=" + (st.Kind == StmtKind.Backup ? "ReadWriteCreate" : "ReadOnly")))
+                        {
+                            disk.Open();
+                            if (st.Kind == StmtKind.Restore) disk.BackupDatabase(_engine);
+                            else
+                            {
+                                _engine.BackupDatabase(disk);
+                                using (var cmd = disk.CreateCommand()) { cmd.CommandText = "PRAGMA journal_mode=DELETE"; cmd.ExecuteNonQuery(); }   // one file, as the live database's WAL mode would leave two beside it
+                            }
+                        }
+                    }
+                    catch (SqliteException e) { throw new SqlError(3201, "Cannot open backup device '" + file + "': " + e.Message); }
+                    return false;
+                case StmtKind.Kill:
+                    int spid;
+                    int.TryParse(st.Option, out spid);
+                    if (spid == _spid) throw new SqlError(6104, "Cannot use KILL to kill your own process.");
+                    if (!_server.Kill(spid)) throw new SqlError(6106, "Process ID " + st.Option + " is not an active process ID.");
                     return false;
                 case StmtKind.SetOption:
                     if (st.Option == "NOCOUNT") _noCount = st.OptionOn;
