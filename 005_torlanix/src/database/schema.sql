@@ -1784,7 +1784,10 @@ CREATE TABLE [SJSH_tblItem] (
     [EvaluationResult] nvarchar(255) NULL,
     [UseCategory] nvarchar(255) NULL,
     [DataAddnew_Operator] nvarchar(255) NULL,
-    [DataAddnew_StartTime] datetime NULL
+    [DataAddnew_StartTime] datetime NULL,
+    [DataAddnew_StopTime] datetime NULL,
+    [DataAddnew_Computer] nvarchar(255) NULL,
+    [UseCategoryID] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [SJSH_tblSubItem] (
