@@ -1172,7 +1172,9 @@ CREATE TABLE [FLYSJC_BasicInformation] (
     [The_Read_Person] nvarchar(255) NULL,
     [getnotes] nvarchar(max) NULL,
     [The_Write_Person] nvarchar(255) NULL,
-    [The_Draw_Person] nvarchar(255) NULL
+    [The_Draw_Person] nvarchar(255) NULL,
+    [The_head_of_unit] nvarchar(255) NULL,
+    [The_Driver] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [FLYSJC_Statistics_City] (
