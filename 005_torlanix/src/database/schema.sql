@@ -163,10 +163,18 @@ CREATE TABLE [DD_ElectronicSignature] (
     [IDcard_Number] nvarchar(255) NULL,
     [ID] nvarchar(255) NULL,
     [ElectronicSignature_idcode1] nvarchar(255) NULL,
+    [ElectronicSignature_IDcode2] nvarchar(255) NULL,
+    [ElectronicSignature_IDcode3] nvarchar(255) NULL,
+    [ElectronicSignature_IDcode4] nvarchar(255) NULL,
+    [ElectronicSignature_IDcode5] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
     [ElectronicSignature_IDcode] nvarchar(255) NULL,
     [CreateTime] datetime NULL,
     [ElectronicSignature_Image1] varbinary(max) NULL,
+    [ElectronicSignature_Image2] varbinary(max) NULL,
+    [ElectronicSignature_Image3] varbinary(max) NULL,
+    [ElectronicSignature_Image4] varbinary(max) NULL,
+    [ElectronicSignature_Image5] varbinary(max) NULL,
     [ElectronicSignature_Image] varbinary(max) NULL
 )
 GO
