@@ -2383,7 +2383,9 @@ SELECT b.[SerialNumber] AS [SerialNumber],
        b.[LastRecheckDate] AS [LastRecheckDate],
        b.[ConstructionUnitPerson] AS [ConstructionUnitPerson],
        b.[ConstructionUnitPerson_TEL] AS [ConstructionUnitPerson_TEL],
-       b.[ConstructionUnitPerson_TEL1] AS [ConstructionUnitPerson_TEL1]
+       b.[ConstructionUnitPerson_TEL1] AS [ConstructionUnitPerson_TEL1],
+       b.[City] AS [City],
+       b.[DetectionUnit] AS [DetectionUnit]
 FROM FLYSJC_BasicInformation b
 GO
 CREATE VIEW [View_FLYSJC_IndustryGroup] AS
