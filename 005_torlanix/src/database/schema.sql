@@ -1790,7 +1790,7 @@ CREATE TABLE [SJSH_tblItem] (
     [usetype] nvarchar(255) NULL,
     [Approvalstatus] nvarchar(255) NULL,
     [ReportStatus] nvarchar(255) NULL,
-    [TheLastTime] datetime NULL,
+    [TheLastTime] nvarchar(255) NULL,
     [EvaluationResult] nvarchar(255) NULL,
     [UseCategory] nvarchar(255) NULL,
     [DataAddnew_Operator] nvarchar(255) NULL,
