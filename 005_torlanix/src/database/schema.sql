@@ -163,10 +163,18 @@ CREATE TABLE [DD_ElectronicSignature] (
     [IDcard_Number] nvarchar(255) NULL,
     [ID] nvarchar(255) NULL,
     [ElectronicSignature_idcode1] nvarchar(255) NULL,
+    [ElectronicSignature_IDcode2] nvarchar(255) NULL,
+    [ElectronicSignature_IDcode3] nvarchar(255) NULL,
+    [ElectronicSignature_IDcode4] nvarchar(255) NULL,
+    [ElectronicSignature_IDcode5] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
     [ElectronicSignature_IDcode] nvarchar(255) NULL,
     [CreateTime] datetime NULL,
     [ElectronicSignature_Image1] varbinary(max) NULL,
+    [ElectronicSignature_Image2] varbinary(max) NULL,
+    [ElectronicSignature_Image3] varbinary(max) NULL,
+    [ElectronicSignature_Image4] varbinary(max) NULL,
+    [ElectronicSignature_Image5] varbinary(max) NULL,
     [ElectronicSignature_Image] varbinary(max) NULL
 )
 GO
@@ -1172,7 +1180,9 @@ CREATE TABLE [FLYSJC_BasicInformation] (
     [The_Read_Person] nvarchar(255) NULL,
     [getnotes] nvarchar(max) NULL,
     [The_Write_Person] nvarchar(255) NULL,
-    [The_Draw_Person] nvarchar(255) NULL
+    [The_Draw_Person] nvarchar(255) NULL,
+    [The_head_of_unit] nvarchar(255) NULL,
+    [The_Driver] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [FLYSJC_Statistics_City] (
@@ -1780,11 +1790,14 @@ CREATE TABLE [SJSH_tblItem] (
     [usetype] nvarchar(255) NULL,
     [Approvalstatus] nvarchar(255) NULL,
     [ReportStatus] nvarchar(255) NULL,
-    [TheLastTime] datetime NULL,
+    [TheLastTime] nvarchar(255) NULL,
     [EvaluationResult] nvarchar(255) NULL,
     [UseCategory] nvarchar(255) NULL,
     [DataAddnew_Operator] nvarchar(255) NULL,
-    [DataAddnew_StartTime] datetime NULL
+    [DataAddnew_StartTime] datetime NULL,
+    [DataAddnew_StopTime] datetime NULL,
+    [DataAddnew_Computer] nvarchar(255) NULL,
+    [UseCategoryID] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [SJSH_tblSubItem] (
@@ -2370,7 +2383,9 @@ SELECT b.[SerialNumber] AS [SerialNumber],
        b.[LastRecheckDate] AS [LastRecheckDate],
        b.[ConstructionUnitPerson] AS [ConstructionUnitPerson],
        b.[ConstructionUnitPerson_TEL] AS [ConstructionUnitPerson_TEL],
-       b.[ConstructionUnitPerson_TEL1] AS [ConstructionUnitPerson_TEL1]
+       b.[ConstructionUnitPerson_TEL1] AS [ConstructionUnitPerson_TEL1],
+       b.[City] AS [City],
+       b.[DetectionUnit] AS [DetectionUnit]
 FROM FLYSJC_BasicInformation b
 GO
 CREATE VIEW [View_FLYSJC_IndustryGroup] AS
@@ -2476,6 +2491,29 @@ SELECT s.[DetectionUnit_Code] AS [DetectionUnit_Code],
        u.[ISClosing] AS [ISClosing],
        s.[LicenseNumber] AS [LicenseNumber],
        s.[IndustryType] AS [IndustryType],
-       s.[City] AS [City]
+       s.[City] AS [City],
+       s.[DepartmentID] AS [DepartmentID],
+       s.[DepartmentName] AS [DepartmentName],
+       s.[District] AS [District],
+       b.[BrAddress] AS [BrAddress],
+       s.[UnitName] AS [UnitName],
+       s.[IndustryID] AS [IndustryID],
+       u.[Industry_Type] AS [Industry_Type],
+       u.[Address] AS [Address],
+       u.[GPS_N] AS [GPS_N],
+       u.[GPS_E] AS [GPS_E],
+       u.[ContactPerson] AS [ContactPerson],
+       u.[ContactPerson_TEL] AS [ContactPerson_TEL],
+       u.[ContactPerson_TEL1] AS [ContactPerson_TEL1],
+       b.[BrName] AS [BrName],
+       s.[BranchTypeID] AS [BranchTypeID],
+       b.[Branch_Type] AS [Branch_Type],
+       b.[BrGPS_N] AS [BrGPS_N],
+       b.[BrGPS_E] AS [BrGPS_E],
+       b.[BrContactPerson] AS [BrContactPerson],
+       b.[BrContactPerson_TEL] AS [BrContactPerson_TEL],
+       b.[BrContactPerson_TEL1] AS [BrContactPerson_TEL1],
+       s.[SiteName] AS [SiteName],
+       s.[ProtectionGrade] AS [ProtectionGrade]
 FROM FLDQJC_UnitsFile_Site s LEFT JOIN FLDQJC_UnitsFile_Branch b ON b.BranchID = s.BranchID LEFT JOIN FLDQJC_UnitsFile u ON u.UnitID = s.UnitID
 GO
