@@ -185,7 +185,8 @@ GO
 CREATE TABLE [DD_FLDQJC_IndustryTypeGroup] (
     [LicenseNumber] nvarchar(255) NULL,
     [Industry_Type] nvarchar(255) NULL,
-    [Number] nvarchar(255) NULL
+    [Number] nvarchar(255) NULL,
+    [ID] nvarchar(255) NOT NULL PRIMARY KEY
 )
 GO
 CREATE TABLE [DD_FLDQJC_LPClass] (
@@ -213,7 +214,8 @@ CREATE TABLE [DD_FlowStatus] (
     [FlowSource] nvarchar(max) NULL,
     [NextStatus] nvarchar(255) NULL,
     [TimeLimit] nvarchar(255) NULL,
-    [CurrentStatus] nvarchar(255) NULL
+    [CurrentStatus] nvarchar(255) NULL,
+    [ID] int IDENTITY(1,1) NOT NULL PRIMARY KEY
 )
 GO
 CREATE TABLE [DD_FLSJSH_DataType] (
@@ -237,13 +239,19 @@ CREATE TABLE [DD_ReportType] (
     [ReportTitleName] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
     [ReportType_Tag] nvarchar(255) NULL,
-    [ReportTemplate] nvarchar(255) NULL
+    [ReportTemplate] nvarchar(255) NULL,
+    [TestItem_IndexID] nvarchar(255) NOT NULL PRIMARY KEY
 )
 GO
 CREATE TABLE [DD_ReportType_TestItem_Index] (
     [ReportTypeID] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
-    [SequenceNumber] nvarchar(255) NULL
+    [SequenceNumber] nvarchar(255) NULL,
+    [ID] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    [GroupID] nvarchar(255) NULL,
+    [TestItem] nvarchar(255) NULL,
+    [Is_Group] nvarchar(255) NULL,
+    [ItemCategory2] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [DD_ReportType_TestItem_private] (
@@ -257,7 +265,22 @@ CREATE TABLE [DD_ReportType_TestItem_private] (
     [IsCalculatedHeight] nvarchar(255) NULL,
     [TempLateTag] nvarchar(255) NULL,
     [IsCalculatedEnvironment] nvarchar(255) NULL,
-    [TestStandard] nvarchar(255) NULL
+    [TestStandard] nvarchar(255) NULL,
+    [TestItemID] nvarchar(255) NOT NULL PRIMARY KEY,
+    [GroupID] nvarchar(255) NULL,
+    [GreatTime] datetime NULL,
+    [ItemCategory2] nvarchar(255) NULL,
+    [MeasureValue] nvarchar(255) NULL,
+    [TestItemUnit] nvarchar(255) NULL,
+    [ChargeItem] nvarchar(255) NULL,
+    [ChargeUnit] nvarchar(255) NULL,
+    [TestItemHeight] nvarchar(255) NULL,
+    [ItemEnvironment] nvarchar(255) NULL,
+    [ChargeStandard] nvarchar(255) NULL,
+    [ChargeUnitPrice] nvarchar(255) NULL,
+    [SiteYearID] nvarchar(255) NULL,
+    [TestItemNumber] nvarchar(255) NULL,
+    [UploadTag] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [DD_ReportType_TestItem_public] (
@@ -273,7 +296,7 @@ CREATE TABLE [DD_ReportType_TestItem_public] (
     [ChargeStandardID] nvarchar(255) NULL,
     [MeasureValue] nvarchar(255) NULL,
     [ChargeUnit] nvarchar(255) NULL,
-    [TestItemID] nvarchar(255) NULL,
+    [TestItemID] nvarchar(255) NOT NULL PRIMARY KEY,
     [ChargeUnitPrice] nvarchar(255) NULL,
     [GreatTime] datetime NULL,
     [ItemEnvironment] nvarchar(255) NULL,
@@ -283,7 +306,10 @@ CREATE TABLE [DD_ReportType_TestItem_public] (
     [TestItem] nvarchar(255) NULL,
     [TestItemHeight] nvarchar(255) NULL,
     [TestItemUnit] nvarchar(255) NULL,
-    [TestStandard] nvarchar(255) NULL
+    [TestStandard] nvarchar(255) NULL,
+    [ReportTypeID] nvarchar(255) NULL,
+    [TestItemNumber] nvarchar(255) NULL,
+    [UploadTag] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [DwTask] (
@@ -316,7 +342,8 @@ CREATE TABLE [DwTaskHelper] (
     [TaskId] nvarchar(255) NULL,
     [HelperName] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
-    [CreateTime] datetime NULL
+    [CreateTime] datetime NULL,
+    [ID] int IDENTITY(1,1) NOT NULL PRIMARY KEY
 )
 GO
 CREATE TABLE [DwTaskProgress] (
@@ -376,12 +403,18 @@ CREATE TABLE [Equipment_Management] (
     [Outperson] nvarchar(255) NULL,
     [inperson] nvarchar(255) NULL,
     [Group_NO] nvarchar(255) NULL,
-    [EM_ID] nvarchar(255) NULL,
+    [EM_ID] nvarchar(255) NOT NULL PRIMARY KEY,
     [instate] int NULL,
     [LicenseNumber] nvarchar(255) NULL,
     [EquipmentName] nvarchar(255) NULL,
     [StateDescribe] nvarchar(max) NULL,
-    [CleanDegree] nvarchar(255) NULL
+    [CleanDegree] nvarchar(255) NULL,
+    [EquipmentID] nvarchar(255) NULL,
+    [StateGetPerson] nvarchar(255) NULL,
+    [StateGetTime] datetime NULL,
+    [EquipmentNumber] nvarchar(255) NULL,
+    [DetectionUnit] nvarchar(255) NULL,
+    [UnitNameOrSiteName] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [FL_FLFG] (
@@ -536,7 +569,7 @@ CREATE TABLE [FLDQJC_BasicInformation] (
     [IndustryID] nvarchar(255) NULL,
     [UnitName] nvarchar(255) NULL,
     [Operator] nvarchar(255) NULL,
-    [SerialNumber] nvarchar(255) NULL,
+    [SerialNumber] nvarchar(200) NOT NULL,
     [LockTag] nvarchar(255) NULL,
     [Site_District] nvarchar(255) NULL,
     [Address] nvarchar(255) NULL,
@@ -545,7 +578,7 @@ CREATE TABLE [FLDQJC_BasicInformation] (
     [CurrentStatus] nvarchar(255) NULL,
     [CurrentStatusTag] int NULL,
     [getperson] nvarchar(255) NULL,
-    [LicenseNumber] nvarchar(255) NULL,
+    [LicenseNumber] nvarchar(200) NOT NULL,
     [BranchName] nvarchar(255) NULL,
     [City] nvarchar(255) NULL,
     [Industry_Type] nvarchar(255) NULL,
@@ -644,7 +677,8 @@ CREATE TABLE [FLDQJC_BasicInformation] (
     [The_Draw_Person] nvarchar(255) NULL,
     [The_head_of_unit] nvarchar(255) NULL,
     [The_Test_Car] nvarchar(255) NULL,
-    [The_Driver] nvarchar(255) NULL
+    [The_Driver] nvarchar(255) NULL,
+    PRIMARY KEY ([SerialNumber], [LicenseNumber])
 )
 GO
 CREATE TABLE [FLDQJC_Charge_Flow] (
@@ -779,7 +813,7 @@ CREATE TABLE [FLDQJC_Statistics_CityDetailed_WholeMonth] (
 GO
 CREATE TABLE [FLDQJC_TestHiddenDanger] (
     [SerialNumber] nvarchar(255) NULL,
-    [HiddenDangerID] nvarchar(255) NULL,
+    [HiddenDangerID] nvarchar(255) NOT NULL PRIMARY KEY,
     [GreatTime] datetime NULL,
     [LicenseNumber] nvarchar(255) NULL,
     [HiddenDangerItem] nvarchar(255) NULL,
@@ -806,7 +840,7 @@ CREATE TABLE [FLDQJC_TestItem] (
     [ChargeStandardID] nvarchar(255) NULL,
     [MeasureValue] nvarchar(255) NULL,
     [ChargeUnit] nvarchar(255) NULL,
-    [TestItemID] nvarchar(255) NULL,
+    [TestItemID] nvarchar(255) NOT NULL PRIMARY KEY,
     [GreatTime] datetime NULL,
     [ItemCategory2] nvarchar(255) NULL,
     [ItemEnvironment] nvarchar(255) NULL,
@@ -817,7 +851,8 @@ CREATE TABLE [FLDQJC_TestItem] (
     [TestItemNumber] nvarchar(255) NULL,
     [TestItemUnit] nvarchar(255) NULL,
     [TestStandard] nvarchar(255) NULL,
-    [UploadTag] nvarchar(255) NULL
+    [UploadTag] nvarchar(255) NULL,
+    [ProtectionGrade] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [FLDQJC_UnitsFile] (
@@ -1213,7 +1248,7 @@ CREATE TABLE [FLYSJC_Statistics_Province] (
 GO
 CREATE TABLE [FLYSJC_TestHiddenDanger] (
     [SerialNumber] nvarchar(255) NULL,
-    [HiddenDangerID] nvarchar(255) NULL,
+    [HiddenDangerID] nvarchar(255) NOT NULL PRIMARY KEY,
     [GreatTime] datetime NULL,
     [LicenseNumber] nvarchar(255) NULL,
     [HiddenDangerItem] nvarchar(255) NULL,
@@ -1223,7 +1258,8 @@ CREATE TABLE [FLYSJC_TestHiddenDanger] (
     [RecheckDate] nvarchar(255) NULL,
     [RecheckValue] nvarchar(255) NULL,
     [TestStandard1] nvarchar(255) NULL,
-    [ItemSort] nvarchar(255) NULL
+    [ItemSort] nvarchar(255) NULL,
+    [UploadTag] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [FLYSJC_TestItem] (
@@ -1232,7 +1268,25 @@ CREATE TABLE [FLYSJC_TestItem] (
     [LicenseNumber] nvarchar(255) NULL,
     [MeasureValue] nvarchar(255) NULL,
     [SequenceNumber] nvarchar(255) NULL,
-    [TestItemID] nvarchar(255) NULL
+    [TestItemID] nvarchar(255) NOT NULL PRIMARY KEY,
+    [GreatTime] datetime NULL,
+    [ItemID] nvarchar(255) NULL,
+    [TestItem] nvarchar(255) NULL,
+    [TestStandard] nvarchar(255) NULL,
+    [TestItemUnit] nvarchar(255) NULL,
+    [ItemCategory2] nvarchar(255) NULL,
+    [TempLateTag] nvarchar(255) NULL,
+    [UploadTag] nvarchar(255) NULL,
+    [ChargeTag] nvarchar(255) NULL,
+    [ChargeItem] nvarchar(255) NULL,
+    [ChargeUnit] nvarchar(255) NULL,
+    [IsCalculatedHeight] nvarchar(255) NULL,
+    [TestItemHeight] nvarchar(255) NULL,
+    [IsCalculatedEnvironment] nvarchar(255) NULL,
+    [ItemEnvironment] nvarchar(255) NULL,
+    [ChargeStandard] nvarchar(255) NULL,
+    [ChargeStandardID] nvarchar(255) NULL,
+    [ChargeUnitPrice] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [History_Gone] (
@@ -1481,7 +1535,10 @@ CREATE TABLE [Public_FileStore] (
     [LicenseNumber] nvarchar(255) NULL,
     [SortID] nvarchar(255) NULL,
     [BusinessSubType] nvarchar(255) NULL,
-    [CreateTime] datetime NULL
+    [CreateTime] datetime NULL,
+    [CreatorName] nvarchar(255) NULL,
+    [DetectionUnit_Code] nvarchar(255) NULL,
+    [SiteYearID] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [Public_FlowRecord] (
@@ -1576,19 +1633,33 @@ CREATE TABLE [Public_PrintReport] (
 GO
 CREATE TABLE [Public_Quality_inspection] (
     [ReportNumber] nvarchar(255) NULL,
-    [LicenseNumber] nvarchar(255) NULL
+    [LicenseNumber] nvarchar(255) NULL,
+    [ID] nvarchar(255) NOT NULL PRIMARY KEY,
+    [CreateTime] datetime NULL,
+    [Handler] nvarchar(255) NULL,
+    [FlowName] nvarchar(255) NULL,
+    [the_error_content] nvarchar(max) NULL,
+    [matter_of_principle] nvarchar(255) NULL,
+    [Not_matter_of_principle] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [Public_Record_P] (
     [ReportNumber] nvarchar(255) NULL,
-    [LicenseNumber] nvarchar(255) NULL
+    [LicenseNumber] nvarchar(255) NULL,
+    [ID] nvarchar(255) NOT NULL PRIMARY KEY,
+    [CreateTime] datetime NULL,
+    [Handler] nvarchar(255) NULL,
+    [FlowName] nvarchar(255) NULL,
+    [the_error_content] nvarchar(max) NULL,
+    [matter_of_principle] nvarchar(255) NULL,
+    [Not_matter_of_principle] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [Public_SerialNumber] (
     [BusinessType] nvarchar(255) NULL,
     [CurrentNumber] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
-    [ID] nvarchar(255) NULL
+    [ID] int IDENTITY(1,1) NOT NULL PRIMARY KEY
 )
 GO
 CREATE TABLE [Sever_State] (
@@ -1654,18 +1725,31 @@ GO
 CREATE TABLE [SJSH_tblAdditionalMaterial] (
     [ItemID] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
-    [SequenceNumber] nvarchar(255) NULL
+    [SequenceNumber] nvarchar(255) NULL,
+    [AddID] nvarchar(255) NOT NULL PRIMARY KEY,
+    [ItemNo] nvarchar(255) NULL,
+    [ItemName] nvarchar(255) NULL,
+    [GreatTime] datetime NULL,
+    [Operator] nvarchar(255) NULL,
+    [MaterialName] nvarchar(255) NULL,
+    [AdditionalDate] datetime NULL,
+    [DetectionUnit_Code] nvarchar(255) NULL,
+    [ItemDescribe] nvarchar(max) NULL,
+    [DetectionUnit] nvarchar(255) NULL,
+    [upload_machine] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [SJSH_tblBasis] (
     [ItemID] nvarchar(255) NULL,
-    [BasisID] nvarchar(255) NULL,
+    [BasisID] nvarchar(255) NOT NULL PRIMARY KEY,
     [LicenseNumber] nvarchar(255) NULL,
     [ItemNo] nvarchar(255) NULL,
     [BasisName] nvarchar(255) NULL,
     [SequenceNo] nvarchar(255) NULL,
     [BasisType] nvarchar(255) NULL,
-    [ExecutionDate] datetime NULL
+    [ExecutionDate] datetime NULL,
+    [SequenceNumber] int NULL,
+    [DetectionUnit_Code] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [SJSH_tblComments] (
@@ -1675,17 +1759,25 @@ CREATE TABLE [SJSH_tblComments] (
     [SubItemID] nvarchar(255) NULL,
     [DetectionUnit] nvarchar(255) NULL,
     [Result] nvarchar(255) NULL,
-    [CommentsID] nvarchar(max) NULL,
+    [CommentsID] nvarchar(255) NOT NULL PRIMARY KEY,
     [GreatTime] datetime NULL,
     [MComments] nvarchar(max) NULL,
     [CommentsDate] datetime NULL,
     [ModifyDate] datetime NULL,
-    [CDrawingNumber] nvarchar(255) NULL
+    [CDrawingNumber] nvarchar(255) NULL,
+    [SubItemContent] nvarchar(max) NULL,
+    [Comments] nvarchar(max) NULL,
+    [ItemName] nvarchar(255) NULL,
+    [DetectionUnit_Code] nvarchar(255) NULL,
+    [ItemDescribe] nvarchar(max) NULL,
+    [ItemNo] nvarchar(255) NULL,
+    [Operator] nvarchar(255) NULL,
+    [upload_machine] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [SJSH_tblContent] (
     [SubItemID] nvarchar(255) NULL,
-    [ContentID] nvarchar(max) NULL,
+    [ContentID] nvarchar(255) NOT NULL PRIMARY KEY,
     [SubItemNO] nvarchar(255) NULL,
     [ItemID] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
