@@ -112,6 +112,126 @@ namespace CsTests
             }
         }
 
+        // Through a command builder over the grid's SELECT: adds a row carrying the given "column=value"s, saves it,
+        // sets the changed "column=value" and saves, then deletes the row and saves. A column given without a value
+        // is a key the table numbers itself, read back after the add.
+        private static void AddChangeDelete(SqlConnection c, string select, string change, params object[] columns)
+        {
+            using (var adapter = new SqlDataAdapter(select, c))
+            using (new SqlCommandBuilder(adapter))
+            {
+                var rows = new DataTable();
+                adapter.Fill(rows);
+                var row = rows.NewRow();
+                bool numbered = false;
+                foreach (var group in columns)
+                    foreach (string column in group as string[] ?? new[] { (string)group })
+                        if (column.Contains("=")) Set(row, column); else numbered = true;
+                rows.Rows.Add(row);
+                Assert.Equal(1, adapter.Update(rows));
+                if (numbered)
+                {
+                    rows.Clear();
+                    adapter.Fill(rows);
+                    row = rows.Rows[0];
+                }
+                Set(row, change);
+                Assert.Equal(1, adapter.Update(rows));
+                row.Delete();
+                Assert.Equal(1, adapter.Update(rows));
+            }
+        }
+
+        private static void Set(DataRow row, string columnAndValue)
+        {
+            int split = columnAndValue.IndexOf('=');
+            row[columnAndValue.Substring(0, split)] = columnAndValue.Substring(split + 1);
+        }
+
+        [Fact]
+        public void The_grids_saved_through_a_command_builder_add_change_and_delete_their_rows()
+        {
+            Func<string> id = () => Guid.NewGuid().ToString();
+            string now = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss"), today = DateTime.Now.ToString("yyyy-MM-dd");
+            // The test item and charge columns the test item grids copy from row to row.
+            string[] item = { "ItemCategory2=接闪器", "TestItem=接闪带", "TestStandard=GB 50057", "MeasureValue=0.5", "TestItemUnit=Ω" };
+            string[] charge = { "ChargeTag=0", "ChargeItem=--", "ChargeUnit=--", "IsCalculatedHeight=0", "TestItemHeight=1", "IsCalculatedEnvironment=0",
+                                "ItemEnvironment=1", "ChargeStandard=0", "ChargeStandardID=0", "ChargeUnitPrice=0" };
+            using (var c = Database())
+            {
+                // FLDQJC's template rows (and the ProtectionGrade the charge editor reads) and Window_FLDQJC_ReportManage's grid.
+                AddChangeDelete(c, "SELECT   *  FROM      FLDQJC_TestItem WHERE   SerialNumber= 'S-33'  order by SequenceNumber", "MeasureValue=0.8",
+                    "TestItemID=" + id(), "Serialnumber=S-33", "SequenceNumber=1", item, charge, "TemplateTag=0", "SiteYearID=SY-33", "GreatTime=" + now,
+                    "LicenseNumber=LN-33", "ProtectionGrade=第三类");
+                // The report manager's new hidden dangers.
+                AddChangeDelete(c, "SELECT   *  FROM  FLDQJC_TestHiddenDanger WHERE   SerialNumber= 'S-33'  order by YHSequenceNumber", "RecheckResult=合格",
+                    "HiddenDangerID=" + id(), "SiteYearID=SY-33", "HiddenDangerItem=接闪带", "TestStandard1=GB 50057", "GreatTime=" + now, "SerialNumber=S-33",
+                    "YHSequenceNumber=1", "RecheckResult=不合格", "RecheckDate=--", "RecheckValue=--", "LicenseNumber=LN-33");
+                // The report state page's 办结 of the chosen reports.
+                AddChangeDelete(c, "SELECT * FROM FLDQJC_BasicInformation WHERE  DetectionUnit_Code = 'C-33' AND BranchID = 'B-33' AND CurrentStatus <>'' AND Test_Year = '2024' ", "Choice=False",
+                    "SerialNumber=S-33", "LicenseNumber=LN-33", "DetectionUnit_Code=C-33", "BranchID=B-33", "Test_Year=2024", "Choice=True", "GetDate=" + today,
+                    "GetPerson=李四", "ResponSiblePerson=王五", "GetNotes=--", "CurrentStatus=已办结", "CurrentStatusTag=13", "Operator=admin", "UploadTag=-1");
+                // The acceptance page's added test items, and the charges its editor reads.
+                AddChangeDelete(c, " SELECT   *  FROM      FLYSJC_TestItem WHERE   (SerialNumber = 'S-33')  ORDER BY SequenceNumber", "MeasureValue=0.8",
+                    "TestItemID=" + id(), "SerialNumber=S-33", "GreatTime=" + now, "ItemID=I-33", "SequenceNumber=1", item, charge, "TemplateTag=0",
+                    "LicenseNumber=LN-33", "uploadtag=1");
+                AddChangeDelete(c, "SELECT   *  FROM      FLYSJC_TestHiddenDanger WHERE   SerialNumber= 'S-33'  order by YHSequenceNumber", "RecheckResult=合格",
+                    "HiddenDangerID=" + id(), "HiddenDangerItem=", "TestStandard1=", "GreatTime=" + now, "SerialNumber=S-33", "YHSequenceNumber=1",
+                    "RecheckResult=不合格", "RecheckDate=--", "RecheckValue=--", "ItemID=I-33", "LicenseNumber=LN-33", "uploadtag=-1");
+                // Page_TypeSet's new report types (the parameter page's SELECT of the same kind).
+                AddChangeDelete(c, "SELECT  * FROM DD_ReportType where ReportType='定期检测' ", "ReportTypeName=防雷装置定期检测报告",
+                    "ReportTypeID=1", "ReportType=定期检测", "ReportTypeName=", "ReportType_Tag=", "ReportTemplate=", "ReportTitleName=", "TestItem_IndexID=" + id());
+                // Page_Site_Type's public and private items, and the index rows of Window_Sitetype_View.
+                AddChangeDelete(c, "Select * From DD_ReportType_TestItem_public where 1=1  order by SequenceNumber", "MeasureValue=0.8",
+                    "TestItemID=" + id(), "SequenceNumber=1", "GroupID=" + id(), "ReportTypeID=RT-33", item, charge, "GreatTime=" + now, "TempLateTag=0",
+                    "LicenseNumber=LN-33", "TestItemNumber=0", "uploadtag=-1");
+                AddChangeDelete(c, "Select * From DD_ReportType_TestItem_private Where ReportTypeID = 'RT-33'    order by SequenceNumber", "MeasureValue=0.8",
+                    "TestItemID=" + id(), "SequenceNumber=1", "GroupID=" + id(), "ReportTypeID=RT-33", item, charge, "GreatTime=" + now, "TempLateTag=0",
+                    "LicenseNumber=LN-33", "ReportTypeName=防雷装置定期检测报告", "SiteYearID=SY-33", "TestItemNumber=0", "uploadtag=-1");
+                AddChangeDelete(c, "Select * From DD_ReportType_TestItem_Index Where ReportTypeID = 'RT-33'  order by SequenceNumber", "SequenceNumber=2",
+                    "ID", "GroupID=" + id(), "ReportTypeID=RT-33", "SequenceNumber=1", "TestItem=接闪带", "Is_Group=否", "ItemCategory2=接闪器");
+                AddChangeDelete(c, "Select * From DD_FLDQJC_IndustryTypeGroup where LicenseNumber='LN-33'", "Industry_Type=化工",
+                    "ID=" + id(), "Number=1");
+                // The flow time limits (rows of a business type and licence).
+                AddChangeDelete(c, "SELECT   *  FROM      DD_FlowStatus WHERE   BusinessType= '定期检测' and LicenseNumber='LN-33' order by SortID", "TimeLimit=5",
+                    "ID", "BusinessType=定期检测", "LicenseNumber=LN-33", "TimeLimit=3", "DelayLimit=2");
+                // The design review's contents, bases, comments and additional material.
+                AddChangeDelete(c, " SELECT * FROM SJSH_tblContent WHERE (SubItemID = 'SI-33')   order by TempLateID", "DesignS=--",
+                    "ContentID=" + id(), "SubItemID=SI-33", "GreatTime=" + now, "SubItemNO=1", "ItemID=I-33", "LicenseNumber=LN-33");
+                AddChangeDelete(c, "select * from SJSH_tblBasis where ItemID='I-33'  order by SequenceNo", "BasisName=GB 50343",
+                    "BasisID=" + id(), "ItemID=I-33", "ItemNo=N-33", "SequenceNumber=1", "BasisType=相关技术规范", "BasisName=GB 50057", "ExecutionDate=" + now,
+                    "DetectionUnit_Code=C-33", "LicenseNumber=LN-33", "SequenceNo=1");
+                AddChangeDelete(c, "SELECT  *  FROM SJSH_tblComments WHERE   ItemID = 'I-33'  ORDER BY SequenceNumber", "Comments=符合",
+                    "CommentsID=" + id(), "ItemID=I-33", "GreatTime=" + now, "ItemNo=N-33", "SubItemContent=接闪器", "Comments=--", "Result=--", "Operator=admin",
+                    "LicenseNumber=LN-33", "SequenceNumber=1", "CDrawingNumber=--", "MComments=--", "CommentsDate=" + today, "ItemName=甲厂",
+                    "DetectionUnit_Code=C-33", "ItemDescribe=--", "DetectionUnit=检测中心", "upload_machine=PC-33");
+                AddChangeDelete(c, "SELECT * FROM SJSH_tblAdditionalMaterial WHERE ItemID = 'I-33'  ORDER BY SequenceNumber", "MaterialName=接地图",
+                    "AddID=" + id(), "SequenceNumber=1", "ItemID=I-33", "ItemNo=N-33", "ItemName=甲厂", "GreatTime=" + now, "Operator=admin", "LicenseNumber=LN-33",
+                    "MaterialName=--", "AdditionalDate=" + today, "DetectionUnit_Code=C-33", "ItemDescribe=--", "DetectionUnit=检测中心", "upload_machine=PC-33");
+                // The equipment page's 申领 of an instrument, and the site its box names.
+                AddChangeDelete(c, "SELECT  * FROM      Equipment_Management where (DetectionUnit_Code = 'C-33') AND (State = '2') AND (Group_NO LIKE '%检测一部%')  ORDER BY Group_NO, EquipmentName", "UnitNameOrSiteName=甲厂",
+                    "EM_ID=" + id(), "EquipmentID=E-33", "Group_NO=检测一部", "BarCode=B-33", "StateGetPerson=admin", "StateGetTime=" + now, "EquipmentName=接地电阻仪",
+                    "EquipmentNumber=1", "DetectionUnit=检测中心", "DetectionUnit_Code=C-33", "State=2", "OutPerson=李四", "LicenseNumber=LN-33");
+                // The quality inspection and record windows' added entries.
+                foreach (string table in new[] { "Public_Quality_inspection", "Public_Record_P" })
+                    AddChangeDelete(c, "SELECT   *  FROM      " + table + " WHERE   ReportNumber= 'S-33' and LicenseNumber='LN-33'", "the_error_content=编号错误",
+                        "ID=" + id(), "CreateTime=" + now, "Handler=admin", "FlowName=审核", "ReportNumber=S-33", "the_error_content=--",
+                        "matter_of_principle=0", "Not_matter_of_principle=0", "LicenseNumber=LN-33");
+                // The work plan's helpers and the report counters.
+                AddChangeDelete(c, "SELECT  * FROM DwTaskHelper Where TaskId='T-33'   ORDER BY CreateTime Desc", "HelperName=王五",
+                    "ID", "TaskId=T-33", "HelperName=李四", "CreateTime=" + now);
+                AddChangeDelete(c, "SELECT * FROM Public_SerialNumber where  LicenseNumber='LN-33'", "CurrentNumber=8",
+                    "ID", "BusinessType=定期检测", "CurrentNumber=7", "LicenseNumber=LN-33");
+
+                // Window_Public_CAD's first save of a drawing.
+                using (var insert = new SqlCommand("insert into  Public_FileStore  (filetype,serialnumber ,filename,CreatorName, DetectionUnit_Code,SiteYearID,BusinessType,BusinessSubType,BusinessSubType1,cadimage,LicenseNumber) values ('AutoCAD文件','S-33','cadimage','admin','C-33','SY-33','定期检测','报告管理','检测报告',@imgDataT,'LN-33')", c))
+                {
+                    insert.Parameters.AddWithValue("@imgDataT", new byte[] { 1, 2, 3 });
+                    Assert.Equal(1, insert.ExecuteNonQuery());
+                }
+            }
+        }
+
         [Fact]
         public void A_lightning_survey_added_on_the_LZDC_page_gets_a_SerialNumber_to_delete_it_by()
         {
