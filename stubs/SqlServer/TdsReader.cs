@@ -111,20 +111,14 @@ namespace SqlServerStandIn
                         if (data == null) return null;
                         return enc == null ? (object)data : enc.GetString(data);
                     }
-                case 0x22: case 0x23: case 0x63:
+                case 0x63:
                     {
-                        // image, text, ntext: SqlClient sends a statement or parameter list of over 4000 characters as ntext.
+                        // ntext: SqlClient sends a statement or parameter list of over 4000 characters as ntext.
                         Int(); // max length
-                        Encoding enc = null;
-                        if (type != 0x22)
-                        {
-                            var coll = Bytes(5);
-                            enc = type == 0x63 ? Encoding.Unicode : CodePage(coll);
-                        }
+                        Bytes(5); // collation
                         int len = Int();
                         if (len == -1) return null;
-                        byte[] data = Bytes(len);
-                        return enc == null ? (object)data : enc.GetString(data);
+                        return Encoding.Unicode.GetString(Bytes(len));
                     }
             }
             throw Unsupported(type);
