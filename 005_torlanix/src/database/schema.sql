@@ -2034,6 +2034,8 @@ CREATE TABLE [SJSH_YSJC_ProjectArchives_TrackRecord] (
     [Creator] nvarchar(255) NULL,
     [ItemName] nvarchar(255) NULL,
     [ItemDescribe] nvarchar(max) NULL,
+    [ItemNo] nvarchar(255) NULL,
+    [DetectionUnit] nvarchar(255) NULL,
     [TrackTime] datetime NULL,
     [TrackCategory] nvarchar(255) NULL,
     [TrackDescribe] nvarchar(max) NULL,
@@ -2045,7 +2047,13 @@ CREATE TABLE [SJSH_YSJC_ProjectArchives_TrackRecord] (
     [TrackObject_Tel] nvarchar(255) NULL,
     [TrackWay] nvarchar(255) NULL,
     [TrackObject_Reply] nvarchar(255) NULL,
-    [Note] nvarchar(max) NULL
+    [Note] nvarchar(max) NULL,
+    [UploadTag] nvarchar(255) NULL,
+    [UploadTime] datetime NULL,
+    [ComputerSerialNumber] nvarchar(255) NULL,
+    [UploadState] nvarchar(255) NULL,
+    [UploadUser] nvarchar(255) NULL,
+    [upload_machine] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [SMS_BusinessType] (
