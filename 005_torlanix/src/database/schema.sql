@@ -2036,7 +2036,7 @@ CREATE TABLE [SJSH_YSJC_ProjectArchives_TrackRecord] (
     [ItemDescribe] nvarchar(max) NULL,
     [ItemNo] nvarchar(255) NULL,
     [DetectionUnit] nvarchar(255) NULL,
-    [TrackTime] datetime NULL,
+    [TrackTime] nvarchar(255) NULL,
     [TrackCategory] nvarchar(255) NULL,
     [TrackDescribe] nvarchar(max) NULL,
     [TrackPeople] nvarchar(255) NULL,
