@@ -2543,13 +2543,13 @@ SELECT c.[ItemID] AS [ItemID],
        c.[SubItemID] AS [SubItemID],
        c.[GreatTime] AS [GreatTime],
        c.[SequenceNumber] AS [SequenceNumber],
-       s.[SubItemContent] AS [SubItemContent],
-       s.[Comments] AS [Comments],
+       c.[SubItemContent] AS [SubItemContent],
+       c.[Comments] AS [Comments],
        c.[MComments] AS [MComments],
        c.[CommentsDate] AS [CommentsDate],
        c.[ModifyDate] AS [ModifyDate],
        c.[CDrawingNumber] AS [CDrawingNumber]
-FROM SJSH_tblComments c LEFT JOIN SJSH_tblItem i ON i.ItemID = c.ItemID LEFT JOIN SJSH_tblSubItem s ON s.SubItemID = c.SubItemID
+FROM SJSH_tblComments c LEFT JOIN SJSH_tblItem i ON i.ItemID = c.ItemID
 GO
 CREATE VIEW [View_SJSH_tblItem] AS
 SELECT i.[ItemID] AS [ItemID],
@@ -2606,6 +2606,7 @@ SELECT s.[DetectionUnit_Code] AS [DetectionUnit_Code],
        b.[BrContactPerson_TEL] AS [BrContactPerson_TEL],
        b.[BrContactPerson_TEL1] AS [BrContactPerson_TEL1],
        s.[SiteName] AS [SiteName],
-       s.[ProtectionGrade] AS [ProtectionGrade]
+       s.[ProtectionGrade] AS [ProtectionGrade],
+       (SELECT SUM(ch.[ReceiptsCost]) FROM FLDQJC_UnitsFile_Charge ch WHERE ch.UnitID = s.UnitID) AS [ReceiptsCost]
 FROM FLDQJC_UnitsFile_Site s LEFT JOIN FLDQJC_UnitsFile_Branch b ON b.BranchID = s.BranchID LEFT JOIN FLDQJC_UnitsFile u ON u.UnitID = s.UnitID
 GO
