@@ -129,12 +129,14 @@ CREATE TABLE [dd_chargestandard] (
 GO
 CREATE TABLE [DD_City] (
     [CityID] nvarchar(255) NULL,
-    [ProID] nvarchar(255) NULL
+    [ProID] nvarchar(255) NULL,
+    [CityName] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [DD_District] (
     [CityID] nvarchar(255) NULL,
-    [LicenseNumber] nvarchar(255) NULL
+    [LicenseNumber] nvarchar(255) NULL,
+    [DistrictName] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [DD_Electronic_official_seal] (
@@ -235,7 +237,9 @@ CREATE TABLE [DD_FLSJSH_IndustryType] (
 )
 GO
 CREATE TABLE [DD_Province] (
-    [CityName] nvarchar(255) NULL
+    [CityName] nvarchar(255) NULL,
+    [ProID] nvarchar(255) NULL,
+    [ProName] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [DD_ReportType] (
