@@ -1,5 +1,5 @@
 // Stand-in for SQL Server: cuts a T-SQL batch into statements, turns the few T-SQL forms the callers use into SQLite (INSERT without INTO, TOP n, dbo. prefixes, isnull, getdate() and friends, UPDATE a SET a.col = ... FROM T a, ..., int IDENTITY and (max) sizes in CREATE TABLE,
-// select items written alias = expression, CONVERT(float, x), DATENAME(hh, x), master..sysprocesses with db_id(name), BACKUP DATABASE, RESTORE DATABASE and KILL) and runs them on SQLite.
+// uniqueidentifier and bit columns in CREATE TABLE, select items written alias = expression, CONVERT(float, x), DATENAME(hh, x), master..sysprocesses with db_id(name), BACKUP DATABASE, RESTORE DATABASE and KILL) and runs them on SQLite.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -9,7 +9,7 @@ using SQLitePCL;
 
 namespace SqlServerStandIn
 {
-    internal enum ColKind { Text, Int, BigInt, Float, Bit, DateTime, Decimal, Binary }
+    internal enum ColKind { Text, Int, BigInt, Float, Bit, DateTime, Decimal, Binary, Guid }
 
     internal struct ColType
     {
@@ -271,6 +271,16 @@ namespace SqlServerStandIn
                     // nvarchar(max), varbinary(max): SQLite takes the type name without a size.
                     toks[sig[k - 1]] = toks[sig[k]] = toks[sig[k + 1]] = new Tok { Text = "" };
                 }
+                else if (first == "CREATE" && Is(S(1), "TABLE") && k > 3 && Is(t, "UNIQUEIDENTIFIER"))
+                {
+                    // [col] uniqueidentifier: GUID text, compared without regard to case, and a value that is no GUID refused (error 8169).
+                    toks[sig[k]] = new Tok { Text = t.Text + " COLLATE uniqueidentifier CONSTRAINT uniqueidentifier CHECK (isguid(" + toks[sig[k - 1]].Text + "))", Sig = true, Word = true };
+                }
+                else if (first == "CREATE" && Is(S(1), "TABLE") && k > 3 && Is(t, "BIT"))
+                {
+                    // [col] bit: text affinity, so that 'True'/'False', 1/0 and '1'/'0', stored or compared, meet under the bit collation.
+                    toks[sig[k]] = new Tok { Text = t.Text + " text COLLATE bit", Sig = true, Word = true };
+                }
             }
 
             if (st.Kind == StmtKind.Update) UpdateFrom(toks);
@@ -495,7 +505,7 @@ namespace SqlServerStandIn
         {
             object v = r.GetValue(i);
             if (declared.Contains("INT")) return r.GetInt64(i);
-            if (declared.Contains("BIT") || declared.Contains("BOOL")) return r.GetBoolean(i);
+            if (declared.Contains("BIT") || declared.Contains("BOOL")) return v is string ? BitOf((string)v).Value : r.GetBoolean(i);
             if (declared.Contains("REAL") || declared.Contains("FLOA") || declared.Contains("DOUB")) return r.GetDouble(i);
             if (declared.Contains("DEC") || declared.Contains("NUMERIC") || declared.Contains("MONEY")) return (decimal)r.GetDouble(i);
             if ((declared.Contains("DATE") || declared.Contains("TIME")) && v is string) return r.GetDateTime(i);
@@ -507,7 +517,7 @@ namespace SqlServerStandIn
         // SQLite gives each value its own type; a TDS column needs one, chosen from the values and the declared type.
         private static ColType TypeOf(ResultSet rs, int col, string declared)
         {
-            bool any = false, allInt = true, allNum = true, allBool = true, allDate = true, allDec = true, allBytes = true;
+            bool any = false, allInt = true, allNum = true, allBool = true, allDate = true, allDec = true, allBytes = true, allGuid = true;
             bool fitsInt = true, max = false;
             int scale = 0;
             foreach (var row in rs.Rows)
@@ -523,6 +533,7 @@ namespace SqlServerStandIn
                 allDate &= v is DateTime;
                 allDec &= v is decimal;
                 allBytes &= v is byte[];
+                allGuid &= v is Guid;
                 if (isInt) { long l = Convert.ToInt64(v); fitsInt &= l >= int.MinValue && l <= int.MaxValue; }
                 if (v is decimal) scale = Math.Max(scale, (decimal.GetBits((decimal)v)[3] >> 16) & 0xFF);
                 if (v is string && ((string)v).Length > 4000) max = true;
@@ -537,6 +548,7 @@ namespace SqlServerStandIn
                 if (declared.Contains("DEC") || declared.Contains("NUMERIC") || declared.Contains("MONEY")) return new ColType { Kind = ColKind.Decimal, Scale = 4 };
                 if (declared.Contains("DATE") || declared.Contains("TIME")) return new ColType { Kind = ColKind.DateTime };
                 if (declared.Contains("BLOB") || declared.Contains("BINARY") || declared.Contains("IMAGE")) return new ColType { Kind = ColKind.Binary };
+                if (declared.Contains("UNIQUEIDENTIFIER") || declared.Contains("GUID")) return new ColType { Kind = ColKind.Guid };
                 return new ColType { Kind = ColKind.Text };
             }
             if (declared.Length == 0 && rs.Rows.TrueForAll(row => row[col] == null || (row[col] is string && DateShape.IsMatch((string)row[col]))))
@@ -551,6 +563,7 @@ namespace SqlServerStandIn
             if (allNum) return new ColType { Kind = ColKind.Float };
             if (allDate) return new ColType { Kind = ColKind.DateTime };
             if (allBytes) return new ColType { Kind = ColKind.Binary, Max = max };
+            if (allGuid) return new ColType { Kind = ColKind.Guid };
             foreach (var row in rs.Rows)
                 if (row[col] != null && AsText(row[col]).Length > 4000) max = true;
             return new ColType { Kind = ColKind.Text, Max = max };
@@ -558,6 +571,20 @@ namespace SqlServerStandIn
 
         private static readonly System.Text.RegularExpressions.Regex DateShape =
             new System.Text.RegularExpressions.Regex(@"^\d{4}-\d{2}-\d{2}( \d{2}:\d{2}:\d{2}(\.\d{1,3})?)?$");
+
+        // The text forms SQL Server takes for a uniqueidentifier: 8-4-4-4-12 hex digits, bare or in braces.
+        private static readonly System.Text.RegularExpressions.Regex GuidShape =
+            new System.Text.RegularExpressions.Regex(@"^([0-9A-Fa-f]{8}-[0-9A-Fa-f]{4}-[0-9A-Fa-f]{4}-[0-9A-Fa-f]{4}-[0-9A-Fa-f]{12}|\{[0-9A-Fa-f]{8}-[0-9A-Fa-f]{4}-[0-9A-Fa-f]{4}-[0-9A-Fa-f]{4}-[0-9A-Fa-f]{12}\})$");
+
+        // The bit a text stands for, as SQL Server converts it: 'True' or 'False' in any case, or a number (any but 0 is 1); null for other text.
+        internal static bool? BitOf(string s)
+        {
+            double d;
+            s = s.Trim();
+            if (s.Equals("true", StringComparison.OrdinalIgnoreCase)) return true;
+            if (s.Equals("false", StringComparison.OrdinalIgnoreCase)) return false;
+            return double.TryParse(s, NumberStyles.Float, CultureInfo.InvariantCulture, out d) ? d != 0 : (bool?)null;
+        }
 
         public static string AsText(object v)
         {
@@ -578,6 +605,7 @@ namespace SqlServerStandIn
             if (msg.Contains("syntax error") || msg.StartsWith("incomplete input")) return new SqlError(102, "Incorrect syntax: " + msg);
             if (msg.StartsWith("UNIQUE constraint failed") || msg.Contains("PRIMARY KEY")) return new SqlError(2627, "Violation of PRIMARY KEY or UNIQUE constraint: " + msg);
             if (msg.StartsWith("NOT NULL constraint failed")) return new SqlError(515, "Cannot insert the value NULL: " + msg);
+            if (msg == "CHECK constraint failed: uniqueidentifier") return new SqlError(8169, "Conversion failed when converting from a character string to uniqueidentifier.");
             if (msg.Contains("constraint failed")) return new SqlError(547, "The statement conflicted with a constraint: " + msg);
             if (msg.Contains("interrupt")) return new SqlError(3617, "The query was cancelled.");
             if (msg.Contains("locked") || msg.Contains("busy")) return new SqlError(1222, "Lock request time out period exceeded: " + msg);
@@ -586,7 +614,8 @@ namespace SqlServerStandIn
 
         // ---- T-SQL functions the callers use, added to SQLite ----
 
-        /// <summary>Adds getdate, len, year, month, day, newid, convert (to float) and datename (hh) to an opened connection.</summary>
+        /// <summary>Adds getdate, len, year, month, day, newid, convert (to float) and datename (hh) to an opened connection,
+        /// and what the uniqueidentifier and bit columns use: isguid and the uniqueidentifier and bit collations.</summary>
         public static void RegisterFunctions(SqliteConnection conn)
         {
             conn.CreateFunction("getdate", () => DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture));
@@ -599,6 +628,13 @@ namespace SqlServerStandIn
                 : v == null || v is DBNull ? DBNull.Value : (object)Convert.ToDouble(v, CultureInfo.InvariantCulture));
             conn.CreateFunction("datename", (string part, object v) => !part.Equals("hh", StringComparison.OrdinalIgnoreCase) ? throw new NotSupportedException("DATENAME " + part)
                 : ToDate(v).HasValue ? (object)ToDate(v).Value.Hour.ToString(CultureInfo.InvariantCulture) : DBNull.Value);
+            conn.CreateFunction("isguid", (object v) => v == null || v is DBNull || (v is string && GuidShape.IsMatch((string)v)));
+            conn.CreateCollation("uniqueidentifier", (x, y) => string.Compare(x.Trim('{', '}'), y.Trim('{', '}'), StringComparison.OrdinalIgnoreCase));
+            conn.CreateCollation("bit", (x, y) =>
+            {
+                bool? a = BitOf(x), b = BitOf(y);
+                return a.HasValue && b.HasValue ? a.Value.CompareTo(b.Value) : string.CompareOrdinal(x, y);
+            });
         }
 
         internal static DateTime? ToDate(object v)

@@ -98,6 +98,7 @@ namespace SqlServerStandIn
                     case ColKind.DateTime: Byte(0x6F); Byte(8); break;
                     case ColKind.Decimal: Byte(0x6A); Byte(17); Byte(38); Byte(t.Scale); break;
                     case ColKind.Binary: Byte(0xA5); UShort(t.Max ? 0xFFFF : 8000); break;
+                    case ColKind.Guid: Byte(0x24); Byte(16); break;
                     default: Byte(0xE7); UShort(t.Max ? 0xFFFF : 8000); Bytes(Collation); break;
                 }
                 BVarchar(rs.Names[i]);
@@ -142,6 +143,7 @@ namespace SqlServerStandIn
                     case ColKind.DateTime: Byte(8); DateTimeValue((DateTime)v); break;
                     case ColKind.Decimal: Byte(17); DecimalValue(Convert.ToDecimal(v), t.Scale); break;
                     case ColKind.Binary: VarValue((byte[])v, t.Max); break;
+                    case ColKind.Guid: Byte(16); Bytes(((Guid)v).ToByteArray()); break;   // the first three groups little-endian, as SqlClient reads them
                     default: VarValue(Encoding.Unicode.GetBytes(SqlEngine.AsText(v)), t.Max); break;
                 }
             }
