@@ -80,11 +80,12 @@ namespace CsTests
         {
             using (var c = Database())
             {
+                string unit = Guid.NewGuid().ToString();
                 Exec(c, "INSERT INTO DD_FLDQJC_IndustryType (IndustryType, IndustryID) VALUES ('化工', 'I7')");
-                Exec(c, "INSERT INTO FLDQJC_UnitsFile (UnitID, Industry_Type) VALUES ('U-sync', '化工')");
+                Exec(c, "INSERT INTO FLDQJC_UnitsFile (UnitID, Industry_Type) VALUES ('" + unit + "', '化工')");
                 // Page_FLDQJC_UnitsFile's 同步行业类别代码 for the unit shown.
-                Assert.Equal(1, Exec(c, "Update DQJC_UnitsFile Set DQJC_UnitsFile.IndustryID=DQJC_IndustryType.IndustryID From FLDQJC_UnitsFile DQJC_UnitsFile,DD_FLDQJC_IndustryType DQJC_IndustryType Where DQJC_UnitsFile.Industry_Type=DQJC_IndustryType.IndustryType And DQJC_UnitsFile.UnitID='U-sync'"));
-                Assert.Equal("I7", Fill(c, "SELECT IndustryID FROM FLDQJC_UnitsFile WHERE UnitID='U-sync'").Rows[0][0]);
+                Assert.Equal(1, Exec(c, "Update DQJC_UnitsFile Set DQJC_UnitsFile.IndustryID=DQJC_IndustryType.IndustryID From FLDQJC_UnitsFile DQJC_UnitsFile,DD_FLDQJC_IndustryType DQJC_IndustryType Where DQJC_UnitsFile.Industry_Type=DQJC_IndustryType.IndustryType And DQJC_UnitsFile.UnitID='" + unit + "'"));
+                Assert.Equal("I7", Fill(c, "SELECT IndustryID FROM FLDQJC_UnitsFile WHERE UnitID='" + unit + "'").Rows[0][0]);
             }
         }
 
@@ -152,6 +153,7 @@ namespace CsTests
         public void The_grids_saved_through_a_command_builder_add_change_and_delete_their_rows()
         {
             Func<string> id = () => Guid.NewGuid().ToString();
+            string branch = id();
             string now = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss"), today = DateTime.Now.ToString("yyyy-MM-dd");
             // The test item and charge columns the test item grids copy from row to row.
             string[] item = { "ItemCategory2=接闪器", "TestItem=接闪带", "TestStandard=GB 50057", "MeasureValue=0.5", "TestItemUnit=Ω" };
@@ -168,8 +170,8 @@ namespace CsTests
                     "HiddenDangerID=" + id(), "SiteYearID=SY-33", "HiddenDangerItem=接闪带", "TestStandard1=GB 50057", "GreatTime=" + now, "SerialNumber=S-33",
                     "YHSequenceNumber=1", "RecheckResult=不合格", "RecheckDate=--", "RecheckValue=--", "LicenseNumber=LN-33");
                 // The report state page's 办结 of the chosen reports.
-                AddChangeDelete(c, "SELECT * FROM FLDQJC_BasicInformation WHERE  DetectionUnit_Code = 'C-33' AND BranchID = 'B-33' AND CurrentStatus <>'' AND Test_Year = '2024' ", "Choice=False",
-                    "SerialNumber=S-33", "LicenseNumber=LN-33", "DetectionUnit_Code=C-33", "BranchID=B-33", "Test_Year=2024", "Choice=True", "GetDate=" + today,
+                AddChangeDelete(c, "SELECT * FROM FLDQJC_BasicInformation WHERE  DetectionUnit_Code = 'C-33' AND BranchID = '" + branch + "' AND CurrentStatus <>'' AND Test_Year = '2024' ", "Choice=False",
+                    "SerialNumber=S-33", "LicenseNumber=LN-33", "DetectionUnit_Code=C-33", "BranchID=" + branch, "Test_Year=2024", "Choice=True", "GetDate=" + today,
                     "GetPerson=李四", "ResponSiblePerson=王五", "GetNotes=--", "CurrentStatus=已办结", "CurrentStatusTag=13", "Operator=admin", "UploadTag=-1");
                 // The acceptance page's added test items, and the charges its editor reads.
                 AddChangeDelete(c, " SELECT   *  FROM      FLYSJC_TestItem WHERE   (SerialNumber = 'S-33')  ORDER BY SequenceNumber", "MeasureValue=0.8",

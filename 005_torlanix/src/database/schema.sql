@@ -153,12 +153,12 @@ CREATE TABLE [DD_Electronic_official_seal] (
     [Electronic_official_seal_Image2] varbinary(max) NULL,
     [Electronic_official_seal_Image3] varbinary(max) NULL,
     [Electronic_official_seal_Image4] varbinary(max) NULL,
-    [IsEnable] nvarchar(255) NULL,
+    [IsEnable] bit NULL,
     [DetectionUnit_GUID] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [DD_ElectronicSignature] (
-    [IsEnable] nvarchar(255) NULL,
+    [IsEnable] bit NULL,
     [name] nvarchar(255) NULL,
     [IDcard_Number] nvarchar(255) NULL,
     [ID] nvarchar(255) NULL,
@@ -215,7 +215,7 @@ CREATE TABLE [DD_FlowStatus] (
     [LicenseNumber] nvarchar(255) NULL,
     [BusinessSubType] nvarchar(255) NULL,
     [CurrentStatusTag] nvarchar(255) NULL,
-    [FlowID] nvarchar(255) NULL,
+    [FlowID] uniqueidentifier NULL,
     [SortID] nvarchar(255) NULL,
     [BusinessSubType1] nvarchar(255) NULL,
     [FlowName] nvarchar(255) NULL,
@@ -565,7 +565,7 @@ CREATE TABLE [FLDQJC_BasicInformation] (
     [barcode] nvarchar(255) NULL,
     [getdate] datetime NULL,
     [TestMark] int NULL,
-    [UnitID] nvarchar(255) NULL,
+    [UnitID] uniqueidentifier NULL,
     [District] nvarchar(255) NULL,
     [TestPopedom] nvarchar(255) NULL,
     [testdate] datetime NULL,
@@ -582,7 +582,7 @@ CREATE TABLE [FLDQJC_BasicInformation] (
     [Site_District] nvarchar(255) NULL,
     [Address] nvarchar(255) NULL,
     [ReportTypeName] nvarchar(255) NULL,
-    [BranchID] nvarchar(255) NULL,
+    [BranchID] uniqueidentifier NULL,
     [CurrentStatus] nvarchar(255) NULL,
     [CurrentStatusTag] int NULL,
     [getperson] nvarchar(255) NULL,
@@ -866,7 +866,7 @@ GO
 CREATE TABLE [FLDQJC_UnitsFile] (
     [DetectionUnit_Code] nvarchar(255) NULL,
     [UnitName] nvarchar(255) NULL,
-    [UnitID] nvarchar(255) NULL,
+    [UnitID] uniqueidentifier NULL,
     [TestMark] nvarchar(255) NULL,
     [IndustryID] nvarchar(255) NULL,
     [ISClosing] nvarchar(255) NULL,
@@ -947,10 +947,10 @@ CREATE TABLE [FLDQJC_UnitsFile] (
 GO
 CREATE TABLE [FLDQJC_UnitsFile_Branch] (
     [DetectionUnit_Code] nvarchar(255) NULL,
-    [UnitID] nvarchar(255) NULL,
+    [UnitID] uniqueidentifier NULL,
     [TestMark] nvarchar(255) NULL,
     [BrName] nvarchar(255) NULL,
-    [BranchID] nvarchar(255) NULL,
+    [BranchID] uniqueidentifier NULL,
     [BranchTypeID] nvarchar(255) NULL,
     [BrISClosing] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
@@ -995,7 +995,7 @@ CREATE TABLE [FLDQJC_UnitsFile_Charge] (
     [TestPopedom] nvarchar(255) NULL,
     [UnitName] nvarchar(255) NULL,
     [ChargeID] nvarchar(255) NULL,
-    [UnitID] nvarchar(255) NULL,
+    [UnitID] uniqueidentifier NULL,
     [Test_Year] nvarchar(255) NULL,
     [AdjustCost] nvarchar(255) NULL,
     [ContactPerson] nvarchar(255) NULL,
@@ -1032,12 +1032,12 @@ GO
 CREATE TABLE [FLDQJC_UnitsFile_Site] (
     [TestMark] nvarchar(255) NULL,
     [SiteName] nvarchar(255) NULL,
-    [BranchID] nvarchar(255) NULL,
+    [BranchID] uniqueidentifier NULL,
     [SiteID] nvarchar(255) NULL,
     [siteisclosing] nvarchar(255) NULL,
     [UnitName] nvarchar(255) NULL,
     [DetectionUnit_Code] nvarchar(255) NULL,
-    [UnitID] nvarchar(255) NULL,
+    [UnitID] uniqueidentifier NULL,
     [SiteSfetyofficer_tel] nvarchar(255) NULL,
     [CreateTime] datetime NULL,
     [EntryPersonnel] nvarchar(255) NULL,
@@ -1410,7 +1410,7 @@ CREATE TABLE [Limits_Action] (
 )
 GO
 CREATE TABLE [Limits_ActionGroupRelation] (
-    [GroupID] nvarchar(255) NULL,
+    [GroupID] uniqueidentifier NULL,
     [ID] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
     [GroupName] nvarchar(255) NULL,
@@ -1435,7 +1435,7 @@ CREATE TABLE [limits_function] (
 GO
 CREATE TABLE [Limits_Group] (
     [SingleOrder] nvarchar(255) NULL,
-    [GroupID] nvarchar(255) NULL,
+    [GroupID] uniqueidentifier NULL,
     [GroupName] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
     [GroupDescription] nvarchar(max) NULL,
@@ -1452,7 +1452,7 @@ CREATE TABLE [Limits_User] (
     [DownTime] datetime NULL,
     [LicenseNumber] nvarchar(255) NULL,
     [personal_id] nvarchar(255) NULL,
-    [UserID] nvarchar(255) NULL,
+    [UserID] uniqueidentifier NULL,
     [Logo_back] varbinary(max) NULL,
     [DepartmentID] nvarchar(255) NULL,
     [Password] nvarchar(255) NULL,
@@ -1473,10 +1473,10 @@ CREATE TABLE [Limits_User] (
 GO
 CREATE TABLE [Limits_UserGroupRelation] (
     [ID] nvarchar(255) NULL,
-    [UserID] nvarchar(255) NULL,
+    [UserID] uniqueidentifier NULL,
     [UserName] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
-    [GroupID] nvarchar(255) NULL,
+    [GroupID] uniqueidentifier NULL,
     [GroupName] nvarchar(255) NULL,
     [GreatorID] nvarchar(255) NULL,
     [GroupDescription] nvarchar(max) NULL,
