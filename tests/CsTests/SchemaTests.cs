@@ -246,5 +246,107 @@ namespace CsTests
                 Assert.Equal(1, Exec(c, "Delete From  FL_LZDC WHERE SerialNumber ='" + rows.Rows[0]["SerialNumber"] + "' and LicenseNumber='LZ-1'"));
             }
         }
+
+        [Fact]
+        public void The_ids_the_code_takes_into_a_Guid_come_back_as_Guids_and_IsEnable_as_the_Boolean_of_IsChecked()
+        {
+            string global_sql = " and LicenseNumber='LN-38'", now = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss"), testDate = "2024-05-06";
+            var image = new byte[] { 1, 2, 3 };
+            using (var c = Database())
+            {
+                // 操作员帐号及权限管理: Window_System_Limits' new operator, System_Limits' new group and MainWindow's Button_AddGroup giving it to the
+                // operator, each read back with its grid's query into the Guid that the grids' double-clicks and the group buttons take.
+                Exec(c, "INSERT Into Limits_User (UserID,DepartmentID,DepartmentName,Name,Post,Unit,Password,CreatTime,GreatorID,DetectionUnit_Code,DetectionUnit,Personal_ID,LicenseNumber) values ('" + Guid.NewGuid().ToString() + "'," +
+                        "NULL,'','张三','检测员','乙检测站','123456','" + now + "'," + "NULL,'C-38','乙检测站','','LN-38')");
+                DataRow user = Fill(c, "Select * From Limits_User Where Unit Like '%乙检测站%' and Name LIKE '%%' OR Name LIKE '%%' and DetectionUnit_Code ='C-38'" + global_sql + " Order by id").Rows[0];
+                Guid userId = (Guid)user["UserID"];
+                Exec(c, "INSERT Into Limits_Group (GroupID,GroupName,GroupDescription,GreatorID,GreatorName,CreateTime,LicenseNumber) values ('" + Guid.NewGuid().ToString() + "','检测员组','检测报告的录入',NULL,'管理员','" + now + "','LN-38') ");
+                DataRow group = Fill(c, "SELECT * FROM Limits_Group where 1=1 ORDER BY SingleOrder").Select("GroupName='检测员组'")[0];
+                Guid groupId = (Guid)group["GroupID"];
+                Exec(c, "Insert into Limits_UserGroupRelation (UserID,UserName,GroupID,GroupName,GroupDescription,GreatorID,GreatorName,CreateTime,LicenseNumber) values ('" + userId.ToString() + "','张三','" + group["GroupID"].ToString() +
+                        "','检测员组','检测报告的录入','" + Guid.NewGuid().ToString() + "','管理员','" + now + "','LN-38')");
+                DataRow relation = Fill(c, "SELECT * FROM Limits_UserGroupRelation WHERE UserID = '" + userId.ToString() + "'" + global_sql + " ORDER BY GroupName").Rows[0];
+                Assert.Equal(groupId, (Guid)relation["GroupID"]);
+                Assert.Equal(userId, (Guid)relation["UserID"]);
+
+                // The units file's new unit and branch, and Page_FLDQJC_ReportManage's new report on a site of the branch, read back as the test-state
+                // page fills its unit and branch grids and as the report-state page finds the branch's reports; the Guids are taken as the test-state,
+                // report-state and report-statistics pages take them from those grids.
+                string unit = Guid.NewGuid().ToString(), branch = Guid.NewGuid().ToString(), site = Guid.NewGuid().ToString();
+                Exec(c, "INSERT INTO FLDQJC_UnitsFile (UnitID,CreateTime,EntryPersonnel,UnitName,AdministrativeUnit,CertificateNumber,ORGCode,UnitNature,IndustryID,Industry_Type,BusinessScope,DangerousSource,Product,RegisteredCapital,Province,City,District,Address,ZIP,GPS_E,GPS_N,GPS_H,Corporation,CorporationPost, Corporation_TEL,Corporation_TEL1,SafetyOfficer,SafetyOfficerPost,SafetyOfficer_TEL,SafetyOfficer_TEL1,ContactPerson,ContactPersonPost,ContactPerson_TEL,ContactPerson_TEL1,Email,BuildDate,ISClosing,ClosingTime,UnitOverview,PersonnelNumbers,BuildingHighest,BuildingArea,FloorArea,LPSafeDuty,LWReceiving,RiskEvaluation,CheckORacceptance,LPSInstall,LDEP,DisasterHistory,SafeEducation,LSWfile,BranchNumber,SiteNumber,State_Change_Info,DepartmentID,DepartmentName,DetectionUnit,DetectionUnit_Code,TestMark,State,LicenseNumber) values ( '"
+                        + unit + "','" + now
+                        + "','张三','甲厂','','','','','' ,'','','','','','','','','','','','','','','', '','','','','','','','','','','',NULL,'False',NULL,'','','','','', '','','','','','','','','',NULL,'','','','','乙检测站','C-38','1','','LN-38')");
+                Exec(c, "INSERT INTO FLDQJC_UnitsFile_Branch (BranchID,BrName,CreateTime,EntryPersonnel,BranchTag,UnitID,City,District,BrAddress,BrDangerousSource,BranchTypeID,Branch_Type,BrZIP,BrEmail,BrGPS_E,BrGPS_N,BrGPS_H,BrSafetyOfficer,BrSafetyOfficerPost,BrSafetyOfficer_TEL,BrSafetyOfficer_TEL1,BrContactPerson,BrContactPersonPost,BrContactPerson_TEL,BrContactPerson_TEL1,BrProduct, BrOverview,BrBuildDate,BrISClosing,BrClosingTime,BrLPSInstall,DepartmentID,DepartmentName,SiteNumber,BRDepartment,State,State_Change_Info,DetectionUnit,DetectionUnit_Code,TestMark,LicenseNumber) values ( '"
+                        + branch + "','一车间','" + now + "','张三','','" + unit + "','','','' ,'','','','','','','','','','','','','','','', '','','',NULL,'False',NULL,'','','','','','','','乙检测站','C-38','1','LN-38')");
+                using (var insert = new SqlCommand("INSERT INTO FLDQJC_BasicInformation (SiteID,UnitID,UnitName,BranchID,BranchName,SiteName,SiteNature,SiteTypeID,SiteType,DetectionCycle,AdministrativeArea,City,District,SiteAddress,SiteGPS_E,SiteGPS_N,SiteGPS_H,Environment,Scale,SiteOverview,SiteNotes,SiteBuildDate,SiteIsClosing,SiteClosingTime,SiteProduct,SiteDangerousSource, LightningFrequency,ProtectionGrade,TotalFloor,TheFloor,DetectionUnit,DetectionUnit_Code,TestMark,Test_Year,SerialNumber,ReportTypeName,IndustryID,Industry_Type,BranchTypeID,Branch_Type,BarCode,BarCodeImage,CreateTime, DataAddnew_Operator,DataAddnew_StartTime,Province,BrSafetyOfficer,BrSafetyOfficer_TEL,BrSafetyOfficer_TEL1,BrContactPerson,BrContactPerson_TEL,BrContactPerson_TEL1,TestDate,TestNature,ValidDate,TestResult,TestCost_Account,DangerNotice,FJ_number,LastRecheckDate,WeatherState,SoilState,SoilResistivity,TestCondition,TestBasis,TestEquipment,TestPeroration,Jianyi,Notes,TestPopedom,TestHead,TestPerson,Operator,CurrentStatusTag,CurrentStatus,FlowName,submittime,BrandType,ProductName,CarType,RegistryDate,VehicleCode,FullyMass,GeneralMass,LPZ,JF_MJ,LockTag,The_tester,The_Read_Person,The_Write_Person,The_Draw_Person,The_head_of_unit,The_Test_Car,The_Driver,LicenseNumber)Values('"
+                                              + site + "','" + unit + "','甲厂','" + branch
+                                              + "','一车间','一号楼','','','','一年','' ,'','','','','','','','','','','','','','','', '','','','','乙检测站','C-38',1,year(getdate()),'S-38','定期检测','','','','','D-38',@imgDataT,'" + now + "','张三','"
+                                              + now + "','', '','','','','','','" + testDate + "','','','合格','','','','','','','','','','','','','','','','','张三','1','数据整理','等待审核','" + now
+                                              + "','','','',NULL ,'','','', '', '','00100001000010000100001000010000100001000010000100001000010000100','','','','','','','','LN-38')", c))
+                {
+                    insert.Parameters.AddWithValue("@imgDataT", image);
+                    Assert.Equal(1, insert.ExecuteNonQuery());
+                }
+                DataRow unitRow = Fill(c, "SELECT * FROM FLDQJC_UnitsFile WHERE  UnitID ='" + unit + "' " + global_sql + " ORDER BY SortID DESC").Rows[0];
+                Guid unitId = (Guid)unitRow["UnitID"];
+                Assert.Equal(new Guid(unit), unitId);
+                DataRow branchRow = Fill(c, "SELECT * FROM FLDQJC_UnitsFile_Branch WHERE UnitID ='" + unitId.ToString() + "' " + global_sql + " ORDER BY SortID DESC").Rows[0];
+                Guid branchId = (Guid)branchRow["BranchID"];
+                Assert.Equal(new Guid(branch), branchId);
+                Assert.Equal(unitId, (Guid)branchRow["UnitID"]);
+                DataRow report = Fill(c, "SELECT * FROM FLDQJC_BasicInformation WHERE  DetectionUnit_Code = 'C-38' AND BranchID = '" + branchId.ToString() + "' AND CurrentStatus <>'' AND Test_Year ='" + DateTime.Now.Year + "' " + global_sql).Rows[0];
+                Assert.Equal(unitId, (Guid)report["UnitID"]);
+
+                // A flow step of DD_FlowStatus (configuration the code reads, written here with its FlowID as a GUID parameter), read as a new
+                // design-review project's flow record reads it.
+                var flow = Guid.NewGuid();
+                using (var insert = new SqlCommand("INSERT INTO DD_FlowStatus (FlowID, BusinessType, BusinessSubType, BusinessSubType1, CurrentStatusTag, FlowName, CurrentStatus, LicenseNumber) " +
+                                                   "VALUES (@flow, @type, @subType, @subType1, @tag, @name, @status, @licence)", c))
+                {
+                    object[] values = { "@flow", flow, "@type", "设计审核", "@subType", "项目管理", "@subType1", "新建项目", "@tag", "1", "@name", "创建任务", "@status", "数据整理", "@licence", "LN-38" };
+                    for (int i = 0; i < values.Length; i += 2) insert.Parameters.AddWithValue((string)values[i], values[i + 1]);
+                    Assert.Equal(1, insert.ExecuteNonQuery());
+                }
+                DataRow step = Fill(c, "select * from DD_FlowStatus where businesstype='设计审核' and businesssubtype='项目管理' and businesssubtype1='新建项目' and CurrentStatusTag='1' and LicenseNumber='LN-38'" + global_sql).Rows[0];
+                Assert.Equal(flow, (Guid)step["FlowId"]);
+
+                // The electronic signature's save (signature 1 added with 启用电子签名 ticked, signature 2 saved with it unticked), each read back into
+                // IsChecked, and the approval window's filter on the enabled signatures.
+                using (var insert = new SqlCommand("Insert into DD_ElectronicSignature(id,CreateTime,Name,IDcard_Number,ElectronicSignature_IDcode1,ElectronicSignature_Image1,IsEnable,LicenseNumber) values('" + Guid.NewGuid().ToString() + "','" + now +
+                                                   "','张三','210100199001010011','SIG-1',@imgDataT,'True','LN-38')", c))
+                {
+                    insert.Parameters.AddWithValue("@imgDataT", image);
+                    Assert.Equal(1, insert.ExecuteNonQuery());
+                }
+                Assert.Equal(true, (bool?)Fill(c, "select * from DD_ElectronicSignature where name='张三'" + global_sql).Rows[0]["IsEnable"]);
+                Assert.Equal(1, Fill(c, "select * from DD_ElectronicSignature where isenable='True' and  name='张三' and LicenseNumber='LN-38'" + global_sql).Rows.Count);
+                using (var update = new SqlCommand("update  DD_ElectronicSignature set IDcard_Number='210100199001010011',ElectronicSignature_IDcode2='SIG-2',ElectronicSignature_Image2=@imgDataT,IsEnable='False' where  name ='张三' and LicenseNumber='LN-38'" + global_sql, c))
+                {
+                    update.Parameters.AddWithValue("@imgDataT", image);
+                    Assert.Equal(1, update.ExecuteNonQuery());
+                }
+                Assert.Equal(false, (bool?)Fill(c, "select * from DD_ElectronicSignature where name='张三'" + global_sql).Rows[0]["IsEnable"]);
+                Assert.Equal(0, Fill(c, "select * from DD_ElectronicSignature where isenable='True' and  name='张三' and LicenseNumber='LN-38'" + global_sql).Rows.Count);
+
+                // The official seal's save of seal 1 on the licence's row, read back into IsChecked and as the approval window tests it. The row is
+                // written with parameters here: the window's own first INSERT names LicenseNumber twice, which SQL Server refuses.
+                string detectionUnitGuid = Guid.NewGuid().ToString();
+                using (var insert = new SqlCommand("INSERT INTO DD_Electronic_official_seal (ID, LicenseNumber, DetectionUnit_GUID) VALUES (@id, @licence, @unit)", c))
+                {
+                    insert.Parameters.AddWithValue("@id", Guid.NewGuid().ToString());
+                    insert.Parameters.AddWithValue("@licence", "LN-38");
+                    insert.Parameters.AddWithValue("@unit", detectionUnitGuid);
+                    Assert.Equal(1, insert.ExecuteNonQuery());
+                }
+                using (var update = new SqlCommand("update  DD_Electronic_official_seal set Electronic_official_seal_Name1='检测专用章', Electronic_official_seal_ID1='SEAL-1',Electronic_official_seal_Image1=@imgDataT,IsEnable='True' where LicenseNumber='LN-38'" + global_sql, c))
+                {
+                    update.Parameters.AddWithValue("@imgDataT", image);
+                    Assert.Equal(1, update.ExecuteNonQuery());
+                }
+                DataRow seal = Fill(c, "select * from DD_Electronic_official_seal where LicenseNumber='LN-38' or ID='" + detectionUnitGuid + "' and LicenseNumber='LN-38'" + global_sql).Rows[0];
+                Assert.Equal(true, (bool?)seal["IsEnable"]);
+                Assert.Equal("True", seal["IsEnable"].ToString());
+            }
+        }
     }
 }
