@@ -52,14 +52,14 @@ CREATE TABLE [BasicInfo_Personnel] (
     [zhicheng] nvarchar(255) NULL,
     [jiangcheng] nvarchar(255) NULL,
     [department] nvarchar(255) NULL,
-    [Post] nvarchar(255) NULL
+    [post] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [basicinfo_units] (
-    [DetectionUnit] nvarchar(255) NULL,
+    [detectionunit] nvarchar(255) NULL,
     [Tag] nvarchar(255) NULL,
-    [City] nvarchar(255) NULL,
-    [DetectionUnit_Code] nvarchar(255) NULL,
+    [city] nvarchar(255) NULL,
+    [detectionunit_code] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
     [Services_Tag] int NULL,
     [UnitID] nvarchar(255) NULL,
@@ -207,8 +207,8 @@ CREATE TABLE [DD_FLDQJC_SiteType] (
     [LicenseNumber] nvarchar(255) NULL,
     [SiteTypeID] nvarchar(255) NULL,
     [SiteType] nvarchar(255) NULL,
-    [DetectionCycle] nvarchar(255) NULL,
-    [LPClass] nvarchar(255) NULL
+    [detectioncycle] nvarchar(255) NULL,
+    [lpclass] nvarchar(255) NULL
 )
 GO
 CREATE TABLE [DD_FlowStatus] (
@@ -375,9 +375,9 @@ CREATE TABLE [Equipment] (
     [unit_code] nvarchar(255) NULL,
     [name] nvarchar(255) NULL,
     [unit] nvarchar(255) NULL,
-    [type] nvarchar(255) NULL,
+    [Type] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
-    [ID] nvarchar(255) NULL,
+    [id] nvarchar(255) NULL,
     [department] nvarchar(255) NULL,
     [BarCode] nvarchar(255) NULL,
     [Type1] nvarchar(255) NULL,
@@ -648,7 +648,7 @@ CREATE TABLE [FLDQJC_BasicInformation] (
     [SiteBuildDate] datetime NULL,
     [SiteProduct] nvarchar(255) NULL,
     [BrSafetyOfficer_TEL] nvarchar(255) NULL,
-    [ReportStateName] nvarchar(255) NULL,
+    [reportstatename] nvarchar(255) NULL,
     [SiteClosingTime] datetime NULL,
     [TotalFloor] nvarchar(255) NULL,
     [BrSafetyOfficer_TEL1] nvarchar(255) NULL,
@@ -1027,7 +1027,7 @@ CREATE TABLE [FLDQJC_UnitsFile_Charge] (
     [InvoiceValue] nvarchar(255) NULL,
     [InvoiceDate] datetime NULL,
     [InvoiceNo] nvarchar(255) NULL,
-    [responsibleperson] nvarchar(255) NULL,
+    [ResponsiblePerson] nvarchar(255) NULL,
     [DataAddnew_Operator] nvarchar(255) NULL,
     [DataAddnew_Time] datetime NULL,
     [The_archive] nvarchar(255) NULL
@@ -1403,7 +1403,7 @@ GO
 CREATE TABLE [Limits_Action] (
     [LicenseNumber] nvarchar(255) NULL,
     [ActionID] nvarchar(255) NULL,
-    [actionName] nvarchar(255) NULL,
+    [ActionName] nvarchar(255) NULL,
     [SingleOrder] nvarchar(255) NULL,
     [ActionDescription] nvarchar(max) NULL,
     [Action] nvarchar(255) NULL,
@@ -1418,7 +1418,7 @@ CREATE TABLE [Limits_ActionGroupRelation] (
     [ID] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
     [GroupName] nvarchar(255) NULL,
-    [actionName] nvarchar(255) NULL,
+    [ActionName] nvarchar(255) NULL,
     [GroupDescription] nvarchar(max) NULL,
     [ActionID] nvarchar(255) NULL,
     [ActionDescription] nvarchar(max) NULL,
@@ -1451,7 +1451,7 @@ GO
 CREATE TABLE [Limits_User] (
     [alive_time] datetime NULL,
     [name] nvarchar(255) NULL,
-    [unit] nvarchar(255) NULL,
+    [Unit] nvarchar(255) NULL,
     [LastLoginTime] datetime NULL,
     [DownTime] datetime NULL,
     [LicenseNumber] nvarchar(255) NULL,
@@ -1912,7 +1912,7 @@ CREATE TABLE [SJSH_tblSubItem] (
     [SUBItemAddress] nvarchar(255) NULL,
     [Operator] nvarchar(255) NULL,
     [CurrentStatus] nvarchar(255) NULL,
-    [usetype] nvarchar(255) NULL,
+    [UseType] nvarchar(255) NULL,
     [FillInDate] datetime NULL,
     [ApprovalStateName] nvarchar(255) NULL,
     [UsingProperties] nvarchar(255) NULL,
@@ -2358,11 +2358,11 @@ CREATE TABLE [UserUnit_LoginRecord] (
     [Detection_unit] nvarchar(255) NULL,
     [LicenseNumber] nvarchar(255) NULL,
     [ZG_Unit] nvarchar(255) NULL,
-    [login_time] datetime NULL,
+    [Login_Time] datetime NULL,
     [SJ_Unit] nvarchar(255) NULL,
     [Address] nvarchar(255) NULL,
-    [tel] nvarchar(255) NULL,
-    [login_name] nvarchar(255) NULL,
+    [Tel] nvarchar(255) NULL,
+    [Login_name] nvarchar(255) NULL,
     [Email] nvarchar(255) NULL,
     [machine_code] nvarchar(255) NULL
 )
@@ -2512,7 +2512,7 @@ SELECT h.[SerialNumber] AS [SerialNumber],
 FROM FLYSJC_TestHiddenDanger h
 GO
 CREATE VIEW [View_Limits] AS
-SELECT g.[actionName] AS [actionName],
+SELECT g.[ActionName] AS [ActionName],
        u.[UserID] AS [UserID],
        r.[GroupID] AS [GroupID],
        u.[name] AS [UserName],
