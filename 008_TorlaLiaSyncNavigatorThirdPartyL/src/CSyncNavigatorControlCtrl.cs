@@ -36,6 +36,9 @@ namespace TorlaLia.SyncNavigator.ThirdPartyLib
 
             //connection management
             CreateClient();
+            // With no address given the client keeps the configured endpoint, which the monitor's settings window writes.
+            if (!string.IsNullOrEmpty(address))
+                m_query.Endpoint.Address = new System.ServiceModel.EndpointAddress(finaladdress);
 
             //connection establish
             return m_query.Connect(m_cacheUserID, m_cacheUserPwd, m_currentVersion);

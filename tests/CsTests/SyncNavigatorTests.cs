@@ -4,8 +4,9 @@ using Xunit;
 
 namespace CsTests
 {
-    // Part 008's client against the sync-service stand-in. The client takes its endpoint from the config file,
-    // which Mono reads once per process, so App.config names a fixed port and the stand-in listens there.
+    // Part 008's client against the sync-service stand-in. The client is made from the config file's endpoint,
+    // which Mono reads once per process, so App.config names a fixed port and the stand-in listens there;
+    // Connect then goes to the address it is given.
     public class SyncNavigatorTests : IClassFixture<SyncNavigatorTests.Service>
     {
         const string Address = "127.0.0.1:19001";
@@ -26,6 +27,17 @@ namespace CsTests
         {
             Assert.Equal(0, new CSyncNavigatorControlCtrl().Connect("monitor", "secret", Address));
             Assert.NotEqual(0, new CSyncNavigatorControlCtrl().Connect("monitor", "wrong", Address));
+        }
+
+        [Fact]
+        public void Connect_goes_to_the_address_it_is_given_rather_than_the_configured_one()
+        {
+            using (var other = new SyncService())
+            {
+                other.AddUser("elsewhere", "pw");
+                other.Start();
+                Assert.Equal(0, new CSyncNavigatorControlCtrl().Connect("elsewhere", "pw", "127.0.0.1:" + other.Port));
+            }
         }
 
         [Fact]
