@@ -493,10 +493,10 @@ Partial Public Class Page_FLDQJC_ReportManage
                     ''--检测项目的环境因素系数
                     newrow("ItemEnvironment") = MainModule.TestItem_ItemEnvironment
                     '''-------检测项目的收费标准，收费标准ID
-                    newrow("ChargeStandard") = CStr(MainModule.TestItem_ChargeStandard)
+                    newrow("ChargeStandard") = MainModule.TestItem_ChargeStandard
                     ' The standard and its ID are stored as strings even when they were defaulted
                     ' to the number 0.
-                    newrow("ChargeStandardID") = CStr(MainModule.TestItem_ChargeStandardID)
+                    newrow("ChargeStandardID") = MainModule.TestItem_ChargeStandardID
                     newrow("ChargeUnitPrice") = MainModule.TestItem_ChargeUnitPrice
                     '---将新建的记录行加入到数据集中 
                     ''----用于添加数据的时间
