@@ -266,7 +266,7 @@ Partial Public Class Page_FLDQJC_ReportManage
 
     End Sub
 
-    Private Sub Button1_Click(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles Button_map.Click
+    Private Sub Button_map_Click(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles Button_map.Click
         Try
 
             ' Both coordinates must be present and numeric before the map window opens. Empty text
