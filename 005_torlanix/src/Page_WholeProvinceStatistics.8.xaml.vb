@@ -100,7 +100,7 @@ Partial Public Class Page_WholeProvinceStatistics
 #End Region
 
 #Region "重新做"
-    Private Sub abc2(ByVal unittype As String, ByVal Strsql As String)
+    Private Sub CountUnitSiteDetections(ByVal unittype As String, ByVal Strsql As String)
         State_DateTime = Me.TextBox_DQJC_StartDateTime.Text
         End_DateTime = Me.TextBox_DQJC_EndDateTime.Text
 
@@ -151,8 +151,8 @@ Partial Public Class Page_WholeProvinceStatistics
             Dim detectionunit_code As String = ""
             detectionunit_code = DaSet.Tables(0).Rows(ii).Item("detectionunit_code").ToString
             Me.DaSet1 = the_svc.EXE_SQL_CAL("", "select * from View_档案场所信息 where detectionunit_code='" & Replace(detectionunit_code, "'", "''") & "' and (" & Strsql & ")", txtMsg, txtAffectRows, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, SYS_DBConnection.DetectionUnit_Code, SP1, True)
-            Dim xxxx As String
-            xxxx = "select * from FLDQJC_UnitsFile_Site where detectionunit_code='" & Replace(detectionunit_code, "'", "''") & "' and (" & Strsql & ")"
+            Dim siteSql As String
+            siteSql = "select * from FLDQJC_UnitsFile_Site where detectionunit_code='" & Replace(detectionunit_code, "'", "''") & "' and (" & Strsql & ")"
             ''开始
             For ii1 As Integer = 0 To DaSet1.Tables(0).Rows.Count - 1
                 If DaSet1.Tables(0).Rows(ii1).Item("DetectionCycle").ToString = "一年" Then

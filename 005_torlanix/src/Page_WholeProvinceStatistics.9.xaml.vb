@@ -9,7 +9,7 @@ Partial Public Class Page_WholeProvinceStatistics
     ''' state, then adds the half-year and yearly counts together. Each unit's run is timed and the
     ''' time is shown in a message box.
     ''' </summary>
-    Private Sub abc1()
+    Private Sub CountUnitFilings()
         State_DateTime = TextBox_DQJC_StartDateTime.Text
         End_DateTime = TextBox_DQJC_EndDateTime.Text
         '----------------------------------------------

@@ -5,7 +5,7 @@ Imports torlanix.MainModule
 Partial Public Class Window_FLDQJC_UnitsFile_SiteSelected
     Inherits System.Windows.Window
 
-    Private Sub abc()
+    Private Sub CheckRequiredSiteFields()
         If TextBox_UnitName.Text = "" Then
             MsgBox("单位名称不能为空，请在基础档案中完善信息！", vbInformation, "提示")
             TextBox_UnitName.Focus()
