@@ -340,7 +340,7 @@ Partial Public Class Page_WholeProvinceStatistics
     ''' Clearing the text on uncheck discards a stale selection, so checking this scope again
     ''' requires a new pick.
     ''' </summary>
-    Private Sub RadioButton_验收统计范围_机构_Unchecked(sender As Object, e As RoutedEventArgs) Handles RadioButton_验收检测统计范围_具体机构.Unchecked
+    Private Sub RadioButton_验收检测统计范围_具体机构_Unchecked(sender As Object, e As RoutedEventArgs) Handles RadioButton_验收检测统计范围_具体机构.Unchecked
         TextBox_YSJC_Unit.Text = ""
     End Sub
 

@@ -180,7 +180,7 @@ Partial Public Class Page_WholeProvinceStatistics
     End Sub
 
 
-    Private Sub RadioButton_SJSH_XZ_Click1(sender As Object, e As RoutedEventArgs) Handles RadioButton_SJSH_XZ.Click
+    Private Sub RadioButton_SJSH_XZ_Click(sender As Object, e As RoutedEventArgs) Handles RadioButton_SJSH_XZ.Click
         Try
             If RadioButton_SJSH_XZ.IsChecked = True Then
                 RadioButton_SJSH_Table.IsEnabled = True

@@ -28,7 +28,7 @@ Partial Public Class Page_WholeProvinceStatistics
 
 #Region "防止服务器停止计算机制"
 
-    Private Sub timer_shown(sender As Object, e As EventArgs) Handles timer_show.Tick
+    Private Sub timer_show_Tick(sender As Object, e As EventArgs) Handles timer_show.Tick
         ' TheServer_LeftTime is used directly as a percentage. At 100 the text reads as completed,
         ' and below 100 it shows the number with "%".
         ProgressBar1.Value = TheServer_LeftTime
@@ -51,7 +51,7 @@ Partial Public Class Page_WholeProvinceStatistics
         timer.Start()
         Button1.IsEnabled = False
     End Sub
-    Private Sub timer_tick_server(sender As Object, e As EventArgs) Handles timer_sever.Tick
+    Private Sub timer_sever_Tick(sender As Object, e As EventArgs) Handles timer_sever.Tick
 
         Dim now_ As String = Nothing
 
@@ -299,7 +299,7 @@ Partial Public Class Page_WholeProvinceStatistics
         TextBox_建档_截止日期2.Text = CType(DatePicker_建档_截止时间2.Text, Date).ToString("yyyy-MM-dd")
     End Sub
 
-    Private Sub TabControl_UnitName_MouseLeftButtonUp(sender As Object, e As Input.MouseButtonEventArgs) Handles TabControl_定期检测统计类别.MouseLeftButtonUp
+    Private Sub TabControl_定期检测统计类别_MouseLeftButtonUp(sender As Object, e As Input.MouseButtonEventArgs) Handles TabControl_定期检测统计类别.MouseLeftButtonUp
         Dim index As Integer = TabControl_定期检测统计类别.SelectedIndex
         ' Not index <> "2" is true only for index 2. The string converts to a number, so the third
         ' tab shows the FlexGrid and every other tab shows the Windows Forms host.

@@ -35,7 +35,7 @@ Partial Public Class Page_WholeProvinceStatistics
     End Sub
 
     '按整月统计
-    Private Sub RadioButton_建档按整月统计_Clickd(sender As Object, e As RoutedEventArgs) Handles RadioButton_建档按整月统计.Click
+    Private Sub RadioButton_建档按整月统计_Click(sender As Object, e As RoutedEventArgs) Handles RadioButton_建档按整月统计.Click
         Try
             If Me.RadioButton_建档按整月统计.IsChecked Then
                 ' Whole-month mode always starts on the first day of the start date's month. A
@@ -67,7 +67,7 @@ Partial Public Class Page_WholeProvinceStatistics
     End Sub
 
     '按日期统计
-    Private Sub RadioButton_DateTime_RQ_Clickd(sender As Object, e As RoutedEventArgs) Handles RadioButton_建档按日期统计.Click
+    Private Sub RadioButton_建档按日期统计_Click(sender As Object, e As RoutedEventArgs) Handles RadioButton_建档按日期统计.Click
         If Me.RadioButton_建档按日期统计.IsChecked Then
             If Me.TextBox3.Text = "" Then
             Else
@@ -80,7 +80,7 @@ Partial Public Class Page_WholeProvinceStatistics
         End If
     End Sub
     '起始日期
-    Private Sub DatePicker_建档_起始时间_CalendarClosedd(sender As Object, e As RoutedEventArgs) Handles DatePicker_建档_起始时间.CalendarClosed
+    Private Sub DatePicker_建档_起始时间_CalendarClosed(sender As Object, e As RoutedEventArgs) Handles DatePicker_建档_起始时间.CalendarClosed
         Try
             If Len(Trim(Me.DatePicker_建档_起始时间.Text)) > 0 Then
                 ' The end text may carry a " 23:59:59.000" suffix, which CDate still parses.
@@ -107,7 +107,7 @@ Partial Public Class Page_WholeProvinceStatistics
 
     End Sub
     '截止日期
-    Private Sub DatePicker_建档_截止时间_CalendarClosedd(sender As Object, e As RoutedEventArgs) Handles DatePicker_建档_截止时间.CalendarClosed
+    Private Sub DatePicker_建档_截止时间_CalendarClosed(sender As Object, e As RoutedEventArgs) Handles DatePicker_建档_截止时间.CalendarClosed
         Try
             If Len(Trim(Me.DatePicker_建档_截止时间.Text)) > 0 Then
 
@@ -166,7 +166,7 @@ Partial Public Class Page_WholeProvinceStatistics
     End Sub
 
     '行业类别 
-    Private Sub ComboBox_建档_行业类别_DropDownClosed2(sender As Object, e As EventArgs) Handles ComboBox_建档_行业类别.DropDownClosed
+    Private Sub ComboBox_建档_行业类别_DropDownClosed(sender As Object, e As EventArgs) Handles ComboBox_建档_行业类别.DropDownClosed
         Try
             ' In VB, an empty string also equals Nothing, so a blank selection exits here too.
             If Me.ComboBox_建档_行业类别.Text = Nothing Then
@@ -185,14 +185,14 @@ Partial Public Class Page_WholeProvinceStatistics
     End Sub
 
     '地区
-    Private Sub ComboBox_City_DropDownClosedd(sender As Object, e As EventArgs) Handles ComboBox2.DropDownClosed
+    Private Sub ComboBox2_DropDownClosed(sender As Object, e As EventArgs) Handles ComboBox2.DropDownClosed
         If Len(Trim(Me.ComboBox2.Text)) > 0 Then
             Me.TextBox_建档_地区.Text = Me.ComboBox2.Text
             Me.TextBox_建档_地区.Focus()
         End If
     End Sub
 
-    Private Sub ComboBox_City_DropDownOpenedd(sender As Object, e As EventArgs) Handles ComboBox2.DropDownOpened
+    Private Sub ComboBox2_DropDownOpened(sender As Object, e As EventArgs) Handles ComboBox2.DropDownOpened
         Try
 
             ' Only units with Services_Tag 1 are listed, minus code 210103, ordered by unit code.
@@ -221,7 +221,7 @@ Partial Public Class Page_WholeProvinceStatistics
 
     End Sub
 
-    Private Sub ComboBox_建档_机构_DropDownClosedd(sender As Object, e As EventArgs) Handles ComboBox_建档_机构.DropDownClosed
+    Private Sub ComboBox_建档_机构_DropDownClosed(sender As Object, e As EventArgs) Handles ComboBox_建档_机构.DropDownClosed
 
         If Len(Trim(Me.ComboBox_建档_机构.Text)) > 0 Then
             Me.TextBox_建档_机构.Text = Me.ComboBox_建档_机构.Text
@@ -235,7 +235,7 @@ Partial Public Class Page_WholeProvinceStatistics
 
     End Sub
 
-    Private Sub ComboBox_建档_机构_DropDownOpenedd(sender As Object, e As EventArgs) Handles ComboBox_建档_机构.DropDownOpened
+    Private Sub ComboBox_建档_机构_DropDownOpened(sender As Object, e As EventArgs) Handles ComboBox_建档_机构.DropDownOpened
         Try
             ' B2 mode narrows the list to units whose city contains the current City. Single
             ' quotes are doubled to keep the SQL literal intact.
@@ -267,11 +267,11 @@ Partial Public Class Page_WholeProvinceStatistics
         End Try
     End Sub
 
-    Private Sub RadioButton_统计范围_机构_Uncheckedd(sender As Object, e As RoutedEventArgs) Handles RadioButton_建档_机构.Unchecked
+    Private Sub RadioButton_建档_机构_Unchecked(sender As Object, e As RoutedEventArgs) Handles RadioButton_建档_机构.Unchecked
         ' Clearing the text keeps a scope that is no longer selected from staying in the entry.
         Me.TextBox_建档_机构.Text = ""
     End Sub
-    Private Sub RadioButton_统计范围_地区_Uncheckedd(sender As Object, e As RoutedEventArgs) Handles RadioButton_建档_地区.Unchecked
+    Private Sub RadioButton_建档_地区_Unchecked(sender As Object, e As RoutedEventArgs) Handles RadioButton_建档_地区.Unchecked
 
         Me.TextBox_建档_地区.Text = ""
     End Sub

@@ -13,7 +13,7 @@ Partial Public Class Window_FLDQJC_Map2
     ''' = False. Every block tests all five boxes, so no block runs while any of them is
     ''' indeterminate.
     ''' </summary>
-    Private Sub View_FLDQJC_SiteYearDataGrid_MouseDoubleClick1(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles View_FLDQJC_SiteYearDataGrid.MouseDoubleClick
+    Private Sub View_FLDQJC_SiteYearDataGrid_MouseDoubleClick(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles View_FLDQJC_SiteYearDataGrid.MouseDoubleClick
         ' CheckBox3 alone: filter by district text.
         If CheckBox3.IsChecked = True And CheckBox4.IsChecked = False And CheckBox5.IsChecked = False And CheckBox6.IsChecked = False And CheckBox7.IsChecked = False Then
             Dim i As Integer
