@@ -80,7 +80,7 @@ Partial Public Class Page_WholeProvinceStatistics
                 ' The two string comparisons together mean "years differ". With no start date the
                 ' start year is an empty string, so any end date is rejected until a start date is
                 ' picked.
-                If CStr(str_jsrq1) > CStr(str_ksrq1) Or CStr(str_jsrq1) < CStr(str_ksrq1) Then
+                If str_jsrq1 > str_ksrq1 Or str_jsrq1 < str_ksrq1 Then
                     MsgBox("只能查询相同年度的数据，不能跨年度查询！", 64, SoftWare_Name)
                     Exit Sub
                 End If
