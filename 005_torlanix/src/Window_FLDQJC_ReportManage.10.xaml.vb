@@ -187,7 +187,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                         Me.TabItem_Report.Focus()
 
                         Select Case Me.TabControl1.SelectedIndex
-                            Case Is = CType("4", String) '选定项为检测报告选项卡时，加载报告
+                            Case Is = "4" '选定项为检测报告选项卡时，加载报告
                                 Load_Report()
                             Case Else
                         End Select

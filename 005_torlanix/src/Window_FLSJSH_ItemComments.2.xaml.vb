@@ -141,7 +141,7 @@ Partial Public Class Window_FLSJSH_ItemComments
         Dim value As String = ""
         Dim nodes As XmlNodeList
         Dim node As XmlElement
-        nodes = CType(doc.SelectSingleNode("configuration").SelectSingleNode("applicationSettings").SelectSingleNode("torlanix.MySettings").SelectSingleNode("setting").ChildNodes, System.Xml.XmlNodeList)
+        nodes = doc.SelectSingleNode("configuration").SelectSingleNode("applicationSettings").SelectSingleNode("torlanix.MySettings").SelectSingleNode("setting").ChildNodes
 
         For Each node In nodes
             If node.Name = "value" Then
@@ -307,9 +307,9 @@ Partial Public Class Window_FLSJSH_ItemComments
             row("ItemID") = SJSH_ItemID.ToString()
             row("GreatTime") = Format(Now, "yyyy-MM-dd HH:mm:ss")
             row("ItemNo") = SJSH_ItemNO
-            row("SubItemContent") = CType(Me.View_SubItemContentDataGrid.SelectedItem, Object)("SubItemContent").ToString()
-            row("Comments") = CType(Me.View_SubItemContentDataGrid.SelectedItem, Object)("ItemCategory2").ToString() + CType(Me.View_SubItemContentDataGrid.SelectedItem, Object)("ApprovalItem").ToString() + CType(Me.View_SubItemContentDataGrid.SelectedItem, Object)("DesignS").ToString()
-            row("Result") = CType(Me.View_SubItemContentDataGrid.SelectedItem, Object)("Conclusion").ToString()
+            row("SubItemContent") = Me.View_SubItemContentDataGrid.SelectedItem("SubItemContent").ToString()
+            row("Comments") = Me.View_SubItemContentDataGrid.SelectedItem("ItemCategory2").ToString() + Me.View_SubItemContentDataGrid.SelectedItem("ApprovalItem").ToString() + Me.View_SubItemContentDataGrid.SelectedItem("DesignS").ToString()
+            row("Result") = Me.View_SubItemContentDataGrid.SelectedItem("Conclusion").ToString()
             row("Operator") = LoginName
             row("LicenseNumber") = LicenseNumber
             row("SequenceNumber") = Me.SJSH_tblCommentsDataGrid.Items.Count + 1
