@@ -122,14 +122,14 @@ Partial Public Class Window_FLDQJC_ReportManage
     Private Sub DatePicker_RegisterDate_SelectedDateChanged(ByVal sender As Object, ByVal e As System.Windows.Controls.SelectionChangedEventArgs) Handles DatePicker_RegisterDate.SelectedDateChanged
     End Sub
     ''' <summary>
-    ''' s is the report type that picks the barcode type code. ss is the serial number.
+    ''' newReportType is the report type that picks the barcode type code. newSerialNumber is the serial number.
     ''' </summary>
-    Public Sub New(ByVal s As String, ByVal ss As String)
+    Public Sub New(ByVal newReportType As String, ByVal newSerialNumber As String)
 
         ' 此调用是设计器所必需的。
         InitializeComponent()
-        ReportType = s
-        SerialNumber = ss
+        ReportType = newReportType
+        SerialNumber = newSerialNumber
         '初始化报表类型
         ' 在 InitializeComponent() 调用之后添加任何初始化。
     End Sub
@@ -151,7 +151,7 @@ Partial Public Class Window_FLDQJC_ReportManage
     '从数据库中获取连接字符串
     Dim ConntionString_SQL As String = ""
     Dim dataedit As Integer = 0
-    Dim iidd As Integer = 0
+    Dim rightClickRowIndex As Integer = 0
     Dim issave As Integer = 0
     Dim caption_window As New Window_Caption
     Dim sp As Boolean = True
@@ -413,15 +413,15 @@ Partial Public Class Window_FLDQJC_ReportManage
         FLDQJC_TestItemDataGrid.IsReadOnly = True
         FLDQJC_TestItemDataGrid.IsReadOnly = False
         If FLDQJC_TestItemDataGrid.SelectedIndex <> -1 Then
-            iidd = FLDQJC_TestItemDataGrid.SelectedIndex
+            rightClickRowIndex = FLDQJC_TestItemDataGrid.SelectedIndex
         End If
         ' A selection in the template grid overrides the item grid's selection. If neither grid
-        ' has a selection, iidd keeps its previous value.
+        ' has a selection, rightClickRowIndex keeps its previous value.
         If TempLate_FLDQJC_DataGrid.SelectedIndex <> -1 Then
-            iidd = TempLate_FLDQJC_DataGrid.SelectedIndex
+            rightClickRowIndex = TempLate_FLDQJC_DataGrid.SelectedIndex
         End If
 
-        FLDQJC_TestItemDataGrid.SelectedIndex = iidd   '右击后DataGrid自动到选中行
+        FLDQJC_TestItemDataGrid.SelectedIndex = rightClickRowIndex   '右击后DataGrid自动到选中行
     End Sub
     Private Sub FLDQJC_TestItemDataGrid_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles FLDQJC_TestItemDataGrid.MouseLeftButtonDown
         Try
