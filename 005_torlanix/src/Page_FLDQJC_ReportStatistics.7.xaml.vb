@@ -40,7 +40,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     Result_Row = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'8' and CurrentStatusTag <'10'")
                     Dim k As Integer
                     For k = 0 To Result_Row.GetUpperBound(0)
-                        newtable.ImportRow(CType(Result_Row(k), DataRow))
+                        newtable.ImportRow(Result_Row(k))
                     Next
                     FLDQJC_BasicInformationDataGrid.ItemsSource = newtable.DefaultView
                 End If
@@ -67,7 +67,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                         Result_Row = dada_t.Tables(0).Select("CurrentStatusTag >'8' and CurrentStatusTag <'10'")
                         Dim k As Integer
                         For k = 0 To Result_Row.GetUpperBound(0)
-                            newtable.ImportRow(CType(Result_Row(k), DataRow))
+                            newtable.ImportRow(Result_Row(k))
                         Next
                         FLDQJC_BasicInformationDataGrid.ItemsSource = newtable.DefaultView
                     End If
@@ -97,7 +97,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     Result_Row = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'10' and CurrentStatusTag <'12'")
                     Dim k As Integer
                     For k = 0 To Result_Row.GetUpperBound(0)
-                        newtable.ImportRow(CType(Result_Row(k), DataRow))
+                        newtable.ImportRow(Result_Row(k))
                     Next
                     FLDQJC_BasicInformationDataGrid.ItemsSource = newtable.DefaultView
                 End If
@@ -120,7 +120,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                         Result_Row = dada_t.Tables(0).Select("CurrentStatusTag >'10' and CurrentStatusTag <'12'")
                         Dim k As Integer
                         For k = 0 To Result_Row.GetUpperBound(0)
-                            newtable.ImportRow(CType(Result_Row(k), DataRow))
+                            newtable.ImportRow(Result_Row(k))
                         Next
                         FLDQJC_BasicInformationDataGrid.ItemsSource = newtable.DefaultView
                     End If
@@ -148,7 +148,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     Result_Row = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'12' and CurrentStatusTag <'14'")
                     Dim k As Integer
                     For k = 0 To Result_Row.GetUpperBound(0)
-                        newtable.ImportRow(CType(Result_Row(k), DataRow))
+                        newtable.ImportRow(Result_Row(k))
                     Next
                     FLDQJC_BasicInformationDataGrid.ItemsSource = newtable.DefaultView
                 End If
@@ -171,7 +171,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                         Result_Row = dada_t.Tables(0).Select("CurrentStatusTag >'12' and CurrentStatusTag <'14'")
                         Dim k As Integer
                         For k = 0 To Result_Row.GetUpperBound(0)
-                            newtable.ImportRow(CType(Result_Row(k), DataRow))
+                            newtable.ImportRow(Result_Row(k))
                         Next
                         FLDQJC_BasicInformationDataGrid.ItemsSource = newtable.DefaultView
                     End If
@@ -201,7 +201,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     Result_Row = dada_t.Tables(0).Select("DetectionCycle = '半年' and ReportTypeName = '建（构）筑物'")
                     Dim k As Integer
                     For k = 0 To Result_Row.GetUpperBound(0)
-                        newtable.ImportRow(CType(Result_Row(k), DataRow))
+                        newtable.ImportRow(Result_Row(k))
                     Next
                     FLDQJC_BasicInformationDataGrid.ItemsSource = newtable.DefaultView
                 End If
@@ -218,7 +218,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     Result_Row = dada_t.Tables(0).Select("ReportTypeName = '" + (sender.content).ToString + "'")
                     Dim k As Integer
                     For k = 0 To Result_Row.GetUpperBound(0)
-                        newtable.ImportRow(CType(Result_Row(k), DataRow))
+                        newtable.ImportRow(Result_Row(k))
                     Next
                     FLDQJC_BasicInformationDataGrid.ItemsSource = newtable.DefaultView
                 End If
