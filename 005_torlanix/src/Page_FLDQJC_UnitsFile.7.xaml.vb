@@ -383,7 +383,7 @@ Partial Public Class Page_FLDQJC_UnitsFile
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
         End Try
     End Sub
-    Private Sub Datepicker_RegistryDate_CalendarClosed(ByVal sendr As Object, ByVal e As System.Windows.RoutedEventArgs) Handles DatePicker_RegistryDate.CalendarClosed
+    Private Sub Datepicker_RegistryDate_CalendarClosed(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles DatePicker_RegistryDate.CalendarClosed
         Try
             ' An empty or blank picker is skipped, so closing the calendar without choosing a date
             ' leaves the text box as it was.

@@ -22,8 +22,8 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
             Dim Charge_txtAffectRows As Integer = 0
             Dim daSet_for_txtMsg As String = ""
             Dim daSet_for_txtAffectRows As Integer = 0
-            Dim sdsd_txtMsg As String = ""
-            Dim sdsd_txtAffectRows As Integer = 0
+            Dim popedom_txtMsg As String = ""
+            Dim popedom_txtAffectRows As Integer = 0
             Dim unitname As String = ""
             Dim unitid As String = ""
             Dim TestPopedom As String = ""
@@ -35,7 +35,7 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
             Dim report_number As Integer = 0
             Dim Industry_Type As String = ""
             Dim ReceivableCost As String = ""
-            Dim sdsd As New DataSet
+            Dim popedomSet As New DataSet
             ' The unit count lands in txtAffectRows and drives both the progress total and the
             ' loop.
             daSet = the_svc.EXE_SQL_CAL("", "select distinct UnitID  FROM FLDQJC_BasicInformation where year(testdate)='" & EscapeQuotes(TextBox_Year.Text) & "' and TestMark>0" & global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
@@ -52,19 +52,19 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
             ' VB evaluates the upper bound once, so later reuse of txtAffectRows does not change
             ' how many units are visited.
             For loop_index = 0 To txtAffectRows - 1
-                sdsd = the_svc.EXE_SQL_CAL("", "select  DISTINCT TestPopedom  FROM FLDQJC_BasicInformation where year(testdate)='" + EscapeQuotes(TextBox_Year.Text) + "' and unitid='" + EscapeQuotes(daSet.Tables(0).Rows(loop_index).Item("UnitID").ToString) + "' " & " and TestMark>0" & global_sql, sdsd_txtMsg, sdsd_txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
+                popedomSet = the_svc.EXE_SQL_CAL("", "select  DISTINCT TestPopedom  FROM FLDQJC_BasicInformation where year(testdate)='" + EscapeQuotes(TextBox_Year.Text) + "' and unitid='" + EscapeQuotes(daSet.Tables(0).Rows(loop_index).Item("UnitID").ToString) + "' " & " and TestMark>0" & global_sql, popedom_txtMsg, popedom_txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                 ' With more than one test scope, each scope gets its own charge record. Otherwise
                 ' the unit and year are handled without a scope filter.
-                If sdsd_txtAffectRows > 1 Then
-                    For i = 0 To sdsd_txtAffectRows - 1
+                If popedom_txtAffectRows > 1 Then
+                    For i = 0 To popedom_txtAffectRows - 1
                         ' Only the row count is used: 0 inserts, more than 1 stops on duplicates,
                         ' -1 reports an error, and exactly 1 updates.
-                        the_svc.EXE_SQL_CAL("", "select *   FROM FLDQJC_UnitsFile_Charge where Test_Year='" + EscapeQuotes(TextBox_Year.Text) + "' and unitid='" + EscapeQuotes(daSet.Tables(0).Rows(loop_index).Item("UnitID").ToString) + "' and testpopedom='" & EscapeQuotes(sdsd.Tables(0).Rows(i).Item("TestPopedom").ToString) & "'" & global_sql, Charge_txtMsg, Charge_txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
-                        daSet_for = the_svc.EXE_SQL_CAL("", "select *  FROM FLDQJC_BasicInformation where year(testdate)='" + EscapeQuotes(TextBox_Year.Text) + "' and unitid='" + EscapeQuotes(daSet.Tables(0).Rows(loop_index).Item("UnitID").ToString) + "' and testpopedom='" & EscapeQuotes(sdsd.Tables(0).Rows(i).Item("TestPopedom").ToString) & "' " & " and TestMark>0" & global_sql, daSet_for_txtMsg, daSet_for_txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
+                        the_svc.EXE_SQL_CAL("", "select *   FROM FLDQJC_UnitsFile_Charge where Test_Year='" + EscapeQuotes(TextBox_Year.Text) + "' and unitid='" + EscapeQuotes(daSet.Tables(0).Rows(loop_index).Item("UnitID").ToString) + "' and testpopedom='" & EscapeQuotes(popedomSet.Tables(0).Rows(i).Item("TestPopedom").ToString) & "'" & global_sql, Charge_txtMsg, Charge_txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
+                        daSet_for = the_svc.EXE_SQL_CAL("", "select *  FROM FLDQJC_BasicInformation where year(testdate)='" + EscapeQuotes(TextBox_Year.Text) + "' and unitid='" + EscapeQuotes(daSet.Tables(0).Rows(loop_index).Item("UnitID").ToString) + "' and testpopedom='" & EscapeQuotes(popedomSet.Tables(0).Rows(i).Item("TestPopedom").ToString) & "' " & " and TestMark>0" & global_sql, daSet_for_txtMsg, daSet_for_txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                         ' An empty or null scope is skipped only after both queries have run.
                         ' DBNull.ToString gives an empty string, so the first test already covers
                         ' null. Continue For moves on to the next scope, not the next unit.
-                        If sdsd.Tables(0).Rows(i).Item("TestPopedom").ToString = "" Or IsDBNull(sdsd.Tables(0).Rows(i).Item("TestPopedom")) Then Continue For
+                        If popedomSet.Tables(0).Rows(i).Item("TestPopedom").ToString = "" Or IsDBNull(popedomSet.Tables(0).Rows(i).Item("TestPopedom")) Then Continue For
                         report_number = daSet_for_txtAffectRows
                         TestCost = 0
                         ' Example: two tests with TestCost_Account 120.5 and 80 and sites A and B
@@ -145,24 +145,24 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
                         ElseIf Charge_txtAffectRows = -1 Then
                             MsgBox("统计异常！")
                         Else
-                            daSet_for = the_svc.EXE_SQL_CAL("", "select *   FROM FLDQJC_BasicInformation where year(testdate)='" + EscapeQuotes(TextBox_Year.Text) + "' and unitid='" + EscapeQuotes(daSet.Tables(0).Rows(loop_index).Item("UnitID").ToString) + "' " & " and testpopedom='" & EscapeQuotes(sdsd.Tables(0).Rows(i).Item("TestPopedom").ToString) & "' " & " and TestMark>0 " & global_sql + " order by CurrentStatusTag", Charge_txtMsg, Charge_txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
+                            daSet_for = the_svc.EXE_SQL_CAL("", "select *   FROM FLDQJC_BasicInformation where year(testdate)='" + EscapeQuotes(TextBox_Year.Text) + "' and unitid='" + EscapeQuotes(daSet.Tables(0).Rows(loop_index).Item("UnitID").ToString) + "' " & " and testpopedom='" & EscapeQuotes(popedomSet.Tables(0).Rows(i).Item("TestPopedom").ToString) & "' " & " and TestMark>0 " & global_sql + " order by CurrentStatusTag", Charge_txtMsg, Charge_txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                             CurrentStatus = daSet_for.Tables(0).Rows(0).Item("CurrentStatusTag").ToString
                             CurrentStatus_Name = daSet_for.Tables(0).Rows(0).Item("CurrentStatus").ToString
                             Industry_Type = daSet_for.Tables(0).Rows(0).Item("Industry_Type").ToString
-                            daSet_for = the_svc.EXE_SQL_CAL("", "select *   FROM FLDQJC_BasicInformation where year(testdate)='" + EscapeQuotes(TextBox_Year.Text) + "' and unitid='" + EscapeQuotes(daSet.Tables(0).Rows(loop_index).Item("UnitID").ToString) + "' " & " and testpopedom='" & EscapeQuotes(sdsd.Tables(0).Rows(i).Item("TestPopedom").ToString) & "' " & " and TestMark>0 " & global_sql + " order by testdate", Charge_txtMsg, Charge_txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
+                            daSet_for = the_svc.EXE_SQL_CAL("", "select *   FROM FLDQJC_BasicInformation where year(testdate)='" + EscapeQuotes(TextBox_Year.Text) + "' and unitid='" + EscapeQuotes(daSet.Tables(0).Rows(loop_index).Item("UnitID").ToString) + "' " & " and testpopedom='" & EscapeQuotes(popedomSet.Tables(0).Rows(i).Item("TestPopedom").ToString) & "' " & " and TestMark>0 " & global_sql + " order by testdate", Charge_txtMsg, Charge_txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                             MaxTestDate = daSet_for.Tables(0).Rows(0).Item("TestDate").ToString
                             ' The existing charge record is read again so its ReceivableCost and
                             ' AdjustCost are known before the update changes them.
-                            daSet_for = the_svc.EXE_SQL_CAL("", "select *   FROM FLDQJC_UnitsFile_Charge where Test_Year='" + EscapeQuotes(TextBox_Year.Text) + "' and unitid='" + EscapeQuotes(daSet.Tables(0).Rows(loop_index).Item("UnitID").ToString) + "' " & " and testpopedom='" & EscapeQuotes(sdsd.Tables(0).Rows(i).Item("TestPopedom").ToString) & "' " & global_sql + " order by testdate", Charge_txtMsg, Charge_txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
+                            daSet_for = the_svc.EXE_SQL_CAL("", "select *   FROM FLDQJC_UnitsFile_Charge where Test_Year='" + EscapeQuotes(TextBox_Year.Text) + "' and unitid='" + EscapeQuotes(daSet.Tables(0).Rows(loop_index).Item("UnitID").ToString) + "' " & " and testpopedom='" & EscapeQuotes(popedomSet.Tables(0).Rows(i).Item("TestPopedom").ToString) & "' " & global_sql + " order by testdate", Charge_txtMsg, Charge_txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                             ' A receivable cost that is already set is left as it is; only an
                             ' empty one is filled in.
                             If Not IsDBNull(daSet_for.Tables(0).Rows(0).Item("ReceivableCost")) Then
-                                the_svc.EXE_SQL_CAL("", "update FLDQJC_UnitsFile_Charge set AdjustCost='" & TestCost.ToString & "',CurrentStatus='" & EscapeQuotes(CurrentStatus) & "',TestDate='" & Format(CDate(MaxTestDate), "yyyy-MM-dd HH:mm:ss") & "',report_number='" & report_number.ToString & "',CurrentStatus_name='" & EscapeQuotes(CurrentStatus_Name) & "',Industry_Type='" & EscapeQuotes(Industry_Type) & "',sitename='" & EscapeQuotes(ReceivableCost) & "'  where unitid='" & EscapeQuotes(daSet.Tables(0).Rows(loop_index).Item("UnitID").ToString) & "' and Test_Year='" + EscapeQuotes(TextBox_Year.Text) + "'  and testpopedom='" & EscapeQuotes(sdsd.Tables(0).Rows(i).Item("TestPopedom").ToString) & "'" & global_sql, Charge_txtMsg, Charge_txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
+                                the_svc.EXE_SQL_CAL("", "update FLDQJC_UnitsFile_Charge set AdjustCost='" & TestCost.ToString & "',CurrentStatus='" & EscapeQuotes(CurrentStatus) & "',TestDate='" & Format(CDate(MaxTestDate), "yyyy-MM-dd HH:mm:ss") & "',report_number='" & report_number.ToString & "',CurrentStatus_name='" & EscapeQuotes(CurrentStatus_Name) & "',Industry_Type='" & EscapeQuotes(Industry_Type) & "',sitename='" & EscapeQuotes(ReceivableCost) & "'  where unitid='" & EscapeQuotes(daSet.Tables(0).Rows(loop_index).Item("UnitID").ToString) & "' and Test_Year='" + EscapeQuotes(TextBox_Year.Text) + "'  and testpopedom='" & EscapeQuotes(popedomSet.Tables(0).Rows(i).Item("TestPopedom").ToString) & "'" & global_sql, Charge_txtMsg, Charge_txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                             Else
                                 ' ReceivableCost takes the AdjustCost read just before this
                                 ' update, so it gets the previous adjusted cost, not the new
                                 ' TestCost.
-                                the_svc.EXE_SQL_CAL("", "update FLDQJC_UnitsFile_Charge set AdjustCost='" & TestCost.ToString & "',CurrentStatus='" & EscapeQuotes(CurrentStatus) & "',TestDate='" & Format(CDate(MaxTestDate), "yyyy-MM-dd HH:mm:ss") & "',ReceivableCost='" & EscapeQuotes(daSet_for.Tables(0).Rows(0).Item("AdjustCost").ToString) & "',report_number='" & report_number.ToString & "',CurrentStatus_name='" & EscapeQuotes(CurrentStatus_Name) & "',Industry_Type='" & EscapeQuotes(Industry_Type) & "',sitename='" & EscapeQuotes(ReceivableCost) & "'  where unitid='" & EscapeQuotes(daSet.Tables(0).Rows(loop_index).Item("UnitID").ToString) & "' and Test_Year='" + EscapeQuotes(TextBox_Year.Text) + "' and testpopedom='" & EscapeQuotes(sdsd.Tables(0).Rows(i).Item("TestPopedom").ToString) & "'" & global_sql, Charge_txtMsg, Charge_txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
+                                the_svc.EXE_SQL_CAL("", "update FLDQJC_UnitsFile_Charge set AdjustCost='" & TestCost.ToString & "',CurrentStatus='" & EscapeQuotes(CurrentStatus) & "',TestDate='" & Format(CDate(MaxTestDate), "yyyy-MM-dd HH:mm:ss") & "',ReceivableCost='" & EscapeQuotes(daSet_for.Tables(0).Rows(0).Item("AdjustCost").ToString) & "',report_number='" & report_number.ToString & "',CurrentStatus_name='" & EscapeQuotes(CurrentStatus_Name) & "',Industry_Type='" & EscapeQuotes(Industry_Type) & "',sitename='" & EscapeQuotes(ReceivableCost) & "'  where unitid='" & EscapeQuotes(daSet.Tables(0).Rows(loop_index).Item("UnitID").ToString) & "' and Test_Year='" + EscapeQuotes(TextBox_Year.Text) + "' and testpopedom='" & EscapeQuotes(popedomSet.Tables(0).Rows(i).Item("TestPopedom").ToString) & "'" & global_sql, Charge_txtMsg, Charge_txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                             End If
 
                         End If

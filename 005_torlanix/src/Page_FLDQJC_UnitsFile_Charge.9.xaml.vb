@@ -45,10 +45,7 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
 
     End Sub
 
-    ''' <summary>
-    ''' Despite its name, this handler is wired to Button_archive.
-    ''' </summary>
-    Private Sub Button16_Click(sender As Object, e As RoutedEventArgs) Handles Button_archive.Click
+    Private Sub Button_archive_Click(sender As Object, e As RoutedEventArgs) Handles Button_archive.Click
         ' Only the text box changes here; nothing is written until the record is saved elsewhere.
         TextBox_the_archive.Text = "已归档"
     End Sub
