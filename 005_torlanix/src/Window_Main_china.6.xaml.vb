@@ -83,10 +83,10 @@ Partial Public Class Window_Main_china
     ''' 选择主题
     ''' </summary>
     Private Sub Button_Style_Click(sender As Object, e As RoutedEventArgs) Handles Button_Style.Click
-        Dim LegacyProtocolsContextMenu As ContextMenu
+        Dim themeMenu As ContextMenu
         ' FindResource throws if no resource keyed "theChange" is in scope, so that key must stay
         ' defined where this window can reach it.
-        LegacyProtocolsContextMenu = Me.FindResource("theChange")
+        themeMenu = Me.FindResource("theChange")
 
     End Sub
 
@@ -123,7 +123,7 @@ Partial Public Class Window_Main_china
 
 #Region "跑马灯效果"
     Private Sub lbTest_MouseLeftButtonDown(sender As Object, e As MouseButtonEventArgs) Handles lbTest.MouseLeftButtonDown
-        Dim mmmm As New RichTextBoxMarquee()
+        Dim marquee As New RichTextBoxMarquee()
     End Sub
 
     Private Sub lbTest_MouseLeave(sender As Object, e As MouseEventArgs) Handles lbTest.MouseLeave
