@@ -251,49 +251,49 @@ Partial Public Class Page_Site_Type
     ''' renumbers the rows after it.
     ''' </summary>
     Private Sub moven()
-        Dim work_unit_value As String
-        Dim work_unit_id As String
-        Dim work_ukey_sn As String
-        Dim work_the_industry As String
-        Dim work_the_work_category As String
-        Dim work_work_licence As String
-        Dim work_licence_office As String
-        Dim work_licence_date As String
-        Dim work_foundation_date As String
-        Dim work_licence_expire_date As String
-        Dim work_the_register_address As String
-        Dim work_the_work_address As String
-        Dim work_the_legal_representative As String
-        Dim work_safetyer_name As String
-        Dim work_safetyer_phone As String
-        Dim work_qrcode_string As String
-        Dim work_upload_tag As String
+        Dim source_ItemCategory2 As String
+        Dim source_TestItem As String
+        Dim source_TestStandard As String
+        Dim source_MeasureValue As String
+        Dim source_TestItemUnit As String
+        Dim source_ChargeTag As String
+        Dim source_ChargeItem As String
+        Dim source_ChargeStandard As String
+        Dim source_ChargeStandardID As String
+        Dim source_ChargeUnitPrice As String
+        Dim source_ChargeUnit As String
+        Dim source_IsCalculatedEnvironment As String
+        Dim source_ItemEnvironment As String
+        Dim source_IsCalculatedHeight As String
+        Dim source_TestItemHeight As String
+        Dim source_TemplateTag As String
+        Dim source_UploadTag As String
         Dim the_datarow As DataRow
         Dim the_from_DATAROWVIEW As DataRowView
         Dim the_to_DATAROWVIEW As DataRowView
 
         Try
 
-            work_unit_value = ""
-            work_unit_id = ""
-            work_ukey_sn = ""
-            work_the_industry = ""
+            source_ItemCategory2 = ""
+            source_TestItem = ""
+            source_TestStandard = ""
+            source_MeasureValue = ""
 
-            work_the_work_category = ""
-            work_work_licence = ""
-            work_licence_office = ""
-            work_licence_date = ""
+            source_TestItemUnit = ""
+            source_ChargeTag = ""
+            source_ChargeItem = ""
+            source_ChargeStandard = ""
 
-            work_foundation_date = ""
-            work_licence_expire_date = ""
-            work_the_register_address = ""
-            work_the_work_address = ""
+            source_ChargeStandardID = ""
+            source_ChargeUnitPrice = ""
+            source_ChargeUnit = ""
+            source_IsCalculatedEnvironment = ""
 
-            work_the_legal_representative = ""
-            work_safetyer_name = ""
-            work_safetyer_phone = ""
-            work_qrcode_string = ""
-            work_upload_tag = ""
+            source_ItemEnvironment = ""
+            source_IsCalculatedHeight = ""
+            source_TestItemHeight = ""
+            source_TemplateTag = ""
+            source_UploadTag = ""
 
             ' Template rows are never moved by this method.
             If CStr(FLDQJC_TestItemDataGrid.SelectedItem("TemplateTag").ToString) = "1" Then
@@ -316,42 +316,42 @@ Partial Public Class Page_Site_Type
             ' These columns are read without a null check. A DBNull in any of them fails the
             ' conversion to String and ends in the error message. The other columns turn DBNull
             ' into "".
-            work_unit_value = the_to_DATAROWVIEW("ItemCategory2")
-            work_unit_id = the_to_DATAROWVIEW("TestItem")
-            work_ukey_sn = the_to_DATAROWVIEW("TestStandard")
-            work_the_industry = the_to_DATAROWVIEW("MeasureValue")
+            source_ItemCategory2 = the_to_DATAROWVIEW("ItemCategory2")
+            source_TestItem = the_to_DATAROWVIEW("TestItem")
+            source_TestStandard = the_to_DATAROWVIEW("TestStandard")
+            source_MeasureValue = the_to_DATAROWVIEW("MeasureValue")
 
-            work_the_work_category = the_to_DATAROWVIEW("TestItemUnit")
-            work_work_licence = the_to_DATAROWVIEW("ChargeTag")
+            source_TestItemUnit = the_to_DATAROWVIEW("TestItemUnit")
+            source_ChargeTag = the_to_DATAROWVIEW("ChargeTag")
             If IsDBNull(the_to_DATAROWVIEW("ChargeItem")) = False Then
-                work_licence_office = the_to_DATAROWVIEW("ChargeItem")
+                source_ChargeItem = the_to_DATAROWVIEW("ChargeItem")
             End If
 
             If IsDBNull(the_to_DATAROWVIEW("ChargeStandard")) = False Then
-                work_licence_date = the_to_DATAROWVIEW("ChargeStandard")
+                source_ChargeStandard = the_to_DATAROWVIEW("ChargeStandard")
             End If
-            work_foundation_date = the_to_DATAROWVIEW("ChargeStandardID")
+            source_ChargeStandardID = the_to_DATAROWVIEW("ChargeStandardID")
             If IsDBNull(the_to_DATAROWVIEW("ChargeUnitPrice")) = False Then
-                work_licence_expire_date = the_to_DATAROWVIEW("ChargeUnitPrice")
+                source_ChargeUnitPrice = the_to_DATAROWVIEW("ChargeUnitPrice")
             End If
             If IsDBNull(the_to_DATAROWVIEW("ChargeUnit")) = False Then
-                work_the_register_address = the_to_DATAROWVIEW("ChargeUnit")
+                source_ChargeUnit = the_to_DATAROWVIEW("ChargeUnit")
             End If
             If IsDBNull(the_to_DATAROWVIEW("IsCalculatedEnvironment")) = False Then
-                work_the_work_address = the_to_DATAROWVIEW("IsCalculatedEnvironment")
+                source_IsCalculatedEnvironment = the_to_DATAROWVIEW("IsCalculatedEnvironment")
             End If
             If IsDBNull(the_to_DATAROWVIEW("ItemEnvironment")) = False Then
-                work_the_legal_representative = the_to_DATAROWVIEW("ItemEnvironment")
+                source_ItemEnvironment = the_to_DATAROWVIEW("ItemEnvironment")
             End If
             If IsDBNull(the_to_DATAROWVIEW("IsCalculatedHeight")) = False Then
-                work_safetyer_name = the_to_DATAROWVIEW("IsCalculatedHeight")
+                source_IsCalculatedHeight = the_to_DATAROWVIEW("IsCalculatedHeight")
             End If
             If IsDBNull(the_to_DATAROWVIEW("TestItemHeight")) = False Then
-                work_safetyer_phone = the_to_DATAROWVIEW("TestItemHeight")
+                source_TestItemHeight = the_to_DATAROWVIEW("TestItemHeight")
             End If
-            work_qrcode_string = the_to_DATAROWVIEW("TemplateTag")
+            source_TemplateTag = the_to_DATAROWVIEW("TemplateTag")
             If IsDBNull(the_to_DATAROWVIEW("UploadTag")) = False Then
-                work_upload_tag = the_to_DATAROWVIEW("UploadTag")
+                source_UploadTag = the_to_DATAROWVIEW("UploadTag")
             End If
             the_to_DATAROWVIEW.EndEdit()
 
@@ -379,50 +379,50 @@ Partial Public Class Page_Site_Type
             the_from_DATAROWVIEW = Nothing
 
             the_datarow("SequenceNumber") = (the_to_row_index + 1).ToString
-            the_datarow("ItemCategory2") = work_unit_value
-            the_datarow("TestItem") = work_unit_id
-            the_datarow("TestStandard") = work_ukey_sn
-            the_datarow("MeasureValue") = work_the_industry
-            the_datarow("TestItemUnit") = work_the_work_category
-            If work_work_licence IsNot Nothing Then
-                the_datarow("ChargeTag") = work_work_licence
+            the_datarow("ItemCategory2") = source_ItemCategory2
+            the_datarow("TestItem") = source_TestItem
+            the_datarow("TestStandard") = source_TestStandard
+            the_datarow("MeasureValue") = source_MeasureValue
+            the_datarow("TestItemUnit") = source_TestItemUnit
+            If source_ChargeTag IsNot Nothing Then
+                the_datarow("ChargeTag") = source_ChargeTag
             Else
                 the_datarow("ChargeTag") = "0"
             End If
-            the_datarow("ChargeItem") = work_licence_office
-            the_datarow("ChargeUnit") = work_the_register_address
-            If work_safetyer_name IsNot Nothing Then
-                the_datarow("IsCalculatedHeight") = work_safetyer_name
+            the_datarow("ChargeItem") = source_ChargeItem
+            the_datarow("ChargeUnit") = source_ChargeUnit
+            If source_IsCalculatedHeight IsNot Nothing Then
+                the_datarow("IsCalculatedHeight") = source_IsCalculatedHeight
             Else
                 the_datarow("IsCalculatedHeight") = "0"
             End If
-            the_datarow("TestItemHeight") = work_safetyer_phone
+            the_datarow("TestItemHeight") = source_TestItemHeight
 
-            If work_the_work_address IsNot Nothing Then
-                the_datarow("IsCalculatedEnvironment") = work_the_work_address
+            If source_IsCalculatedEnvironment IsNot Nothing Then
+                the_datarow("IsCalculatedEnvironment") = source_IsCalculatedEnvironment
             Else
                 the_datarow("IsCalculatedEnvironment") = "0"
             End If
-            If work_the_legal_representative IsNot Nothing Then
-                the_datarow("ItemEnvironment") = work_the_legal_representative
+            If source_ItemEnvironment IsNot Nothing Then
+                the_datarow("ItemEnvironment") = source_ItemEnvironment
             Else
                 the_datarow("ItemEnvironment") = "0"
             End If
 
-            If work_licence_date IsNot Nothing Then
-                the_datarow("ChargeStandard") = work_licence_date
+            If source_ChargeStandard IsNot Nothing Then
+                the_datarow("ChargeStandard") = source_ChargeStandard
             Else
                 the_datarow("ChargeStandard") = "0"
             End If
 
-            If work_foundation_date IsNot Nothing Then
-                the_datarow("ChargeStandardID") = work_foundation_date
+            If source_ChargeStandardID IsNot Nothing Then
+                the_datarow("ChargeStandardID") = source_ChargeStandardID
             Else
                 the_datarow("ChargeStandardID") = "0"
             End If
 
-            If work_licence_expire_date IsNot Nothing Then
-                the_datarow("ChargeUnitPrice") = work_licence_expire_date
+            If source_ChargeUnitPrice IsNot Nothing Then
+                the_datarow("ChargeUnitPrice") = source_ChargeUnitPrice
             Else
                 the_datarow("ChargeUnitPrice") = "0"
             End If
@@ -459,75 +459,75 @@ Partial Public Class Page_Site_Type
 
         Dim the_from_DATAROWVIEW As DataRowView
         Dim the_to_DATAROWVIEW As DataRowView
-        Dim work_unit_value_from As String
-        Dim work_unit_id_from As String
-        Dim work_ukey_sn_from As String
-        Dim work_the_industry_from As String
-        Dim work_the_work_category_from As String
-        Dim work_work_licence_from As String
-        Dim work_licence_office_from As String
-        Dim work_licence_date_from As String
-        Dim work_foundation_date_from As String
-        Dim work_licence_expire_date_from As String
-        Dim work_the_register_address_from As String
-        Dim work_the_work_address_from As String
-        Dim work_the_legal_representative_from As String
-        Dim work_safetyer_name_from As String
-        Dim work_safetyer_phone_from As String
-        Dim work_qrcode_string_from As String
-        Dim work_upload_tag_from As String
-        Dim work_unit_value_to As String
-        Dim work_unit_id_to As String
-        Dim work_ukey_sn_to As String
-        Dim work_the_industry_to As String
-        Dim work_the_work_category_to As String
-        Dim work_work_licence_to As String
-        Dim work_licence_office_to As String
-        Dim work_licence_date_to As String
-        Dim work_foundation_date_to As String
-        Dim work_licence_expire_date_to As String
-        Dim work_the_register_address_to As String
-        Dim work_the_work_address_to As String
-        Dim work_the_legal_representative_to As String
-        Dim work_safetyer_name_to As String
-        Dim work_safetyer_phone_to As String
-        Dim work_qrcode_string_to As String
-        Dim work_upload_tag_to As String
+        Dim from_ItemCategory2 As String
+        Dim from_TestItem As String
+        Dim from_TestStandard As String
+        Dim from_MeasureValue As String
+        Dim from_TestItemUnit As String
+        Dim from_ChargeTag As String
+        Dim from_ChargeItem As String
+        Dim from_ChargeStandard As String
+        Dim from_ChargeStandardID As String
+        Dim from_ChargeUnitPrice As String
+        Dim from_ChargeUnit As String
+        Dim from_IsCalculatedEnvironment As String
+        Dim from_ItemEnvironment As String
+        Dim from_IsCalculatedHeight As String
+        Dim from_TestItemHeight As String
+        Dim from_TemplateTag As String
+        Dim from_UploadTag As String
+        Dim to_ItemCategory2 As String
+        Dim to_TestItem As String
+        Dim to_TestStandard As String
+        Dim to_MeasureValue As String
+        Dim to_TestItemUnit As String
+        Dim to_ChargeTag As String
+        Dim to_ChargeItem As String
+        Dim to_ChargeStandard As String
+        Dim to_ChargeStandardID As String
+        Dim to_ChargeUnitPrice As String
+        Dim to_ChargeUnit As String
+        Dim to_IsCalculatedEnvironment As String
+        Dim to_ItemEnvironment As String
+        Dim to_IsCalculatedHeight As String
+        Dim to_TestItemHeight As String
+        Dim to_TemplateTag As String
+        Dim to_UploadTag As String
         Try
-            work_unit_value_from = ""
-            work_unit_id_from = ""
-            work_ukey_sn_from = ""
-            work_the_industry_from = ""
-            work_the_work_category_from = ""
-            work_work_licence_from = ""
-            work_licence_office_from = ""
-            work_licence_date_from = ""
-            work_foundation_date_from = ""
-            work_licence_expire_date_from = ""
-            work_the_register_address_from = ""
-            work_the_work_address_from = ""
-            work_the_legal_representative_from = ""
-            work_safetyer_name_from = ""
-            work_safetyer_phone_from = ""
-            work_qrcode_string_from = ""
-            work_upload_tag_from = ""
-            work_unit_value_to = ""
-            work_unit_id_to = ""
-            work_ukey_sn_to = ""
-            work_the_industry_to = ""
-            work_the_work_category_to = ""
-            work_work_licence_to = ""
-            work_licence_office_to = ""
-            work_licence_date_to = ""
-            work_foundation_date_to = ""
-            work_licence_expire_date_to = ""
-            work_the_register_address_to = ""
-            work_the_work_address_to = ""
-            work_the_legal_representative_to = ""
-            work_safetyer_name_to = ""
-            work_safetyer_phone_to = ""
-            work_qrcode_string_to = ""
-            work_upload_tag_to = ""
+            from_ItemCategory2 = ""
+            from_TestItem = ""
+            from_TestStandard = ""
+            from_MeasureValue = ""
+            from_TestItemUnit = ""
+            from_ChargeTag = ""
+            from_ChargeItem = ""
+            from_ChargeStandard = ""
+            from_ChargeStandardID = ""
+            from_ChargeUnitPrice = ""
+            from_ChargeUnit = ""
+            from_IsCalculatedEnvironment = ""
+            from_ItemEnvironment = ""
+            from_IsCalculatedHeight = ""
+            from_TestItemHeight = ""
+            from_TemplateTag = ""
+            from_UploadTag = ""
+            to_ItemCategory2 = ""
+            to_TestItem = ""
+            to_TestStandard = ""
+            to_MeasureValue = ""
+            to_TestItemUnit = ""
+            to_ChargeTag = ""
+            to_ChargeItem = ""
+            to_ChargeStandard = ""
+            to_ChargeStandardID = ""
+            to_ChargeUnitPrice = ""
+            to_ChargeUnit = ""
+            to_IsCalculatedEnvironment = ""
+            to_ItemEnvironment = ""
+            to_IsCalculatedHeight = ""
+            to_TestItemHeight = ""
+            to_TemplateTag = ""
+            to_UploadTag = ""
             the_from_DATAROWVIEW = Nothing
             the_to_DATAROWVIEW = Nothing
 
@@ -543,134 +543,134 @@ Partial Public Class Page_Site_Type
             the_from_DATAROWVIEW.BeginEdit()
             ' These columns are read without a null check. A DBNull in any of them makes the
             ' conversion to String fail and ends in the error message.
-            work_unit_value_from = the_from_DATAROWVIEW("ItemCategory2")
-            work_unit_id_from = the_from_DATAROWVIEW("TestItem")
-            work_ukey_sn_from = the_from_DATAROWVIEW("TestStandard")
-            work_the_industry_from = the_from_DATAROWVIEW("MeasureValue")
+            from_ItemCategory2 = the_from_DATAROWVIEW("ItemCategory2")
+            from_TestItem = the_from_DATAROWVIEW("TestItem")
+            from_TestStandard = the_from_DATAROWVIEW("TestStandard")
+            from_MeasureValue = the_from_DATAROWVIEW("MeasureValue")
 
-            work_the_work_category_from = the_from_DATAROWVIEW("TestItemUnit")
-            work_work_licence_from = the_from_DATAROWVIEW("ChargeTag")
+            from_TestItemUnit = the_from_DATAROWVIEW("TestItemUnit")
+            from_ChargeTag = the_from_DATAROWVIEW("ChargeTag")
             If IsDBNull(the_from_DATAROWVIEW("ChargeItem")) = False Then
-                work_licence_office_from = the_from_DATAROWVIEW("ChargeItem")
+                from_ChargeItem = the_from_DATAROWVIEW("ChargeItem")
             End If
 
             If IsDBNull(the_from_DATAROWVIEW("ChargeStandard")) = False Then
-                work_licence_date_from = the_from_DATAROWVIEW("ChargeStandard")
+                from_ChargeStandard = the_from_DATAROWVIEW("ChargeStandard")
             End If
-            work_foundation_date_from = the_from_DATAROWVIEW("ChargeStandardID")
+            from_ChargeStandardID = the_from_DATAROWVIEW("ChargeStandardID")
             If IsDBNull(the_from_DATAROWVIEW("ChargeUnitPrice")) = False Then
-                work_licence_expire_date_from = the_from_DATAROWVIEW("ChargeUnitPrice")
+                from_ChargeUnitPrice = the_from_DATAROWVIEW("ChargeUnitPrice")
             End If
             If IsDBNull(the_from_DATAROWVIEW("ChargeUnit")) = False Then
-                work_the_register_address_from = the_from_DATAROWVIEW("ChargeUnit")
+                from_ChargeUnit = the_from_DATAROWVIEW("ChargeUnit")
             End If
             If IsDBNull(the_from_DATAROWVIEW("IsCalculatedEnvironment")) = False Then
-                work_the_work_address_from = the_from_DATAROWVIEW("IsCalculatedEnvironment")
+                from_IsCalculatedEnvironment = the_from_DATAROWVIEW("IsCalculatedEnvironment")
             End If
             If IsDBNull(the_from_DATAROWVIEW("ItemEnvironment")) = False Then
-                work_the_legal_representative_from = the_from_DATAROWVIEW("ItemEnvironment")
+                from_ItemEnvironment = the_from_DATAROWVIEW("ItemEnvironment")
             End If
             If IsDBNull(the_from_DATAROWVIEW("IsCalculatedHeight")) = False Then
-                work_safetyer_name_from = the_from_DATAROWVIEW("IsCalculatedHeight")
+                from_IsCalculatedHeight = the_from_DATAROWVIEW("IsCalculatedHeight")
             End If
             If IsDBNull(the_from_DATAROWVIEW("TestItemHeight")) = False Then
-                work_safetyer_phone_from = the_from_DATAROWVIEW("TestItemHeight")
+                from_TestItemHeight = the_from_DATAROWVIEW("TestItemHeight")
             End If
-            work_qrcode_string_from = the_from_DATAROWVIEW("TemplateTag")
+            from_TemplateTag = the_from_DATAROWVIEW("TemplateTag")
             If IsDBNull(the_from_DATAROWVIEW("UploadTag")) = False Then
-                work_upload_tag_from = the_from_DATAROWVIEW("UploadTag")
+                from_UploadTag = the_from_DATAROWVIEW("UploadTag")
             End If
             the_from_DATAROWVIEW.EndEdit()
 
             the_to_DATAROWVIEW.BeginEdit()
-            work_unit_value_to = the_to_DATAROWVIEW("ItemCategory2")
-            work_unit_id_to = the_to_DATAROWVIEW("TestItem")
-            work_ukey_sn_to = the_to_DATAROWVIEW("TestStandard")
-            work_the_industry_to = the_to_DATAROWVIEW("MeasureValue")
+            to_ItemCategory2 = the_to_DATAROWVIEW("ItemCategory2")
+            to_TestItem = the_to_DATAROWVIEW("TestItem")
+            to_TestStandard = the_to_DATAROWVIEW("TestStandard")
+            to_MeasureValue = the_to_DATAROWVIEW("MeasureValue")
 
-            work_the_work_category_to = the_to_DATAROWVIEW("TestItemUnit")
-            work_work_licence_to = the_to_DATAROWVIEW("ChargeTag")
+            to_TestItemUnit = the_to_DATAROWVIEW("TestItemUnit")
+            to_ChargeTag = the_to_DATAROWVIEW("ChargeTag")
             If IsDBNull(the_to_DATAROWVIEW("ChargeItem")) = False Then
-                work_licence_office_to = the_to_DATAROWVIEW("ChargeItem")
+                to_ChargeItem = the_to_DATAROWVIEW("ChargeItem")
             End If
 
             If IsDBNull(the_to_DATAROWVIEW("ChargeStandard")) = False Then
-                work_licence_date_to = the_to_DATAROWVIEW("ChargeStandard")
+                to_ChargeStandard = the_to_DATAROWVIEW("ChargeStandard")
             End If
-            work_foundation_date_to = the_to_DATAROWVIEW("ChargeStandardID")
+            to_ChargeStandardID = the_to_DATAROWVIEW("ChargeStandardID")
             If IsDBNull(the_to_DATAROWVIEW("ChargeUnitPrice")) = False Then
-                work_licence_expire_date_to = the_to_DATAROWVIEW("ChargeUnitPrice")
+                to_ChargeUnitPrice = the_to_DATAROWVIEW("ChargeUnitPrice")
             End If
             If IsDBNull(the_to_DATAROWVIEW("ChargeUnit")) = False Then
-                work_the_register_address_to = the_to_DATAROWVIEW("ChargeUnit")
+                to_ChargeUnit = the_to_DATAROWVIEW("ChargeUnit")
             End If
             If IsDBNull(the_to_DATAROWVIEW("IsCalculatedEnvironment")) = False Then
-                work_the_work_address_to = the_to_DATAROWVIEW("IsCalculatedEnvironment")
+                to_IsCalculatedEnvironment = the_to_DATAROWVIEW("IsCalculatedEnvironment")
             End If
             If IsDBNull(the_to_DATAROWVIEW("ItemEnvironment")) = False Then
-                work_the_legal_representative_to = the_to_DATAROWVIEW("ItemEnvironment")
+                to_ItemEnvironment = the_to_DATAROWVIEW("ItemEnvironment")
             End If
             If IsDBNull(the_to_DATAROWVIEW("IsCalculatedHeight")) = False Then
-                work_safetyer_name_to = the_to_DATAROWVIEW("IsCalculatedHeight")
+                to_IsCalculatedHeight = the_to_DATAROWVIEW("IsCalculatedHeight")
             End If
             If IsDBNull(the_to_DATAROWVIEW("TestItemHeight")) = False Then
-                work_safetyer_phone_to = the_to_DATAROWVIEW("TestItemHeight")
+                to_TestItemHeight = the_to_DATAROWVIEW("TestItemHeight")
             End If
-            work_qrcode_string_to = the_to_DATAROWVIEW("TemplateTag")
+            to_TemplateTag = the_to_DATAROWVIEW("TemplateTag")
             If IsDBNull(the_to_DATAROWVIEW("UploadTag")) = False Then
-                work_upload_tag_to = the_to_DATAROWVIEW("UploadTag")
+                to_UploadTag = the_to_DATAROWVIEW("UploadTag")
             End If
             the_to_DATAROWVIEW.EndEdit()
 
             ' The selected row receives the upper row's values. Columns that were DBNull arrive as
             ' "".
             the_from_DATAROWVIEW.BeginEdit()
-            the_from_DATAROWVIEW("ItemCategory2") = work_unit_value_to
-            the_from_DATAROWVIEW("TestItem") = work_unit_id_to
-            the_from_DATAROWVIEW("TestStandard") = work_ukey_sn_to
-            the_from_DATAROWVIEW("MeasureValue") = work_the_industry_to
-            the_from_DATAROWVIEW("TestItemUnit") = work_the_work_category_to
-            the_from_DATAROWVIEW("ChargeTag") = work_work_licence_to
-            If work_licence_office_to IsNot Nothing Then
-                the_from_DATAROWVIEW("ChargeItem") = work_licence_office_to
+            the_from_DATAROWVIEW("ItemCategory2") = to_ItemCategory2
+            the_from_DATAROWVIEW("TestItem") = to_TestItem
+            the_from_DATAROWVIEW("TestStandard") = to_TestStandard
+            the_from_DATAROWVIEW("MeasureValue") = to_MeasureValue
+            the_from_DATAROWVIEW("TestItemUnit") = to_TestItemUnit
+            the_from_DATAROWVIEW("ChargeTag") = to_ChargeTag
+            If to_ChargeItem IsNot Nothing Then
+                the_from_DATAROWVIEW("ChargeItem") = to_ChargeItem
             End If
 
-            If work_licence_date_to IsNot Nothing Then
-                the_from_DATAROWVIEW("ChargeStandard") = work_licence_date_to
+            If to_ChargeStandard IsNot Nothing Then
+                the_from_DATAROWVIEW("ChargeStandard") = to_ChargeStandard
             End If
 
-            the_from_DATAROWVIEW("ChargeStandardID") = work_foundation_date_to
-            If work_licence_expire_date_to IsNot Nothing Then
-                the_from_DATAROWVIEW("ChargeUnitPrice") = work_licence_expire_date_to
+            the_from_DATAROWVIEW("ChargeStandardID") = to_ChargeStandardID
+            If to_ChargeUnitPrice IsNot Nothing Then
+                the_from_DATAROWVIEW("ChargeUnitPrice") = to_ChargeUnitPrice
             End If
 
-            If work_the_register_address_to IsNot Nothing Then
-                the_from_DATAROWVIEW("ChargeUnit") = work_the_register_address_to
+            If to_ChargeUnit IsNot Nothing Then
+                the_from_DATAROWVIEW("ChargeUnit") = to_ChargeUnit
             End If
 
-            If work_the_work_address_to IsNot Nothing Then
-                the_from_DATAROWVIEW("IsCalculatedEnvironment") = work_the_work_address_to
+            If to_IsCalculatedEnvironment IsNot Nothing Then
+                the_from_DATAROWVIEW("IsCalculatedEnvironment") = to_IsCalculatedEnvironment
             End If
 
-            If work_the_legal_representative_to IsNot Nothing Then
-                the_from_DATAROWVIEW("ItemEnvironment") = work_the_legal_representative_to
+            If to_ItemEnvironment IsNot Nothing Then
+                the_from_DATAROWVIEW("ItemEnvironment") = to_ItemEnvironment
             End If
 
-            If work_safetyer_name_to IsNot Nothing Then
-                the_from_DATAROWVIEW("IsCalculatedHeight") = work_safetyer_name_to
+            If to_IsCalculatedHeight IsNot Nothing Then
+                the_from_DATAROWVIEW("IsCalculatedHeight") = to_IsCalculatedHeight
             End If
 
-            If work_safetyer_phone_to IsNot Nothing Then
-                the_from_DATAROWVIEW("TestItemHeight") = work_safetyer_phone_to
+            If to_TestItemHeight IsNot Nothing Then
+                the_from_DATAROWVIEW("TestItemHeight") = to_TestItemHeight
             End If
 
-            the_from_DATAROWVIEW("TemplateTag") = work_qrcode_string_to
-            If work_upload_tag_to IsNot Nothing Then
+            the_from_DATAROWVIEW("TemplateTag") = to_TemplateTag
+            If to_UploadTag IsNot Nothing Then
                 ' An empty or DBNull UploadTag is stored as "0", not "".
-                If work_upload_tag_to = "" Then
+                If to_UploadTag = "" Then
                     the_from_DATAROWVIEW("UploadTag") = "0"
                 Else
-                    the_from_DATAROWVIEW("UploadTag") = work_upload_tag_to
+                    the_from_DATAROWVIEW("UploadTag") = to_UploadTag
                 End If
             End If
 
@@ -678,53 +678,53 @@ Partial Public Class Page_Site_Type
             the_from_DATAROWVIEW.EndEdit()
 
             the_to_DATAROWVIEW.BeginEdit()
-            the_to_DATAROWVIEW("ItemCategory2") = work_unit_value_from
-            the_to_DATAROWVIEW("TestItem") = work_unit_id_from
-            the_to_DATAROWVIEW("TestStandard") = work_ukey_sn_from
-            the_to_DATAROWVIEW("MeasureValue") = work_the_industry_from
-            the_to_DATAROWVIEW("TestItemUnit") = work_the_work_category_from
-            the_to_DATAROWVIEW("ChargeTag") = work_work_licence_from
+            the_to_DATAROWVIEW("ItemCategory2") = from_ItemCategory2
+            the_to_DATAROWVIEW("TestItem") = from_TestItem
+            the_to_DATAROWVIEW("TestStandard") = from_TestStandard
+            the_to_DATAROWVIEW("MeasureValue") = from_MeasureValue
+            the_to_DATAROWVIEW("TestItemUnit") = from_TestItemUnit
+            the_to_DATAROWVIEW("ChargeTag") = from_ChargeTag
 
 
-            If work_licence_office_from IsNot Nothing Then
-                the_to_DATAROWVIEW("ChargeItem") = work_licence_office_from
+            If from_ChargeItem IsNot Nothing Then
+                the_to_DATAROWVIEW("ChargeItem") = from_ChargeItem
             End If
 
-            If work_licence_date_from IsNot Nothing Then
-                the_to_DATAROWVIEW("ChargeStandard") = work_licence_date_from
+            If from_ChargeStandard IsNot Nothing Then
+                the_to_DATAROWVIEW("ChargeStandard") = from_ChargeStandard
             End If
 
-            the_to_DATAROWVIEW("ChargeStandardID") = work_foundation_date_from
-            If work_licence_expire_date_from IsNot Nothing Then
-                the_to_DATAROWVIEW("ChargeUnitPrice") = work_licence_expire_date_from
+            the_to_DATAROWVIEW("ChargeStandardID") = from_ChargeStandardID
+            If from_ChargeUnitPrice IsNot Nothing Then
+                the_to_DATAROWVIEW("ChargeUnitPrice") = from_ChargeUnitPrice
             End If
 
-            If work_the_register_address_from IsNot Nothing Then
-                the_to_DATAROWVIEW("ChargeUnit") = work_the_register_address_from
+            If from_ChargeUnit IsNot Nothing Then
+                the_to_DATAROWVIEW("ChargeUnit") = from_ChargeUnit
             End If
 
-            If work_the_work_address_from IsNot Nothing Then
-                the_to_DATAROWVIEW("IsCalculatedEnvironment") = work_the_work_address_from
+            If from_IsCalculatedEnvironment IsNot Nothing Then
+                the_to_DATAROWVIEW("IsCalculatedEnvironment") = from_IsCalculatedEnvironment
             End If
 
-            If work_the_legal_representative_from IsNot Nothing Then
-                the_to_DATAROWVIEW("ItemEnvironment") = work_the_legal_representative_from
+            If from_ItemEnvironment IsNot Nothing Then
+                the_to_DATAROWVIEW("ItemEnvironment") = from_ItemEnvironment
             End If
 
-            If work_safetyer_name_from IsNot Nothing Then
-                the_to_DATAROWVIEW("IsCalculatedHeight") = work_safetyer_name_from
+            If from_IsCalculatedHeight IsNot Nothing Then
+                the_to_DATAROWVIEW("IsCalculatedHeight") = from_IsCalculatedHeight
             End If
 
-            If work_safetyer_phone_from IsNot Nothing Then
-                the_to_DATAROWVIEW("TestItemHeight") = work_safetyer_phone_from
+            If from_TestItemHeight IsNot Nothing Then
+                the_to_DATAROWVIEW("TestItemHeight") = from_TestItemHeight
             End If
 
-            the_to_DATAROWVIEW("TemplateTag") = work_qrcode_string_from
-            If work_upload_tag_from IsNot Nothing Then
-                If work_upload_tag_from = "" Then
+            the_to_DATAROWVIEW("TemplateTag") = from_TemplateTag
+            If from_UploadTag IsNot Nothing Then
+                If from_UploadTag = "" Then
                     the_to_DATAROWVIEW("UploadTag") = "0"
                 Else
-                    the_to_DATAROWVIEW("UploadTag") = work_upload_tag_from
+                    the_to_DATAROWVIEW("UploadTag") = from_UploadTag
                 End If
 
             End If
