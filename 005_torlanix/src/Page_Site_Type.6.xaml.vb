@@ -115,7 +115,7 @@ Partial Public Class Page_Site_Type
         For i As Integer = Int32.Parse(Me.DataGrid_private.SelectedItem("SequenceNumber").ToString()) + 1 To Me.DataGrid_private.Items.Count - 1
             ' Items is read after the insert, so index i must follow the table order. A sorted or
             ' filtered view would renumber the wrong rows.
-            drview = CType(Me.DataGrid_private, System.Windows.Controls.DataGrid).Items(i)
+            drview = Me.DataGrid_private.Items(i)
             drview.BeginEdit()
             drview("SequenceNumber") = (Integer.Parse(drview("SequenceNumber").ToString()) + 1).ToString
             drview.EndEdit()
@@ -201,7 +201,7 @@ Partial Public Class Page_Site_Type
         daset_public.Tables(0).Rows.InsertAt(newrow0, Int32.Parse(Me.DataGrid_public.SelectedItem("SequenceNumber").ToString()))
 
         For i As Integer = Int32.Parse(Me.DataGrid_public.SelectedItem("SequenceNumber").ToString()) + 1 To Me.DataGrid_public.Items.Count - 1
-            drview = CType(Me.DataGrid_public, System.Windows.Controls.DataGrid).Items(i)
+            drview = Me.DataGrid_public.Items(i)
             drview.BeginEdit()
             drview("SequenceNumber") = (Integer.Parse(drview("SequenceNumber").ToString()) + 1).ToString
             drview.EndEdit()
@@ -278,7 +278,7 @@ Partial Public Class Page_Site_Type
 
         ' The rows after the copy are renumbered by one, as in the grid-button versions.
         For i As Integer = item_n + 1 To DataGrid_private.Items.Count - 1
-            drview = CType(Me.DataGrid_private, System.Windows.Controls.DataGrid).Items(i)
+            drview = Me.DataGrid_private.Items(i)
             drview.BeginEdit()
             drview("SequenceNumber") = (Integer.Parse(drview("SequenceNumber").ToString()) + 1).ToString
             drview.EndEdit()
