@@ -159,17 +159,17 @@ Partial Public Class Window_FZBG_WorkPlan
         ' A row must be selected in DataGrid_DwTask_DB; with none, SelectedItem is Nothing and
         ' this line throws.
         TeskID = DataGrid_DwTask_DB.SelectedItem("DW_ID").ToString
-        Dim _GuiTemponse As New Window_FZBG_RYBM
+        Dim WindowFZBG_RYBM As New Window_FZBG_RYBM
         ' ShowDialog blocks until the picker closes, so Name_XBRY is read only after the user has
         ' chosen.
-        _GuiTemponse.ShowDialog()
+        WindowFZBG_RYBM.ShowDialog()
         ' When nothing was chosen, the textbox keeps its previous value.
         If Name_XBRY = Nothing Then
-            GoTo GuiTemponse
+            GoTo NoHelperChosen
         End If
         TextBox_XBRY.Text = Name_XBRY
         Exit Sub
-GuiTemponse:
+NoHelperChosen:
     End Sub
 #End Region
     '将设置任务提醒时间读出
