@@ -314,20 +314,20 @@ Partial Public Class Page_Site_Type
             Next
 
             If 1 Then
-                Dim it1eminfo As DataRowView = Nothing
+                Dim renumber_row As DataRowView = Nothing
                 Dim tStr As String = "0"
 
                 For j = 0 To FLDQJC_TestItemDataGrid.Items.Count - 1
-                    it1eminfo = FLDQJC_TestItemDataGrid.Items(j)
+                    renumber_row = FLDQJC_TestItemDataGrid.Items(j)
                     ' BeginEdit/EndEdit commit each new sequence number as one edit of the row.
-                    it1eminfo.BeginEdit()
+                    renumber_row.BeginEdit()
                     ' j.ToString + 1 is evaluated as a number, so row j = 0 gets 1, j = 4 gets 5;
                     ' every row is renumbered 1..N in the grid's current order.
-                    If it1eminfo("SequenceNumber") <> j.ToString + 1 Then
+                    If renumber_row("SequenceNumber") <> j.ToString + 1 Then
                         tStr = "1"
                     End If
-                    it1eminfo("SequenceNumber") = j.ToString + 1
-                    it1eminfo.EndEdit()
+                    renumber_row("SequenceNumber") = j.ToString + 1
+                    renumber_row.EndEdit()
                 Next
             End If
 
