@@ -57,7 +57,7 @@ Partial Public Class Window_FZBG_WorkPlan
 
 
 
-    Private Sub vvpp(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
+    Private Sub ShowTaskReview(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         MsgBox(DataGrid_DwTaskAP.SelectedItem("CompletionStatus").ToString)
         ' Doubling single quotes keeps the task id from closing the SQL string literal; the same
         ' escaping is applied to LoginName below.
