@@ -38,8 +38,8 @@ Public Class Class_Progress_Update
         Dim ftp1 As New ftp.ftp_sdk
         Dim FileList As String() = Nothing
         Try   '获取服务器文件列表， 先将最新的文件下载下来，然后判断那些与最新文件有关，再将它们更新
-            Dim ftpconnect As New Class_DB_ISConnect(SYS_DBConnection.ConntionString_CenterServer)
-            If ftpconnect.ISServerConnect() Then flag_net = 1 Else MainWindow.state = "无网络连接"
+            Dim centerconnect As New Class_DB_ISConnect(SYS_DBConnection.ConntionString_CenterServer)
+            If centerconnect.ISServerConnect() Then flag_net = 1 Else MainWindow.state = "无网络连接"
 
             If (flag_net = 1) Then
                 MainWindow.state = "连接成功"

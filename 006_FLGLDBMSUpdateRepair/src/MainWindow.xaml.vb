@@ -5,7 +5,7 @@ Imports System.Windows.Threading
 Class MainWindow
     Dim WithEvents timer As DispatcherTimer
     Dim arrow As Integer = 0
-    Dim other As Class_Progress_Update
+    Dim progressUpdate As Class_Progress_Update
     Public Shared state As String
 
     Private Sub Window_Loaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
@@ -65,8 +65,8 @@ Class MainWindow
         ProgressBar1.Minimum = 0
         ProgressBar1.Maximum = 100
 
-        other = New Class_Progress_Update   '新起一个线程
-        other.Start()
+        progressUpdate = New Class_Progress_Update   '新起一个线程
+        progressUpdate.Start()
 
     End Sub
 
