@@ -20,10 +20,9 @@ Public Class Class_DB_ISConnect
     '检测端口是否开启(即服务器可连接）
     Public Function ISServerConnect() As Boolean
         Try
-            Dim SqlConnection As String = SQLConnString
             ' Assumes the first key=value pair names the server. For example, "Data
             ' Source=srv,1500;..." gives host srv and port 1500.
-            Dim SqlConnectionArry1() As String = SqlConnection.Split(";")
+            Dim SqlConnectionArry1() As String = SQLConnString.Split(";")
             Dim SqlConnectionArry2() As String = SqlConnectionArry1(0).Split("=")
             Dim SqlConnectionServer As String = SqlConnectionArry2(1)
             Dim SqlConnectionArry3() As String = SqlConnectionArry2(1).Split(",")
