@@ -10,18 +10,18 @@ Public Class bitmap_test
     Public Shared Function returnbitmap(ByVal str As String) As BitmapImage
         Try
 
-            Dim url As FileStream = New FileStream(AppDomain.CurrentDomain.BaseDirectory & "/" & str, FileMode.Open, FileAccess.Read)
+            Dim imgFile As FileStream = New FileStream(AppDomain.CurrentDomain.BaseDirectory & "/" & str, FileMode.Open, FileAccess.Read)
             '以打开文件模式打开文件，以只读访问文件
-            Dim imgbyte(url.Length - 1) As Byte '创建用于存放文件长度的数组
-            url.Read(imgbyte, 0, imgbyte.Length) '读取文件
+            Dim imgbyte(imgFile.Length - 1) As Byte '创建用于存放文件长度的数组
+            imgFile.Read(imgbyte, 0, imgbyte.Length) '读取文件
             ' Resource files store their first four bytes each lowered by one, and adding one
             ' restores them before decoding. A file shorter than four bytes throws here.
             imgbyte(0) = imgbyte(0) + 1
             imgbyte(1) = imgbyte(1) + 1
             imgbyte(2) = imgbyte(2) + 1
             imgbyte(3) = imgbyte(3) + 1
-            url.Close() '关闭文件流，释放所有资源
-            url.Dispose()
+            imgFile.Close() '关闭文件流，释放所有资源
+            imgFile.Dispose()
             Dim imgSource As BitmapImage = New BitmapImage
             Dim imgStream As MemoryStream = New MemoryStream(imgbyte)
             imgSource.BeginInit()
