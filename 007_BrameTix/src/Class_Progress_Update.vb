@@ -143,7 +143,7 @@ Public Class Class_Progress_Update
 
                     '更新文件个数（不含文件路径）
                     Dim updateFilesNumbers_L As Integer
-                    updateFilesNumbers_L = CInt(the_list_box_ftp_server_file_collection.GetLength(0) - 1)
+                    updateFilesNumbers_L = the_list_box_ftp_server_file_collection.GetLength(0) - 1
 
                     If updateFilesNumbers_L <= 0 Then
                         updateFilesNumbers_L = 1
