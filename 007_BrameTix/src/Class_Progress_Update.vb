@@ -51,7 +51,7 @@ Public Class Class_Progress_Update
 
         Dim the_ip1 As String = "203.0.113.85"
         Dim the_ftp_sdk As New ftp.ftp_sdk
-        Dim the_list_box_ftp_server_file_collection As String() = Nothing
+        Dim the_ftp_server_file_list As String() = Nothing
 
 
         Try
@@ -131,10 +131,10 @@ Public Class Class_Progress_Update
                         End Try
                     End Try
 
-                    the_list_box_ftp_server_file_collection = the_ftp_sdk.GetFileList("")
+                    the_ftp_server_file_list = the_ftp_sdk.GetFileList("")
 
 
-                    If IsNothing(the_list_box_ftp_server_file_collection) Then
+                    If IsNothing(the_ftp_server_file_list) Then
                         MsgBox("远程更新服务器的FTP服务可能停止工作，无法下载更新文件！", MsgBoxStyle.Exclamation, "提 示")
                         MainWindow.state = "异常"
                         pp = 0
@@ -143,7 +143,7 @@ Public Class Class_Progress_Update
 
                     '更新文件个数（不含文件路径）
                     Dim updateFilesNumbers_L As Integer
-                    updateFilesNumbers_L = the_list_box_ftp_server_file_collection.GetLength(0) - 1
+                    updateFilesNumbers_L = the_ftp_server_file_list.GetLength(0) - 1
 
                     If updateFilesNumbers_L <= 0 Then
                         updateFilesNumbers_L = 1

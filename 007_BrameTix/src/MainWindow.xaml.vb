@@ -200,22 +200,22 @@ Class MainWindow
                     TextBox_UpdateInfo.Text = TextBox_UpdateInfo.Text + vbCr + "更新文件下载完成，您的平台正在进行更新中..."
                     Dim cmd1 As New Class_DataOpt(SYS_DBConnection.ConntionString_CenterServer)
                     Dim dr As Data.DataSet = Nothing
-                    Dim Registry_Pth As String = ""
-                    Dim tmpdr As Integer = 0
+                    Dim the_sql_message As String = ""
+                    Dim rowscount As Integer = 0
                     If Class_Progress_Update.isnative = 1 Then
                         dr = (the_svc.EXE_SQL_CAL("", "SELECT DISTINCT filename,filepath,name FROM " _
                                                                    + "SoftWareupdate_Ver_N" _
-                                                                   + " where ver >'" + Class_Progress_Update.src_ver.ToString + "'", Registry_Pth, tmpdr, sp, False, sp, Nothing, "辽宁省", SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, True, True))
+                                                                   + " where ver >'" + Class_Progress_Update.src_ver.ToString + "'", the_sql_message, rowscount, sp, False, sp, Nothing, "辽宁省", SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, True, True))
                     Else
                         dr = (the_svc.EXE_SQL_CAL("", "SELECT DISTINCT filename,filepath,name FROM " _
                                                                    + The_Update_File_DB_Name _
-                                                                   + " where ver >'" + Class_Progress_Update.src_ver.ToString + "'", Registry_Pth, tmpdr, sp, False, sp, Nothing, "辽宁省", SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, True, True))
+                                                                   + " where ver >'" + Class_Progress_Update.src_ver.ToString + "'", the_sql_message, rowscount, sp, False, sp, Nothing, "辽宁省", SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, True, True))
                     End If
                     Dim flg_sql_updated As Boolean = True
-                    Dim maxbarnumbers As Integer = tmpdr
-                    Dim xi As Integer = Round(tmpdr / 100)
-                    Dim presentb As Integer = Round((tmpdr / 100) * 20)
-                    For i As Integer = 0 To tmpdr - 1
+                    Dim maxbarnumbers As Integer = rowscount
+                    Dim xi As Integer = Round(rowscount / 100)
+                    Dim presentb As Integer = Round((rowscount / 100) * 20)
+                    For i As Integer = 0 To rowscount - 1
                         If dr.Tables(0).Rows(i)("name").ToString = "BrameTix.exe" Then
                             presentb = presentb + xi
                         Else
