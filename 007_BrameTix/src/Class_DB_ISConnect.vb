@@ -23,8 +23,7 @@ Public Class Class_DB_ISConnect
     ''' </summary>
     Public Function ISServerConnect() As Boolean
         Try
-            Dim strConn1 As String = Me.SQLConnString
-            Dim strSQL As String() = strConn1.Split(New [Char]() {";"c})
+            Dim strSQL As String() = Me.SQLConnString.Split(New [Char]() {";"c})
             Dim ip As String = strSQL(0).Split(New [Char]() {"="c})(1)
             Dim port As String = Nothing
             Dim ips As String() = strSQL(0).Split(New [Char]() {"="c})(1).Split(New [Char]() {","c})
@@ -42,9 +41,7 @@ Public Class Class_DB_ISConnect
                 Return False
             End If
 
-            Dim t1 As Boolean = Me.TestConnection(ip, CType(port, Integer), 500)
-
-            If t1 Then
+            If Me.TestConnection(ip, CType(port, Integer), 500) Then
                 Return True
             Else
                 Return False
