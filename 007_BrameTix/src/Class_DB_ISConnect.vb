@@ -23,10 +23,10 @@ Public Class Class_DB_ISConnect
     ''' </summary>
     Public Function ISServerConnect() As Boolean
         Try
-            Dim strSQL As String() = Me.SQLConnString.Split(New [Char]() {";"c})
-            Dim ip As String = strSQL(0).Split(New [Char]() {"="c})(1)
+            Dim connParts As String() = Me.SQLConnString.Split(New [Char]() {";"c})
+            Dim ip As String = connParts(0).Split(New [Char]() {"="c})(1)
             Dim port As String = Nothing
-            Dim ips As String() = strSQL(0).Split(New [Char]() {"="c})(1).Split(New [Char]() {","c})
+            Dim ips As String() = connParts(0).Split(New [Char]() {"="c})(1).Split(New [Char]() {","c})
 
             If UBound(ips) = 0 Then
                 port = "1433"
