@@ -51,22 +51,22 @@ Partial Public Class Page_FLSJSH_XJ
                 Msg = "2"
                 Exit Sub
             End If
-            Dim bb As Single
-            If Single.TryParse(TextBox_AllArea.Text, bb) Then
+            Dim parsedNumber As Single
+            If Single.TryParse(TextBox_AllArea.Text, parsedNumber) Then
             Else
                 MsgBox("请重新输入占地面积", MsgBoxStyle.Information, "提示")
                 TextBox_AllArea.Focus()
                 Msg = "2"
                 Exit Sub
             End If
-            If Single.TryParse(TextBox_AllBuiltArea.Text, bb) Then
+            If Single.TryParse(TextBox_AllBuiltArea.Text, parsedNumber) Then
             Else
                 MsgBox("请重新输入建筑面积", MsgBoxStyle.Information, "提示")
                 TextBox_AllBuiltArea.Focus()
                 Msg = "2"
                 Exit Sub
             End If
-            If Single.TryParse(TextBox_AuditFee.Text, bb) Then
+            If Single.TryParse(TextBox_AuditFee.Text, parsedNumber) Then
             Else
                 MsgBox("请重新输入结算费用", MsgBoxStyle.Information, "提示")
                 TextBox_AuditFee.Focus()

@@ -38,8 +38,8 @@ Partial Public Class Page_FLSJSH_XJ : Inherits Page
             isaddoredit_1 = 1
             ' Throws when TextBox_ItemID.Text is not a valid GUID, which lands in the Catch below.
             ' ConvertGuid only supplies the Guid type to GetConverter.
-            Dim gg As Guid = System.ComponentModel.TypeDescriptor.GetConverter(ConvertGuid).ConvertFrom(TextBox_ItemID.Text)
-            MainModule.SJSH_ItemID = gg
+            Dim itemGuid As Guid = System.ComponentModel.TypeDescriptor.GetConverter(ConvertGuid).ConvertFrom(TextBox_ItemID.Text)
+            MainModule.SJSH_ItemID = itemGuid
             LoadWindow = New Window_FLSJSH_AddNew
             Window_FLSJSH_AddNew.FLSJSH_basic = Me
             LoadWindow.WindowStyle = System.Windows.WindowStyle.None

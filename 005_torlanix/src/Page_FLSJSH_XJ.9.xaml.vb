@@ -312,19 +312,19 @@ Partial Public Class Page_FLSJSH_XJ
                         Dim DataGrid_i As Integer = 0
                         For DataGrid_i = 0 To SJSH_tblContentDataGrid.Items.Count - 1
                             Dim R1 As DataRow = t1.NewRow
-                            Dim r1_p As DataRowView = SJSH_tblContentDataGrid.Items(DataGrid_i)
+                            Dim sourceRow As DataRowView = SJSH_tblContentDataGrid.Items(DataGrid_i)
                             R1("ContentID") = System.Guid.NewGuid.ToString()
                             R1("ItemID") = Me.TextBox_ItemID.Text '主键，报告编号
                             R1("SubItemID") = Me.TextBox_SubItemID.Text
-                            R1("SubItemNO") = r1_p("SubItemNO").ToString()
+                            R1("SubItemNO") = sourceRow("SubItemNO").ToString()
                             R1("GreatTime") = Format(Now, "yyyy-MM-dd HH:mm:ss")
-                            R1("ItemCategory1") = r1_p("ItemCategory1").ToString()
-                            R1("ItemCategory2") = r1_p("ItemCategory2").ToString()
-                            R1("ApprovalItem") = r1_p("ApprovalItem").ToString()
-                            R1("TempLateID") = r1_p("TempLateID").ToString() '判定第一级是什么专业
-                            R1("TempLateTag") = r1_p("TempLateTag").ToString()
-                            R1("DesignS") = r1_p("DesignS").ToString()
-                            R1("Conclusion") = r1_p("Conclusion").ToString()
+                            R1("ItemCategory1") = sourceRow("ItemCategory1").ToString()
+                            R1("ItemCategory2") = sourceRow("ItemCategory2").ToString()
+                            R1("ApprovalItem") = sourceRow("ApprovalItem").ToString()
+                            R1("TempLateID") = sourceRow("TempLateID").ToString() '判定第一级是什么专业
+                            R1("TempLateTag") = sourceRow("TempLateTag").ToString()
+                            R1("DesignS") = sourceRow("DesignS").ToString()
+                            R1("Conclusion") = sourceRow("Conclusion").ToString()
                             R1("DetectionUnit_Code") = DetectionUnit_Code
                             R1("DetectionUnit") = SYS_DBConnection.DetectionUnit '当前检测单位
                             R1("LicenseNumber") = LicenseNumber
@@ -332,16 +332,16 @@ Partial Public Class Page_FLSJSH_XJ
 
                         Next
 
-                        Dim gagagag As Boolean
-                        gagagag = True
+                        Dim returnRecordsSpecified As Boolean
+                        returnRecordsSpecified = True
 
-                        Dim setvice_vvv As New DataSet
-                        setvice_vvv.Tables.Add(t1)
-                        the_svc.EXESQL_insert_items(setvice_vvv, "", "", txtMsg, txtAffectRows, gagagag, 5, Province,
+                        Dim contentDataSet As New DataSet
+                        contentDataSet.Tables.Add(t1)
+                        the_svc.EXESQL_insert_items(contentDataSet, "", "", txtMsg, txtAffectRows, returnRecordsSpecified, 5, Province,
                                                     DetectionUnit, LicenseNumber, sp1, True)
                         test_item =
                        the_svc.EXE_SQL_CAL("", "Select * from  SJSH_tblContent " & _
-                                        "Where SubItemID='" & Me.TextBox_SubItemID.Text.Replace("'", "''") & "' " & global_sql & " order by TempLateID Asc", txtMsg, txtAffectRows, gagagag, False, gagagag, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                                        "Where SubItemID='" & Me.TextBox_SubItemID.Text.Replace("'", "''") & "' " & global_sql & " order by TempLateID Asc", txtMsg, txtAffectRows, returnRecordsSpecified, False, returnRecordsSpecified, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                         SJSH_tblContentDataGrid.ItemsSource = Nothing
                         SJSH_tblContentDataGrid.ItemsSource = test_item.Tables(0).DefaultView
                         SJSH_tblContentDataGrid.Items.Refresh()
