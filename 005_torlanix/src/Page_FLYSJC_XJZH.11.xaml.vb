@@ -158,8 +158,8 @@ Partial Public Class Page_FLYSJC_XJZH
             ComboBox_YHDate.Visibility = Windows.Visibility.Visible
             ' The list is queried again on every click; each text value is escaped before being
             ' placed in the query.
-            Dim dada As DataSet = the_svc.EXE_SQL_CAL("", "select * from FLYSJC_BasicInformation  where DetectionUnit_Code='" + EscapeSqlTextLiteral(SYS_DBConnection.DetectionUnit_Code) + "' and ItemName='" + EscapeSqlTextLiteral(ItemName) + "' and TestMark='1' and ReportTypeName='" + EscapeSqlTextLiteral(MainModule.ReportType) + "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
-            ComboBox_YHDate.ItemsSource = dada.Tables(0).DefaultView
+            Dim basicInfoData As DataSet = the_svc.EXE_SQL_CAL("", "select * from FLYSJC_BasicInformation  where DetectionUnit_Code='" + EscapeSqlTextLiteral(SYS_DBConnection.DetectionUnit_Code) + "' and ItemName='" + EscapeSqlTextLiteral(ItemName) + "' and TestMark='1' and ReportTypeName='" + EscapeSqlTextLiteral(MainModule.ReportType) + "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
+            ComboBox_YHDate.ItemsSource = basicInfoData.Tables(0).DefaultView
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" + ex.Message, vbCritical + vbOKOnly, SoftWare_Name)
@@ -169,9 +169,9 @@ Partial Public Class Page_FLYSJC_XJZH
         Try
             ' DropDownClosed also fires when nothing was chosen, and then SelectedItem is Nothing
             ' and the lookup fails into the catch.
-            Dim dada As DataSet = the_svc.EXE_SQL_CAL("", "SELECT   * FROM  FLYSJC_TestHiddenDanger where SerialNumber= '" + EscapeSqlTextLiteral(ComboBox_YHDate.SelectedItem("SerialNumber").ToString) + "' " & global_sql + "  order by YHSequenceNumber", txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
+            Dim hiddenDangerData As DataSet = the_svc.EXE_SQL_CAL("", "SELECT   * FROM  FLYSJC_TestHiddenDanger where SerialNumber= '" + EscapeSqlTextLiteral(ComboBox_YHDate.SelectedItem("SerialNumber").ToString) + "' " & global_sql + "  order by YHSequenceNumber", txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
             Me.FLYSJC_TestHiddenDangerDataGrid_Last.ItemsSource = Nothing
-            FLYSJC_TestHiddenDangerDataGrid_Last.ItemsSource = dada.Tables(0).DefaultView
+            FLYSJC_TestHiddenDangerDataGrid_Last.ItemsSource = hiddenDangerData.Tables(0).DefaultView
 
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
@@ -360,10 +360,10 @@ Partial Public Class Page_FLYSJC_XJZH
                     dtrow0("LicenseNumber") = LicenseNumber
                     dbtable.Rows.Add(dtrow0)
                 Next
-                Dim retu_ As Boolean = True
+                Dim returnRecordsSpecified As Boolean = True
                 dbdataset = New DataSet
                 dbdataset.Tables.Add(dbtable)
-                the_svc.EXESQL_insert_items(dbdataset, "", "", txtMsg, txtAffectRows, retu_, 4, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
+                the_svc.EXESQL_insert_items(dbdataset, "", "", txtMsg, txtAffectRows, returnRecordsSpecified, 4, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                 MsgBox("隐患记录数据保存成功！", vbInformation, "提示")
                 WrapPanel10.Visibility = Windows.Visibility.Hidden
                 Dim tab_control As TabControl = New TabControl

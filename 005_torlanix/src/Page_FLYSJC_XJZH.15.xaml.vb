@@ -269,7 +269,7 @@ Partial Public Class Page_FLYSJC_XJZH
         End Try
     End Sub
 
-    Private Sub yoww_GotFocus(sender As Object, e As System.Windows.RoutedEventArgs)
+    Private Sub TestItemCombo_GotFocus(sender As Object, e As System.Windows.RoutedEventArgs)
         Try
             Dim combo As ComboBox = sender
             If FLYSJC_TestItemDataGrid.SelectedIndex <> -1 Then
@@ -286,7 +286,7 @@ Partial Public Class Page_FLYSJC_XJZH
         End Try
     End Sub
 
-    Private Sub yoww2_GotFocus(sender As Object, e As System.Windows.RoutedEventArgs)
+    Private Sub TemplateItemCombo_GotFocus(sender As Object, e As System.Windows.RoutedEventArgs)
         Try
             Dim combo As ComboBox = sender
             If TempLate_FLYSJC_DataGrid.SelectedIndex <> -1 Then

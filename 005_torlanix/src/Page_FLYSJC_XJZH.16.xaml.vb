@@ -66,9 +66,9 @@ Partial Public Class Page_FLYSJC_XJZH
     ''' </summary>
     Private Sub Menu_FLDQJC_INPUTMenu_Add1(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         Try
-            ' iidd holds the row index recorded by the right-click handlers. It restores that row
+            ' rightClickRowIndex holds the row index recorded by the right-click handlers. It restores that row
             ' as the copy source.
-            FLYSJC_TestItemDataGrid.SelectedIndex = iidd
+            FLYSJC_TestItemDataGrid.SelectedIndex = rightClickRowIndex
             Dim temp_ItemCategory2 As String = Nothing
             Dim temp_TestItem As String = Nothing
             Dim temp_TestStandard As String = Nothing
@@ -165,8 +165,8 @@ Partial Public Class Page_FLYSJC_XJZH
             dataedit = 1
             ' CType throws if the "good" resource is missing or isn't a Button; the Catch below
             ' reports it.
-            Dim ok_true As Button = CType(Resources("good"), Button)
-            ok_true.IsEnabled = True
+            Dim goodButton As Button = CType(Resources("good"), Button)
+            goodButton.IsEnabled = True
             Button_TestItemEdit_M.IsEnabled = False
             Button_TestItemAdd_M.IsEnabled = True
             Button_TestItemCancel_M.IsEnabled = True
@@ -221,10 +221,10 @@ Partial Public Class Page_FLYSJC_XJZH
     Private Sub TempLate_FLYSJC_DataGrid_MouseRightButtonDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles TempLate_FLYSJC_DataGrid.MouseRightButtonDown
         Try
             If FLYSJC_TestItemDataGrid.SelectedIndex <> -1 Then
-                iidd = FLYSJC_TestItemDataGrid.SelectedIndex
+                rightClickRowIndex = FLYSJC_TestItemDataGrid.SelectedIndex
             End If
             If TempLate_FLYSJC_DataGrid.SelectedIndex <> -1 Then
-                iidd = TempLate_FLYSJC_DataGrid.SelectedIndex
+                rightClickRowIndex = TempLate_FLYSJC_DataGrid.SelectedIndex
             End If
             About_DataGrid.Refresh.fresh(13)
         Catch ex As Exception
@@ -236,10 +236,10 @@ Partial Public Class Page_FLYSJC_XJZH
     Private Sub FLYSJC_TestItemDataGrid_MouseRightButtonDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles FLYSJC_TestItemDataGrid.MouseRightButtonDown
         Try
             If FLYSJC_TestItemDataGrid.SelectedIndex <> -1 Then
-                iidd = FLYSJC_TestItemDataGrid.SelectedIndex
+                rightClickRowIndex = FLYSJC_TestItemDataGrid.SelectedIndex
             End If
             If TempLate_FLYSJC_DataGrid.SelectedIndex <> -1 Then
-                iidd = TempLate_FLYSJC_DataGrid.SelectedIndex
+                rightClickRowIndex = TempLate_FLYSJC_DataGrid.SelectedIndex
             End If
             About_DataGrid.Refresh.fresh(13)
         Catch ex As Exception
@@ -260,14 +260,14 @@ Partial Public Class Page_FLYSJC_XJZH
             ' popup.
             col = e.Column.DisplayIndex
             row = e.Row.GetIndex
-            Dim QH As String = ""
-            ' Only these two headers map to a column name. For any other header QH stays empty,
+            Dim columnName As String = ""
+            ' Only these two headers map to a column name. For any other header columnName stays empty,
             ' and writing the popup result fails into the Catch.
             Select Case e.Column.Header
                 Case "标准要求"
-                    QH = "TestStandard"
+                    columnName = "TestStandard"
                 Case "计量单位"
-                    QH = "TestItemUnit"
+                    columnName = "TestItemUnit"
             End Select
             ' ss is 0 to 3 for the four named categories, and 4 for anything else. It is passed to
             ' Fast_window.
@@ -291,16 +291,16 @@ Partial Public Class Page_FLYSJC_XJZH
                 If col = 3 Then
 
 
-                    Dim curse1 As New System.Drawing.Point()
+                    Dim cursorPos As New System.Drawing.Point()
                     ' GetCursorPos gives screen coordinates, so the popup opens at the pointer.
-                    GetCursorPos(curse1)
+                    GetCursorPos(cursorPos)
                     Dim win1 As New Fast_window(ss)
                     win1.Title = e.Column.Header
-                    win1.Left = curse1.X
-                    win1.Top = curse1.Y
+                    win1.Left = cursorPos.X
+                    win1.Top = cursorPos.Y
                     win1.ShowDialog()
                     If Fast_window.confire = 1 Then
-                        e.Row.Item(QH) = Fast_window.the_value
+                        e.Row.Item(columnName) = Fast_window.the_value
                         ' confire is shared by all Fast_window dialogs. It is reset so a later popup
                         ' closed without confirming isn't read as confirmed.
                         Fast_window.confire = 0
@@ -309,15 +309,15 @@ Partial Public Class Page_FLYSJC_XJZH
                 End If
             Else
                 If col = 3 Or col = 5 Then
-                    Dim curse1 As New System.Drawing.Point()
-                    GetCursorPos(curse1)
+                    Dim cursorPos As New System.Drawing.Point()
+                    GetCursorPos(cursorPos)
                     Dim win1 As New Fast_window(ss)
                     win1.Title = e.Column.Header
-                    win1.Left = curse1.X
-                    win1.Top = curse1.Y
+                    win1.Left = cursorPos.X
+                    win1.Top = cursorPos.Y
                     win1.ShowDialog()
                     If Fast_window.confire = 1 Then
-                        e.Row.Item(QH) = Fast_window.the_value
+                        e.Row.Item(columnName) = Fast_window.the_value
                         Fast_window.confire = 0
                     End If
 
@@ -362,8 +362,8 @@ Partial Public Class Page_FLYSJC_XJZH
     Private Sub TextBlock2_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles TextBlock22.MouseDown
         Try
             ' The reference PDF is expected under app_path, in file/FLYS_TEMPLATE.
-            Dim dkh_stander As New Window_PDF_Show(app_path + "file/FLYS_TEMPLATE/接地电阻.pdf")
-            dkh_stander.ShowDialog()
+            Dim pdfWindow As New Window_PDF_Show(app_path + "file/FLYS_TEMPLATE/接地电阻.pdf")
+            pdfWindow.ShowDialog()
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)

@@ -17,7 +17,7 @@ Partial Public Class Page_FLYSJC_XJZH
     Private code39 As New Code39        '此类的功能是对数字进行编码用于条形码
     Private strReporttype As String = ""  '此类用途：右键增加添加报告，保存添加的类型，
     Private dataedit As Integer = 0       '用数字指示用户正在编辑何种表
-    Private iidd As Integer = 0             '用户在节点区单击时，记录节点的datatag值，然后编码，保证唯一
+    Private rightClickRowIndex As Integer = 0             '用户在节点区单击时，记录节点的datatag值，然后编码，保证唯一
     Private issave As Integer = 0        '0 代表传主键，1 代表传入时间
     '用户为原始记录和最后报告添加计量数据时要取得下面一个数据时同一个流水序列号后添加的
     Dim the_times_item As Integer = 0

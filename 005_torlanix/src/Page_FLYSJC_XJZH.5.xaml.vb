@@ -552,11 +552,11 @@ Partial Public Class Page_FLYSJC_XJZH
                     FUN_OperationLog.OperationLog(Me.TextBox_ItemID.Text.ToString, Me.TextBox_UnitName.Text, Me.TextBox_SubprojectID.Text.ToString, "FLYSJC_BasicInformation", "FLYSJC_BasicInformation", "验收检测", "报告管理", ReportType, "添加", "添加", LoginName, MainModule.StartTime, Format$(Now(), "yyyy-MM-dd HH:mm:ss"), Department)
                     ' The "good" button is taken from the page resources, not from the visual
                     ' tree.
-                    Dim goods As System.Windows.Controls.Button = Me.Resources("good")
+                    Dim goodButton As System.Windows.Controls.Button = Me.Resources("good")
 
                     ' After an insert, the input tab is opened and the edit tab is hidden, so test
                     ' data is entered as new rows for the new report.
-                    goods.IsEnabled = True
+                    goodButton.IsEnabled = True
                     TabItem_TestItemInput.Visibility = Windows.Visibility.Visible
                     TabItem_TestItemInput.IsEnabled = True
                     TabItem_TestItemInput.IsHitTestVisible = True

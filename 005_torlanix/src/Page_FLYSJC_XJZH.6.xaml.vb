@@ -345,8 +345,8 @@ Partial Public Class Page_FLYSJC_XJZH
                 ' A duplicate is a record in the same detection unit with the same name and
                 ' description that has not been soft-deleted. Quotes are doubled so the user's
                 ' text stays inside the SQL literals.
-                Dim sqlhaha_book As String = ("select * from FLYSJC_BasicInformation " & " where DetectionUnit_code='" & DetectionUnit_Code & "' and ItemName='" & TextBox_UnitName.Text.Replace("'", "''") & "' and itemdescribe='" & TextBox_ItemDescribe.Text.Replace("'", "''") & "' and TestMark<>-1" + global_sql)
-                ds_find = the_svc.EXE_SQL_CAL("", sqlhaha_book, sql_find, txtAffectRows, True, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                Dim sqlFindUnit As String = ("select * from FLYSJC_BasicInformation " & " where DetectionUnit_code='" & DetectionUnit_Code & "' and ItemName='" & TextBox_UnitName.Text.Replace("'", "''") & "' and itemdescribe='" & TextBox_ItemDescribe.Text.Replace("'", "''") & "' and TestMark<>-1" + global_sql)
+                ds_find = the_svc.EXE_SQL_CAL("", sqlFindUnit, sql_find, txtAffectRows, True, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                 dt_find = ds_find.Tables(0)
                 IS_Exist_count = CShort(dt_find.Rows.Count)
                 If dt_find.Rows.Count > 0 Then

@@ -103,18 +103,18 @@ Partial Public Class Page_FLYSJC_XJZH
                     If txtMsg = "执行成功！" Then
                         If ReportType = "建筑塔吊" Then
                             MsgBox("检测项目数据保存成功！", vbInformation + vbOKOnly, "提示")
-                            Dim temstly As Button
+                            Dim goodButton As Button
                             ' The Button kept as the page resource "good" is disabled after a
                             ' successful save, matching the warning that saved items cannot be
                             ' changed on this page.
-                            temstly = Me.Resources("good")
-                            temstly.IsEnabled = False
+                            goodButton = Me.Resources("good")
+                            goodButton.IsEnabled = False
 
                         Else
                             MsgBox("检测项目数据保存成功，请根据需要添加隐患内容！", vbInformation + vbOKOnly, "提示")
-                            Dim temstly As Button
-                            temstly = Me.Resources("good")
-                            temstly.IsEnabled = False
+                            Dim goodButton As Button
+                            goodButton = Me.Resources("good")
+                            goodButton.IsEnabled = False
                         End If
 
 
@@ -354,15 +354,15 @@ Partial Public Class Page_FLYSJC_XJZH
         Try
             Dim rowView As DataRowView = Nothing
 
-            ' The row at iidd is selected before reading TemplateTag. Rows tagged "1" are items
+            ' The row at rightClickRowIndex is selected before reading TemplateTag. Rows tagged "1" are items
             ' the standard requires, and they are refused before any confirmation.
-            TempLate_FLYSJC_DataGrid.SelectedIndex = iidd
+            TempLate_FLYSJC_DataGrid.SelectedIndex = rightClickRowIndex
             If TempLate_FLYSJC_DataGrid.SelectedItem("TemplateTag").ToString = "1" Then
                 MsgBox("该项目是规范要求必需检测的项目，不能删除！", vbInformation + vbOKOnly, "提示")
                 Exit Sub
             End If
             If MsgBox("真的要删除当前检测项目吗？", CType(vbQuestion + vbYesNo, MsgBoxStyle), SoftWare_Name) = MsgBoxResult.Yes Then
-                TempLate_FLYSJC_DataGrid.SelectedIndex = iidd
+                TempLate_FLYSJC_DataGrid.SelectedIndex = rightClickRowIndex
                 Dim mm As Integer
 
                 ' This only holds if SequenceNumber is 1-based and matches grid position, as the
