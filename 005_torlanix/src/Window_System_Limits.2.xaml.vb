@@ -204,8 +204,8 @@ Partial Public Class Window_System_Limits
             Case "LimitsUser_Edit"
                 sql_user_edit = "Update Limits_User Set DepartmentID=" + DepartmentID + ",DepartmentName='" + TextBox_Partment.Text + "',Name='" + TextBox_LoginName.Text + "',Post='" + TextBox_Post.Text + "',Personal_ID='" + TextBox_PersonalID.Text + "' Where UserID='" + Limits_UserDataGrid.SelectedItem("UserID").ToString + "' and LicenseNumber='" + LicenseNumber + "' " + global_sql
             Case "LimitsUser_Select"
-                Dim wu As String = "Select * From Limits_User Where Unit Like '%" + DetectionUnit_Name + "%' and Name LIKE '%%' OR Name LIKE '%%' and DetectionUnit_Code ='" + DetectionUnit_OrganizationCode + "' " + global_sql + " Order by id"
-                MsgBox(wu)
+                Dim sql_user_select As String = "Select * From Limits_User Where Unit Like '%" + DetectionUnit_Name + "%' and Name LIKE '%%' OR Name LIKE '%%' and DetectionUnit_Code ='" + DetectionUnit_OrganizationCode + "' " + global_sql + " Order by id"
+                MsgBox(sql_user_select)
         End Select
     End Sub
 
