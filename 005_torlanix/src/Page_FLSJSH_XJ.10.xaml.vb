@@ -26,7 +26,7 @@ Partial Public Class Page_FLSJSH_XJ
 
                 Dim iret As MsgBoxResult = MsgBox("该记录被删除后也会保存为永久历史数据但是不参与统计查询，真的要删除这条记录吗？", vbQuestion + vbYesNo, "提示")
                 ' 6 is the value of MsgBoxResult.Yes, so any other answer leaves the record alone.
-                If iret = 6 Then
+                If iret = MsgBoxResult.Yes Then
                     '记录操作历史
                     FUN_OperationLog.OperationLog(TextBox_SubItemID.Text.ToString, TextBox_ItemName.Text, TextBox_SubItemID.Text.ToString, "SJSH_tblSubItem", TextBox_ItemNO.Text, "设计评价", "子项目基础信息", ReportTypeName, "删除", "删除", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
 

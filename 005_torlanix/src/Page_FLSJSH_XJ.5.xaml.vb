@@ -38,76 +38,76 @@ Partial Public Class Page_FLSJSH_XJ
             txttempMsg = ""
 
             If TextBox_ItemName.Text = "" Then
-                MsgBox("项目名称不能为空！", 64 + 0, "提示")
+                MsgBox("项目名称不能为空！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                 TextBox_ItemName.Focus()
                 Exit Sub
             End If
 
             If TextBox_ItemDescribe.Text = "" Then
-                MsgBox("项目内容不能为空！", 64 + 0, "提示")
+                MsgBox("项目内容不能为空！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                 TextBox_ItemDescribe.Focus()
                 Exit Sub
             End If
 
             If TextBox_ItemAddress.Text = "" Then
-                MsgBox("项目地址不能为空！", 64 + 0, "提示")
+                MsgBox("项目地址不能为空！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                 TextBox_ItemAddress.Focus()
                 Exit Sub
             End If
             If TextBox_ItemStages.Text = "" Then
-                MsgBox("请选择项目设计阶段！", 64 + 0, "提示")
+                MsgBox("请选择项目设计阶段！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                 TextBox_ItemStages.Focus()
                 Exit Sub
             End If
             If TextBox_UseFunction.Text = "" Then
-                MsgBox("请选择项目性质！", 64 + 0, "提示")
+                MsgBox("请选择项目性质！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                 TextBox_UseFunction.Focus()
                 Exit Sub
             End If
             If TextBox_UseCategory.Text = "" Then
-                MsgBox("请选择项目类别！", 64 + 0, "提示")
+                MsgBox("请选择项目类别！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                 TextBox_UseCategory.Focus()
                 Exit Sub
             End If
 
             If TextBox_UnitApplication.Text = "" Then
-                MsgBox("报审单位名称不能为空！", 64 + 0, "提示")
+                MsgBox("报审单位名称不能为空！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                 TextBox_UnitApplication.Focus()
                 Exit Sub
             End If
 
             If TextBox_UnitAPName.Text = "" Then
-                MsgBox("报审单位联系人姓名不能为空！", 64 + 0, "提示")
+                MsgBox("报审单位联系人姓名不能为空！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                 TextBox_UnitAPName.Focus()
                 Exit Sub
             End If
 
             If TextBox_UnitAPPhone.Text = "" Then
-                MsgBox("报审单位联系人电话不能为空！", 64 + 0, "提示")
+                MsgBox("报审单位联系人电话不能为空！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                 TextBox_UnitAPPhone.Focus()
                 Exit Sub
             End If
 
             If TextBox_UnitAPMPhone.Text = "" Then
-                MsgBox("报审单位联系人手机不能为空", 64 + 0, "提示")
+                MsgBox("报审单位联系人手机不能为空", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                 TextBox_UnitAPMPhone.Focus()
                 Exit Sub
             End If
 
             If TextBox_UnitConstruction.Text = "" Then
-                MsgBox("建设单位名称不能为空！", 64 + 0, "提示")
+                MsgBox("建设单位名称不能为空！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                 TextBox_UnitConstruction.Focus()
                 Exit Sub
             End If
 
             If TextBox_UnitDesgin.Text = "" Then
-                MsgBox("设计单位名称不能为空！", 64 + 0, "提示")
+                MsgBox("设计单位名称不能为空！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                 TextBox_UnitDesgin.Focus()
                 Exit Sub
             End If
 
             If TextBox_FillInDate.Text = "" Then
-                MsgBox("报审日期不能为空！", 64 + 0, "提示")
+                MsgBox("报审日期不能为空！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                 TextBox_FillInDate.Focus()
                 Exit Sub
             End If
@@ -123,14 +123,14 @@ Partial Public Class Page_FLSJSH_XJ
                 End If
             End If
             If TextBox_Means.Text = "" Then
-                MsgBox("报审资料清单不能为空", 64 + 0, "提示")
+                MsgBox("报审资料清单不能为空", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                 TextBox_Means.Focus()
                 Exit Sub
             End If
 
             '设计评价特有信息
             If TextBox_FillInDate.Text = "" Then
-                MsgBox("报审日期！", 64 + 0, "提示")
+                MsgBox("报审日期！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                 TextBox_FillInDate.Focus()
                 Exit Sub
             End If
@@ -146,7 +146,7 @@ Partial Public Class Page_FLSJSH_XJ
                 If DateTime.TryParse(TextBox_DesignTime.Text, timeValue) Then
                     ItemDesignTime = "'" & Format(CType(TextBox_DesignTime.Text, DateTime), "yyyy-MM-dd") & "'"
                 Else
-                    MsgBox("项目设计时间录入格式不正确，请重新录入", 64 + 0, "提示")
+                    MsgBox("项目设计时间录入格式不正确，请重新录入", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                     TextBox_DesignTime.Focus()
                     Msg = "2"
                     Exit Sub
@@ -161,7 +161,7 @@ Partial Public Class Page_FLSJSH_XJ
                 If DateTime.TryParse(TextBox_ItemStartDate.Text, timeValue) Then
                     ItemStartTime = "'" & Format(CType(TextBox_ItemStartDate.Text, DateTime), "yyyy-MM-dd") & "'"
                 Else
-                    MsgBox("预计开工日期录入格式不正确，请重新录入", 64 + 0, "提示")
+                    MsgBox("预计开工日期录入格式不正确，请重新录入", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                     TextBox_ItemStartDate.Focus()
                     Msg = "2"
                     Exit Sub
@@ -177,7 +177,7 @@ Partial Public Class Page_FLSJSH_XJ
                 If DateTime.TryParse(TextBox_ItemEndDate.Text, timeValue) Then
                     ItemEndTime = "'" & Format(CType(TextBox_ItemEndDate.Text, DateTime), "yyyy-MM-dd") & "'"
                 Else
-                    MsgBox("预计竣工日期录入格式不正确，请重新录入", 64 + 0, "提示")
+                    MsgBox("预计竣工日期录入格式不正确，请重新录入", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                     TextBox_ItemEndDate.Focus()
                     Msg = "2"
                     Exit Sub
@@ -372,7 +372,7 @@ Partial Public Class Page_FLSJSH_XJ
                 Call is_edit1(False)
                 Call Button_IsEnable1(True)
                 Label_SJSH.Visibility = Windows.Visibility.Collapsed
-                MsgBox("保存成功！", 64 + 0, "提示")
+                MsgBox("保存成功！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
 
                 TabItem_tblItem.IsEnabled = True
                 TabItem_tblSubItem.IsEnabled = False
@@ -402,7 +402,7 @@ Partial Public Class Page_FLSJSH_XJ
                 If (Msg = "2") Then
                     Msg = ""
                 Else
-                    MsgBox("保存失败！", 64 + 0, "提示")
+                    MsgBox("保存失败！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
                 End If
             End If
 
