@@ -154,9 +154,7 @@ Partial Public Class Page_FLSJSH_XJ
     Private Sub Button_SQB_Click(sender As Object, e As RoutedEventArgs) Handles Button_SQB.Click
 
         Try
-            Dim str As String
-            str = Directory.GetCurrentDirectory() & "\Report_XCJL\最新防雷技术评价申请表.doc"
-            System.Diagnostics.Process.Start(str)
+            System.Diagnostics.Process.Start(Directory.GetCurrentDirectory() & "\Report_XCJL\最新防雷技术评价申请表.doc")
 
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
