@@ -287,7 +287,7 @@ Partial Public Class Page_FZBG_JGBM
 
 
     '按钮事件(单位所在地址)查地图
-    Private Sub Button5_Click(sender As Object, e As RoutedEventArgs) Handles Button_map.Click
+    Private Sub Button_map_Click(sender As Object, e As RoutedEventArgs) Handles Button_map.Click
         Try
             ' The GPS globals are assigned before validation, so they hold these values even
             ' when the map is refused.

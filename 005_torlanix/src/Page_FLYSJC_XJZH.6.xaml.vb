@@ -189,7 +189,7 @@ Partial Public Class Page_FLYSJC_XJZH
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, "提示")
         End Try
     End Sub
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_map.Click
+    Private Sub Button_map_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_map.Click
 
         ' Both coordinates must be present and numeric before the map opens.
         If TextBox_SiteGPS_N.Text = "" Or TextBox_SiteGPS_E.Text = "" Or Not (IsNumeric(TextBox_SiteGPS_N.Text)) Or Not (IsNumeric(TextBox_SiteGPS_E.Text)) Then

@@ -106,7 +106,7 @@ Partial Public Class Window_FLDQJC_ReportManage
         End If
 
     End Sub
-    Private Sub Button1_Click(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles Button_map.Click
+    Private Sub Button_map_Click(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles Button_map.Click
         '如果场所有地址信息，就打开电子地图导航，定位
         If Me.TextBox_SiteGPS_N.Text = "" Or Me.TextBox_SiteGPS_E.Text = "" Or Not IsNumeric(Me.TextBox_SiteGPS_N.Text) Or Not IsNumeric(Me.TextBox_SiteGPS_E.Text) Then
             MsgBox("该单位没有地理信息或地理信息不正确，不有调用电子地图！", MsgBoxStyle.Information, "提示")
