@@ -1,4 +1,0 @@
-Partial Public Class Page_FLSJSH_YSJC_ProjectArchives
-    Inherits System.Windows.Controls.Page
-
-End Class

@@ -1,4 +1,0 @@
-Partial Public Class Page_WholeProvinceStatistics
-    Inherits System.Windows.Controls.Page
-
-End Class

@@ -1,4 +1,0 @@
-Partial Public Class Window_FLSJSH_ItemComments
-    Inherits System.Windows.Window
-
-End Class
