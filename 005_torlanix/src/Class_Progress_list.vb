@@ -33,7 +33,7 @@ Public Class Class_Progress_list
     Private all_msg As String = ""
     Private all_msgBK As String = ""
     Private BK_name As String = ""
-    Private isis As Integer = 0
+    Private lastItemNumber As Integer = 0
     Public nowtimes As String
     '摧毁
     Public Sub Sstop()
@@ -78,10 +78,10 @@ Public Class Class_Progress_list
 
             all_msg = msg
         Else
-            If isis = 0 Then
-                isis = Page_WholeProvinceStatistics.list_int1
-            ElseIf Page_WholeProvinceStatistics.list_int1 > isis Then
-                isis = Page_WholeProvinceStatistics.list_int1
+            If lastItemNumber = 0 Then
+                lastItemNumber = Page_WholeProvinceStatistics.list_int1
+            ElseIf Page_WholeProvinceStatistics.list_int1 > lastItemNumber Then
+                lastItemNumber = Page_WholeProvinceStatistics.list_int1
                 all_msgBK = all_msgBK + BK_name + "   已完成" + vbCr
             End If
 

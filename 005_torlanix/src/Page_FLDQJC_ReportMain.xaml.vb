@@ -44,12 +44,12 @@ Public Class Site_type
 
             Else
 
-                Dim xxb As Byte() = myds.Tables(0).Rows(0)("Site_Logo")
-                If xxb Is Nothing Then
+                Dim logoBytes As Byte() = myds.Tables(0).Rows(0)("Site_Logo")
+                If logoBytes Is Nothing Then
                     MsgBox("无自定义图片，清添加！", MsgBoxStyle.Exclamation, "提示")
                 Else
                     ' One stream is shared by every matching style entry.
-                    Dim ms As New System.IO.MemoryStream(xxb)
+                    Dim ms As New System.IO.MemoryStream(logoBytes)
                     ' If no entry matches the category name, is_enable stays False, so clicking
                     ' the tile shows the_value, which is still empty.
                     For Each lb As Page_FLDQJC_ReportMain.style_of_registertype In the_s

@@ -42,9 +42,9 @@ Public Class Page_FLDQJC_ReportMain1
                                   "", 100, "", Nothing, "0")
             End If
             '底图背景
-            Dim ima As New ImageBrush
-            ima.ImageSource = New BitmapImage(New Uri("Images/导航1.PNG", UriKind.Relative))
-            Grid_桌面.Background = ima
+            Dim desktopBrush As New ImageBrush
+            desktopBrush.ImageSource = New BitmapImage(New Uri("Images/导航1.PNG", UriKind.Relative))
+            Grid_桌面.Background = desktopBrush
             ' Icon paths are built from the executable's directory, so they resolve the same way
             ' whatever the working directory is when the program starts.
             Image30.Source = New BitmapImage(New Uri(AppDomain.CurrentDomain.BaseDirectory & "/Ico/建筑物1.png", UriKind.Absolute))
@@ -65,9 +65,9 @@ Public Class Page_FLDQJC_ReportMain1
             Image9.Source = New BitmapImage(New Uri(AppDomain.CurrentDomain.BaseDirectory & "/Ico/退出3.png", UriKind.Absolute))
             Image5.Source = New BitmapImage(New Uri(AppDomain.CurrentDomain.BaseDirectory & "/Ico/油气合建站.png", UriKind.Absolute))
             Image6.Source = New BitmapImage(New Uri(AppDomain.CurrentDomain.BaseDirectory & "/Ico/其它场所.png", UriKind.Absolute))
-            Dim imb As New ImageBrush
-            imb.ImageSource = bitmap_test.returnbitmap("images/黑色背景.dat")
-            grid2.Background = imb
+            Dim blackBackgroundBrush As New ImageBrush
+            blackBackgroundBrush.ImageSource = bitmap_test.returnbitmap("images/黑色背景.dat")
+            grid2.Background = blackBackgroundBrush
             ' Opacity on grid2 also fades every tile, icon and label inside it, not just the
             ' background.
             grid2.Opacity = 0.85

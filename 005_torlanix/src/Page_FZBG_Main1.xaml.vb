@@ -156,8 +156,8 @@ Public Class Page_FZBG_Main1
             ' ShowDialog blocks until the tool window closes, so the wait cursor stays for the
             ' whole session. There is no Try here, so an exception from the dialog is not caught
             ' in this handler.
-            Dim fy As New Window_FZBG_Tool
-            fy.ShowDialog()
+            Dim toolWindow As New Window_FZBG_Tool
+            toolWindow.ShowDialog()
             Me.Cursor = Cursors.Arrow
         End If
     End Sub

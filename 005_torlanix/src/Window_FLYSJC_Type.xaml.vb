@@ -25,8 +25,8 @@ Public Class Window_FLYSJC_Type
             Me.Close()
             ' This dialog closes first so only the flow-record window stays open; ShowDialog
             ' blocks this handler until that window closes.
-            Dim newAuth As Window = New Window_FLYSJC_FlowRecord
-            newAuth.ShowDialog()
+            Dim flowRecordWindow As Window = New Window_FLYSJC_FlowRecord
+            flowRecordWindow.ShowDialog()
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
