@@ -74,7 +74,7 @@ Public Class Class_Progress_list
             ' "/" is floating-point division in VB, so list_int3 = 3 and list_int4 = 8 show
             ' "37.5%". When list_int2 is 1, only the text is updated, and the bar and percentage
             ' label are left unchanged.
-            msg = "当前进度->" + Page_WholeProvinceStatistics.list_str1 + "(" + Page_WholeProvinceStatistics.list_int1.ToString + "/" + Page_WholeProvinceStatistics.list_int2.ToString + "):" + Page_WholeProvinceStatistics.list_str2 + " " + CType(Math.Round(Page_WholeProvinceStatistics.list_int3 / Page_WholeProvinceStatistics.list_int4 * 100, 2), Double).ToString + "%" + vbCr
+            msg = "当前进度->" + Page_WholeProvinceStatistics.list_str1 + "(" + Page_WholeProvinceStatistics.list_int1.ToString + "/" + Page_WholeProvinceStatistics.list_int2.ToString + "):" + Page_WholeProvinceStatistics.list_str2 + " " + Math.Round(Page_WholeProvinceStatistics.list_int3 / Page_WholeProvinceStatistics.list_int4 * 100, 2).ToString + "%" + vbCr
 
             all_msg = msg
         Else
@@ -85,7 +85,7 @@ Public Class Class_Progress_list
                 all_msgBK = all_msgBK + BK_name + "   已完成" + vbCr
             End If
 
-            msg = "当前进度->" + Page_WholeProvinceStatistics.list_str1 + "(" + Page_WholeProvinceStatistics.list_int1.ToString + "/" + Page_WholeProvinceStatistics.list_int2.ToString + "):" + Page_WholeProvinceStatistics.list_str2 + " " + CType(Math.Round(Page_WholeProvinceStatistics.list_int3 / Page_WholeProvinceStatistics.list_int4 * 100, 2), Double).ToString + "%" + vbCr
+            msg = "当前进度->" + Page_WholeProvinceStatistics.list_str1 + "(" + Page_WholeProvinceStatistics.list_int1.ToString + "/" + Page_WholeProvinceStatistics.list_int2.ToString + "):" + Page_WholeProvinceStatistics.list_str2 + " " + Math.Round(Page_WholeProvinceStatistics.list_int3 / Page_WholeProvinceStatistics.list_int4 * 100, 2).ToString + "%" + vbCr
 
             windowa.ProgressBar1.Maximum = Page_WholeProvinceStatistics.list_int2
             windowa.ProgressBar1.Value = Page_WholeProvinceStatistics.list_int1
