@@ -83,10 +83,9 @@ Public Class Page_FLDQJC_ReportMain1
                 ' completes, or by the Catch if a step below throws.
                 Me.Cursor = Cursors.Wait
                 Frame1.Source = New Uri(loadpage, UriKind.RelativeOrAbsolute)
-                Dim str As String = ReportType
                 ' Selects the tile to highlight for the category already stored in ReportType.
                 ' Values with no Case here, such as 建筑塔吊, leave every tile's style as it was.
-                Select Case str
+                Select Case ReportType
 
                     Case "建（构）筑物"
                         ' Each mark has 15 characters, one per tile in Set_Button_color's fixed

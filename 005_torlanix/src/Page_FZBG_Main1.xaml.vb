@@ -234,8 +234,7 @@ Public Class Page_FZBG_Main1
         Border_process.Visibility = Windows.Visibility.Collapsed
         Me.Cursor = Cursors.Wait
         '是否在此窗体打开菜单
-        Dim the_uri As Uri = New Uri(loadpage, System.UriKind.RelativeOrAbsolute)
-        Me.Frame1.Source = the_uri
+        Me.Frame1.Source = New Uri(loadpage, System.UriKind.RelativeOrAbsolute)
         ' The match is an exact, case-sensitive string comparison against loadpage as given, so a
         ' differently cased path leaves no tile highlighted.
         Select Case Me.Frame1.Source.ToString
