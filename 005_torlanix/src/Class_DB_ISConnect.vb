@@ -31,7 +31,7 @@ Public Class Class_DB_ISConnect
             connStr = SQLConnString
 
             Dim isProp() As String
-            Dim isdbPortis() As String
+            Dim hostPortParts() As String
             port = Nothing
 
             ' The server must be the first key=value pair. For example, "Data
@@ -40,12 +40,12 @@ Public Class Class_DB_ISConnect
             isProp = connStr.Split(";")
             isProp = isProp(0).Split("=")
             ipadress = isProp(1) '截取服务器IP地址
-            isdbPortis = isProp(1).Split(",")
-            If UBound(isdbPortis) = 0 Then
+            hostPortParts = isProp(1).Split(",")
+            If UBound(hostPortParts) = 0 Then
                 port = "1433" 'IS数据库端口号
             Else
-                port = isdbPortis(1) 'IS数据库端口号
-                ipadress = isdbPortis(0)
+                port = hostPortParts(1) 'IS数据库端口号
+                ipadress = hostPortParts(0)
             End If
             If port >= 65535 Then
                 Return False

@@ -72,10 +72,10 @@ Partial Public Class Page_WholeProvinceStatistics
 
             Dim local_DaSet As DataSet = Nothing
 
-            Dim sys As New Class_Progress_list("进度", "进度", 60)
+            Dim progressList As New Class_Progress_list("进度", "进度", 60)
 
-            sys.Start()
-            sys.nowtimes = nowtimes
+            progressList.Start()
+            progressList.nowtimes = nowtimes
 
             Dim now As Date = Date.Now
             list_int2 = txtAffectRows
@@ -282,7 +282,7 @@ Partial Public Class Page_WholeProvinceStatistics
                 End Try
             End Try
 
-            sys.Sstop()
+            progressList.Sstop()
             Return True
 
         Catch ex As Exception
