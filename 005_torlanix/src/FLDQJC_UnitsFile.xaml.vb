@@ -13,7 +13,7 @@ Partial Public Class Page_FLDQJC_UnitsFile
 
     Private Sub button_UnitsDC_Click(sender As Object, e As RoutedEventArgs) Handles button_UnitsDC.Click
         Try
-            Dim m_conn As Object '建立EXCEL应用
+            Dim excelApp As Object '建立EXCEL应用
             Dim newpath As String      '设置文件路径以及文件名
 
             '---------------------------------------------------------------------------------
@@ -38,12 +38,12 @@ Partial Public Class Page_FLDQJC_UnitsFile
                 End If
                 newpath = saveDlg.FileName
                 '--------------------------------------------------------------------------
-                m_conn = CreateObject("Excel.Application")
+                excelApp = CreateObject("Excel.Application")
 
                 '如打开excel文件只想隐藏可以把trUE变成false
-                m_conn.DisplayAlerts = False
-                m_conn.Workbooks.Add(True)
-                m_conn.Visible = False
+                excelApp.DisplayAlerts = False
+                excelApp.Workbooks.Add(True)
+                excelApp.Visible = False
                 For ii = 0 To dateTable.Columns.Count - 1
                     Dim columnName As String = dateTable.Columns(ii).ToString
                     '显示FLDQJC_UnitsFile表的列名
@@ -102,19 +102,19 @@ Partial Public Class Page_FLDQJC_UnitsFile
                     ' A column added to the query needs its own branch above, because
                     ' ExeclTable_Title is not reset between columns and an unmatched name would
                     ' get the previous column's header.
-                    m_conn.Cells(1, (ii + 1)) = ExeclTable_Title
+                    excelApp.Cells(1, (ii + 1)) = ExeclTable_Title
 
                 Next
                 '----------------------------------------------------------------------------------------
                 For ii = 0 To dateTable.Rows.Count - 1
                     For jj = 0 To (dateTable.Columns.Count - 1)
                         '--------------------DataGrid数据复制到EXECL表的单元格中-----------------------------------
-                        m_conn.Cells((ii + 2), (jj + 1)) = dateTable.Rows(ii)(jj).ToString
+                        excelApp.Cells((ii + 2), (jj + 1)) = dateTable.Rows(ii)(jj).ToString
                     Next
                 Next
 
                 '----------------------------------------------------------------------------------------
-                m_conn.Workbooks(1).SaveCopyAs(newpath)
+                excelApp.Workbooks(1).SaveCopyAs(newpath)
                 MsgBox("数据导出成功！", vbInformation, "提示")
             Else
                 MsgBox("没有记录不能导出数据！", vbInformation, "提示")
