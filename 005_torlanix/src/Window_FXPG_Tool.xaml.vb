@@ -357,11 +357,11 @@ Public Class Window_FXPG_Tool
     ''' Checks only the last character: a digit, ".", or an empty box passes. Anything else clears
     ''' the box, and the re-raised TextChanged exits at the empty check.
     ''' </summary>
-    Private Sub zf(ByVal abc As TextBox)
-        If Char.IsNumber(Right(abc.Text, 1)) Then Exit Sub
-        If Right(abc.Text, 1) = "." Or abc.Text = "" Then Exit Sub
+    Private Sub zf(ByVal box As TextBox)
+        If Char.IsNumber(Right(box.Text, 1)) Then Exit Sub
+        If Right(box.Text, 1) = "." Or box.Text = "" Then Exit Sub
         MsgBox("您输入了非数字的字符，请重新输入！", MsgBoxStyle.Critical, "提示")
-        abc.Text = "" : abc.Focus()
+        box.Text = "" : box.Focus()
     End Sub
 
     Private Sub L_TextChanged(sender As Object, e As System.Windows.Controls.TextChangedEventArgs) Handles L.TextChanged
