@@ -136,13 +136,13 @@ Partial Public Class Page_FLYSJC_ReportStatistics
 
             ReportTypeName_Find = ""
 
-            Dim sss As String
+            Dim sql As String
             ' ReportTypeName_Find is empty here. The LIKE '%%' tests therefore match any value but
             ' still drop rows whose ReportTypeName or Operator is NULL. The tag bounds 0 and 16
             ' are the same pair the 全部 radio sets. global_sql sits between the TestMark test and
             ' ORDER BY, so it must be empty or start with a connector such as AND.
-            sss = "SELECT * FROM FLYSJC_BasicInformation WHERE DetectionUnit_Code = '" & DetectionUnit_Code & "' " & "AND ReportTypeName LIKE '%" & ReportTypeName_Find & "%' " & "AND Operator LIKE '%%' AND CurrentStatusTag >'0' AND CurrentStatusTag <'16' AND TestDate >='" & StartDate & "' AND TestDate <= '" & StopDate & "' and TestMark='1' " & global_sql & " ORDER BY SubmitTime DESC"
-            dada = the_svc.EXE_SQL_CAL("", sss, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+            sql = "SELECT * FROM FLYSJC_BasicInformation WHERE DetectionUnit_Code = '" & DetectionUnit_Code & "' " & "AND ReportTypeName LIKE '%" & ReportTypeName_Find & "%' " & "AND Operator LIKE '%%' AND CurrentStatusTag >'0' AND CurrentStatusTag <'16' AND TestDate >='" & StartDate & "' AND TestDate <= '" & StopDate & "' and TestMark='1' " & global_sql & " ORDER BY SubmitTime DESC"
+            dada = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
             FLYSJC_BasicInformationDataGrid.ItemsSource = dada.Tables(0).DefaultView
 
             ' RemainingProgress is not stored by the query. It has to be computed after
@@ -280,11 +280,11 @@ Partial Public Class Page_FLYSJC_ReportStatistics
             StartDate = TextBox_StartDate.Text
             StopDate = TextBox_StopDate.Text
 
-            Dim sss As String
+            Dim sql As String
             ' This first query has no text filter. It is what the grid keeps when the filter text
             ' is empty or ComboBox_Filter1 is 全部 or unmatched.
-            sss = "SELECT   * FROM FLYSJC_BasicInformation WHERE  DetectionUnit_Code = '" & DetectionUnit_Code & "'  AND CurrentStatusTag < '" & Report_CurrentStatus_High & "' AND CurrentStatusTag > '" & Report_CurrentStatus_Low & "' AND TestDate >= '" & Replace(StartDate, "'", "''") & "' AND TestDate <= '" & Replace(StopDate, "'", "''") & "' and TestMark='1' " & global_sql & " ORDER BY SubmitTime DESC"
-            dada = the_svc.EXE_SQL_CAL("", sss, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+            sql = "SELECT   * FROM FLYSJC_BasicInformation WHERE  DetectionUnit_Code = '" & DetectionUnit_Code & "'  AND CurrentStatusTag < '" & Report_CurrentStatus_High & "' AND CurrentStatusTag > '" & Report_CurrentStatus_Low & "' AND TestDate >= '" & Replace(StartDate, "'", "''") & "' AND TestDate <= '" & Replace(StopDate, "'", "''") & "' and TestMark='1' " & global_sql & " ORDER BY SubmitTime DESC"
+            dada = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
             FLYSJC_BasicInformationDataGrid.ItemsSource = dada.Tables(0).DefaultView
 
             ' ComboBox_Filter2 offers only 包含, so every text filter is a LIKE '%text%' match.
@@ -295,8 +295,8 @@ Partial Public Class Page_FLYSJC_ReportStatistics
                         ' values after the page is gone.
                         UnitName = TextBox_DetectionUnit.Text
 
-                        sss = "SELECT * FROM FLYSJC_BasicInformation WHERE DetectionUnit_Code = '" & DetectionUnit_Code & "' AND ItemName LIKE '%" & Replace(UnitName, "'", "''") & "%' AND CurrentStatusTag < '" & Report_CurrentStatus_High & "' AND CurrentStatusTag > '" & Report_CurrentStatus_Low & "' AND TestDate >= '" & Replace(StartDate, "'", "''") & "' AND TestDate <= '" & Replace(StopDate, "'", "''") & "' and TestMark='1' " & global_sql & " ORDER BY SubmitTime DESC"
-                        dada = the_svc.EXE_SQL_CAL("", sss, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                        sql = "SELECT * FROM FLYSJC_BasicInformation WHERE DetectionUnit_Code = '" & DetectionUnit_Code & "' AND ItemName LIKE '%" & Replace(UnitName, "'", "''") & "%' AND CurrentStatusTag < '" & Report_CurrentStatus_High & "' AND CurrentStatusTag > '" & Report_CurrentStatus_Low & "' AND TestDate >= '" & Replace(StartDate, "'", "''") & "' AND TestDate <= '" & Replace(StopDate, "'", "''") & "' and TestMark='1' " & global_sql & " ORDER BY SubmitTime DESC"
+                        dada = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                         FLYSJC_BasicInformationDataGrid.ItemsSource = dada.Tables(0).DefaultView
 
 
@@ -307,8 +307,8 @@ Partial Public Class Page_FLYSJC_ReportStatistics
                         ' The ItemName test uses whatever UnitName currently holds, so text from
                         ' an earlier 项目名称 search still narrows this result. An empty UnitName
                         ' gives LIKE '%%', which drops only NULL names.
-                        sss = "SELECT *  FROM FLYSJC_BasicInformation WHERE DetectionUnit_Code = '" & DetectionUnit_Code & "' AND ItemName LIKE '%" & Replace(UnitName, "'", "''") & "%' AND TestPopedom LIKE '%" & Replace(TestPopedom, "'", "''") & "%' AND CurrentStatusTag < '" & Report_CurrentStatus_High & "' AND CurrentStatusTag > '" & Report_CurrentStatus_Low & "' AND TestDate >= '" & Replace(StartDate, "'", "''") & "' AND TestDate <= '" & Replace(StopDate, "'", "''") & "' and TestMark='1' " & global_sql & " ORDER BY SubmitTime DESC"
-                        dada = the_svc.EXE_SQL_CAL("", sss, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                        sql = "SELECT *  FROM FLYSJC_BasicInformation WHERE DetectionUnit_Code = '" & DetectionUnit_Code & "' AND ItemName LIKE '%" & Replace(UnitName, "'", "''") & "%' AND TestPopedom LIKE '%" & Replace(TestPopedom, "'", "''") & "%' AND CurrentStatusTag < '" & Report_CurrentStatus_High & "' AND CurrentStatusTag > '" & Report_CurrentStatus_Low & "' AND TestDate >= '" & Replace(StartDate, "'", "''") & "' AND TestDate <= '" & Replace(StopDate, "'", "''") & "' and TestMark='1' " & global_sql & " ORDER BY SubmitTime DESC"
+                        dada = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                         FLYSJC_BasicInformationDataGrid.ItemsSource = dada.Tables(0).DefaultView
 
                     Case "报告类别"
@@ -317,8 +317,8 @@ Partial Public Class Page_FLYSJC_ReportStatistics
 
                         ' ItemName is narrowed by the current UnitName here as well, in the same
                         ' way as the 检测所 case.
-                        sss = "SELECT *  FROM FLYSJC_BasicInformation WHERE  DetectionUnit_Code = '" & DetectionUnit_Code & "' AND ItemName LIKE '%" & Replace(UnitName, "'", "''") & "%' AND ReportTypeName LIKE '%" & Replace(ReportType, "'", "''") & "%'  AND CurrentStatusTag < '" & Report_CurrentStatus_High & "' AND CurrentStatusTag > '" & Report_CurrentStatus_Low & "' AND TestDate >= '" & Replace(StartDate, "'", "''") & "' AND TestDate <= '" & Replace(StopDate, "'", "''") & "' and TestMark='1' " & global_sql & " ORDER BY SubmitTime DESC"
-                        dada = the_svc.EXE_SQL_CAL("", sss, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                        sql = "SELECT *  FROM FLYSJC_BasicInformation WHERE  DetectionUnit_Code = '" & DetectionUnit_Code & "' AND ItemName LIKE '%" & Replace(UnitName, "'", "''") & "%' AND ReportTypeName LIKE '%" & Replace(ReportType, "'", "''") & "%'  AND CurrentStatusTag < '" & Report_CurrentStatus_High & "' AND CurrentStatusTag > '" & Report_CurrentStatus_Low & "' AND TestDate >= '" & Replace(StartDate, "'", "''") & "' AND TestDate <= '" & Replace(StopDate, "'", "''") & "' and TestMark='1' " & global_sql & " ORDER BY SubmitTime DESC"
+                        dada = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                         FLYSJC_BasicInformationDataGrid.ItemsSource = dada.Tables(0).DefaultView
 
                 End Select
@@ -366,96 +366,96 @@ Partial Public Class Page_FLYSJC_ReportStatistics
     ''' by its CurrentStatus text, not its tag.
     ''' </summary>
     Private Sub Report_CurrentStatus_QB()
-        Dim NN As Integer
+        Dim matchCount As Integer
         Try
             '数据整理中
-            NN = dada.Tables(0).Select("CurrentStatus='数据整理中' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
-            If (NN = -1) Then
-                NN = 0
+            matchCount = dada.Tables(0).Select("CurrentStatus='数据整理中' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
+            If (matchCount = -1) Then
+                matchCount = 0
             Else
-                NN = NN + 1
+                matchCount = matchCount + 1
             End If
-            TextBlock_SJZLZ.Text = NN.ToString
+            TextBlock_SJZLZ.Text = matchCount.ToString
             '审核未通过
-            NN = dada.Tables(0).Select("CurrentStatus='审核未通过' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
-            If (NN = -1) Then
-                NN = 0
+            matchCount = dada.Tables(0).Select("CurrentStatus='审核未通过' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
+            If (matchCount = -1) Then
+                matchCount = 0
             Else
-                NN = NN + 1
+                matchCount = matchCount + 1
             End If
-            TextBlock_SHWTG.Text = NN.ToString
+            TextBlock_SHWTG.Text = matchCount.ToString
             '等待审核
-            NN = dada.Tables(0).Select("CurrentStatus='等待审核' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
-            If (NN = -1) Then
-                NN = 0
+            matchCount = dada.Tables(0).Select("CurrentStatus='等待审核' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
+            If (matchCount = -1) Then
+                matchCount = 0
             Else
-                NN = NN + 1
+                matchCount = matchCount + 1
             End If
-            TextBlock_DDSH.Text = NN.ToString
+            TextBlock_DDSH.Text = matchCount.ToString
             '批准未通过
-            NN = dada.Tables(0).Select("CurrentStatus='批准未通过' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
-            If (NN = -1) Then
-                NN = 0
+            matchCount = dada.Tables(0).Select("CurrentStatus='批准未通过' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
+            If (matchCount = -1) Then
+                matchCount = 0
             Else
-                NN = NN + 1
+                matchCount = matchCount + 1
             End If
-            TextBlock_PZWTG.Text = NN.ToString
+            TextBlock_PZWTG.Text = matchCount.ToString
             '等待批准
-            NN = dada.Tables(0).Select("CurrentStatus='等待批准' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
-            If (NN = -1) Then
-                NN = 0
+            matchCount = dada.Tables(0).Select("CurrentStatus='等待批准' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
+            If (matchCount = -1) Then
+                matchCount = 0
             Else
-                NN = NN + 1
+                matchCount = matchCount + 1
             End If
-            TextBlock_DDPZ.Text = NN.ToString
+            TextBlock_DDPZ.Text = matchCount.ToString
             '批准有误
-            NN = dada.Tables(0).Select("CurrentStatus='批准有误' and ReportTypeName like '%" & ReportTypeName_Find & "%'  and TestMark='1'").GetUpperBound(0)
-            If (NN = -1) Then
-                NN = 0
+            matchCount = dada.Tables(0).Select("CurrentStatus='批准有误' and ReportTypeName like '%" & ReportTypeName_Find & "%'  and TestMark='1'").GetUpperBound(0)
+            If (matchCount = -1) Then
+                matchCount = 0
             Else
-                NN = NN + 1
+                matchCount = matchCount + 1
             End If
-            TextBlock_PZYW.Text = NN.ToString
+            TextBlock_PZYW.Text = matchCount.ToString
             '等待打印
-            NN = dada.Tables(0).Select("CurrentStatus='等待打印' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
-            If (NN = -1) Then
-                NN = 0
+            matchCount = dada.Tables(0).Select("CurrentStatus='等待打印' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
+            If (matchCount = -1) Then
+                matchCount = 0
             Else
-                NN = NN + 1
+                matchCount = matchCount + 1
             End If
-            TextBlock_DDDY.Text = NN.ToString
+            TextBlock_DDDY.Text = matchCount.ToString
             '打印有误
-            NN = dada.Tables(0).Select("CurrentStatus='打印有误' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
-            If (NN = -1) Then
-                NN = 0
+            matchCount = dada.Tables(0).Select("CurrentStatus='打印有误' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
+            If (matchCount = -1) Then
+                matchCount = 0
             Else
-                NN = NN + 1
+                matchCount = matchCount + 1
             End If
-            TextBlock_DYYW.Text = NN.ToString
+            TextBlock_DYYW.Text = matchCount.ToString
             '等待签字盖章
-            NN = dada.Tables(0).Select("CurrentStatus='等待签字盖章' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
-            If (NN = -1) Then
-                NN = 0
+            matchCount = dada.Tables(0).Select("CurrentStatus='等待签字盖章' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
+            If (matchCount = -1) Then
+                matchCount = 0
             Else
-                NN = NN + 1
+                matchCount = matchCount + 1
             End If
-            TextBlock_DDQZGZ.Text = NN.ToString
+            TextBlock_DDQZGZ.Text = matchCount.ToString
             '等待用户领取报告
-            NN = dada.Tables(0).Select("CurrentStatus='等待用户领取报告' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
-            If (NN = -1) Then
-                NN = 0
+            matchCount = dada.Tables(0).Select("CurrentStatus='等待用户领取报告' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
+            If (matchCount = -1) Then
+                matchCount = 0
             Else
-                NN = NN + 1
+                matchCount = matchCount + 1
             End If
-            TextBlock_DDYHLQ.Text = NN.ToString
+            TextBlock_DDYHLQ.Text = matchCount.ToString
             '已办结
-            NN = dada.Tables(0).Select("CurrentStatus='已办结' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
-            If (NN = -1) Then
-                NN = 0
+            matchCount = dada.Tables(0).Select("CurrentStatus='已办结' and ReportTypeName like '%" & ReportTypeName_Find & "%' and TestMark='1'").GetUpperBound(0)
+            If (matchCount = -1) Then
+                matchCount = 0
             Else
-                NN = NN + 1
+                matchCount = matchCount + 1
             End If
-            TextBlock_YBJ.Text = NN.ToString
+            TextBlock_YBJ.Text = matchCount.ToString
 
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
@@ -467,7 +467,7 @@ Partial Public Class Page_FLYSJC_ReportStatistics
     ''' computed and the others are set to 0.
     ''' </summary>
     Private Sub Report_CurrentStatus_FL()
-        Dim NN As Integer
+        Dim matchCount As Integer
         Try
             ' The cases follow the High values the radios assign. Any other value leaves the
             ' counters as they were.
@@ -475,13 +475,13 @@ Partial Public Class Page_FLYSJC_ReportStatistics
 
                 Case "2"
                     '数据整理中
-                    NN = dada.Tables(0).Select("CurrentStatus='数据整理中' and TestMark='1'").GetUpperBound(0)
-                    If (NN = -1) Then
-                        NN = 0
+                    matchCount = dada.Tables(0).Select("CurrentStatus='数据整理中' and TestMark='1'").GetUpperBound(0)
+                    If (matchCount = -1) Then
+                        matchCount = 0
                     Else
-                        NN = NN + 1
+                        matchCount = matchCount + 1
                     End If
-                    TextBlock_SJZLZ.Text = NN
+                    TextBlock_SJZLZ.Text = matchCount
                     TextBlock_SHWTG.Text = 0
                     TextBlock_DDSH.Text = 0
                     TextBlock_PZWTG.Text = 0
@@ -497,13 +497,13 @@ Partial Public Class Page_FLYSJC_ReportStatistics
                 Case "3"
                     TextBlock_SJZLZ.Text = 0
                     '审核未通过
-                    NN = dada.Tables(0).Select("CurrentStatus='审核未通过' and TestMark='1'").GetUpperBound(0)
-                    If (NN = -1) Then
-                        NN = 0
+                    matchCount = dada.Tables(0).Select("CurrentStatus='审核未通过' and TestMark='1'").GetUpperBound(0)
+                    If (matchCount = -1) Then
+                        matchCount = 0
                     Else
-                        NN = NN + 1
+                        matchCount = matchCount + 1
                     End If
-                    TextBlock_SHWTG.Text = NN.ToString
+                    TextBlock_SHWTG.Text = matchCount.ToString
                     TextBlock_DDSH.Text = 0
                     TextBlock_PZWTG.Text = 0
                     TextBlock_DDPZ.Text = 0
@@ -519,13 +519,13 @@ Partial Public Class Page_FLYSJC_ReportStatistics
                     '等待审核
                     TextBlock_SJZLZ.Text = 0
                     TextBlock_SHWTG.Text = 0
-                    NN = dada.Tables(0).Select("CurrentStatus='等待审核' and TestMark='1'").GetUpperBound(0)
-                    If (NN = -1) Then
-                        NN = 0
+                    matchCount = dada.Tables(0).Select("CurrentStatus='等待审核' and TestMark='1'").GetUpperBound(0)
+                    If (matchCount = -1) Then
+                        matchCount = 0
                     Else
-                        NN = NN + 1
+                        matchCount = matchCount + 1
                     End If
-                    TextBlock_DDSH.Text = NN.ToString
+                    TextBlock_DDSH.Text = matchCount.ToString
                     TextBlock_PZWTG.Text = 0
                     TextBlock_DDPZ.Text = 0
                     TextBlock_PZYW.Text = 0
@@ -542,13 +542,13 @@ Partial Public Class Page_FLYSJC_ReportStatistics
                     TextBlock_SHWTG.Text = 0
                     TextBlock_DDSH.Text = 0
                     '批准未通过
-                    NN = dada.Tables(0).Select("CurrentStatus='批准未通过' and TestMark='1'").GetUpperBound(0)
-                    If (NN = -1) Then
-                        NN = 0
+                    matchCount = dada.Tables(0).Select("CurrentStatus='批准未通过' and TestMark='1'").GetUpperBound(0)
+                    If (matchCount = -1) Then
+                        matchCount = 0
                     Else
-                        NN = NN + 1
+                        matchCount = matchCount + 1
                     End If
-                    TextBlock_PZWTG.Text = NN.ToString
+                    TextBlock_PZWTG.Text = matchCount.ToString
                     TextBlock_DDPZ.Text = 0
                     TextBlock_PZYW.Text = 0
                     TextBlock_DDDY.Text = 0
@@ -564,13 +564,13 @@ Partial Public Class Page_FLYSJC_ReportStatistics
                     TextBlock_DDSH.Text = 0
                     TextBlock_PZWTG.Text = 0
                     '等待批准
-                    NN = dada.Tables(0).Select("CurrentStatus='等待批准' and TestMark='1'").GetUpperBound(0)
-                    If (NN = -1) Then
-                        NN = 0
+                    matchCount = dada.Tables(0).Select("CurrentStatus='等待批准' and TestMark='1'").GetUpperBound(0)
+                    If (matchCount = -1) Then
+                        matchCount = 0
                     Else
-                        NN = NN + 1
+                        matchCount = matchCount + 1
                     End If
-                    TextBlock_DDPZ.Text = NN
+                    TextBlock_DDPZ.Text = matchCount
                     TextBlock_PZYW.Text = 0
                     TextBlock_DDDY.Text = 0
                     TextBlock_DYYW.Text = 0
@@ -587,13 +587,13 @@ Partial Public Class Page_FLYSJC_ReportStatistics
                     TextBlock_PZWTG.Text = 0
                     TextBlock_DDPZ.Text = 0
                     '批准有误
-                    NN = dada.Tables(0).Select("CurrentStatus='批准有误' and TestMark='1'").GetUpperBound(0)
-                    If (NN = -1) Then
-                        NN = 0
+                    matchCount = dada.Tables(0).Select("CurrentStatus='批准有误' and TestMark='1'").GetUpperBound(0)
+                    If (matchCount = -1) Then
+                        matchCount = 0
                     Else
-                        NN = NN + 1
+                        matchCount = matchCount + 1
                     End If
-                    TextBlock_PZYW.Text = NN.ToString
+                    TextBlock_PZYW.Text = matchCount.ToString
                     TextBlock_DDDY.Text = 0
                     TextBlock_DYYW.Text = 0
                     TextBlock_DDQZGZ.Text = 0
@@ -610,13 +610,13 @@ Partial Public Class Page_FLYSJC_ReportStatistics
                     TextBlock_DDPZ.Text = 0
                     TextBlock_PZYW.Text = 0
                     '等待打印
-                    NN = dada.Tables(0).Select("CurrentStatus='等待打印' and TestMark='1'").GetUpperBound(0)
-                    If (NN = -1) Then
-                        NN = 0
+                    matchCount = dada.Tables(0).Select("CurrentStatus='等待打印' and TestMark='1'").GetUpperBound(0)
+                    If (matchCount = -1) Then
+                        matchCount = 0
                     Else
-                        NN = NN + 1
+                        matchCount = matchCount + 1
                     End If
-                    TextBlock_DDDY.Text = NN.ToString
+                    TextBlock_DDDY.Text = matchCount.ToString
                     TextBlock_DYYW.Text = 0
                     TextBlock_DDQZGZ.Text = 0
                     TextBlock_DDYHLQ.Text = 0
@@ -633,13 +633,13 @@ Partial Public Class Page_FLYSJC_ReportStatistics
                     TextBlock_PZYW.Text = 0
                     TextBlock_DDDY.Text = 0
                     '打印有误
-                    NN = dada.Tables(0).Select("CurrentStatus='打印有误' and TestMark='1'").GetUpperBound(0)
-                    If (NN = -1) Then
-                        NN = 0
+                    matchCount = dada.Tables(0).Select("CurrentStatus='打印有误' and TestMark='1'").GetUpperBound(0)
+                    If (matchCount = -1) Then
+                        matchCount = 0
                     Else
-                        NN = NN + 1
+                        matchCount = matchCount + 1
                     End If
-                    TextBlock_DYYW.Text = NN.ToString
+                    TextBlock_DYYW.Text = matchCount.ToString
                     TextBlock_DDQZGZ.Text = 0
                     TextBlock_DDYHLQ.Text = 0
                     TextBlock_YBJ.Text = 0
@@ -656,13 +656,13 @@ Partial Public Class Page_FLYSJC_ReportStatistics
                     TextBlock_DDDY.Text = 0
                     TextBlock_DYYW.Text = 0
                     '等待签字盖章
-                    NN = dada.Tables(0).Select("CurrentStatus='等待签字盖章' and TestMark='1'").GetUpperBound(0)
-                    If (NN = -1) Then
-                        NN = 0
+                    matchCount = dada.Tables(0).Select("CurrentStatus='等待签字盖章' and TestMark='1'").GetUpperBound(0)
+                    If (matchCount = -1) Then
+                        matchCount = 0
                     Else
-                        NN = NN + 1
+                        matchCount = matchCount + 1
                     End If
-                    TextBlock_DDQZGZ.Text = NN.ToString
+                    TextBlock_DDQZGZ.Text = matchCount.ToString
                     TextBlock_DDYHLQ.Text = 0
                     TextBlock_YBJ.Text = 0
 
@@ -693,13 +693,13 @@ Partial Public Class Page_FLYSJC_ReportStatistics
                     TextBlock_DYYW.Text = 0
                     TextBlock_DDQZGZ.Text = 0
                     '等待用户领取报告
-                    NN = dada.Tables(0).Select("CurrentStatus='等待用户领取报告' and TestMark='1'").GetUpperBound(0)
-                    If (NN = -1) Then
-                        NN = 0
+                    matchCount = dada.Tables(0).Select("CurrentStatus='等待用户领取报告' and TestMark='1'").GetUpperBound(0)
+                    If (matchCount = -1) Then
+                        matchCount = 0
                     Else
-                        NN = NN + 1
+                        matchCount = matchCount + 1
                     End If
-                    TextBlock_DDYHLQ.Text = NN
+                    TextBlock_DDYHLQ.Text = matchCount
                     TextBlock_YBJ.Text = 0
 
                 Case "16"
@@ -715,13 +715,13 @@ Partial Public Class Page_FLYSJC_ReportStatistics
                     TextBlock_DDQZGZ.Text = 0
                     TextBlock_DDYHLQ.Text = 0
                     '已办结
-                    NN = dada.Tables(0).Select("CurrentStatus='已办结' and TestMark='1'").GetUpperBound(0)
-                    If (NN = -1) Then
-                        NN = 0
+                    matchCount = dada.Tables(0).Select("CurrentStatus='已办结' and TestMark='1'").GetUpperBound(0)
+                    If (matchCount = -1) Then
+                        matchCount = 0
                     Else
-                        NN = NN + 1
+                        matchCount = matchCount + 1
                     End If
-                    TextBlock_YBJ.Text = NN
+                    TextBlock_YBJ.Text = matchCount
 
             End Select
         Catch ex As Exception
@@ -734,36 +734,36 @@ Partial Public Class Page_FLYSJC_ReportStatistics
     ''' state or type selection.
     ''' </summary>
     Private Sub Report_Button_QB()
-        Dim NN As Integer
+        Dim matchCount As Integer
         Try
             ' The Select strings below use literal names. ReportTypeName_Find changes here only so
             ' that it ends empty at the end.
             ReportTypeName_Find = "新建工程综合验收"
-            NN = dada.Tables(0).Select("ReportTypeName='新建工程综合验收' and TestMark='1'").GetUpperBound(0)
-            If (NN = -1) Then
-                NN = 0
+            matchCount = dada.Tables(0).Select("ReportTypeName='新建工程综合验收' and TestMark='1'").GetUpperBound(0)
+            If (matchCount = -1) Then
+                matchCount = 0
             Else
-                NN = NN + 1
+                matchCount = matchCount + 1
             End If
-            TextBlock_XJZH.Text = NN
+            TextBlock_XJZH.Text = matchCount
 
             ReportTypeName_Find = "专项防雷工程验收"
-            NN = dada.Tables(0).Select("ReportTypeName='专项防雷工程验收' and TestMark='1'").GetUpperBound(0)
-            If (NN = -1) Then
-                NN = 0
+            matchCount = dada.Tables(0).Select("ReportTypeName='专项防雷工程验收' and TestMark='1'").GetUpperBound(0)
+            If (matchCount = -1) Then
+                matchCount = 0
             Else
-                NN = NN + 1
+                matchCount = matchCount + 1
             End If
-            TextBlock_ZXZH.Text = NN
+            TextBlock_ZXZH.Text = matchCount
 
             ReportTypeName_Find = "建筑塔吊"
-            NN = dada.Tables(0).Select("ReportTypeName='建筑塔吊' and TestMark='1'").GetUpperBound(0)
-            If (NN = -1) Then
-                NN = 0
+            matchCount = dada.Tables(0).Select("ReportTypeName='建筑塔吊' and TestMark='1'").GetUpperBound(0)
+            If (matchCount = -1) Then
+                matchCount = 0
             Else
-                NN = NN + 1
+                matchCount = matchCount + 1
             End If
-            TextBlock_JZTD.Text = NN
+            TextBlock_JZTD.Text = matchCount
 
             ' Reached only without an exception. A failure midway leaves ReportTypeName_Find set
             ' to one of the types.
@@ -778,40 +778,40 @@ Partial Public Class Page_FLYSJC_ReportStatistics
     ''' rows already in dada.
     ''' </summary>
     Private Sub Report_Button_FL()
-        Dim NN As Integer
+        Dim matchCount As Integer
         Try
             ReportTypeName_Find = "新建工程综合验收"
 
             ' StartDate and StopDate enter this filter without their quotes being doubled.
-            NN = dada.Tables(0).Select("DetectionUnit_Code='" & DetectionUnit_Code & "' and ReportTypeName='" & ReportTypeName_Find & "' and CurrentStatusTag < '" & Report_CurrentStatus_High & "' AND CurrentStatusTag > '" & Report_CurrentStatus_Low & "' AND TestDate >= '" & StartDate & "' AND TestDate <= '" & StopDate & "' and TestMark='1'").GetUpperBound(0)
-            If (NN = -1) Then
-                NN = 0
+            matchCount = dada.Tables(0).Select("DetectionUnit_Code='" & DetectionUnit_Code & "' and ReportTypeName='" & ReportTypeName_Find & "' and CurrentStatusTag < '" & Report_CurrentStatus_High & "' AND CurrentStatusTag > '" & Report_CurrentStatus_Low & "' AND TestDate >= '" & StartDate & "' AND TestDate <= '" & StopDate & "' and TestMark='1'").GetUpperBound(0)
+            If (matchCount = -1) Then
+                matchCount = 0
             Else
-                NN = NN + 1
+                matchCount = matchCount + 1
             End If
-            TextBlock_XJZH.Text = NN
+            TextBlock_XJZH.Text = matchCount
 
-            NN = 0
+            matchCount = 0
             ReportTypeName_Find = "专项防雷工程验收"
 
-            NN = dada.Tables(0).Select("DetectionUnit_Code='" & DetectionUnit_Code & "' and ReportTypeName='" & ReportTypeName_Find & "' and CurrentStatusTag < '" & Report_CurrentStatus_High & "' AND CurrentStatusTag > '" & Report_CurrentStatus_Low & "' AND TestDate >= '" & StartDate & "' AND TestDate <= '" & StopDate & "' and TestMark='1'").GetUpperBound(0)
-            If (NN = -1) Then
-                NN = 0
+            matchCount = dada.Tables(0).Select("DetectionUnit_Code='" & DetectionUnit_Code & "' and ReportTypeName='" & ReportTypeName_Find & "' and CurrentStatusTag < '" & Report_CurrentStatus_High & "' AND CurrentStatusTag > '" & Report_CurrentStatus_Low & "' AND TestDate >= '" & StartDate & "' AND TestDate <= '" & StopDate & "' and TestMark='1'").GetUpperBound(0)
+            If (matchCount = -1) Then
+                matchCount = 0
             Else
-                NN = NN + 1
+                matchCount = matchCount + 1
             End If
-            TextBlock_ZXZH.Text = NN
+            TextBlock_ZXZH.Text = matchCount
 
-            NN = 0
+            matchCount = 0
             ReportTypeName_Find = "建筑塔吊"
 
-            NN = dada.Tables(0).Select("DetectionUnit_Code='" & DetectionUnit_Code & "' and ReportTypeName='" & ReportTypeName_Find & "' and CurrentStatusTag < '" & Report_CurrentStatus_High & "' AND CurrentStatusTag > '" & Report_CurrentStatus_Low & "' AND TestDate >= '" & StartDate & "' AND TestDate <= '" & StopDate & "' and TestMark='1'").GetUpperBound(0)
-            If (NN = -1) Then
-                NN = 0
+            matchCount = dada.Tables(0).Select("DetectionUnit_Code='" & DetectionUnit_Code & "' and ReportTypeName='" & ReportTypeName_Find & "' and CurrentStatusTag < '" & Report_CurrentStatus_High & "' AND CurrentStatusTag > '" & Report_CurrentStatus_Low & "' AND TestDate >= '" & StartDate & "' AND TestDate <= '" & StopDate & "' and TestMark='1'").GetUpperBound(0)
+            If (matchCount = -1) Then
+                matchCount = 0
             Else
-                NN = NN + 1
+                matchCount = matchCount + 1
             End If
-            TextBlock_JZTD.Text = NN
+            TextBlock_JZTD.Text = matchCount
 
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
