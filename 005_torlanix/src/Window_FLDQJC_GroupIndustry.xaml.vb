@@ -158,21 +158,21 @@ Public Class Window_FLDQJC_GroupIndustry
     Private Sub Button_Save_Click(sender As Object, e As RoutedEventArgs) Handles Button_Save.Click
         Try
             Dim i, Reocrd_i As Integer
-            Dim H_R_D As DataRowView
+            Dim rowView As DataRowView
             i = 0
             ' Unlocking the grid for editing adds a new-item placeholder as its last item, and
             ' that placeholder is not a DataRowView. Stopping at Count - 2 skips it. With 3 rows
             ' the count is 4, so indices 0 to 2 are checked.
             Reocrd_i = DD_FLDQJC_IndustryTypeGroupDataGrid.Items.Count - 2
             For i = 0 To Reocrd_i
-                H_R_D = Nothing
-                H_R_D = DD_FLDQJC_IndustryTypeGroupDataGrid.Items(i)
+                rowView = Nothing
+                rowView = DD_FLDQJC_IndustryTypeGroupDataGrid.Items(i)
                 ' A group needs both a type and a number. The first empty one aborts the save
                 ' before the buttons are reset, so the window stays in edit mode.
-                If H_R_D("Industry_Type").ToString = "" Then
+                If rowView("Industry_Type").ToString = "" Then
                     MsgBox("不能保存类别为空的数据！", vbInformation, "提示")
                     Exit Sub
-                ElseIf H_R_D("Number").ToString = "" Then
+                ElseIf rowView("Number").ToString = "" Then
                     MsgBox("不能保存序号为空的记录！", vbInformation, "提示")
                     Exit Sub
                 End If

@@ -208,21 +208,21 @@ Public Class Window_FLSJSH_FGGF
     Private Sub Button_Save_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_Save.Click
         If MsgBox("请确定设计评价依据数据输入完整，确认吗？", vbQuestion + vbYesNo, "辽宁省防雷业务综合管理平台") = MsgBoxResult.Yes Then
             Try
-                Dim nvr As DataRowView
+                Dim rowView As DataRowView
                 Dim i As Integer = 0
                 For j As Integer = 0 To Me.SJSH_tblBasisDataGrid_GF.Items.Count - 1
                     i = j
-                    nvr = Me.SJSH_tblBasisDataGrid_GF.Items(i)
-                    If nvr("SequenceNo").ToString = "" Then
-                        MsgBox("序号为： <" & nvr("SequenceNo").ToString & "> 的依据序号为空，请检查完整性！", vbInformation + vbOKOnly, "提示")
+                    rowView = Me.SJSH_tblBasisDataGrid_GF.Items(i)
+                    If rowView("SequenceNo").ToString = "" Then
+                        MsgBox("序号为： <" & rowView("SequenceNo").ToString & "> 的依据序号为空，请检查完整性！", vbInformation + vbOKOnly, "提示")
                         Exit Sub
                     End If
-                    If nvr("BasisType").ToString = "" Then
-                        MsgBox("序号为： <" & nvr("SequenceNo").ToString & "> 的依据类别为空，请检查完整性！", vbInformation + vbOKOnly, "提示")
+                    If rowView("BasisType").ToString = "" Then
+                        MsgBox("序号为： <" & rowView("SequenceNo").ToString & "> 的依据类别为空，请检查完整性！", vbInformation + vbOKOnly, "提示")
                         Exit Sub
                     End If
-                    If nvr("BasisName").ToString = "" Then
-                        MsgBox("序号为： <" & nvr("SequenceNo").ToString & "> 的依据名称为空，请检查完整性！", vbInformation + vbOKOnly, "提示")
+                    If rowView("BasisName").ToString = "" Then
+                        MsgBox("序号为： <" & rowView("SequenceNo").ToString & "> 的依据名称为空，请检查完整性！", vbInformation + vbOKOnly, "提示")
                         Exit Sub
                     End If
                     TextBox_BasisID.Text = System.Guid.NewGuid().ToString()
