@@ -19,9 +19,9 @@ Partial Public Class Page_FLSJSH_Main1
                 CreateWindowTitleBar1(Me, Grid_Main, Grid_桌面, Frame1, ReportType & "防雷装置检测报告管理", 0, 0, bg_Img, Rectangle_Root, "", 100, "", Nothing, "0")
             End If
 
-            Dim bb As New ImageBrush
-            bb.ImageSource = returnbitmap("images/导航1.dat")
-            Me.Grid_桌面.Background = bb
+            Dim desktopBrush As New ImageBrush
+            desktopBrush.ImageSource = returnbitmap("images/导航1.dat")
+            Me.Grid_桌面.Background = desktopBrush
 
             Dim b As New ImageBrush
             b.ImageSource = returnbitmap("images/黑色背景.dat")

@@ -11,8 +11,8 @@ Public Class Window_Main_China1
     ''' window.
     ''' </summary>
     Private Sub Window_Main_China1_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
-        Dim flag_1 As New Window_Login_select
-        flag_1.Show()
+        Dim loginSelectWindow As New Window_Login_select
+        loginSelectWindow.Show()
 
     End Sub
 
