@@ -559,8 +559,8 @@ Public Class Window_Public_FileStore
                 '*************************************************************
                 Try
                     ' When the ImagesID cell is blank, the id falls back to TextBox_ImageID.
-                    Dim kk As Integer = Len(Trim(FLDQJC_ImageDataGrid1.SelectedItem("ImagesID").ToString()))
-                    If kk > 0 Then
+                    Dim idLength As Integer = Len(Trim(FLDQJC_ImageDataGrid1.SelectedItem("ImagesID").ToString()))
+                    If idLength > 0 Then
                         ItemID = TypeDescriptor.GetConverter(ConvertGuid2).ConvertFrom(FLDQJC_ImageDataGrid1.SelectedItem("ImagesID").ToString())
                     Else
                         ItemID = TypeDescriptor.GetConverter(ConvertGuid2).ConvertFrom(TextBox_ImageID.Text)
@@ -611,8 +611,8 @@ Public Class Window_Public_FileStore
             ' Any failure loading the next picture is swallowed here, and only the cursor is
             ' reset. The previous image stays on screen.
             Try
-                Dim kk As Integer = Len(Trim(FLDQJC_ImageDataGrid1.SelectedItem("ImagesID").ToString()))
-                If kk > 0 Then
+                Dim idLength As Integer = Len(Trim(FLDQJC_ImageDataGrid1.SelectedItem("ImagesID").ToString()))
+                If idLength > 0 Then
                     ItemID = TypeDescriptor.GetConverter(ConvertGuid2).ConvertFrom(FLDQJC_ImageDataGrid1.SelectedItem("ImagesID").ToString())
                 Else
                     ItemID = TypeDescriptor.GetConverter(ConvertGuid2).ConvertFrom(TextBox_ImageID.Text)
@@ -689,8 +689,8 @@ Public Class Window_Public_FileStore
             Dim ds1 As DataSet
             Dim sJPGPicData As Byte()
 
-            Dim kk As Integer = Len(Trim(FLDQJC_ImageDataGrid1.SelectedItem("ImagesID").ToString()))
-            If kk > 0 Then
+            Dim idLength As Integer = Len(Trim(FLDQJC_ImageDataGrid1.SelectedItem("ImagesID").ToString()))
+            If idLength > 0 Then
                 ItemID = TypeDescriptor.GetConverter(ConvertGuid2).ConvertFrom(FLDQJC_ImageDataGrid1.SelectedItem("ImagesID").ToString())
             Else
                 ItemID = TypeDescriptor.GetConverter(ConvertGuid2).ConvertFrom(TextBox_ImageID.Text)
@@ -820,8 +820,8 @@ Public Class Window_Public_FileStore
             '*************************************************************
             Try
 
-                Dim kk As Integer = Len(Trim(FLDQJC_notesDataGrid.SelectedItem("ImagesID").ToString()))
-                If kk > 0 Then
+                Dim idLength As Integer = Len(Trim(FLDQJC_notesDataGrid.SelectedItem("ImagesID").ToString()))
+                If idLength > 0 Then
                     ItemID = TypeDescriptor.GetConverter(ConvertGuid2).ConvertFrom(FLDQJC_notesDataGrid.SelectedItem("ImagesID").ToString())
                 Else
                     ItemID = TypeDescriptor.GetConverter(ConvertGuid2).ConvertFrom(TextBox_ImageID.Text)
@@ -867,8 +867,8 @@ Public Class Window_Public_FileStore
 
             Try
 
-                Dim kk As Integer = Len(Trim(FLDQJC_notesDataGrid.SelectedItem("ImagesID").ToString()))
-                If kk > 0 Then
+                Dim idLength As Integer = Len(Trim(FLDQJC_notesDataGrid.SelectedItem("ImagesID").ToString()))
+                If idLength > 0 Then
                     ItemID = TypeDescriptor.GetConverter(ConvertGuid2).ConvertFrom(FLDQJC_notesDataGrid.SelectedItem("ImagesID").ToString())
                 Else
                     ItemID = TypeDescriptor.GetConverter(ConvertGuid2).ConvertFrom(TextBox_ImageID.Text)
@@ -1039,8 +1039,8 @@ Public Class Window_Public_FileStore
             '*************************************************************
             Try
 
-                Dim kk As Integer = Len(Trim(FLDQJC_notesDataGrid.SelectedItem("ImagesID").ToString()))
-                If kk > 0 Then
+                Dim idLength As Integer = Len(Trim(FLDQJC_notesDataGrid.SelectedItem("ImagesID").ToString()))
+                If idLength > 0 Then
                     ItemID = TypeDescriptor.GetConverter(ConvertGuid2).ConvertFrom(FLDQJC_notesDataGrid.SelectedItem("ImagesID").ToString())
                 Else
                     ItemID = TypeDescriptor.GetConverter(ConvertGuid2).ConvertFrom(TextBox_ImageID.Text)
@@ -1085,8 +1085,8 @@ Public Class Window_Public_FileStore
 
             Try
 
-                Dim kk As Integer = Len(Trim(FLDQJC_ImageDataGrid1.SelectedItem("ImagesID").ToString()))
-                If kk > 0 Then
+                Dim idLength As Integer = Len(Trim(FLDQJC_ImageDataGrid1.SelectedItem("ImagesID").ToString()))
+                If idLength > 0 Then
                     ItemID = TypeDescriptor.GetConverter(ConvertGuid2).ConvertFrom(FLDQJC_ImageDataGrid1.SelectedItem("ImagesID").ToString())
                 Else
                     ItemID = TypeDescriptor.GetConverter(ConvertGuid2).ConvertFrom(TextBox_ImageID.Text)
@@ -1462,14 +1462,14 @@ Public Class Window_Public_FileStore
             ' back.
             TextControl_record.Save(the_word, TXTextControl.BinaryStreamType.InternalUnicodeFormat)
 
-            Dim sss As String = 0
-            Dim iii As Integer = 0
-            ' This select only decides update against insert: any row count reported into iii
+            Dim selectMsg As String = 0
+            Dim matchCount As Integer = 0
+            ' This select only decides update against insert: any row count reported into matchCount
             ' means update. The update rewrites DocumentFile on every matching row and leaves
             ' FileName alone. A new row gets the file name 数据流.
-            the_svc.EXE_SQL_CAL("", "select * from Public_FileStore where SerialNumber='" & SqlLiteral(sSerialnumber) & "'  and FileType='检测报告电子档案' and LicenseNumber='" & LicenseNumber & "'" & global_sql & "", sss, iii, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
+            the_svc.EXE_SQL_CAL("", "select * from Public_FileStore where SerialNumber='" & SqlLiteral(sSerialnumber) & "'  and FileType='检测报告电子档案' and LicenseNumber='" & LicenseNumber & "'" & global_sql & "", selectMsg, matchCount, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
 
-            If iii > 0 Then
+            If matchCount > 0 Then
                 sql = "UPDATE Public_FileStore SET DocumentFile = @imgDataT where SerialNumber='" & SqlLiteral(sSerialnumber) & "' and FileType='检测报告电子档案' and LicenseNumber='" & LicenseNumber & "'" & global_sql & ""
             Else
                 sql = "Insert into Public_FileStore(imagesid,Serialnumber,BusinessType,BusinessSubType,BusinessSubType1,DocumentFile,FileName,FileType,LicenseNumber) values('" & Guid.NewGuid.ToString() & "','" & SqlLiteral(sSerialnumber) & "','" & sBusinessType & "','报告管理','" & sBusinessSubType1 & "',@imgDataT,'数据流','检测报告电子档案','" & LicenseNumber & "')"
