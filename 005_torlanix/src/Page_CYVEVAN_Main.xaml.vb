@@ -12,12 +12,12 @@ Public Class Page_CYVEVAN_Main
                 ' Only these two detection units get the module, and the match is exact, so any
                 ' other spelling gets the install message.
                 If SYS_DBConnection.DetectionUnit = "本溪市防雷中心" Or SYS_DBConnection.DetectionUnit = "辽宁省气象局" Then
-                    Dim ww As New Window_CYVEVAN_Main
-                    ww.WindowStyle = Windows.WindowStyle.None
+                    Dim cyvevanWindow As New Window_CYVEVAN_Main
+                    cyvevanWindow.WindowStyle = Windows.WindowStyle.None
                     ' Without this cap a borderless window, once maximized, would cover the
                     ' taskbar.
-                    ww.MaxHeight = System.Windows.SystemParameters.WorkArea.Height
-                    ww.Show()
+                    cyvevanWindow.MaxHeight = System.Windows.SystemParameters.WorkArea.Height
+                    cyvevanWindow.Show()
 
                 Else
                     MsgBox("该功能模块的运行文件大小约为5G，需要单独配置安装，如需使用请联系技术支持！", MsgBoxStyle.Information, SYS_IsRegister.SoftWare_Name)
@@ -35,10 +35,10 @@ Public Class Page_CYVEVAN_Main
             If e.ChangedButton = System.Windows.Input.MouseButton.Left And e.ClickCount = 1 Then
                 ' Same unit check and window as the first tile, so keep both in step.
                 If SYS_DBConnection.DetectionUnit = "本溪市防雷中心" Or SYS_DBConnection.DetectionUnit = "辽宁省气象局" Then
-                    Dim ww As New Window_CYVEVAN_Main
-                    ww.WindowStyle = Windows.WindowStyle.None
-                    ww.MaxHeight = System.Windows.SystemParameters.WorkArea.Height
-                    ww.Show()
+                    Dim cyvevanWindow As New Window_CYVEVAN_Main
+                    cyvevanWindow.WindowStyle = Windows.WindowStyle.None
+                    cyvevanWindow.MaxHeight = System.Windows.SystemParameters.WorkArea.Height
+                    cyvevanWindow.Show()
 
                 Else
                     MsgBox("该功能模块的运行文件大小约为5G，需要单独配置安装，如需使用请联系技术支持！", MsgBoxStyle.Information, SYS_IsRegister.SoftWare_Name)

@@ -62,7 +62,7 @@ Partial Public Class Window_CYVEVAN_Main
 
     Public sx As Double
     Public sy As Double
-    Dim ALLL As Integer = 0
+    Dim receivedCount As Integer = 0
     Dim LTime As String = ""
     Dim LE As String = ""
     Dim LN As String = ""
@@ -227,8 +227,8 @@ Partial Public Class Window_CYVEVAN_Main
 
             receiving_area.Content = "辽宁省"
             Receiving_interface.Content = "SQL数据库"
-            ' ALLL is still 0 here, so the label starts at zero received records.
-            Have_received.Content = "已接收" & ALLL.ToString & "条数据"
+            ' receivedCount is still 0 here, so the label starts at zero received records.
+            Have_received.Content = "已接收" & receivedCount.ToString & "条数据"
             DB_Name.Content = "test"
             Time.Content = LTime
             GPS_E.Content = LE
