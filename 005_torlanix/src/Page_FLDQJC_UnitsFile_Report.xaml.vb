@@ -170,13 +170,13 @@ Public Class Page_FLDQJC_UnitsFile_Report
             Border_main.BorderThickness = New Thickness(1)
 
             '使主布局面板具有阴影
-            Dim fbl As New DropShadowEffect
-            fbl.BlurRadius = "5"
-            fbl.Color = Color.FromArgb(255, 255, 255, 255)
+            Dim shadow As New DropShadowEffect
+            shadow.BlurRadius = "5"
+            shadow.Color = Color.FromArgb(255, 255, 255, 255)
             ' With zero depth, the shadow spreads evenly on all sides as a white glow.
-            fbl.Direction = "0"
-            fbl.ShadowDepth = "0"
-            Border_main.Effect = fbl
+            shadow.Direction = "0"
+            shadow.ShadowDepth = "0"
+            Border_main.Effect = shadow
 
             '以下为创建工具条
             CreateWindowTitleBar(Me, Grid_main, Nothing, Nothing, "关联的检测报告", Nothing, 2, 35, "关联的检测报告", Nothing)

@@ -36,14 +36,14 @@ Public Class Window_PDF_Show
             Border_Main.CornerRadius = New CornerRadius(3)
             Border_Main.Margin = New Thickness(1)
             Border_Main.BorderThickness = New Thickness(1)
-            Dim mdf As New DropShadowEffect
-            mdf.BlurRadius = "5"
-            mdf.Color = System.Windows.Media.Color.FromArgb(255, 255, 255, 255)
-            mdf.Direction = "0"
+            Dim shadow As New DropShadowEffect
+            shadow.BlurRadius = "5"
+            shadow.Color = System.Windows.Media.Color.FromArgb(255, 255, 255, 255)
+            shadow.Direction = "0"
             ' Zero depth with a white colour gives an even glow on all sides rather than an offset
             ' shadow.
-            mdf.ShadowDepth = "0"
-            Border_Main.Effect = mdf
+            shadow.ShadowDepth = "0"
+            Border_Main.Effect = shadow
             ' The 35 passed here equals the fixed height of grid_main's first row.
             CreateWindowTitleBar1(Me, grid_main, Nothing, Nothing, "", 0, 0, Nothing, Nothing, CInt(0), 35, "报告录入说明文档", Nothing, "0")
             ' The document loads last, so a load error leaves the styled frame and title bar in
