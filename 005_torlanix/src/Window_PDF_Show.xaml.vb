@@ -45,7 +45,7 @@ Public Class Window_PDF_Show
             shadow.ShadowDepth = "0"
             Border_Main.Effect = shadow
             ' The 35 passed here equals the fixed height of grid_main's first row.
-            CreateWindowTitleBar1(Me, grid_main, Nothing, Nothing, "", 0, 0, Nothing, Nothing, CInt(0), 35, "报告录入说明文档", Nothing, "0")
+            CreateWindowTitleBar1(Me, grid_main, Nothing, Nothing, "", 0, 0, Nothing, Nothing, 0, 35, "报告录入说明文档", Nothing, "0")
             ' The document loads last, so a load error leaves the styled frame and title bar in
             ' place.
             C1PdfViewer1.LoadDocument(filename)
