@@ -117,19 +117,19 @@ Public Class Class_Progress_Update
                             Exit Sub
                         End If
                         '取用户的 单位在注册表 中的                        
-                        Dim compine As Microsoft.Win32.RegistryKey
-                        compine = Microsoft.Win32.Registry.CurrentUser
-                        Dim ss11 As String = "未知"
+                        Dim currentUserKey As Microsoft.Win32.RegistryKey
+                        currentUserKey = Microsoft.Win32.Registry.CurrentUser
+                        Dim userUnitName As String = "未知"
                         If Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\LPMS\Preferences\UserData", "UnitName", 0) = Nothing Then
-                            ss11 = "未知"
+                            userUnitName = "未知"
                         Else
-                            ss11 = CStr(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\LPMS\Preferences\UserData", "UnitName", 0))
+                            userUnitName = CStr(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\LPMS\Preferences\UserData", "UnitName", 0))
                         End If
 
                         Dim hostInfo As New System.Net.IPHostEntry '获取计算机名
                         hostInfo = System.Net.Dns.GetHostByName(System.Net.Dns.GetHostName())
                         '记录到 远程服务器 中  SoftWareupdate_Record 表
-                        dst_Class_DataOpt.ExecuteSQL("insert into SoftWareupdate_Record (UniteName,UniteCode,ComputerName,ComputeCode,Ver,UpdateTime) VALUES ('" & ss11.Replace("'", "''") & "','','" & hostInfo.HostName.ToString().Replace("'", "''") & "','" & Runtime.InteropServices.Marshal.PtrToStringAnsi(SYS_IsRegister.ReturnID).ToUpper & "','" & dst_ver.ToString & "','" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "')", ErrorMessage, numbers)
+                        dst_Class_DataOpt.ExecuteSQL("insert into SoftWareupdate_Record (UniteName,UniteCode,ComputerName,ComputeCode,Ver,UpdateTime) VALUES ('" & userUnitName.Replace("'", "''") & "','','" & hostInfo.HostName.ToString().Replace("'", "''") & "','" & Runtime.InteropServices.Marshal.PtrToStringAnsi(SYS_IsRegister.ReturnID).ToUpper & "','" & dst_ver.ToString & "','" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "')", ErrorMessage, numbers)
 
                         '记录成功完成
                         pp = 100

@@ -12,7 +12,7 @@ Imports System.Windows.Input
 ''' Set_Button_color.
 ''' </summary>
 Public Class Page_FLDQJC_Main1
-    Dim abc As New Window_Public_Progress()
+    Dim progressWindow As New Window_Public_Progress()
     Dim Border_Clicked As Border
     Private Sub Page_FLDQJC_Main1_Loaded(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles Me.Loaded
         Dim brush As System.Windows.Media.ImageBrush

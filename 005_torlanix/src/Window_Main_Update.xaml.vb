@@ -6,7 +6,7 @@ Imports System.Windows.Threading
 Public Class Window_Main_Update
     Dim WithEvents timer As DispatcherTimer
     Dim arrow As Integer = 0
-    Dim other As Class_Progress_Update
+    Dim updateTask As Class_Progress_Update
     Private Load_WindowLogin As Window_Login = New torlanix.Window_Login()
     Public Shared state As String
     Private WithEvents Button_Login As New Button
@@ -58,8 +58,8 @@ Public Class Window_Main_Update
             timer.Start()
             Me.ProgressBar1.Minimum = 0
             Me.ProgressBar1.Maximum = 100
-            other = New Class_Progress_Update
-            other.Start()
+            updateTask = New Class_Progress_Update
+            updateTask.Start()
 
 
         Catch exc As Exception
@@ -177,8 +177,8 @@ Public Class Window_Main_Update
         timer.Start()
         Me.ProgressBar1.Minimum = 0
         Me.ProgressBar1.Maximum = 100
-        other = New Class_Progress_Update
-        other.Start()
+        updateTask = New Class_Progress_Update
+        updateTask.Start()
     End Sub
     Private Sub Button_Login_Click(ByVal sender As Object, ByVal e As RoutedEventArgs) Handles Button_Login.Click
         Me.Hide()

@@ -53,8 +53,8 @@ Public Class Window_Public_CAD
             '批量插入检测图VB.NET窗体代码
             Dim aResbuf1 As MxDrawXLib.IMxDrawResbuf = CAD_AxMxDrawX.Call("Mx_IsModifyed", "")
             If aResbuf1.AtLong(1) = 1 Then
-                Dim barg00 As MsgBoxResult = MsgBox("您已经修改了内容，要保存吗？", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "提示")
-                If barg00 = MsgBoxResult.Yes Then
+                Dim saveAnswer As MsgBoxResult = MsgBox("您已经修改了内容，要保存吗？", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "提示")
+                If saveAnswer = MsgBoxResult.Yes Then
                     '保存CAD
                     CAD_AxMxDrawX.SaveDwgFile(System.AppDomain.CurrentDomain.BaseDirectory + "temp\CAD_Temp.dwg")
                     Read_AndSaveToFile(System.AppDomain.CurrentDomain.BaseDirectory + "temp\", sSerialnumber, 0)
@@ -71,7 +71,7 @@ Public Class Window_Public_CAD
                         Save_File(System.AppDomain.CurrentDomain.BaseDirectory + "temp\Image_Temp_Rollback.jpg", 1)
                     End If
                 End If
-                If barg00 = MsgBoxResult.No Then
+                If saveAnswer = MsgBoxResult.No Then
                     Exit Sub
                 End If
             End If
@@ -436,10 +436,10 @@ Public Class Window_Public_CAD
 
             If txtAffectRows > 0 Then                      ''//如果已保存图片，则下载
                 FileImage = ds.Tables(0).Rows(0)(fieldname)
-                Dim aaa As FileInfo = Nothing
-                If type = 0 Then aaa = New FileInfo(str + "CAD_Temp_Rollback.dwg")
-                If type = 1 Then aaa = New FileInfo(str + "JPG_Temp_Rollback.jpg")
-                Dim fw As FileStream = aaa.OpenWrite()
+                Dim rollbackFile As FileInfo = Nothing
+                If type = 0 Then rollbackFile = New FileInfo(str + "CAD_Temp_Rollback.dwg")
+                If type = 1 Then rollbackFile = New FileInfo(str + "JPG_Temp_Rollback.jpg")
+                Dim fw As FileStream = rollbackFile.OpenWrite()
                 fw.Write(FileImage, 0, FileImage.Length)
                 fw.Close()
             End If

@@ -76,8 +76,8 @@ Public Class msg_show
     End Sub
 
     Private Sub lbTest_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles lbTest.MouseLeftButtonDown
-        Dim QQ As New The_News_Config(current_msg_type, 0)
-        QQ.ShowDialog()
+        Dim newsConfigWindow As New The_News_Config(current_msg_type, 0)
+        newsConfigWindow.ShowDialog()
 
     End Sub
 
