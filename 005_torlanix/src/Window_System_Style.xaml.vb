@@ -117,7 +117,7 @@ Public Class Window_System_Style
     ''' </summary>
     Private Sub Button_TbFontStyle_Click(sender As Object, e As RoutedEventArgs) Handles Button_TbFontStyle.Click
         '修改set.xml文件设置为0（样式）
-        Dim If_change As New XmlDocument
+        Dim memoryRecordDoc As New XmlDocument
         Dim bColor As Int32
         Dim gColor As Int32
         Dim rColor As Int32
@@ -129,20 +129,20 @@ Public Class Window_System_Style
         Dim Style_ChangeNumber As String = ""
 
         ' With no resolver, external DTDs and entities in the file are not fetched while loading.
-        If_change.XmlResolver = Nothing
+        memoryRecordDoc.XmlResolver = Nothing
         ' The relative path resolves against the process's current directory, not the executable's
         ' folder.
-        If_change.Load(FilePath)    '// 加载文件
+        memoryRecordDoc.Load(FilePath)    '// 加载文件
         ' The root element must be MemoryRecord. Otherwise SelectSingleNode returns Nothing and
         ' the ChildNodes access throws.
-        Dim nodes As XmlNodeList = If_change.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
+        Dim nodes As XmlNodeList = memoryRecordDoc.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
         '保存节点到XmlNode
         For Each node As XmlNode In nodes
             ' The file is saved once per matching element. If there is no ButtonStyle element,
             ' set.xml stays untouched. Duplicate elements are all set.
             If node.Name = "ButtonStyle" Then
                 node.InnerText = "0"
-                If_change.Save(FilePath)    '// 保存样式文件
+                memoryRecordDoc.Save(FilePath)    '// 保存样式文件
             End If
         Next
         ' set.xml has already been saved at this point. Cancelling the dialog leaves the flag
@@ -217,7 +217,7 @@ Public Class Window_System_Style
     ''' </summary>
     Private Sub Button_LabelFontColor_Click(sender As Object, e As RoutedEventArgs) Handles Button_LabelFontColor.Click
         '修改set.xml文件设置为1（样式）
-        Dim If_change As New XmlDocument
+        Dim memoryRecordDoc As New XmlDocument
         Dim bColor As Int32
         Dim gColor As Int32
         Dim rColor As Int32
@@ -228,14 +228,14 @@ Public Class Window_System_Style
         Dim FilePathChange As String = Label_FilePath
         Dim Style_ChangeNumber As String = ""
 
-        If_change.XmlResolver = Nothing
-        If_change.Load(FilePath)    '// 加载文件
-        Dim nodes As XmlNodeList = If_change.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
+        memoryRecordDoc.XmlResolver = Nothing
+        memoryRecordDoc.Load(FilePath)    '// 加载文件
+        Dim nodes As XmlNodeList = memoryRecordDoc.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
         '保存节点到XmlNode
         For Each node As XmlNode In nodes
             If node.Name = "FontStyle" Then
                 node.InnerText = "1"
-                If_change.Save(FilePath)    '// 保存样式文件
+                memoryRecordDoc.Save(FilePath)    '// 保存样式文件
             End If
         Next
         Dim CorDialog = New ColorDialog()
@@ -290,16 +290,16 @@ Public Class Window_System_Style
         Button_TabFontStyle.IsEnabled = True
         Button_TabColorStyle.IsEnabled = True
         '修改set.xml文件设置为0（样式）
-        Dim If_change As New XmlDocument
+        Dim memoryRecordDoc As New XmlDocument
         Dim FilePath As String = "set.xml"
-        If_change.XmlResolver = Nothing
-        If_change.Load(FilePath)    '// 加载文件
-        Dim nodes As XmlNodeList = If_change.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
+        memoryRecordDoc.XmlResolver = Nothing
+        memoryRecordDoc.Load(FilePath)    '// 加载文件
+        Dim nodes As XmlNodeList = memoryRecordDoc.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
         '保存节点到XmlNode
         For Each node As XmlNode In nodes
             If node.Name = "TabControlStyle" Then
                 node.InnerText = "0"
-                If_change.Save(FilePath)    '// 保存样式文件
+                memoryRecordDoc.Save(FilePath)    '// 保存样式文件
             End If
         Next
         ' This runs after the save, so the new TabControlStyle value is already on disk when
@@ -314,7 +314,7 @@ Public Class Window_System_Style
     ''' </summary>
     Private Sub Button_TabFontStyle_Click(sender As Object, e As RoutedEventArgs) Handles Button_TabFontStyle.Click
         '修改set.xml文件设置为0（样式）
-        Dim If_change As New XmlDocument
+        Dim memoryRecordDoc As New XmlDocument
         Dim bColor As Int32
         Dim gColor As Int32
         Dim rColor As Int32
@@ -325,14 +325,14 @@ Public Class Window_System_Style
         Dim FilePathChange As String = Tab_FilePath
         Dim Style_ChangeNumber As String
 
-        If_change.XmlResolver = Nothing
-        If_change.Load(FilePath)    '// 加载文件
-        Dim nodes As XmlNodeList = If_change.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
+        memoryRecordDoc.XmlResolver = Nothing
+        memoryRecordDoc.Load(FilePath)    '// 加载文件
+        Dim nodes As XmlNodeList = memoryRecordDoc.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
         '保存节点到XmlNode
         For Each node As XmlNode In nodes
             If node.Name = "ControlStyle" Then
                 node.InnerText = "0"
-                If_change.Save(FilePath)    '// 保存样式文件
+                memoryRecordDoc.Save(FilePath)    '// 保存样式文件
             End If
         Next
         Dim CorDialog = New ColorDialog()
@@ -380,7 +380,7 @@ Public Class Window_System_Style
 
     Private Sub Button_TabColorStyle_Click(sender As Object, e As RoutedEventArgs) Handles Button_TabColorStyle.Click
         '修改set.xml文件设置为0（样式）
-        Dim If_change As New XmlDocument
+        Dim memoryRecordDoc As New XmlDocument
         Dim bColor As Int32
         Dim gColor As Int32
         Dim rColor As Int32
@@ -391,15 +391,15 @@ Public Class Window_System_Style
         Dim FilePathChange As String = Tab_FilePath
         Dim Style_ChangeNumber As String = ""
 
-        If_change.XmlResolver = Nothing
-        If_change.Load(FilePath)    '// 加载文件
-        Dim nodes As XmlNodeList = If_change.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
+        memoryRecordDoc.XmlResolver = Nothing
+        memoryRecordDoc.Load(FilePath)    '// 加载文件
+        Dim nodes As XmlNodeList = memoryRecordDoc.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
         '保存节点到XmlNode
         For Each node As XmlNode In nodes
             ' This is the same ControlStyle flag that the font-color button sets.
             If node.Name = "ControlStyle" Then
                 node.InnerText = "0"
-                If_change.Save(FilePath)    '// 保存样式文件
+                memoryRecordDoc.Save(FilePath)    '// 保存样式文件
             End If
         Next
         '——————————判断属性
@@ -454,16 +454,16 @@ Public Class Window_System_Style
         Button_TabFontStyle.IsEnabled = True
         Button_TabColorStyle.IsEnabled = True
         '——————————修改文件
-        Dim If_change As New XmlDocument
+        Dim memoryRecordDoc As New XmlDocument
         Dim FilePath As String = "set.xml"
-        If_change.XmlResolver = Nothing
-        If_change.Load(FilePath)
-        Dim nodes As XmlNodeList = If_change.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
+        memoryRecordDoc.XmlResolver = Nothing
+        memoryRecordDoc.Load(FilePath)
+        Dim nodes As XmlNodeList = memoryRecordDoc.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
         For Each node As XmlNode In nodes
             If node.Name = "TabControlStyle" Then
                 ' The scheme two value is "1" (see the mapping above scheme one).
                 node.InnerText = "1"
-                If_change.Save(FilePath)
+                memoryRecordDoc.Save(FilePath)
             End If
         Next
         '————————重新加载或引用
@@ -478,15 +478,15 @@ Public Class Window_System_Style
         Button_TabFontStyle.IsEnabled = True
         Button_TabColorStyle.IsEnabled = True
         '——————————修改文件
-        Dim If_change As New XmlDocument
+        Dim memoryRecordDoc As New XmlDocument
         Dim FilePath As String = "set.xml"
-        If_change.XmlResolver = Nothing
-        If_change.Load(FilePath)
-        Dim nodes As XmlNodeList = If_change.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
+        memoryRecordDoc.XmlResolver = Nothing
+        memoryRecordDoc.Load(FilePath)
+        Dim nodes As XmlNodeList = memoryRecordDoc.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
         For Each node As XmlNode In nodes
             If node.Name = "TabControlStyle" Then
                 node.InnerText = "2"
-                If_change.Save(FilePath)
+                memoryRecordDoc.Save(FilePath)
             End If
         Next
         '————————重新加载或引用
@@ -506,7 +506,7 @@ Public Class Window_System_Style
     ''' </summary>
     Private Sub Button_TeFontStyle_Click(sender As Object, e As RoutedEventArgs) Handles Button_TeFontStyle.Click
         '修改set.xml文件设置为1（样式）
-        Dim If_change As New XmlDocument
+        Dim memoryRecordDoc As New XmlDocument
         Dim bColor As Int32
         Dim gColor As Int32
         Dim rColor As Int32
@@ -517,16 +517,16 @@ Public Class Window_System_Style
         Dim FilePathChange As String = Text_FilePath
         Dim Style_ChangeNumber As String = ""
 
-        If_change.XmlResolver = Nothing
-        If_change.Load(FilePath)    '// 加载文件
-        Dim nodes As XmlNodeList = If_change.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
+        memoryRecordDoc.XmlResolver = Nothing
+        memoryRecordDoc.Load(FilePath)    '// 加载文件
+        Dim nodes As XmlNodeList = memoryRecordDoc.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
         '保存节点到XmlNode
         For Each node As XmlNode In nodes
             ' The element name is matched exactly. A set.xml element spelled any other way is left
             ' unchanged and the file is not saved.
             If node.Name = "TextBoStyle" Then
                 node.InnerText = "1"
-                If_change.Save(FilePath)    '// 保存样式文件
+                memoryRecordDoc.Save(FilePath)    '// 保存样式文件
             End If
         Next
         Dim CorDialog = New ColorDialog()
