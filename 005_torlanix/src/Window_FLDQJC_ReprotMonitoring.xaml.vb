@@ -8,7 +8,7 @@ Partial Public Class Window_FLDQJC_ReprotMonitoring
     Public Shared Page_Close As NavigationWindow
     Public Shared is_me As Boolean = False
     Private i As Integer = 0
-    Private i2 As Integer = 0
+    Private lastRowIndex As Integer = 0
     Private DQJC_BasicInformation As DataSet
     Private the_svc As New SVC.Service1 '定义中间层服务
     Private txtMsg As String
@@ -38,8 +38,8 @@ Partial Public Class Window_FLDQJC_ReprotMonitoring
                 FLDQJC_BasicInformationDataGrid.ItemsSource = DQJC_BasicInformation.Tables(0).DefaultView
                 Me.FLDQJC_BasicInformationDataGrid.SelectedIndex = 0
             End If
-            i2 = DQJC_BasicInformation.Tables(0).Rows.Count - 1
-            For Me.i = 0 To Me.i2 Step +1
+            lastRowIndex = DQJC_BasicInformation.Tables(0).Rows.Count - 1
+            For Me.i = 0 To Me.lastRowIndex Step +1
                 Dim drv As DataRowView
                 drv = CType(FLDQJC_BasicInformationDataGrid.Items(Me.i), DataRowView)
                 If drv("SerialNumber").ToString = FlowRecord_SerialNumber Then
