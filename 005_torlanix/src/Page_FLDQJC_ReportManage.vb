@@ -107,8 +107,8 @@ Partial Public Class Page_FLDQJC_ReportManage
     '原始记录项目1
     Private Sub MenuItem_原始记录1_Click(sender As Object, e As RoutedEventArgs) Handles MenuItem_原始记录1.Click
         Try
-            Dim the_temp As New Window_original_record(Label_Serialnumber.Content, "0")
-            the_temp.ShowDialog()
+            Dim recordWindow As New Window_original_record(Label_Serialnumber.Content, "0")
+            recordWindow.ShowDialog()
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, vbOKOnly + vbCritical, SoftWare_Name)
@@ -117,8 +117,8 @@ Partial Public Class Page_FLDQJC_ReportManage
     '原始记录项目2
     Private Sub MenuItem_原始记录2_Click(sender As Object, e As RoutedEventArgs) Handles MenuItem_原始记录2.Click
         Try
-            Dim the_temp As New Window_original_record(Label_Serialnumber.Content, "1")
-            the_temp.ShowDialog()
+            Dim recordWindow As New Window_original_record(Label_Serialnumber.Content, "1")
+            recordWindow.ShowDialog()
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, vbOKOnly + vbCritical, SoftWare_Name)
