@@ -76,22 +76,19 @@ Public Class Window_Main_Update
             '实现箭头的不同闪烁效果
             Select Case arrow
                 Case 0
-                    Dim bm = bitmap_test.returnbitmap("images/更新箭头.dat")
-                    Image1.Source = bm
+                    Image1.Source = bitmap_test.returnbitmap("images/更新箭头.dat")
                     Image2.Source = Nothing
                     Image3.Source = Nothing
                     arrow += 1
                 Case 1
                     Image1.Source = Nothing
-                    Dim bm = bitmap_test.returnbitmap("images/更新箭头.dat")
-                    Image2.Source = bm
+                    Image2.Source = bitmap_test.returnbitmap("images/更新箭头.dat")
                     Image3.Source = Nothing
                     arrow += 1
                 Case 2
                     Image1.Source = Nothing
                     Image2.Source = Nothing
-                    Dim bm = bitmap_test.returnbitmap("images/更新箭头.dat")
-                    Image3.Source = bm
+                    Image3.Source = bitmap_test.returnbitmap("images/更新箭头.dat")
                     arrow += 1
                 Case 3
                     Image1.Source = Nothing
@@ -106,8 +103,7 @@ Public Class Window_Main_Update
                     Image2.Source = Nothing
                     Image3.Source = Nothing
                     Me.TextBox_UpdateInfo.Text = "与更新服务器连接失败，请检查网络连接，以确保您的平台是最新版本！"
-                    Dim bm = bitmap_test.returnbitmap("images/更新未连接.dat")
-                    Image2.Source = bm
+                    Image2.Source = bitmap_test.returnbitmap("images/更新未连接.dat")
                     Me.Button_Login.Visibility = Visibility.Visible
                     Me.Button_Retry.Visibility = Visibility.Visible
                     timer.Stop()
@@ -117,8 +113,7 @@ Public Class Window_Main_Update
                     Image2.Source = Nothing
                     Image3.Source = Nothing
                     Me.TextBox_UpdateInfo.Text = "远程更新服务器的FTP服务可能停止工作，无法下载更新文件！"
-                    Dim bm = bitmap_test.returnbitmap("images/更新未连接.dat")
-                    Image2.Source = bm
+                    Image2.Source = bitmap_test.returnbitmap("images/更新未连接.dat")
                     Me.Button_Login.Visibility = Visibility.Visible
                     Me.Button_Retry.Visibility = Visibility.Visible
                     timer.Stop()
@@ -128,8 +123,7 @@ Public Class Window_Main_Update
                     Image2.Source = Nothing
                     Image3.Source = Nothing
                     Me.TextBox_UpdateInfo.Text = "<ProgramFiles\FLGL_DBMS2014>文件夹权限不足，无法下载更新文件！"
-                    Dim bm = bitmap_test.returnbitmap("images/更新未连接.dat")
-                    Image2.Source = bm
+                    Image2.Source = bitmap_test.returnbitmap("images/更新未连接.dat")
                     Me.Button_Login.Visibility = Visibility.Visible
                     Me.Button_Retry.Visibility = Visibility.Visible
                     timer.Stop()
@@ -142,12 +136,9 @@ Public Class Window_Main_Update
                         Me.TextBox_UpdateInfo.Text += vbCr + "更新内容：" + vbCr + Class_Progress_Update.StrUpdateContent
                     End If
                 Case "下载完成"
-                    Dim bm1 = bitmap_test.returnbitmap("images/更新箭头.dat")
-                    Image1.Source = bm1
-                    Dim bm = bitmap_test.returnbitmap("images/更新连接成功.dat")
-                    Image2.Source = bm
-                    Dim bm2 = bitmap_test.returnbitmap("images/更新箭头.dat")
-                    Image3.Source = bm2
+                    Image1.Source = bitmap_test.returnbitmap("images/更新箭头.dat")
+                    Image2.Source = bitmap_test.returnbitmap("images/更新连接成功.dat")
+                    Image3.Source = bitmap_test.returnbitmap("images/更新箭头.dat")
                     Me.TextBox_UpdateInfo.Text += vbCr + "更新文件下载完成，您的平台正在进行更新中..."
                     Dim process As New Process
                     process.StartInfo.FileName = "cmd"
@@ -157,8 +148,7 @@ Public Class Window_Main_Update
                     Exit Sub
                 Case "无需更新"
                     Image1.Source = Nothing
-                    Dim bm = bitmap_test.returnbitmap("images/更新连接成功.dat")
-                    Image2.Source = bm
+                    Image2.Source = bitmap_test.returnbitmap("images/更新连接成功.dat")
                     Image3.Source = Nothing
                     Me.TextBox_UpdateInfo.Text = "您的平台已是最新版本，无需更新！"
                     Me.Visibility = Visibility.Collapsed
