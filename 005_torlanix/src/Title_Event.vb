@@ -175,8 +175,7 @@ Public Class Title_Event
             .ViewportUnits = BrushMappingMode.Absolute
         End With
         '---------------------------------------------------------------------------------按钮样式
-        Dim bb = Application.Current.FindResource("ButtonStyle1")
-        Dim sd As Style = bb
+        Dim sd As Style = Application.Current.FindResource("ButtonStyle1")
         '---------------------------------------------------------------------------------------------图案1
         With ButtonStyle
             ' The Name is the key ChangeSkin switches on, so "defaultn" and "skin1" to "skin4"
