@@ -70,7 +70,7 @@ Public Class The_News_Config
                     Dim row1 = The_News_Table.NewRow()
                     ' A null source column leaves that cell DBNull in the new row.
                     If Not IsDBNull(daSet.Tables(0).Rows(i2)("msg_type")) Then
-                        row1!msg_type = CType(daSet.Tables(0).Rows(i2)("msg_type").ToString, String)
+                        row1!msg_type = daSet.Tables(0).Rows(i2)("msg_type").ToString
                     End If
                     If Not IsDBNull(daSet.Tables(0).Rows(i2)("CreateTime")) Then
                         ' The date goes through its string form, so Convert.ToDateTime parses it
@@ -78,10 +78,10 @@ Public Class The_News_Config
                         row1!CreateTime = Convert.ToDateTime(daSet.Tables(0).Rows(i2)("CreateTime").ToString)
                     End If
                     If Not IsDBNull(daSet.Tables(0).Rows(i2)("Title")) Then
-                        row1!Title = CType(daSet.Tables(0).Rows(i2)("Title").ToString, String)
+                        row1!Title = daSet.Tables(0).Rows(i2)("Title").ToString
                     End If
                     If Not IsDBNull(daSet.Tables(0).Rows(i2)("Msg")) Then
-                        row1!Msg = CType(daSet.Tables(0).Rows(i2)("Msg").ToString, String)
+                        row1!Msg = daSet.Tables(0).Rows(i2)("Msg").ToString
                     End If
 
                     ''''添加这一行
@@ -104,16 +104,16 @@ Public Class The_News_Config
                 For i2 As Integer = 0 To affectedRows - 1
                     Dim row1 = The_News_Table.NewRow()
                     If Not IsDBNull(daSet.Tables(0).Rows(i2)("msg_type")) Then
-                        row1!msg_type = CType(daSet.Tables(0).Rows(i2)("msg_type").ToString, String)
+                        row1!msg_type = daSet.Tables(0).Rows(i2)("msg_type").ToString
                     End If
                     If Not IsDBNull(daSet.Tables(0).Rows(i2)("CreateTime")) Then
                         row1!CreateTime = Convert.ToDateTime(daSet.Tables(0).Rows(i2)("CreateTime").ToString)
                     End If
                     If Not IsDBNull(daSet.Tables(0).Rows(i2)("Title")) Then
-                        row1!Title = CType(daSet.Tables(0).Rows(i2)("Title").ToString, String)
+                        row1!Title = daSet.Tables(0).Rows(i2)("Title").ToString
                     End If
                     If Not IsDBNull(daSet.Tables(0).Rows(i2)("Msg")) Then
-                        row1!Msg = CType(daSet.Tables(0).Rows(i2)("Msg").ToString, String)
+                        row1!Msg = daSet.Tables(0).Rows(i2)("Msg").ToString
                     End If
                     ''''添加这一行
                     The_News_Table.Rows.Add(row1)

@@ -48,7 +48,7 @@ Partial Public Class Window_Feedback
         CreateWindowTitleBar1(Me, Me.Grid_Main, Me.Grid_Name, _
                              Nothing, Nothing, _
                              0, 2, _
-                             Me.Rectangle_Root, Me.bg_Img, CInt(0), _
+                             Me.Rectangle_Root, Me.bg_Img, 0, _
                              30, Nothing, False, "0")
 
         strSQL = "Select * From  SoftWare_ProblemFeedback where 1=1" & global_sql & " Order by CreateTime Desc"
