@@ -138,7 +138,7 @@ Public Class Class_ToDo
         Dim the_svc As New SVC.Service1
         DaSet = Nothing
         Dim sp As Boolean = True
-        Dim dds As Integer = 0
+        Dim returnRecords As Integer = 0
         ' Modes other than C3 and A1 return at once without polling.
         If AuthorizeMode = "C3" Then
             While stops = 0
@@ -148,10 +148,10 @@ Public Class Class_ToDo
                     ' With no WHERE clause, every row gets the client's local time, in yyyy-MM-dd
                     ' HH:mm:ss form, as its alive stamp.
                     Dim state_text As String = "UPDATE FLDQJC_Statistics_CityDetailed_State SET Server_Isalive='" & Update_pen_time & "'"
-                    DaSet = the_svc.EXE_SQL_CAL("", state_text, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", state_text, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
 
                     Dim system_text As String = "select * FROM The_News where msg_type='系统公告' order by createtime desc"
-                    DaSet = the_svc.EXE_SQL_CAL("", system_text, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, True, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", system_text, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, True, True)
                     If DaSet.Tables(0).Rows.Count > 0 Then
                         ' Only the newest title per announcement type is kept, padded with five
                         ' trailing spaces.
@@ -161,7 +161,7 @@ Public Class Class_ToDo
                     End If
 
                     Dim province_text As String = "select * FROM The_News where msg_type='全省公告' order by createtime desc"
-                    DaSet = the_svc.EXE_SQL_CAL("", province_text, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, True, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", province_text, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, True, True)
                     If DaSet.Tables(0).Rows.Count > 0 Then
                         province_msg = "全省公告->" & DaSet.Tables(0).Rows(0)("title").ToString & "     "
                     Else
@@ -170,7 +170,7 @@ Public Class Class_ToDo
 
 
                     Dim unit_text As String = "select * FROM The_News where msg_type='单位内部公告' order by createtime desc"
-                    DaSet = the_svc.EXE_SQL_CAL("", unit_text, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", unit_text, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     If DaSet.Tables(0).Rows.Count > 0 Then
                         unit_msg = "单位内部公告->" & DaSet.Tables(0).Rows(0)("title").ToString & "     "
                     Else
@@ -189,14 +189,14 @@ Public Class Class_ToDo
         End If
 
         If AuthorizeMode = "A1" Then
-            Dim ghy As Integer = 0
+            Dim reportTypeCount As Integer = 0
 
-            DaSet_dqjc = the_svc.EXE_SQL_CAL("", "SELECT  * FROM DD_ReportType where ReportType='定期检测' order by ReportTypeID", txtMsg, ghy, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+            DaSet_dqjc = the_svc.EXE_SQL_CAL("", "SELECT  * FROM DD_ReportType where ReportType='定期检测' order by ReportTypeID", txtMsg, reportTypeCount, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
 
-            ' ReDim gives ghy + 1 slots (0 to ghy), and the loop below fills only 0 to ghy - 1,
-            ' one per report type in ReportTypeID order. ghy is read once, so report types added
+            ' ReDim gives reportTypeCount + 1 slots (0 to reportTypeCount), and the loop below fills only 0 to reportTypeCount - 1,
+            ' one per report type in ReportTypeID order. reportTypeCount is read once, so report types added
             ' later are not counted until this method runs again.
-            ReDim the_site_type_todo(ghy)
+            ReDim the_site_type_todo(reportTypeCount)
 
 
             While stops = 0
@@ -210,23 +210,23 @@ Public Class Class_ToDo
                     ' Unassigned tasks therefore count for every user, and the LIKE on LoginName
                     ' is a substring match. This query covers all three report types at once,
                     ' while the three below count each type alone.
-                    DaSet = the_svc.EXE_SQL_CAL("", todo, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", todo, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
 
                     todo_YSJC1 = DaSet.Tables(0).Rows.Count
 
                     Dim todo1 As String = "select * from  FLYSJC_BasicInformation WHERE   (DetectionUnit LIKE '%" & _
                                            SqlText(DetectionUnit) & "%') AND (ReportTypeName LIKE '%新建工程综合验收%') AND  (SerialNumber LIKE '%%')   and (currentstatustag<13 or currentstatustag is null ) and (Operator LIKE '%" & SqlText(LoginName) & "%'  or  len(operator)<2 or operator is null) and TestMark='1'"
-                    DaSet = the_svc.EXE_SQL_CAL("", todo1, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", todo1, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     todo_YSJC2_XJZHYS = DaSet.Tables(0).Rows.Count
 
 
                     Dim todo2 As String = "select * from  FLYSJC_BasicInformation WHERE   (DetectionUnit LIKE '%" & _
                                           SqlText(DetectionUnit) & "%') AND (ReportTypeName LIKE '%专项防雷工程验收%') AND  (SerialNumber LIKE '%%')   and (currentstatustag<13 or currentstatustag is null ) and (Operator LIKE '%" & SqlText(LoginName) & "%'  or  len(operator)<2 or operator is null) and TestMark='1'"
-                    DaSet = the_svc.EXE_SQL_CAL("", todo2, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", todo2, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     todo_YSJC2_ZXGCYS = DaSet.Tables(0).Rows.Count
                     Dim todo3 As String = "select * from  FLYSJC_BasicInformation WHERE   (DetectionUnit LIKE '%" & _
                                          SqlText(DetectionUnit) & "%') AND (ReportTypeName LIKE '%建筑塔吊%') AND  (SerialNumber LIKE '%%')   and (currentstatustag<13 or currentstatustag is null ) and (Operator LIKE '%" & SqlText(LoginName) & "%'  or  len(operator)<2 or operator is null) and TestMark='1'"
-                    DaSet = the_svc.EXE_SQL_CAL("", todo3, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", todo3, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     todo_YSJC2_JZTD = DaSet.Tables(0).Rows.Count
 
                     '定期检测
@@ -234,36 +234,36 @@ Public Class Class_ToDo
                         SqlText(DetectionUnit) & "%') AND (ReportTypeName LIKE '%" & SqlText(ReportType) & "%') AND  (SerialNumber LIKE '%%')  AND (TestMark = 1) and (currentstatustag<13 or currentstatustag is null ) and (Operator LIKE '%" & SqlText(LoginName) & "%'  or  len(operator)<2 or operator is null) and currentstatustag<>'11'"
                     ' Same filter on FLDQJC_BasicInformation for the current ReportType, with
                     ' status tag 11 also excluded.
-                    DaSet = the_svc.EXE_SQL_CAL("", todo_, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", todo_, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     todo_DQJC1 = DaSet.Tables(0).Rows.Count
 
                     Dim todo_2 = "SELECT  * FROM FLDQJC_BasicInformation WHERE   (DetectionUnit LIKE '%" & _
                          SqlText(DetectionUnit) & "%') AND (ReportTypeName LIKE '%" & SqlText(ReportType) & "%') AND  (SerialNumber LIKE '%%')  AND (TestMark = 1) and (currentstatustag<13 or currentstatustag is null ) and (Operator LIKE '%" & SqlText(LoginName) & "%'  or  len(operator)<2 or operator is null) and currentstatustag<>'11'"
-                    DaSet = the_svc.EXE_SQL_CAL("", todo_2, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", todo_2, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     todo_DQJC2_JCBG = DaSet.Tables(0).Rows.Count
 
                     ' One count per DD_ReportType row, stored at that row's position.
-                    For ggg As Integer = 0 To ghy - 1
+                    For typeIndex As Integer = 0 To reportTypeCount - 1
                         Dim todo_3 As String = "SELECT  * FROM FLDQJC_BasicInformation WHERE   (DetectionUnit LIKE '%" & _
-                            SqlText(DetectionUnit) & "%') AND (ReportTypeName LIKE '%" & SqlText(DaSet_dqjc.Tables(0).Rows(ggg)("ReportTypeName").ToString) & "%') AND  (SerialNumber LIKE '%%')  AND (TestMark = 1) and (currentstatustag<13 or currentstatustag is null ) and (Operator LIKE '%" & SqlText(LoginName) & "%'  or  len(operator)<2 or operator is null) and currentstatustag<>'11'"
-                        DaSet = the_svc.EXE_SQL_CAL("", todo_3, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
-                        the_site_type_todo(ggg) = DaSet.Tables(0).Rows.Count
+                            SqlText(DetectionUnit) & "%') AND (ReportTypeName LIKE '%" & SqlText(DaSet_dqjc.Tables(0).Rows(typeIndex)("ReportTypeName").ToString) & "%') AND  (SerialNumber LIKE '%%')  AND (TestMark = 1) and (currentstatustag<13 or currentstatustag is null ) and (Operator LIKE '%" & SqlText(LoginName) & "%'  or  len(operator)<2 or operator is null) and currentstatustag<>'11'"
+                        DaSet = the_svc.EXE_SQL_CAL("", todo_3, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                        the_site_type_todo(typeIndex) = DaSet.Tables(0).Rows.Count
                     Next
                     '上级评价
                     Dim todo2_ As String = "SELECT  * FROM SJSH_tblItem WHERE   (Detection_Unit LIKE '%" & _
                             SqlText(DetectionUnit) & "%')  and (currentstatustag<13 or currentstatustag is null ) and (Operator LIKE '%" & SqlText(LoginName) & "%'  or  len(operator)<2 or operator is null)"
                     ' Review items filter on Detection_Unit and have no TestMark test.
-                    DaSet = the_svc.EXE_SQL_CAL("", todo2_, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", todo2_, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     todo_SJPJ1 = DaSet.Tables(0).Rows.Count
 
                     Dim todo2_1 As String = "SELECT  * FROM SJSH_tblItem WHERE   (Detection_Unit LIKE '%" & _
                             SqlText(DetectionUnit) & "%') AND (ProjctNature LIKE '%新、改、扩建项目%')  and (currentstatustag<13 or currentstatustag is null ) and (Operator LIKE '%" & SqlText(LoginName) & "%'  or  len(operator)<2 or operator is null)"
-                    DaSet = the_svc.EXE_SQL_CAL("", todo2_1, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", todo2_1, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     todo_SJPJ2_XGKJ = DaSet.Tables(0).Rows.Count
 
                     Dim todo2_2 As String = "SELECT  * FROM SJSH_tblItem WHERE   (Detection_Unit LIKE '%" & _
                             SqlText(DetectionUnit) & "%') AND (ProjctNature LIKE '%专项防雷工程%') and (currentstatustag<13 or currentstatustag is null ) and (Operator LIKE '%" & SqlText(LoginName) & "%'  or  len(operator)<2 or operator is null)"
-                    DaSet = the_svc.EXE_SQL_CAL("", todo2_2, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", todo2_2, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     todo_SJPJ2_ZXFL = DaSet.Tables(0).Rows.Count
 
                     '网站消息
@@ -273,7 +273,7 @@ Public Class Class_ToDo
                     ' type. A null msg or an empty table leaves the previous text, which starts as
                     ' spaces.
                     Dim newstext As String = "SELECT  * FROM The_News order by CreateTime DESC"
-                    DaSet = the_svc.EXE_SQL_CAL("", newstext, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, True, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", newstext, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, True, True)
                     If DaSet.Tables(0).Rows.Count > 0 Then
                         If Not IsDBNull(DaSet.Tables(0).Rows(0).Item("msg")) Then
                             the_back_news = DaSet.Tables(0).Rows(0).Item("msg").ToString
@@ -283,7 +283,7 @@ Public Class Class_ToDo
                     txtAffectRows = 0
                     the_back_news = ""
                     Dim newstext1 As String = "SELECT  * FROM The_News order by CreateTime DESC"
-                    DaSet = the_svc.EXE_SQL_CAL("", newstext1, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, True, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", newstext1, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, True, True)
                     If DaSet.Tables(0).Rows.Count > 0 Then
                         If Not IsDBNull(DaSet.Tables(0).Rows(0).Item("msg")) Then
                             the_back_news = DaSet.Tables(0).Rows(0).Item("msg").ToString
@@ -292,7 +292,7 @@ Public Class Class_ToDo
                     End If
 
                     Dim system_text As String = "select * FROM The_News where msg_type='系统公告' order by createtime desc"
-                    DaSet = the_svc.EXE_SQL_CAL("", system_text, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, True, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", system_text, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, True, True)
                     If DaSet.Tables(0).Rows.Count > 0 Then
                         system_msg = "系统公告->" & DaSet.Tables(0).Rows(0)("title").ToString & "     "
                     Else
@@ -300,7 +300,7 @@ Public Class Class_ToDo
                     End If
 
                     Dim province_text As String = "select * FROM The_News where msg_type='全省公告' order by createtime desc"
-                    DaSet = the_svc.EXE_SQL_CAL("", province_text, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, True, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", province_text, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, True, True)
                     If DaSet.Tables(0).Rows.Count > 0 Then
                         province_msg = "全省公告->" & DaSet.Tables(0).Rows(0)("title").ToString & "     "
                     Else
@@ -309,7 +309,7 @@ Public Class Class_ToDo
 
 
                     Dim unit_text As String = "select * FROM The_News where msg_type='单位内部公告' order by createtime desc"
-                    DaSet = the_svc.EXE_SQL_CAL("", unit_text, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", unit_text, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     If DaSet.Tables(0).Rows.Count > 0 Then
                         unit_msg = "单位内部公告->" & DaSet.Tables(0).Rows(0)("title").ToString & "     "
                     Else
@@ -319,7 +319,7 @@ Public Class Class_ToDo
                     ' User heartbeat stamped with the server clock through getdate(). The C3
                     ' branch sends the client's local time instead.
                     Dim update_l As String = "UPDATE Limits_User SET alive_time=getdate(),LoginTag='1' where name='" + SqlText(LoginName) + "'"
-                    DaSet = the_svc.EXE_SQL_CAL("", update_l, txtMsg, dds, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", update_l, txtMsg, returnRecords, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
 
                     ' One pass roughly every 10 seconds plus query time.
                     System.Threading.Thread.Sleep(1000 * 10)

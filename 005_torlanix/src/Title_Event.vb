@@ -175,7 +175,7 @@ Public Class Title_Event
             .ViewportUnits = BrushMappingMode.Absolute
         End With
         '---------------------------------------------------------------------------------按钮样式
-        Dim sd As Style = Application.Current.FindResource("ButtonStyle1")
+        Dim thumbnailStyle As Style = Application.Current.FindResource("ButtonStyle1")
         '---------------------------------------------------------------------------------------------图案1
         With ButtonStyle
             ' The Name is the key ChangeSkin switches on, so "defaultn" and "skin1" to "skin4"
@@ -188,7 +188,7 @@ Public Class Title_Event
             ' Each thumbnail takes 100 width plus a 20 left margin, 120 in all. Four would need
             ' 480, so at most three share a row of the 380-wide popup.
             .Margin = New Thickness(20, 20, 0, 0)
-            .Style = sd
+            .Style = thumbnailStyle
             .SnapsToDevicePixels = False
             .Background = i
         End With
@@ -200,7 +200,7 @@ Public Class Title_Event
             .Width = 100
             .BorderBrush = Brushes.White
             .Margin = New Thickness(20, 20, 0, 0)
-            .Style = sd
+            .Style = thumbnailStyle
 
             .Background = i
         End With
@@ -212,7 +212,7 @@ Public Class Title_Event
             .Width = 100
             .BorderBrush = Brushes.White
             .Margin = New Thickness(20, 20, 0, 0)
-            .Style = sd
+            .Style = thumbnailStyle
 
             .Background = i
         End With
@@ -224,7 +224,7 @@ Public Class Title_Event
             .Width = 100
             .BorderBrush = Brushes.White
             .Margin = New Thickness(20, 20, 0, 0)
-            .Style = sd
+            .Style = thumbnailStyle
 
             .Background = i
         End With
@@ -236,7 +236,7 @@ Public Class Title_Event
             .Width = 100
             .BorderBrush = Brushes.White
             .Margin = New Thickness(20, 20, 0, 0)
-            .Style = sd
+            .Style = thumbnailStyle
 
             .Background = i
         End With
@@ -248,33 +248,33 @@ Public Class Title_Event
             .Width = 100
             .BorderBrush = Brushes.White
             .Margin = New Thickness(20, 20, 0, 0)
-            .Style = sd
+            .Style = thumbnailStyle
 
             .Background = i
         End With
         '-----------------------------------------------------------------------------
 
-        Dim t As New TabControl
-        Dim t2 As New TabItem
-        Dim t3 As New TabItem
+        Dim skinTabs As New TabControl
+        Dim backgroundTab As New TabItem
+        Dim appearanceTab As New TabItem
         Dim grid1 As New Grid
         Dim gird2 As New Grid
-        With t
+        With skinTabs
             .Margin = New Thickness(0)
             .Background = Brushes.Transparent
             .HorizontalAlignment = Windows.HorizontalAlignment.Left
             .VerticalAlignment = Windows.VerticalAlignment.Top
             .Width = 380
 
-            .Items.Add(t2)
-            .Items.Add(t3)
+            .Items.Add(backgroundTab)
+            .Items.Add(appearanceTab)
         End With
-        t2.Content = grid1
-        t2.Header = "窗体背景"
+        backgroundTab.Content = grid1
+        backgroundTab.Header = "窗体背景"
         grid1.Children.Add(Style_Border)
 
-        t3.Content = gird2
-        t3.Header = "外观样式"
+        appearanceTab.Content = gird2
+        appearanceTab.Header = "外观样式"
         gird2.Children.Add(style_Border1)
 
 
@@ -442,7 +442,7 @@ Public Class Title_Event
         NStyleLable_Tab.Children.Add(Tab_ButtonStyleDefault)
 
         '----------------------------------------------------------------------------
-        Grid_main.Children.Add(t)
+        Grid_main.Children.Add(skinTabs)
         Dim GridBackgroudStyleImagage As New Grid
         Style_Border.Child = GridBackgroudStyleImagage
 
