@@ -316,12 +316,12 @@ Partial Public Class MainWindow
                         cmd.Connection = conn
                         cmd.CommandText = "select DocumentFile from Public_FileStore where ItemID=@ItemID and BusinessType='新建项目档案管理' and Businesssubtype='验收检测' and filetype='合同文件'"
                         cmd.Parameters.AddWithValue("@ItemID", DirectCast(_ParentWindow, Page_FLSJSH_YSJC_ProjectArchives).TextBox_ItemID.Text)
-                        Dim daga As SqlDataReader = cmd.ExecuteReader()
+                        Dim reader As SqlDataReader = cmd.ExecuteReader()
                         Dim the_word As Byte() = Nothing
-                        If daga.Read() Then
+                        If reader.Read() Then
                             ' A NULL DocumentFile cannot be cast to Byte() and ends in the Catch.
-                            the_word = DirectCast(daga(0), Byte())
-                            daga.Close()
+                            the_word = DirectCast(reader(0), Byte())
+                            reader.Close()
                             _textControl.Load(the_word, BinaryStreamType.MSWord)
                         Else
                             MsgBox("没有合同文件！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")

@@ -200,14 +200,14 @@ Public Class Page_FZBG_FLFG
             If result = True And dlg.FileName.Length > 0 Then
                 Me.TextBox5.Text = dlg.FileName
                 Me.TextBox5.Text = dlg.FileName
-                Dim punkat As Integer
+                Dim slashIndex As Integer
                 Dim file As String
                 ' Keeps only the text after the last backslash. For "C:\App\File_flfg\a.mht" the
                 ' backslash is at 16 of 21 characters, so Right takes 5 and gives "a.mht". With no
                 ' backslash InStrRev gives 0 and the whole text is kept. The file is later looked
                 ' up only inside File_flfg.
-                punkat = InStrRev(Me.TextBox5.Text, "\") ' 获取标记位置
-                file = Microsoft.VisualBasic.Right(Me.TextBox5.Text, Len(Me.TextBox5.Text) - (punkat))
+                slashIndex = InStrRev(Me.TextBox5.Text, "\") ' 获取标记位置
+                file = Microsoft.VisualBasic.Right(Me.TextBox5.Text, Len(Me.TextBox5.Text) - (slashIndex))
                 Me.TextBox5.Text = file
             Else
                 Exit Sub

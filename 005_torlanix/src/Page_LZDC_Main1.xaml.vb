@@ -165,8 +165,8 @@ Public Class Page_LZDC_Main1
         End If
     End Sub
     Private Sub Set_Button_color(ByVal mark As String)
-        Dim _rrr As New SolidColorBrush(System.Windows.Media.Color.FromRgb(12, 41, 142))
-        _rrr.Opacity = 0.7
+        Dim buttonBrush As New SolidColorBrush(System.Windows.Media.Color.FromRgb(12, 41, 142))
+        buttonBrush.Opacity = 0.7
         If mark.Substring(0, 1) = 1 Then
             Border_XCKC.Style = Me.FindResource("BordClickedStyle")
         Else

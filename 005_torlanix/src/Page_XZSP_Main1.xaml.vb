@@ -59,7 +59,7 @@ Class Page_XZSP_Main1
     Private Sub Limits_Load()
         Try
             Dim clsData As New Class_DataOpt(ConntionString_SQL)
-            Dim aa As String = ""
+            Dim err_message As String = ""
             Dim number As Integer = 0
             Dim sql As String = ""
             Dim dts As DataTable = Nothing
@@ -74,7 +74,7 @@ Class Page_XZSP_Main1
             Try
 
                 Dim ds As New DataSet
-                ds = the_svc.EXE_SQL_CAL("", sql, aa, number, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                ds = the_svc.EXE_SQL_CAL("", sql, err_message, number, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
 
                 dts = ds.Tables(0)
             Catch ex As Exception

@@ -191,7 +191,7 @@ Partial Public Class Window_FZBG_RYBM
                     End If
                 End If
                 Dim RowCountRe As Integer
-                Dim sq As String = ""
+                Dim foundFlag As String = ""
                 Dim Count1 As String
                 Dim Rowc As DataRow
                 If DataGrid_HTCD.Items.Count > 0 Then     ' 如果已包含则删除，不包含则添加
@@ -201,11 +201,11 @@ Partial Public Class Window_FZBG_RYBM
                 For d As Integer = 0 To Count1 - 1
                     ' The loop has no exit, so the last matching HelperName decides RowCountRe.
                     If DataGrid_PersonnelXB.SelectedItem("name").ToString() = DataGrid_HTCD.Items(d).Item("HelperName").ToString Then
-                        sq = "1"
+                        foundFlag = "1"
                         RowCountRe = d
                     End If
                 Next
-                If sq = "1" Then
+                If foundFlag = "1" Then
                     ' RemoveAt drops the row from the DataTable instead of marking it deleted, so
                     ' Update has nothing to send for it. The index comes from the grid's view
                     ' order, which must match the table's row order.

@@ -30,12 +30,12 @@ Public Class Window_Main_Select
         Dim DTB1 As DataTable
         Dim sqlstr As String
         Dim result1 As String = ""
-        Dim yzm1 As String
+        Dim matchedRecord As String
         sqlstr = ""
-        yzm1 = 0
+        matchedRecord = 0
         DTB1 = Nothing
         sqlstr = "update Limits_User set downtime='" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "',logintag=0 where userid='" & Replace(UserID, "'", "''") & "'"
-        the_svc.EXE_SQL_CAL("", sqlstr, result1, yzm1, sp1, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+        the_svc.EXE_SQL_CAL("", sqlstr, result1, matchedRecord, sp1, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
     End Sub
     Private Sub Window_Main_Select_Loaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles MyBase.Loaded
         Dim ssflag As Integer
@@ -65,26 +65,26 @@ Public Class Window_Main_Select
                 Me.Close()
         End Select
 
-        Dim a1 As System.IO.StreamReader = New System.IO.StreamReader("Images\maps\辽宁.dat")
-        Dim flag1 As Integer = 0
-        flag1 = Integer.Parse(a1.ReadLine)
-        ReDim the_era1(flag1)
-        For ssflag = 0 To flag1 - 2
+        Dim reader1 As System.IO.StreamReader = New System.IO.StreamReader("Images\maps\辽宁.dat")
+        Dim count1 As Integer = 0
+        count1 = Integer.Parse(reader1.ReadLine)
+        ReDim the_era1(count1)
+        For ssflag = 0 To count1 - 2
             the_era1(ssflag) = New xy
-            Dim value1 As String() = a1.ReadLine.ToString.Split(",")
+            Dim value1 As String() = reader1.ReadLine.ToString.Split(",")
             the_era1(ssflag).x1 = Integer.Parse(value1(0))
             the_era1(ssflag).x2 = Integer.Parse(value1(1))
             the_era1(ssflag).y1 = Integer.Parse(value1(2))
             the_era1(ssflag).y2 = Integer.Parse(value1(3))
         Next
 
-        Dim a2 As System.IO.StreamReader = New System.IO.StreamReader("Images\maps\黑龙江.dat")
-        Dim flag2 As Integer = 0
-        flag2 = Integer.Parse(a2.ReadLine)
-        ReDim the_era2(flag2)
-        For ssflag = 0 To flag2 - 2
+        Dim reader2 As System.IO.StreamReader = New System.IO.StreamReader("Images\maps\黑龙江.dat")
+        Dim count2 As Integer = 0
+        count2 = Integer.Parse(reader2.ReadLine)
+        ReDim the_era2(count2)
+        For ssflag = 0 To count2 - 2
             the_era2(ssflag) = New xy
-            Dim value2 As String() = a2.ReadLine.ToString.Split(",")
+            Dim value2 As String() = reader2.ReadLine.ToString.Split(",")
             the_era2(ssflag).x1 = Integer.Parse(value2(0))
             the_era2(ssflag).x2 = Integer.Parse(value2(1))
             the_era2(ssflag).y1 = Integer.Parse(value2(2))
@@ -93,18 +93,18 @@ Public Class Window_Main_Select
         the_image1 = System.Drawing.Image.FromFile("Images\maps\全国_A.PNG")
         the_image2 = System.Drawing.Image.FromFile("Images\maps\辽宁_A.PNG")
         the_image3 = System.Drawing.Image.FromFile("Images\maps\黑龙江_A.PNG")
-        Dim a As New System.Drawing.Bitmap(the_image1)
-        Dim hBitmap As IntPtr = a.GetHbitmap()
+        Dim bitmap1 As New System.Drawing.Bitmap(the_image1)
+        Dim hBitmap As IntPtr = bitmap1.GetHbitmap()
         WpfBitmap1 = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hBitmap, IntPtr.Zero, Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
         Me.Image1.Source = WpfBitmap1
 
 
-        Dim b As New System.Drawing.Bitmap(the_image2)
-        Dim hBitmap1 As IntPtr = b.GetHbitmap()
+        Dim bitmap2 As New System.Drawing.Bitmap(the_image2)
+        Dim hBitmap1 As IntPtr = bitmap2.GetHbitmap()
         WpfBitmap2 = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hBitmap1, IntPtr.Zero, Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
 
-        Dim c As New System.Drawing.Bitmap(the_image3)
-        Dim hBitmap2 As IntPtr = c.GetHbitmap()
+        Dim bitmap3 As New System.Drawing.Bitmap(the_image3)
+        Dim hBitmap2 As IntPtr = bitmap3.GetHbitmap()
         WpfBitmap3 = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hBitmap2, IntPtr.Zero, Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
 
         labl1.Width = 100
@@ -143,8 +143,8 @@ Public Class Window_Main_Select
                     Me.Close()
                     Exit Sub
                 End If
-                Dim aa As New Window_Main
-                aa.Show()
+                Dim windowMain As New Window_Main
+                windowMain.Show()
                 Me.Close()
                 Me.Cursor = Cursors.Hand
             End If
