@@ -654,9 +654,7 @@ Public Class Window_ApprovalFlow
             newbitmap = New System.Drawing.Bitmap(QM_img)
 
             Dim hbitmap As IntPtr = newbitmap.GetHbitmap()
-            Dim bmpSource As BitmapSource
-            bmpSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hbitmap, IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
-            Image1.Source = bmpSource
+            Image1.Source = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hbitmap, IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
 
             Dim ms As New MemoryStream()
 
