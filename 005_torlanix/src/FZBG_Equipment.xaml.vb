@@ -102,7 +102,7 @@ Partial Public Class Page_FZBG_Equipment
             TextBox_InPersonTime.Text = "自动提取当前时间"
             TextBox_InAdministrator.Text = "自动提取当前用户"
 
-            abc = Format(Now, "yyyy-MM-dd 22:00:00")
+            claimDeadline = Format(Now, "yyyy-MM-dd 22:00:00")
 
 
             TextBox1.Text = LoginName

@@ -52,7 +52,7 @@ ByVal hModule As Int32, ByVal dwFlags As Int32) As Int32
     ''' An unassigned DateTime holds DateTime.MinValue, not Nothing, so a check for "not yet set"
     ''' has to compare against that value.
     ''' </summary>
-    Dim abc As DateTime
+    Dim claimDeadline As DateTime
     ''' <summary>
     ''' After the adapter's SelectCommand changes, call RefreshSchema on this builder so the
     ''' commands it generates match the new query.

@@ -138,7 +138,7 @@ Partial Public Class Page_FZBG_Equipment
 
     Private Sub Button_AddEquipMent_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_AddEquipMent.Click
         Try
-            If Now > abc Then MsgBox("申领时间为20点之前，已经超出申领时间，无法添加设备！", MsgBoxStyle.Information, SoftWare_Name) : Exit Sub
+            If Now > claimDeadline Then MsgBox("申领时间为20点之前，已经超出申领时间，无法添加设备！", MsgBoxStyle.Information, SoftWare_Name) : Exit Sub
             If TextBox_OutPerson_.Text = "" Then MsgBox("请选择出库人！", MsgBoxStyle.Information, SoftWare_Name) : TextBox_OutPerson_.Focus() : Exit Sub
 
             TextBox_PanDuanID.Text = EquipmentDataGrid1.SelectedItem("EquipmentID").ToString
@@ -181,7 +181,7 @@ Partial Public Class Page_FZBG_Equipment
 
     Private Sub Button_DeleEquipMent_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_DeleEquipMent.Click
         Try
-            If Now > abc Then MsgBox("申领仪器已提交，无法进行删除！", MsgBoxStyle.Information, SoftWare_Name) : Exit Sub
+            If Now > claimDeadline Then MsgBox("申领仪器已提交，无法进行删除！", MsgBoxStyle.Information, SoftWare_Name) : Exit Sub
 
             If Equipment_ManagementDataGrid.SelectedItems.Count = 0 Then
                 MsgBox("没有要删除的记录！", MsgBoxStyle.Information, SoftWare_Name)
@@ -205,7 +205,7 @@ Partial Public Class Page_FZBG_Equipment
         Dim MsgSend As Msg_Send
 
         Try
-            If Now > abc Then MsgBox("已经超出申领时取，无法提交！", MsgBoxStyle.Information, SoftWare_Name) : Exit Sub
+            If Now > claimDeadline Then MsgBox("已经超出申领时取，无法提交！", MsgBoxStyle.Information, SoftWare_Name) : Exit Sub
             If Equipment_ManagementDataGrid.Items.Count = 0 And daset_sl.Tables(0).Rows.Count = 0 Then MsgBox("没有要提交的记录！", MsgBoxStyle.Information, SoftWare_Name) : Exit Sub
             If MsgBox("确定所选仪器设备准确无误吗?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, SoftWare_Name) = MsgBoxResult.Yes Then
                 For i = 0 To Equipment_ManagementDataGrid.Items.Count - 1
