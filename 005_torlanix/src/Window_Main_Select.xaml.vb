@@ -30,12 +30,12 @@ Public Class Window_Main_Select
         Dim DTB1 As DataTable
         Dim sqlstr As String
         Dim result1 As String = ""
-        Dim matchedRecord As String
+        Dim affectedRows As String
         sqlstr = ""
-        matchedRecord = 0
+        affectedRows = 0
         DTB1 = Nothing
         sqlstr = "update Limits_User set downtime='" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "',logintag=0 where userid='" & Replace(UserID, "'", "''") & "'"
-        the_svc.EXE_SQL_CAL("", sqlstr, result1, matchedRecord, sp1, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+        the_svc.EXE_SQL_CAL("", sqlstr, result1, affectedRows, sp1, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
     End Sub
     Private Sub Window_Main_Select_Loaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles MyBase.Loaded
         Dim ssflag As Integer
