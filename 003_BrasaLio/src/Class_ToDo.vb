@@ -52,6 +52,7 @@ Public Class Class_ToDo
             Dim SYNC_PWD As String = ""
             Dim iw_project_id As String = ""
 
+            If System.IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "/SYNC_Config.txt") Then
             Dim SReader As New System.IO.StreamReader(AppDomain.CurrentDomain.BaseDirectory & "/SYNC_Config.txt")
             If Not SReader.EndOfStream Then
                 SYNC_Name = SReader.ReadLine()
@@ -63,6 +64,7 @@ Public Class Class_ToDo
                 iw_project_id = SReader.ReadLine()
             End If
             SReader.Close()
+            End If
             Dim CastState As Boolean = False
             If SYNC_PWD = "NULL" Then
                 SYNC_PWD = ""
