@@ -51,14 +51,14 @@ Public Partial Class Window_SYNC
 		Try
 			Dim xmlDoc As XmlDocument = New XmlDocument()
 			xmlDoc.XmlResolver = Nothing
-			xmlDoc.Load("BrasaLio.exe.config")
+			xmlDoc.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BrasaLio.exe.config"))
 			Dim nodeList As XmlNodeList = xmlDoc.GetElementsByTagName("endpoint")
 			For Each node As XmlElement In nodeList
 				Dim strVal As String = node.GetAttribute("address")
 
 				node.SetAttribute("address", "http://127.0.0.1:9001/entry/Soap")
 			Next
-			xmlDoc.Save("BrasaLio.exe.config")
+			xmlDoc.Save(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BrasaLio.exe.config"))
 
 		Catch ex As Exception
 			MsgBox(ex.Message)
@@ -90,14 +90,14 @@ Public Partial Class Window_SYNC
 		Try
 			Dim xmlDoc As XmlDocument = New XmlDocument()
 			xmlDoc.XmlResolver = Nothing
-			xmlDoc.Load("BrasaLio.exe.config")
+			xmlDoc.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BrasaLio.exe.config"))
 			Dim nodeList As XmlNodeList = xmlDoc.GetElementsByTagName("endpoint")
 			For Each node As XmlElement In nodeList
 				Dim strVal As String = node.GetAttribute("address")
 
 				node.SetAttribute("address", "http://" & TextBox_IP2.Text & ":9001/entry/Soap")
 			Next
-			xmlDoc.Save("BrasaLio.exe.config")
+			xmlDoc.Save(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BrasaLio.exe.config"))
 
 		Catch ex As Exception
 			MsgBox(ex.Message)
