@@ -21,10 +21,15 @@ Partial Public Class earth_msg_X
         Me.RegisterName("earthoffset", earthoffset)
         Me.RegisterName("cam", cam)
         ' One per-frame handler drives all three globes.
+        RemoveHandler CompositionTarget.Rendering, AddressOf CompositionTarget_Rendering
         AddHandler CompositionTarget.Rendering, AddressOf CompositionTarget_Rendering
         ' Sized on load to hold all three globes.
         Me.Width = 680
         Me.Height = 680
+    End Sub
+
+    Private Sub earth_msg_Unloaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CompositionTarget.Rendering, AddressOf CompositionTarget_Rendering
     End Sub
 
     Private Sub earthmodel_MouseLeftButtonDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs)
