@@ -99,15 +99,15 @@ Public Class Class_DataOpt
     End Function
 
     ''' <summary>
-    ''' Opens the shared connection used by Province_ExecuteSQL. On any exception it calls itself
-    ''' again, so it returns only after Open has succeeded.
+    ''' Opens the shared connection used by Province_ExecuteSQL. On any exception it passes the
+    ''' exception to the caller, so it returns only after Open has succeeded.
     ''' </summary>
     Public Sub _Begin()                     '打开连接
         Try
             dbConnection = New SqlConnection(SQLConnString)
             dbConnection.Open()
         Catch ex As Exception
-            _Begin()
+            Throw
         End Try
     End Sub
 
@@ -244,7 +244,7 @@ Public Class Class_DataOpt
                 daSet = New DataSet                             '新建一个数据集，用来存放返回的记录
                 msgString = "执行成功！"
                 da.Fill(daSet)                                  '将数据适配器所返回的记录填充到数据集中
-                ReturnRecords = daSet.Tables(0).Rows.Count      '返回所影响的记录数
+                ReturnRecords = CShort(Math.Min(daSet.Tables(0).Rows.Count, Int16.MaxValue))      '返回所影响的记录数
                 Return daSet                                    '返回查询到的数据集
             End If
         Catch sqlExcept As OleDbException
