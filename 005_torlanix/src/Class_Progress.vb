@@ -47,12 +47,14 @@ Public Class Class_Progress
 
     Public Sub Sstop()
         Try
+            stops = 1
             If Thread1.IsAlive Then
                 timer.Stop()
                 ' Window_Progress belongs to Thread1, so Close must run through its Dispatcher.
-                ' The thread stays in Dispatcher.Run after the window closes.
+                ' Shutting the dispatcher down lets the thread leave Dispatcher.Run.
                 Window_Progress.Dispatcher.Invoke(New Action(Sub()
                                                                  Window_Progress.Close()        '关闭进度条
+                                                                 Window_Progress.Dispatcher.InvokeShutdown()
                                                              End Sub))
             End If
         Catch ex As Exception
@@ -128,6 +130,12 @@ Public Class Class_Progress
     ''' 30 and switches to the waiting message.
     ''' </summary>
     Private Sub timer_tick(ByVal sender As Object, ByVal e As EventArgs) Handles timer.Tick
+        If stops = 1 Then
+            timer.Stop()
+            Window_Progress.Close()
+            Window_Progress.Dispatcher.InvokeShutdown()
+            Return
+        End If
         time = time - 1
         If time < 0 Then
             time = 30
