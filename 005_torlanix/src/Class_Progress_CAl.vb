@@ -41,25 +41,34 @@ Public Class Class_Progress_CAL
     Dim SQL As String = "" 'DBMS_CAL 存储过程名称
     Dim the_svc As New torlanix.SVC.Service1           '实例化查询统计web服务
     Dim sp As Boolean = True                                 '是否继续执行存储过程
+    Private ReadOnly stopLock As New Object
+    Private stopRequested As Boolean = False
 
     '摧毁
     Public Sub Sstop()
-        ' windowa is Nothing until DoSome has run on the new thread, and in that case Sstop does
-        ' nothing.
-        If windowa IsNot Nothing Then
-            windowa.Dispatcher.Invoke(New Action(Sub()
-                                                     windowa.Close()
-                                                 End Sub))
-        End If
+        ' windowa is Nothing until DoSome has run on the new thread; in that case the request is
+        ' recorded and DoSome does not create the window.
+        SyncLock stopLock
+            stopRequested = True
+            If windowa IsNot Nothing Then
+                windowa.Dispatcher.Invoke(New Action(Sub()
+                                                         windowa.Close()
+                                                     End Sub))
+            End If
+        End SyncLock
     End Sub
 
     Public Sub DoSome()
-        windowa = New Window_public_progresslist1  'New一个窗口
+        SyncLock stopLock
+            If stopRequested Then Return
+            windowa = New Window_public_progresslist1  'New一个窗口
+            AddHandler windowa.Closed, Sub(s, e) windowa.Dispatcher.BeginInvokeShutdown(Windows.Threading.DispatcherPriority.Background)
+        End SyncLock
         windowa.Show()     '显示窗口
-        ' Dispatcher.Run is restarted whenever it returns, so Thread1 does not finish after Sstop
-        ' closes the window.
+        ' Closing the window shuts the dispatcher down, so Dispatcher.Run returns and Thread1
+        ' finishes.
         Do
             Windows.Threading.Dispatcher.Run()
-        Loop
+        Loop Until windowa.Dispatcher.HasShutdownStarted
     End Sub
 End Class
