@@ -36,6 +36,7 @@ Public Class Class_Progress_ShowPercent
     End Sub
 
     Public Sub Sstop()
+        stops = 1
         Try
             If Thread1.IsAlive Then
                 timer.Stop()
@@ -110,6 +111,11 @@ Public Class Class_Progress_ShowPercent
 
 
     Private Sub timer_tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles timer.Tick
+        If stops = 1 Then
+            timer.Stop()
+            Window_Progress.Close()
+            Return
+        End If
         RemainingTime.Dispatcher.Invoke(New Action(Sub()
 
 
@@ -124,6 +130,10 @@ Public Class Class_Progress_ShowPercent
 
     Private Sub Window_Loaded(sender As Object, e As RoutedEventArgs) Handles Window_Progress.Unloaded
         GC.Collect()
+    End Sub
+
+    Private Sub Window_Closed(sender As Object, e As EventArgs) Handles Window_Progress.Closed
+        Window_Progress.Dispatcher.BeginInvokeShutdown(Windows.Threading.DispatcherPriority.Background)
     End Sub
 
 End Class
