@@ -22,7 +22,7 @@ Public Class Class_Progress_Update
     End Sub
 
     Public Sub Sstop()
-
+        If Window_Progress Is Nothing Then Exit Sub
         Window_Progress.Dispatcher.Invoke(New Action(Sub()
 
                                                          Window_Progress.Close()
@@ -59,13 +59,13 @@ Public Class Class_Progress_Update
                     StrUpdateContent = r_dataset.Tables(0).Rows(0).Item("UpdateContent").ToString
                     ftpuser = r_dataset.Tables(0).Rows(0).Item("ftpuser").ToString
                     ftppass = r_dataset.Tables(0).Rows(0).Item("ftppass").ToString
-                    Dim str As New System.IO.StreamReader(System.AppDomain.CurrentDomain.BaseDirectory & "/ver.txt") '查找当前系统中版本号
+                    Using str As New System.IO.StreamReader(System.AppDomain.CurrentDomain.BaseDirectory & "/ver.txt") '查找当前系统中版本号
                     If str.EndOfStream = False Then
                         src_ver = Double.Parse(str.ReadLine)
                     Else
                         src_ver = 0
                     End If
-                    str.Close()
+                    End Using
                     If src_ver = dst_ver Then '为同一个版本不进行更新
                         Window_Main_Update.state = "无需更新"
                     End If
