@@ -37,10 +37,12 @@ Public Class Class_Progress_list
     Public nowtimes As String
     '摧毁
     Public Sub Sstop()
+        stops = 1
         If windowa IsNot Nothing Then
             windowa.Dispatcher.Invoke(New Action(Sub()
                                                      windowa.Close()
                                                  End Sub))
+            windowa.Dispatcher.InvokeShutdown()
         End If
     End Sub
 
@@ -59,9 +61,13 @@ Public Class Class_Progress_list
         color.A = 50
         windowa.WindowStartupLocation = WindowStartupLocation.CenterScreen
         windowa.Show()     '显示窗口
+        If stops = 1 Then
+            windowa.Close()
+            windowa.Dispatcher.BeginInvokeShutdown(Windows.Threading.DispatcherPriority.Normal)
+        End If
         Do
             Windows.Threading.Dispatcher.Run()
-        Loop
+        Loop Until windowa.Dispatcher.HasShutdownStarted
     End Sub
 
     Private Sub timer_tick(ByVal sender As Object, ByVal e As EventArgs) Handles timer.Tick
@@ -102,10 +108,10 @@ Public Class Class_Progress_list
 
 
         End If
-        windowa.RichTextBox1.ScrollToEnd()
         ' The whole document is rebuilt from all_msg on every tick. The finished-items list is
         ' kept in all_msgBK, so the text only grows.
         richtext(all_msg)
+        windowa.RichTextBox1.ScrollToEnd()
     End Sub
 
     Public Sub richtext(ByVal msg As String)
