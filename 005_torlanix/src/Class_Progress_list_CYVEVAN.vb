@@ -41,9 +41,12 @@ Public Class Class_Progress_list_CYVEVAN
     End Sub
 
     Public Sub Sstop()
+        stops = 1
         If Not windowa Is Nothing Then
             windowa.Dispatcher.Invoke(New Action(Sub()
+                                                     timer.Stop()
                                                      windowa.Close()
+                                                     windowa.Dispatcher.BeginInvokeShutdown(Windows.Threading.DispatcherPriority.Normal)
                                                  End Sub))
         End If
 
@@ -63,7 +66,12 @@ Public Class Class_Progress_list_CYVEVAN
         RGBColor.A = 50
         windowa.WindowStartupLocation = WindowStartupLocation.CenterScreen
         windowa.Show()
-        While True
+        If stops = 1 Then
+            timer.Stop()
+            windowa.Close()
+            windowa.Dispatcher.BeginInvokeShutdown(Windows.Threading.DispatcherPriority.Normal)
+        End If
+        While Not Windows.Threading.Dispatcher.CurrentDispatcher.HasShutdownStarted
             Windows.Threading.Dispatcher.Run()
         End While
 
