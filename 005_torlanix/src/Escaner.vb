@@ -17,6 +17,9 @@ Public Class Escaner
             ' Scans land in the program folder.
             AxEScanControl1.FilePath = System.AppDomain.CurrentDomain.BaseDirectory
             Dim RS As UInteger = AxEScanControl1.Execute(0)
+            If RS <> 0 Then
+                MsgBox("错误：" & RS.ToString(), MsgBoxStyle.Critical, "扫描仪")
+            End If
             Me.Close()
         Catch ex As Exception
             Me.Close()
