@@ -200,11 +200,14 @@ Partial Public Class Page_FLDQJC_ReportManage
 
     Private Sub ComboBox_account_SelectionChanged(sender As Object, e As SelectionChangedEventArgs) Handles ComboBox_account.SelectionChanged
         ' Manual account entry is enabled for every choice except automatic settlement.
-        If ComboBox_account.Text = "自动结算" Then
-            TextBox_Account.IsEnabled = False
-        Else
-            TextBox_Account.IsEnabled = True
-        End If
+        ' Text is updated after this event, so the check runs once the selection has settled.
+        Dispatcher.BeginInvoke(New Action(Sub()
+                                              If ComboBox_account.Text = "自动结算" Then
+                                                  TextBox_Account.IsEnabled = False
+                                              Else
+                                                  TextBox_Account.IsEnabled = True
+                                              End If
+                                          End Sub))
     End Sub
 
 
