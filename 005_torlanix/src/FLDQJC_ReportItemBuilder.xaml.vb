@@ -128,10 +128,9 @@ Partial Public Class Page_FLDQJC_ReportManage
             row0("ChargeTag") = temprowchargetag1
             If Row1_ChargeItem IsNot Nothing Then row0("ChargeItem") = Row1_ChargeItem
             If Row1_ChargeStandard IsNot Nothing Then row0("ChargeStandard") = Row1_ChargeStandard
-            ' An empty ChargeStandardID is not written, so the target keeps its own value. For
-            ' example, if row0 has "12" and row1 has DBNull, row0 keeps "12" and row1 receives
-            ' "12", so both end with "12".
-            If Row1_ChargeStandardID IsNot Nothing And Row1_ChargeStandardID <> "" Then row0("ChargeStandardID") = Row1_ChargeStandardID
+            ' An empty ChargeStandardID is written as DBNull. For example, if row0 has "12" and
+            ' row1 has DBNull, row0 receives DBNull and row1 receives "12".
+            If Row1_ChargeStandardID IsNot Nothing Then row0("ChargeStandardID") = If(Row1_ChargeStandardID = "", CObj(DBNull.Value), Row1_ChargeStandardID)
             If Row1_ChargeUnitPrice IsNot Nothing Then row0("ChargeUnitPrice") = Row1_ChargeUnitPrice
             If Row1_ChargeUnit IsNot Nothing Then row0("ChargeUnit") = Row1_ChargeUnit
             If Row1_IsCalculatedEnvironment IsNot Nothing Then row0("IsCalculatedEnvironment") = Row1_IsCalculatedEnvironment
@@ -159,7 +158,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             row1("ChargeTag") = temprowchargetag0
             If Row0_ChargeItem IsNot Nothing Then row1("ChargeItem") = Row0_ChargeItem
             If Row0_ChargeStandard IsNot Nothing Then row1("ChargeStandard") = Row0_ChargeStandard
-            If Row0_ChargeStandardID IsNot Nothing And Row0_ChargeStandardID <> "" Then row1("ChargeStandardID") = Row0_ChargeStandardID
+            If Row0_ChargeStandardID IsNot Nothing Then row1("ChargeStandardID") = If(Row0_ChargeStandardID = "", CObj(DBNull.Value), Row0_ChargeStandardID)
             If Row0_ChargeUnitPrice IsNot Nothing Then row1("ChargeUnitPrice") = Row0_ChargeUnitPrice
             If Row0_ChargeUnit IsNot Nothing Then row1("ChargeUnit") = Row0_ChargeUnit
             If Row0_IsCalculatedEnvironment IsNot Nothing Then row1("IsCalculatedEnvironment") = Row0_IsCalculatedEnvironment
@@ -284,10 +283,10 @@ Partial Public Class Page_FLDQJC_ReportManage
             row0("TestItemUnit") = temprowunit1
             row0("ChargeTag") = temprowchargetag1
             If Row1_ChargeItem IsNot Nothing Then row0("ChargeItem") = Row1_ChargeItem
-            ' Here ChargeStandard is also skipped when empty, so the target keeps its own
-            ' ChargeStandard. In moveu, an empty ChargeStandard is still written as "".
-            If Row1_ChargeStandard IsNot Nothing And Row1_ChargeStandard <> "" Then row0("ChargeStandard") = Row1_ChargeStandard
-            If Row1_ChargeStandardID IsNot Nothing And Row1_ChargeStandardID <> "" Then row0("ChargeStandardID") = Row1_ChargeStandardID
+            ' As in moveu, an empty ChargeStandard is written as "" and an empty ChargeStandardID
+            ' as DBNull.
+            If Row1_ChargeStandard IsNot Nothing Then row0("ChargeStandard") = Row1_ChargeStandard
+            If Row1_ChargeStandardID IsNot Nothing Then row0("ChargeStandardID") = If(Row1_ChargeStandardID = "", CObj(DBNull.Value), Row1_ChargeStandardID)
             If Row1_ChargeUnitPrice IsNot Nothing Then row0("ChargeUnitPrice") = Row1_ChargeUnitPrice
             If Row1_ChargeUnit IsNot Nothing Then row0("ChargeUnit") = Row1_ChargeUnit
             If Row1_IsCalculatedEnvironment IsNot Nothing Then row0("IsCalculatedEnvironment") = Row1_IsCalculatedEnvironment
@@ -313,8 +312,8 @@ Partial Public Class Page_FLDQJC_ReportManage
             row1("TestItemUnit") = temprowunit0
             row1("ChargeTag") = temprowchargetag0
             If Row0_ChargeItem IsNot Nothing Then row1("ChargeItem") = Row0_ChargeItem
-            If Row0_ChargeStandard IsNot Nothing And Row0_ChargeStandard <> "" Then row1("ChargeStandard") = Row0_ChargeStandard
-            If Row0_ChargeStandardID IsNot Nothing And Row0_ChargeStandardID <> "" Then row1("ChargeStandardID") = Row0_ChargeStandardID
+            If Row0_ChargeStandard IsNot Nothing Then row1("ChargeStandard") = Row0_ChargeStandard
+            If Row0_ChargeStandardID IsNot Nothing Then row1("ChargeStandardID") = If(Row0_ChargeStandardID = "", CObj(DBNull.Value), Row0_ChargeStandardID)
             If Row0_ChargeUnitPrice IsNot Nothing Then row1("ChargeUnitPrice") = Row0_ChargeUnitPrice
             If Row0_ChargeUnit IsNot Nothing Then row1("ChargeUnit") = Row0_ChargeUnit
             If Row0_IsCalculatedEnvironment IsNot Nothing Then row1("IsCalculatedEnvironment") = Row0_IsCalculatedEnvironment
