@@ -44,7 +44,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                 Window_ApprovalFlow.ShowDialog()
                 Me.Cursor = Cursors.Arrow
                 ClearVariable()
-            ElseIf TextBox_CurrentStatusTag.Text <= 13 Or (TextBox_CurrentStatusTag.Text >= 13 And Label5.Content <> "已办结") Then
+            ElseIf TextBox_CurrentStatusTag.Text < 13 Or (TextBox_CurrentStatusTag.Text <= 13 And Limits_Pz) Or (TextBox_CurrentStatusTag.Text >= 13 And Label5.Content <> "已办结") Then
                 Flow_LoadType = "提交任务"
                 Flow_ItemID = TextBox_SiteYearID.Text
                 Flow_UnitID = TextBox_UnitID.Text
@@ -136,7 +136,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                     Else
                         If dt.Rows(0).Item("CurrentStatusTag").ToString < 13 Then
                             the_svc.EXE_SQL_CAL("", "UPDATE Public_FlowRecord SET IsProcess = 0 WHERE  (ReportNumber = '" & SqlText(Label_Serialnumber.Content) & "')" & " AND (SortID =(SELECT  MAX(SortID) AS Expr1  FROM  Public_FlowRecord AS Public_FlowRecord_1 WHERE      (ReportNumber = '" & SqlText(Label_Serialnumber.Content) & "'))) and LicenseNumber='" & SqlText(LicenseNumber) & "'" & global_sql, txtMsg, txtAffectRows, False, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
-                            If txtMsg = "执行成功" Then
+                            If txtMsg = "执行成功！" Then
                                 MsgBox("异常流程状态修复成功！", MsgBoxStyle.Information, "提示")
                                 OperationLog(TextBox_SiteYearID.Text.ToString, TextBox_UnitName.Text, TextBox_UnitID.Text.ToString, "FLDQJC_BasicInformation", "FLDQJC_BasicInformation", "定期检测", "报告管理", ReportType, "修复异常", "修复异常", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
                             Else
