@@ -398,6 +398,10 @@ End If
                 '添加删除记录ID
                 OperationLog(TextBox_SiteID.Text.ToString, TextBox_SiteName.Text, TextBox_SiteID.Text.ToString, "FLDQJC_UnitsFile_site", "UnitFile_001", "定期检测", "单位建档", "场所或部位", "删除", "删除", LoginName, StartTime, Format(Now(), "yyyy-MM-dd HH:mm:ss"), Department)
                 DataInformation("FLDQJC_UnitsFile_Site", "Delete")
+                If Msg = "2" Then
+                    Msg = ""
+                    Exit Sub
+                End If
                 DataInformation("FLDQJC_UnitsFile_Site", "Select1")
                 MsgBox("删除成功！", MsgBoxStyle.Information, "提示")
             End If
