@@ -136,9 +136,8 @@ Partial Public Class Page_FZBG_Equipment
     Private Sub CommunicationLine()
         Dim Read_The_Net_Name As String
         Dim xmlDoc As New System.Xml.XmlDocument()
-        ' Relative path, so the config file is read from the current directory, not necessarily
-        ' the program folder.
-        xmlDoc.Load("FLGL_DBMS2014.exe.config")
+        ' The config file is read from the program folder, whatever the current directory is.
+        xmlDoc.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
         Read_The_Net_Name = ""
         Dim xn As Object = xmlDoc.SelectSingleNode("configuration")
         Dim settingNodes As System.Xml.XmlNodeList = xn.SelectSingleNode("applicationSettings").SelectSingleNode("torlanix.MySettings").SelectSingleNode("setting").ChildNodes
@@ -193,8 +192,8 @@ Partial Public Class Page_FZBG_Equipment
                 ' barcode are changed.
                 strSQL = "Update Equipment_Management set OutOperator='" & SqlText(LoginName) & "',OutPersonTime='" & Now() & "',Outperson='" & SqlText(TextBox_OutPerson.Text) & "',state=1 where barcode='" & SqlText(TextBox_OutBarCode.Text) & "' and state=2" & MainModule.global_sql
                 the_svc.EXE_SQL_CAL("", "Update Equipment_Management set OutOperator='" & SqlText(LoginName) & "',OutPersonTime='" & Now() & "',Outperson='" & SqlText(TextBox_OutPerson.Text) & "',state=1 where barcode='" & SqlText(TextBox_OutBarCode.Text) & "' and state=2 and LicenseNumber='" & SqlText(LicenseNumber) & "'" & MainModule.global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, MainModule.Province, SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, MainModule.sp1, True)
-                ' Success is judged by the service's message text, not by txtAffectRows.
-                If txtMsg = "执行成功！" Then
+                ' Success rests on the number of rows the update changed, as for a return.
+                If txtAffectRows > 0 Then
 
                     smsg &= Equipment_ManagementDataGrid1.SelectedItem("Equipmentname").ToString
                     TextBlock_State.Text = EquipmentName & "出库成功！"
@@ -255,6 +254,7 @@ Partial Public Class Page_FZBG_Equipment
 
                 ' Return sets state 0, not back to 2. "1" records the fixed text for good
                 ' condition. "0" stores EquipmentState. Any other strState writes nothing.
+                txtAffectRows = 0
                 If strState = "1" Then
                     the_svc.EXE_SQL_CAL("", "Update Equipment_Management set inOperator='" & SqlText(LoginName) & "',InPersonTime='" & Now() & "',inperson='" & SqlText(TextBox_InPerson.Text) & "',state=0,instate=1,StateDescribe='良好' where barcode='" & SqlText(TextBox_IntBarCode.Text) & "' and state=1 and LicenseNumber='" & SqlText(LicenseNumber) & "'" & MainModule.global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, MainModule.Province, SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, MainModule.sp1, True)
                     daSet = Nothing
@@ -263,8 +263,8 @@ Partial Public Class Page_FZBG_Equipment
                     daSet = Nothing
                 End If
 
-                ' Success here rests on the earlier lookup count, not on the update's outcome.
-                If IntNo > 0 Then
+                ' Success here rests on the number of rows the update changed.
+                If txtAffectRows > 0 Then
                     smsg &= Equipment_ManagementDataGrid1.SelectedItem("Equipmentname").ToString
                     TextBlock_State.Text = EquipmentName & "入库成功！"
                     ' After a return the grid shows items still checked out (state 1).
