@@ -115,6 +115,7 @@ Partial Public Class [GoTo]
         ' section selected
         Me.IsSection = True
         lblWhat.Content = "Section:"
+        txtNumber.Text = CheckValue(MaxSections, txtNumber.Text)
     End Sub
 
 	''' <summary>
@@ -178,7 +179,7 @@ Partial Public Class [GoTo]
         ' "12", and "99999999999" gives "1".
         Dim count As Integer = 1
         Try
-            count = Math.Min(max, Convert.ToInt32(text))
+            count = Math.Max(1, Math.Min(max, Convert.ToInt32(text)))
         Catch
         End Try
 
