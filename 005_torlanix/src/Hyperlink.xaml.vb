@@ -162,7 +162,7 @@ Public Class Hyperlink
             Me.radioButtonSelectedFile.IsChecked = True
         ElseIf (Not dl Is Nothing) Then
             Me.textBoxLinkedText.Text = dl.Text
-            Me.textBoxLinkTarget.Text = dl.DocumentTarget.TargetName
+            Me.textBoxLinkTarget.Text = "#" + dl.DocumentTarget.TargetName
 
             Me.radioButtonCurrentPage.IsChecked = True
             Me.radioButtonSelectedFile.IsEnabled = False
