@@ -93,7 +93,7 @@ Partial Public Class Page_LZDC_LZDC
             ' Clearing the DataContext before setting it again makes the panel re-read its
             ' bindings instead of keeping the edited values on screen.
             WrapPanel34.DataContext = Nothing
-            WrapPanel34.DataContext = FL_LZDCDataGrid.SelectedIndex
+            WrapPanel34.DataContext = FL_LZDCDataGrid.SelectedItem
         End If
 
         isaddoredit = ""
@@ -270,7 +270,7 @@ Partial Public Class Page_LZDC_LZDC
         ''修改
         If isaddoredit = "2" Then
             WrapPanel2.DataContext = Nothing
-            WrapPanel2.DataContext = FL_LZDCDataGrid1.SelectedIndex
+            WrapPanel2.DataContext = FL_LZDCDataGrid1.SelectedItem
         End If
 
         isaddoredit = ""
@@ -492,8 +492,11 @@ Partial Public Class Page_LZDC_LZDC
     End Sub
     ''取消
     Private Sub button_cancel2_Click(sender As Object, e As RoutedEventArgs) Handles button_cancel2.Click
-        ' Only the mode and the button states are reset here; the form is left bound to the
-        ' current row.
+        ' An added row is removed; otherwise only the mode and the button states are reset here,
+        ' and the form is left bound to the current row.
+        If isaddoredit = "1" Then
+            LZDC_Basic.Tables(0).Rows(LZDC_Basic.Tables(0).Rows.Count - 1).Delete()
+        End If
         isaddoredit = ""
         kcjl.IsEnabled = True
         dcfx.IsEnabled = True
