@@ -57,12 +57,13 @@ Public Class Local_Class_DataOpt
         mydt = New DataTable
         myds = New DataSet
         mycomd_ce = Nothing
+        Dim sp As System.Data.SqlServerCe.SqlCeDataAdapter = Nothing
 
         Try
             cn = New System.Data.SqlServerCe.SqlCeConnection(SqlConnectionString)
             cn.Open()
             '实例化SQL语句
-            Dim sp As New System.Data.SqlServerCe.SqlCeDataAdapter
+            sp = New System.Data.SqlServerCe.SqlCeDataAdapter
 
             ' Only the first space-separated word picks the path, so a statement must begin with
             ' its keyword followed by a space.
@@ -92,9 +93,15 @@ Public Class Local_Class_DataOpt
         Catch e As SqlCeException
             msgString = e.ToString()
             ReturnRecords = -1
-            msgString = "执行失败！"
+            msgString = "执行失败！" & msgString
             Return Nothing
         Finally
+            If Not sp Is Nothing Then
+                sp.Dispose()
+            End If
+            If Not mycomd_ce Is Nothing Then
+                mycomd_ce.Dispose()
+            End If
             ' The connection is closed on every path, including both early returns.
             If Not cn Is Nothing Then
 
