@@ -752,6 +752,7 @@ Module MainModule
                 ' bars.
                 If data.IndexOf(strSource(j)) = -1 OrElse strSource(j) = "*"c Then
                     g.DrawString("含有非法字元", System.Drawing.SystemFonts.DefaultFont, System.Drawing.Brushes.Red, width, height)
+                    g.Dispose()
                     Return mybit
                 End If
                 coded = String.Format("{0}0{1}", coded, code(data.IndexOf(strSource(j))))
@@ -772,6 +773,7 @@ Module MainModule
                 g.FillRectangle(If((j Mod 2 = 0), System.Drawing.Brushes.Black, System.Drawing.Brushes.White), width, height, i, heigher1)
                 width += i
             Next
+            g.Dispose()
             Return mybit
         Catch ex As Exception
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -862,11 +864,12 @@ Module MainModule
 
             ' OpenOrCreate means a missing theme file is created empty. XamlReader then fails on
             ' it and the function returns False.
-            Dim xaml_stream_Overlay1 As New System.IO.FileStream(System.AppDomain.CurrentDomain.SetupInformation.ApplicationBase + themefile, System.IO.FileMode.OpenOrCreate)
+            Using xaml_stream_Overlay1 As New System.IO.FileStream(System.AppDomain.CurrentDomain.SetupInformation.ApplicationBase + themefile, System.IO.FileMode.OpenOrCreate)
 
-            ' WPF gives later merged dictionaries precedence, so keys here replace keys from
-            ' dictionaries merged earlier.
-            Window_Name.Resources.MergedDictionaries.Add(Windows.Markup.XamlReader.Load(xaml_stream_Overlay1))
+                ' WPF gives later merged dictionaries precedence, so keys here replace keys from
+                ' dictionaries merged earlier.
+                Window_Name.Resources.MergedDictionaries.Add(Windows.Markup.XamlReader.Load(xaml_stream_Overlay1))
+            End Using
 
             Return True
         Catch ex As Exception
@@ -907,8 +910,9 @@ Module MainModule
             End Select
             ' The chosen path is kept globally even if loading it fails below.
             Window_FilePath = Window_Filename
-            Dim Window_Stream As New System.IO.FileStream(Window_Filename, System.IO.FileMode.OpenOrCreate)
-            Window_Name.Resources.MergedDictionaries.Add(Windows.Markup.XamlReader.Load(Window_Stream))
+            Using Window_Stream As New System.IO.FileStream(Window_Filename, System.IO.FileMode.OpenOrCreate)
+                Window_Name.Resources.MergedDictionaries.Add(Windows.Markup.XamlReader.Load(Window_Stream))
+            End Using
             Return True
         Catch ex As Exception
             Return False
@@ -948,8 +952,9 @@ Module MainModule
                     Window_FilePath1 = System.AppDomain.CurrentDomain.SetupInformation.ApplicationBase + "resources\FontStyle\Default\Default1.xaml"
             End Select
             Label_FilePath = Window_FilePath1
-            Dim Window_Stream As New System.IO.FileStream(Window_FilePath1, System.IO.FileMode.OpenOrCreate)
-            Window_Name.Resources.MergedDictionaries.Add(Windows.Markup.XamlReader.Load(Window_Stream))
+            Using Window_Stream As New System.IO.FileStream(Window_FilePath1, System.IO.FileMode.OpenOrCreate)
+                Window_Name.Resources.MergedDictionaries.Add(Windows.Markup.XamlReader.Load(Window_Stream))
+            End Using
             Return True
         Catch ex As Exception
             Return False
@@ -991,8 +996,9 @@ Module MainModule
                     Window_FileName = System.AppDomain.CurrentDomain.SetupInformation.ApplicationBase + "resources\WindowStyle\TabControlStyle\Tab_Default.xaml"
             End Select
             Tab_FilePath = Window_FileName
-            Dim Window_Stream As New System.IO.FileStream(Window_FileName, System.IO.FileMode.OpenOrCreate)
-            Window_Name.Resources.MergedDictionaries.Add(Windows.Markup.XamlReader.Load(Window_Stream))
+            Using Window_Stream As New System.IO.FileStream(Window_FileName, System.IO.FileMode.OpenOrCreate)
+                Window_Name.Resources.MergedDictionaries.Add(Windows.Markup.XamlReader.Load(Window_Stream))
+            End Using
             Return True
         Catch ex As Exception
             Return False
@@ -1032,8 +1038,9 @@ Module MainModule
                     Window_FileName = System.AppDomain.CurrentDomain.SetupInformation.ApplicationBase + "resources\WindowStyle\TextBoxStyle\TextBox_DefaultStyle.xaml"
             End Select
             Text_FilePath = Window_FileName
-            Dim Window_Stream As New System.IO.FileStream(Window_FileName, System.IO.FileMode.OpenOrCreate)
-            Window_Name.Resources.MergedDictionaries.Add(Windows.Markup.XamlReader.Load(Window_Stream))
+            Using Window_Stream As New System.IO.FileStream(Window_FileName, System.IO.FileMode.OpenOrCreate)
+                Window_Name.Resources.MergedDictionaries.Add(Windows.Markup.XamlReader.Load(Window_Stream))
+            End Using
             Return True
         Catch ex As Exception
             Return False
@@ -1072,8 +1079,9 @@ Module MainModule
                     Window_FileName = System.AppDomain.CurrentDomain.SetupInformation.ApplicationBase + "resources\WindowStyle\DataGridStyle\DataGrid_DefaultStyle.xaml"
             End Select
             DataGrid_FilePath = Window_FileName
-            Dim Window_Stream As New System.IO.FileStream(Window_FileName, System.IO.FileMode.OpenOrCreate)
-            Window_Name.Resources.MergedDictionaries.Add(Windows.Markup.XamlReader.Load(Window_Stream))
+            Using Window_Stream As New System.IO.FileStream(Window_FileName, System.IO.FileMode.OpenOrCreate)
+                Window_Name.Resources.MergedDictionaries.Add(Windows.Markup.XamlReader.Load(Window_Stream))
+            End Using
             Return True
         Catch ex As Exception
             Return False
@@ -1113,8 +1121,9 @@ Module MainModule
                     Window_FilePath1 = System.AppDomain.CurrentDomain.SetupInformation.ApplicationBase + "resources\WindowStyle\ButtonSytle\Button_DefaultStyle.xaml"
             End Select
             Button_FilePath = Window_FilePath1
-            Dim Window_Stream As New System.IO.FileStream(Window_FilePath1, System.IO.FileMode.OpenOrCreate)
-            Window_Name.Resources.MergedDictionaries.Add(Windows.Markup.XamlReader.Load(Window_Stream))
+            Using Window_Stream As New System.IO.FileStream(Window_FilePath1, System.IO.FileMode.OpenOrCreate)
+                Window_Name.Resources.MergedDictionaries.Add(Windows.Markup.XamlReader.Load(Window_Stream))
+            End Using
             Return True
         Catch ex As Exception
             Return False
@@ -1154,8 +1163,9 @@ Module MainModule
                     Window_FileName = System.AppDomain.CurrentDomain.SetupInformation.ApplicationBase + "resources\WindowStyle\TextBlockStyle\TextBlock_DefaultStyle.xaml"
             End Select
             TextBlock_FilePath = Window_FileName
-            Dim Window_Stream As New System.IO.FileStream(Window_FileName, System.IO.FileMode.OpenOrCreate)
-            Window_Name.Resources.MergedDictionaries.Add(Windows.Markup.XamlReader.Load(Window_Stream))
+            Using Window_Stream As New System.IO.FileStream(Window_FileName, System.IO.FileMode.OpenOrCreate)
+                Window_Name.Resources.MergedDictionaries.Add(Windows.Markup.XamlReader.Load(Window_Stream))
+            End Using
             Return True
         Catch ex As Exception
             Return False
@@ -1195,8 +1205,9 @@ Module MainModule
                     Window_FileName = System.AppDomain.CurrentDomain.SetupInformation.ApplicationBase + "resources\WindowStyle\ToolBarStyle\ToolBar_DefaultStyle.xaml"
             End Select
             ToolBar_FilePath = Window_FileName
-            Dim Window_Stream As New System.IO.FileStream(Window_FileName, System.IO.FileMode.OpenOrCreate)
-            Window_Name.Resources.MergedDictionaries.Add(Windows.Markup.XamlReader.Load(Window_Stream))
+            Using Window_Stream As New System.IO.FileStream(Window_FileName, System.IO.FileMode.OpenOrCreate)
+                Window_Name.Resources.MergedDictionaries.Add(Windows.Markup.XamlReader.Load(Window_Stream))
+            End Using
             Return True
         Catch ex As Exception
             Return False
