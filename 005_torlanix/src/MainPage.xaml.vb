@@ -17,8 +17,8 @@ Partial Public Class Page_FLDQJC_ReportManage
     Dim Read_The_Net_Type As String
     Private builder As OleDbCommandBuilder
     ''' <summary>
-    ''' Shared by the add handler and the reload after a save. Its first table must exist before a
-    ''' row can be added.
+    ''' Filled by the reload after a save. Its first table backs the last-inspection grid after that
+    ''' reload.
     ''' </summary>
     Dim dada_item_yh As DataSet
 #End Region
@@ -122,23 +122,22 @@ Partial Public Class Page_FLDQJC_ReportManage
                 MsgBox("请导入上一次隐患内容后再添加隐患项目！", MsgBoxStyle.Information, "提示")
                 Exit Sub
             End If
-            ' The new row goes into the first table of dada_item_yh, which is filled at the end of
-            ' the save handler.
-            Dim the_newrow As DataRow = dada_item_yh.Tables(0).NewRow()
+            ' The new row goes into the table behind the last-inspection grid's view.
+            Dim the_newrow As DataRow = CType(FLDQJC_TestHiddenDangerDataGrid_Last.ItemsSource, DataView).Table.NewRow()
             the_newrow("HiddenDangerID") = System.Guid.NewGuid.ToString
             the_newrow("SiteYearID") = TextBox_SiteYearID.Text
             the_newrow("GreatTime") = Format(Now(), "yyyy-MM-dd HH:mm:ss")
             the_newrow("SerialNumber") = Label_Serialnumber.Content
-            ' Numbered after the rows in FLDQJC_TestHiddenDangerDataGrid, not the last-inspection
-            ' grid. With 4 rows there the new row gets 5.
-            the_newrow("YHSequenceNumber") = FLDQJC_TestHiddenDangerDataGrid.Items.Count + 1
+            ' Numbered after the rows in the last-inspection grid. With 4 rows there the new row
+            ' gets 5.
+            the_newrow("YHSequenceNumber") = FLDQJC_TestHiddenDangerDataGrid_Last.Items.Count + 1
             ' "不合格" and the "--" placeholders are non-empty, so a new row passes the save
             ' handler's empty checks until it is edited.
             the_newrow("RecheckResult") = "不合格"
             the_newrow("RecheckDate") = "--"
             the_newrow("RecheckValue") = "--"
             the_newrow("LicenseNumber") = LicenseNumber
-            dada_item_yh.Tables(0).Rows.Add(the_newrow)
+            CType(FLDQJC_TestHiddenDangerDataGrid_Last.ItemsSource, DataView).Table.Rows.Add(the_newrow)
 
             TextBox_HiddenDangerID_Last.Text = System.Guid.NewGuid.ToString
             TextBox_serialnumber_yh_Last.Text = Label_Serialnumber.Content
@@ -274,9 +273,8 @@ Partial Public Class Page_FLDQJC_ReportManage
                 RadioButton1.Focus()
                 TabItem1.Focus()
 
-            End If
-            ' This reload sits outside the confirmation If, so it also runs when the user answers
-            ' No and refills the grid from the database either way.
+            ' This reload sits inside the confirmation If, so it runs only after a confirmed save
+            ' and refills the grid from the database.
             the_conn = New OleDbConnection(the_svc.GetConnectionStrings(1, True, Read_The_Net_Type, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True))
             the_conn.Open()
 
@@ -289,7 +287,9 @@ Partial Public Class Page_FLDQJC_ReportManage
             ' Fill merges into the table already held in dada_item_yh. Rows matching on a primary
             ' key are updated and the rest are appended.
             adapter.Fill(dada_item_yh)
+            the_conn.Close()
             FLDQJC_TestHiddenDangerDataGrid_Last.ItemsSource = dada_item_yh.Tables(0).DefaultView
+            End If
         Catch ex As Exception
             MsgBox(String.Format("Commit Exception Type: {0}", ex.GetType()))
             MsgBox(String.Format("  Message: {0}", ex.Message))
