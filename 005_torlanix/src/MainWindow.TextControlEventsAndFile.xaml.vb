@@ -182,6 +182,7 @@ Partial Public Class MainWindow
                 ' resources and opened directly, and e.Cancel stops the control's own menu from
                 ' showing.
                 Dim contextMenu As System.Windows.Controls.ContextMenu = CType(Me.Resources("_contextMenuApplicationFields"), System.Windows.Controls.ContextMenu)
+                RemoveHandler contextMenu.Opened, New System.Windows.RoutedEventHandler(AddressOf ContextMenuFields_Opened)
                 AddHandler contextMenu.Opened, New System.Windows.RoutedEventHandler(AddressOf ContextMenuFields_Opened)
                 contextMenu.IsOpen = True
                 e.Cancel = True
