@@ -252,13 +252,13 @@ Partial Public Class MainWindow
         End If
 
         ' Preview is switched off before the buffered document is reloaded, and the document
-        ' is then left read-only.
+        ' is then left editable.
         rtgbtnPreviewFields.IsChecked = False
 
         ' reload buffered document
         ReloadBufferedDoc()
 
-        _textControl.EditMode = EditMode.ReadOnly
+        _textControl.EditMode = EditMode.Edit
         UpdateFieldValues()
     End Sub
 
