@@ -372,7 +372,7 @@ Partial Public Class Page_FLDQJC_Main
                     If the_DtaTable.Rows.Count > 0 Then
 
                         '综合统计汇总
-                        Me.Menu_Button9.IsEnabled = False
+                        Me.Menu_Button9.IsEnabled = True
                     Else
                         '综合统计汇总
                         Me.Menu_Button9.IsEnabled = False
