@@ -81,9 +81,13 @@ Public Class Page_FLDQJC_ParameterSet
             sjsh_temp = the_svc.EXE_SQL_CAL("", "SELECT  * FROM DD_ReportType where ReportType='设计评价' " & global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
             DD_ReportTypeDataGrid11.ItemsSource = sjsh_temp.Tables(0).DefaultView
         Catch ex As Exception
+            If adapter_dqjc.SelectCommand IsNot Nothing Then adapter_dqjc.SelectCommand.Connection.Close()
             MsgBox("数据连接时出现错误，请检查网络连接！", vbCritical + vbOKOnly, "提示")
             Exit Sub
         End Try
+    End Sub
+    Private Sub Window_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Closed
+        If adapter_dqjc.SelectCommand IsNot Nothing Then adapter_dqjc.SelectCommand.Connection.Close()
     End Sub
     Private Sub CommunicationLine()
         Try
@@ -206,6 +210,8 @@ Public Class Page_FLDQJC_ParameterSet
                         jpg = Nothing
                         Me.TextBox_JPGPath.Text = myFileStream
                         jpg = myFileName
+                    Else
+                        Exit Sub
                     End If
                     Try
                         fs = New FileStream(ofd.FileName.ToString, FileMode.Open, FileAccess.Read)
@@ -238,7 +244,11 @@ Public Class Page_FLDQJC_ParameterSet
                         conn.Close()
                         fs.Close()
                     Catch ex As Exception
+                        conn.Close()
+                        fs.Close()
                         MsgBox(ex.Message)
+                        button21.Content = "设置报告管理首页图片"
+                        Exit Sub
                     End Try
                     MsgBox("保存成功", vbInformation + vbOKOnly, "提示")
                     button21.Content = "设置报告管理首页图片"
