@@ -55,7 +55,6 @@ Public Class Page_FLDQJC_ReportMain
     Private Sub Page_FLDQJC_ReportMain_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
         Try
             ToDo_Timer.Interval = TimeSpan.FromMilliseconds(500)
-            ToDo_Timer.Start()
             WrapPanel8.Margin = New Thickness(29, 80 + top_rule, 12, 0)
             The_Resource = Me.FindResource("shortcutItemStyle")
             Dim Authorize_info As String '权限内容
@@ -146,6 +145,7 @@ Public Class Page_FLDQJC_ReportMain
                     End If
                 Next
             Next
+            ToDo_Timer.Start()
         Catch ex As Exception
             MsgBox("加载资源文件时出现错误！原因：" & ex.Message, MsgBoxStyle.Information, Title:="提示")
         End Try
