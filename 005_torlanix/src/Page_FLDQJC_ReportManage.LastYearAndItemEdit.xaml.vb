@@ -313,6 +313,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             ' above. The hazard grid is refreshed either way.
             Dim ChargeuniType As New OleDbConnection(the_svc.GetConnectionStrings(1, True, Read_The_Net_Type, MainModule.Province, SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, MainModule.sp1, True))
 
+            Try
             ChargeuniType.Open()
             Dim ChargeuniTypeString As String
 
@@ -330,6 +331,9 @@ Partial Public Class Page_FLDQJC_ReportManage
             ' matching rows are refreshed; otherwise each reload appends copies. adapter and
             ' dada_item must already exist here.
             Me.adapter.Fill(Me.dada_item)
+            Finally
+                ChargeuniType.Close()
+            End Try
             ' The grid shows DefaultView, so rows added to Tables(0) by the manual-add button
             ' appear in it without a rebind.
             Me.FLDQJC_TestItemDataGrid_YH.ItemsSource = Me.dada_item.Tables(0).DefaultView
