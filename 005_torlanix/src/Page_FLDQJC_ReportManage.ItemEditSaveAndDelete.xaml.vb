@@ -170,9 +170,11 @@ Partial Public Class Page_FLDQJC_ReportManage
                 btn.IsEnabled = False
                 Call Is_Edit(WrapPanel_M, False)
                 Call FLDQJC_Account(True)
+            Else
+                Exit Sub
             End If
-            ' Everything from here runs whether or not the user confirmed. A "No" still reloads
-            ' from the database, dropping unsaved grid edits, and still writes the log entry.
+            ' Everything from here runs only after the user confirmed. A "No" leaves unsaved
+            ' grid edits in place and writes no log entry.
             btn = Resources("good")
             btn.IsEnabled = False
             dataedit = 0
@@ -191,6 +193,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             ' select command changed.
             dada_item.Tables.Clear()
             adapter.Fill(dada_item)
+            conn_E.Close()
             ' Both grids share one view, so they always show the same rows and edits.
             FLDQJC_TestItemDataGrid_YH.ItemsSource = dada_item.Tables(0).DefaultView
             FLDQJC_TestItemDataGrid.ItemsSource = dada_item.Tables(0).DefaultView
