@@ -113,6 +113,7 @@ Partial Public Class Page_FLDQJC_ReportManage
 
             ' Subreports get no data until this handler supplies it, so it must be attached before
             ' RefreshReport.
+            RemoveHandler ReportViewer.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH
             AddHandler ReportViewer.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH
             ReportViewer.RefreshReport()
         Catch ex As Exception
