@@ -223,13 +223,15 @@ Partial Public Class Page_FLDQJC_ReportManage
             Dim bmp As System.Drawing.Bitmap = code39.CreateBarCode(strBarCode, strBarCode, strBarCode, 0, 0)
             Dim memoryStream As New MemoryStream()
             bmp.Save(memoryStream, System.Drawing.Imaging.ImageFormat.Jpeg)
+            bmp.Dispose()
             '设置当前流的位置为流的开始 
             memoryStream.Position = 0
-            ' A VB array bound is the upper index, so this array is one byte longer than the
-            ' stream. Its last byte stays zero and is stored with the image.
-            Dim data() As Byte = New Byte(memoryStream.Length) {}
+            ' A VB array bound is the upper index, so the bound is one less than the stream
+            ' length.
+            Dim data() As Byte = New Byte(memoryStream.Length - 1) {}
             memoryStream.Read(data, 0, Convert.ToInt32(memoryStream.Length))
             memoryStream.Flush()
+            memoryStream.Dispose()
             Dim boolen As Boolean = True
             ' Single quotes in the serial are doubled so it stays inside the SQL string literal.
             the_svc.EXE_SQL_CAL("", "update fldqjc_basicinformation set BarCodeImage=@imgDatat where serialnumber ='" & Label_Serialnumber.Content.ToString.Replace("'", "''") & "'" & global_sql, txtMsg, txtAffectRows, boolen, True, boolen, data, Province, DetectionUnit, LicenseNumber, sp1, True)
