@@ -2,6 +2,8 @@ Imports System.Data
 Imports System.Windows.Controls
 Imports System.Windows.Controls.Primitives
 Imports System.Windows.Input
+Imports System.Windows
+Imports System.Windows.Media
 Imports C1.WPF.Excel
 Imports C1.WPF
 Imports C1.C1Excel
@@ -163,10 +165,12 @@ Partial Public Class Page_FLDQJC_ReportManage
             If FLDQJC_TestItemDataGrid.SelectedIndex <> -1 Then
                 ' A DBNull TemplateTag skips every change here, while BeginningEdit handles the
                 ' same row as a non-template row.
+                Dim clicked As Integer = ClickedColumnIndex(e.OriginalSource)
+                If clicked <> -1 Then col = clicked + 1
                 If Not IsDBNull(FLDQJC_TestItemDataGrid.SelectedItem("TemplateTag")) Then
                     ' IsReadOnly covers the whole grid, so each branch sets editability for every
-                    ' cell until the next change, and col comes from the last BeginningEdit, not
-                    ' from the cell just clicked. Counting from 1, template rows allow 4 and 5,
+                    ' cell until the next change, and col is taken from the cell just clicked when
+                    ' there is one. Counting from 1, template rows allow 4 and 5,
                     ' other rows 2 to 6; a col of 0 or above 6 leaves the state as it was.
                     If FLDQJC_TestItemDataGrid.SelectedItem("TemplateTag").ToString = "1" Then
                         If col = 1 Then
@@ -287,6 +291,8 @@ Partial Public Class Page_FLDQJC_ReportManage
 
     Private Sub FLDQJC_TestItemDataGrid_MouseLeftButtonDown(sender As Object, e As MouseButtonEventArgs) Handles FLDQJC_TestItemDataGrid.MouseLeftButtonDown
         Try
+            Dim clicked As Integer = ClickedColumnIndex(e.OriginalSource)
+            If clicked <> -1 Then col = clicked
             ' With no selected row, SelectedItem is Nothing and indexing it throws, which is the
             ' case the catch message reports.
             If Not IsDBNull(FLDQJC_TestItemDataGrid.SelectedItem("TemplateTag")) Then
@@ -415,7 +421,7 @@ Partial Public Class Page_FLDQJC_ReportManage
 
             Me.Button_TestItem_dele_M_Click(Nothing, Nothing)
 
-            row1 = FLDQJC_TestItemDataGrid.Items(kk - 1) '得到即将上移的那一行的内容
+            If kk - 1 < FLDQJC_TestItemDataGrid.Items.Count Then row1 = FLDQJC_TestItemDataGrid.Items(kk - 1) '得到即将上移的那一行的内容
 
             Dim row As DataRow = dada_item.Tables("FLDQJC_TestItem").NewRow()
             Dim row_t As DataRowView = Nothing
@@ -492,5 +498,14 @@ Partial Public Class Page_FLDQJC_ReportManage
         End Try
 
     End Sub
+
+    Private Function ClickedColumnIndex(source As Object) As Integer
+        Dim d As DependencyObject = TryCast(source, DependencyObject)
+        While d IsNot Nothing AndAlso Not TypeOf d Is DataGridCell
+            If TypeOf d Is Visual Then d = VisualTreeHelper.GetParent(d) Else d = LogicalTreeHelper.GetParent(d)
+        End While
+        If d Is Nothing OrElse CType(d, DataGridCell).Column Is Nothing Then Return -1
+        Return CType(d, DataGridCell).Column.DisplayIndex
+    End Function
 
 End Class
