@@ -355,8 +355,8 @@ Partial Public Class Page_FLDQJC_ReportManage
 
 
             ' Edit and delete are on for the owner (Label77) at stage 1 or any even stage, and
-            ' always for the one named login. CInt throws on a non-numeric stage. The empty Catch
-            ' then leaves every button in its previous state.
+            ' always for the one named login. CInt throws on a non-numeric stage, as on a page
+            ' with no record. The Catch then turns edit and delete off.
             If ((CInt(TextBox_CurrentStatusTag.Text) = 1 And Label77.Content = LoginName) Or (CInt(TextBox_CurrentStatusTag.Text) Mod 2 = 0 And Label77.Content = LoginName)) Or (LoginName = "daltanex") Then
                 button_dele.IsEnabled = True
                 Button_TestItem_dele_M.IsEnabled = True
@@ -401,7 +401,10 @@ Partial Public Class Page_FLDQJC_ReportManage
 
 
         Catch ex As Exception
-
+            button_dele.IsEnabled = False
+            Button_TestItem_dele_M.IsEnabled = False
+            Button_YHdele.IsEnabled = False
+            button_edit.IsEnabled = False
         End Try
     End Sub
 
