@@ -93,10 +93,10 @@ Partial Public Class Page_FLDQJC_ReportManage
     Private Sub TextBlock1_MouseEnter(sender As Object, e As MouseEventArgs) Handles TextBlock1.MouseEnter
         Try
             Me.Cursor = Cursors.Hand
-            ' Mouse.GetPosition(Me) is relative to this page, not the screen, so the caption is
-            ' offset 150 left and 100 up from the pointer in page coordinates.
-            caption_window.Left = Mouse.GetPosition(Me).X - 150
-            caption_window.Top = Mouse.GetPosition(Me).Y - 100
+            ' The pointer position is converted from page to screen coordinates, so the caption
+            ' is offset 150 left and 100 up from the pointer on screen.
+            caption_window.Left = Me.PointToScreen(Mouse.GetPosition(Me)).X - 150
+            caption_window.Top = Me.PointToScreen(Mouse.GetPosition(Me)).Y - 100
             caption_window.Show()
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
@@ -252,6 +252,7 @@ Partial Public Class Page_FLDQJC_ReportManage
                 ' the grid's rows can later be saved through the same adapter.
                 builder = New OleDbCommandBuilder(adapter)
                 adapter.Fill(dada_item)
+                connect_dada_link.Close()
                 Me.FLDQJC_TestItemDataGrid.ItemsSource = dada_item.Tables(0).DefaultView
                 the_times_item = 1
             End If
@@ -279,6 +280,7 @@ Partial Public Class Page_FLDQJC_ReportManage
                 adapter_yh.SelectCommand = New OleDbCommand("SELECT   *  FROM  FLDQJC_TestHiddenDanger WHERE   SerialNumber= '" + Replace(CStr(Me.Label_Serialnumber.Content), "'", "''") + "' " + global_sql + " order by YHSequenceNumber", connect_dada_link)
                 builder_yh = New OleDbCommandBuilder(adapter_yh)
                 adapter_yh.Fill(dada_item_yh)
+                connect_dada_link.Close()
                 Me.FLDQJC_TestHiddenDangerDataGrid.ItemsSource = dada_item_yh.Tables(0).DefaultView
                 the_times_hiden = 1
             End If
