@@ -75,8 +75,8 @@ Partial Public Class Page_FLDQJC_ReportManage
     Private Sub Button_Tool_Click(sender As Object, e As RoutedEventArgs) Handles Button_Tool.Click
         Try
             Dim tool As New Window_FZBG_Tool
-            tool.ShowDialog()
             tool.WindowStartupLocation = Windows.WindowStartupLocation.CenterScreen
+            tool.ShowDialog()
 
         Catch ex As Exception
 
@@ -203,19 +203,25 @@ Partial Public Class Page_FLDQJC_ReportManage
                     Case "审批通过"
                         '=======================插入审批日志=========================
                         myprogress.Start()
-                        SubmitNextFlow("2", TextBox_CurrentStatusTag.Text)
-                        OperationLog(TextBox_SiteYearID.Text.ToString, TextBox_UnitName.Text, TextBox_UnitID.Text.ToString, "FLDQJC_BasicInformation", "FLDQJC_BasicInformation", "定期检测", "报告管理", ReportType, "提交流程", Flow_CurrentStatus, LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
-                        Add_Flow_times() '加一次审批次数
-                        refresh_todo()
-                        myprogress.Sstop()
+                        Try
+                            SubmitNextFlow("2", TextBox_CurrentStatusTag.Text)
+                            OperationLog(TextBox_SiteYearID.Text.ToString, TextBox_UnitName.Text, TextBox_UnitID.Text.ToString, "FLDQJC_BasicInformation", "FLDQJC_BasicInformation", "定期检测", "报告管理", ReportType, "提交流程", Flow_CurrentStatus, LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
+                            Add_Flow_times() '加一次审批次数
+                            refresh_todo()
+                        Finally
+                            myprogress.Sstop()
+                        End Try
                     Case "审批未通过"
                         '=======================插入审批日志=========================
                         myprogress.Start()
-                        SubmitBeforeFlow(Flow_CurrentStatusTag)
-                        OperationLog(TextBox_SiteYearID.Text.ToString, TextBox_UnitName.Text, TextBox_UnitID.Text.ToString, "FLDQJC_BasicInformation", "FLDQJC_BasicInformation", "定期检测", "报告管理", ReportType, "提交流程", Flow_CurrentStatus, LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
-                        Add_Flow_times() '加一次审批次数
-                        refresh_todo()
-                        myprogress.Sstop()
+                        Try
+                            SubmitBeforeFlow(Flow_CurrentStatusTag)
+                            OperationLog(TextBox_SiteYearID.Text.ToString, TextBox_UnitName.Text, TextBox_UnitID.Text.ToString, "FLDQJC_BasicInformation", "FLDQJC_BasicInformation", "定期检测", "报告管理", ReportType, "提交流程", Flow_CurrentStatus, LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
+                            Add_Flow_times() '加一次审批次数
+                            refresh_todo()
+                        Finally
+                            myprogress.Sstop()
+                        End Try
                     Case "未审批"
                         Me.Cursor = Cursors.Arrow
                         Exit Sub
@@ -263,7 +269,7 @@ Partial Public Class Page_FLDQJC_ReportManage
 
             If FLJC_BasicInformationDataGrid.Items.Count > 0 Then
 
-                FLJC_BasicInformationDataGrid.SelectedIndex = 1
+                FLJC_BasicInformationDataGrid.SelectedIndex = 0
 
 
             Else
