@@ -64,6 +64,9 @@ Partial Public Class Page_FLDQJC_ReportManage
                             adapter.Fill(dada_item)
                             FLDQJC_TestItemDataGrid.ItemsSource = dada_item.Tables(0).DefaultView
                         Catch ex As Exception
+                            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+                        Finally
+                            If conn_dada IsNot Nothing Then conn_dada.Close()
                         End Try
                         If FLDQJC_TestItemDataGrid.Items.Count = 0 Then
                         Else
@@ -233,7 +236,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             End If
         Catch ex As Exception
             MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", 16, "错误")
-            Me.TextBox_TestDate.Focus()
+            Me.TextBox_LastRecheckDate.Focus()
         End Try
     End Sub
 
@@ -248,7 +251,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             End If
         Catch ex As Exception
             MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", 16, "错误")
-            Me.TextBox_TestDate.Focus()
+            Me.TextBox_RegistryDate.Focus()
         End Try
     End Sub
 
