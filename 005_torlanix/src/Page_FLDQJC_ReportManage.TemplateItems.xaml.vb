@@ -361,8 +361,8 @@ Partial Public Class Page_FLDQJC_ReportManage
             TextBox_TemplateTag_T.Text = 0
 
             ' Items.Count is read before the dialog runs, so for a grid of 12 rows the new item
-            ' starts as 12 in both the box and the global.
-            TextBox_ItemId_T.Text = TempLate_FLDQJC_DataGrid.Items.Count
+            ' starts as 13 in both the box and the global.
+            TextBox_ItemId_T.Text = TempLate_FLDQJC_DataGrid.Items.Count + 1
 
             TextBox_ItemCategory2_T.Text = "等电位连接及接地"
 
@@ -374,7 +374,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             '将检测模板的内容写入公共变量TestItem_xxxx中传递到检测项目对话框
 
             MainModule.TestItem_TemplateTag = 0
-            MainModule.TestItem_SequenceNumber = TempLate_FLDQJC_DataGrid.Items.Count
+            MainModule.TestItem_SequenceNumber = TempLate_FLDQJC_DataGrid.Items.Count + 1
 
             If Len(Trim(TextBox_ProtectionGrade.Text)) > 0 Then
                 MainModule.TestItem_ProtectionGrade = TextBox_ProtectionGrade.Text
