@@ -203,7 +203,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             TextBox_Find1.Text = Now.Year.ToString & "年01月01日"
             TextBox_Find2.Text = Now.ToString("yyyy" & "年" & "MM" & "月" & "dd" & "日")
         Catch ex As Exception
-            the_process.Sstop()
+            If the_process IsNot Nothing Then the_process.Sstop()
             the_process = Nothing
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
