@@ -396,6 +396,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
 				' tests keep their previous number.
 				If secondfindclick Then
 					For Each the_button In the_LCJK_Button
+						If the_button Is Nothing Then Continue For
 						If the_button.Button.Content = "建（构）筑物" Then
 							the_button.number.Text = dada_t.Tables(0).Select("ReportTypeName='建（构）筑物'").Count.ToString
 						End If
