@@ -140,9 +140,9 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             Next
 
             ' The match is a substring match, so reports named 其它场所2 also contain 其它场所. They are
-            ' counted here as well as under the 其它场所2 button below.
+            ' left out here and counted only under the 其它场所2 button below.
             ReportTypeName_Find = "其它场所"
-            r_count = dada_t.Tables(0).Select("CurrentStatusTag < '" & Report_CurrentStatus_High & "' AND CurrentStatusTag > '" & Report_CurrentStatus_Low & "'  and ReportTypeName like '%" & ReportTypeName_Find & "%'").GetUpperBound(0)
+            r_count = dada_t.Tables(0).Select("CurrentStatusTag < '" & Report_CurrentStatus_High & "' AND CurrentStatusTag > '" & Report_CurrentStatus_Low & "'  and ReportTypeName like '%" & ReportTypeName_Find & "%' and NOT (ReportTypeName like '%其它场所2%')").GetUpperBound(0)
             For Each abutton As LCJK_Button In the_LCJK_Button
                 If abutton IsNot Nothing Then
                     If abutton.Button.Content = "其它场所" Then
