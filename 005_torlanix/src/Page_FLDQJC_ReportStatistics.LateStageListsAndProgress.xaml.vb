@@ -256,6 +256,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                 If Not IsDBNull(dr("CurrentStatusTag")) Then
                     If dr("CurrentStatusTag") > 11 Then
                         dr("RemainingProgress") = 1
+                        Continue For
                     End If
                 End If
                 If IsDBNull(dr("RemainingProgress")) Then
