@@ -420,6 +420,7 @@ Partial Public Class Page_FLDQJC_TestState
 
     Private Sub FLDQJC_BasicInformationDataGrid_MouseUp(sender As Object, e As MouseButtonEventArgs) Handles FLDQJC_BasicInformationDataGrid.MouseUp
         Try
+            If Me.FLDQJC_BasicInformationDataGrid.SelectedItem Is Nothing Then Exit Sub
 
             Unit_Name_ID = Me.FLDQJC_BasicInformationDataGrid.SelectedItem("UnitID")
             UnitsFile_Basic = the_svc.EXE_SQL_UnitsFile("", "SELECT * FROM FLDQJC_UnitsFile WHERE  UnitID ='" & Unit_Name_ID.ToString & "' " & global_sql & " ORDER BY SortID DESC", txtMsg, txtAffectRows, sp, False, sp, Nothing, Me.FLDQJC_BasicInformationDataGrid.SelectedItem("Province").ToString, Me.FLDQJC_BasicInformationDataGrid.SelectedItem("City").ToString, Me.FLDQJC_BasicInformationDataGrid.SelectedItem("District").ToString, sp1, True)
@@ -435,7 +436,7 @@ Partial Public Class Page_FLDQJC_TestState
 
 
         Catch ex As Exception
-
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 
