@@ -135,14 +135,13 @@ hWndNewParent As Integer) As Long
             UserControl_ShowMaps.AxMap1.Focus()
 
             R = Nothing
-            ' Only rows whose sitegps_e is numeric get a point. sitegps_n is converted at each
-            ' showbmp call without a check, so a non-numeric value there throws into the Catch
-            ' below and plotting stops.
+            ' Only rows whose sitegps_e and sitegps_n are both numeric get a point. Other rows
+            ' are skipped and plotting goes on with the next row.
             For i As Integer = 0 To Call_Window.FLDQJC_BasicInformationDataGrid.Items.Count - 1
 
                 R = DirectCast(Call_Window.FLDQJC_BasicInformationDataGrid.Items(i), DataRowView)
                 R.BeginEdit()
-                If IsNumeric(R("sitegps_e")) Then
+                If IsNumeric(R("sitegps_e")) AndAlso IsNumeric(R("sitegps_n")) Then
                     ' Icon family depends on the selected state type. "收费" uses fee icons (Y_*),
                     ' "行业类别" plots nothing, and anything else picks an icon set by detection
                     ' cycle.
@@ -259,8 +258,9 @@ hWndNewParent As Integer) As Long
             Me.Cursor = Cursors.Arrow
             Call_Window.Cursor = Cursors.Arrow
         Catch ex As Exception
-            ' The window was hidden at the start and is not shown again on this path. Only the
-            ' progress box and the cursors are restored here.
+            ' The window was hidden at the start and is shown again on this path. The progress
+            ' box and the cursors are restored here as well.
+            Me.Show()
             P.Sstop()
             P = Nothing
             Me.Cursor = Cursors.Arrow
@@ -327,9 +327,8 @@ hWndNewParent As Integer) As Long
                 MsgBox("请输入有效数值！", MsgBoxStyle.Information, "提示")
 
             ElseIf TextBox3.Text > 4 And TextBox3.Text < 400 Then
-                ' Integer.Parse throws on a decimal entry such as "50.5", which passed the checks
-                ' above, and the Catch then reports it.
-                Dim z As New MapInfo.Geometry.Distance(Integer.Parse(TextBox3.Text), DistanceUnit.Mile)
+                ' A decimal entry such as "50.5", which passed the checks above, is accepted as is.
+                Dim z As New MapInfo.Geometry.Distance(Double.Parse(TextBox3.Text), DistanceUnit.Mile)
                 UserControl_ShowMaps.AxMap1.Map.Zoom = z
 
             Else
