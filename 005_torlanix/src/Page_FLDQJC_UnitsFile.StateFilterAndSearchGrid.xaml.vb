@@ -147,7 +147,7 @@ Partial Public Class Page_FLDQJC_UnitsFile
                 DataInformation("FLDQJC_UnitsFile_Branch", "Select_1")
                 DataInformation("FLDQJC_UnitsFile_Site", "Select_1")
                 TabItem_UnitsFile.Focus()
-                FLJC_UnitsFileDataGrid.SelectedItem = 0
+                FLJC_UnitsFileDataGrid.SelectedIndex = 0
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
