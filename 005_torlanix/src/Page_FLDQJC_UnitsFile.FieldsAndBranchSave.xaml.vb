@@ -187,19 +187,20 @@ Partial Public Class Page_FLDQJC_UnitsFile
 
             ' "1" is add mode and "2" is edit mode. Any other value skips both the insert and the
             ' update.
-            If isaddoredit_1 = 1 Then
+            If isaddoredit_1 = "1" Then
 
                 DataInformation("FLDQJC_UnitsFile_Branch", "Insert")
                 ' Msg "2" from DataInformation stops the save before logging. It is cleared so the
                 ' next save starts fresh.
                 If Msg = "2" Then
                     Msg = ""
+                    Me.Cursor = System.Windows.Input.Cursors.Arrow
                     Exit Sub
                 End If
 
                 OperationLog(TextBox_BranchID.Text.ToString, TextBox_BRName.Text, TextBox_BranchID.Text.ToString, "FLDQJC_UnitsFile_Branch", "UnitFile_001", "定期检测", "单位建档", "下属机构", "添加", "添加", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
             End If
-            If isaddoredit_1 = 2 Then
+            If isaddoredit_1 = "2" Then
                 ' The state was changed during this edit, so a dated from/to note is appended and
                 ' the change time is reset to now.
                 If Me.TextBox_BRState.Text <> strStateName Then
@@ -216,6 +217,7 @@ Partial Public Class Page_FLDQJC_UnitsFile
                 DataInformation("FLDQJC_UnitsFile_Branch", "Update")
                 If Msg = "2" Then
                     Msg = ""
+                    Me.Cursor = System.Windows.Input.Cursors.Arrow
                     Exit Sub
                 End If
 
