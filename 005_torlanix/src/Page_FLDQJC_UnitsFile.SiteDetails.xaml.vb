@@ -143,6 +143,11 @@ Partial Public Class Page_FLDQJC_UnitsFile
                     WrapPanel_UnitsFileSite.DataContext = FLJC_UnitsFile_SiteDataGrid.SelectedItem
                     Label_Branch.DataContext = Me.FLJC_UnitsFile_BranchDataGrid.SelectedItem
                 End If
+            Else
+                Site_TextBox_dq.Text = 0
+                Site_TextBlock_zong.Text = "/" + FLJC_UnitsFile_SiteDataGrid.Items.Count.ToString
+                TabItem_UnitsFileSite.IsHitTestVisible = False
+                TabItem_UnitsFileSite.Foreground = BackColor_set_F
             End If
 
             ' Site_TextBox_dq holds the one-based position as text, and VB compares it with 1
