@@ -84,6 +84,7 @@ Partial Public Class Page_FLDQJC_UnitsFile
 
                     ReportViewer.LocalReport.ReportPath = System.IO.Directory.GetCurrentDirectory() & "\report\Report_FLDQJC_UnitsFileTB.rdlc"
                     ReportViewer.SetDisplayMode(DisplayMode.PrintLayout)
+                    ReportViewer.LocalReport.DataSources.Clear()
                     ReportViewer.LocalReport.DataSources.Add(New ReportDataSource("DataSet1", ds3.Tables(0)))
                     ReportViewer.LocalReport.SetParameters(New ReportParameter("Report", CStr(UnitsNumber)))
                     ReportViewer.LocalReport.SetParameters(New ReportParameter("UnitsClose", CStr(IsCloseAll.Tables(0).Rows.Count)))
@@ -146,13 +147,13 @@ Partial Public Class Page_FLDQJC_UnitsFile
                 Case "下属机构"
                     If TextBox_UnitID.Text = "" Then
                         ComboBox_QueryType.Text = "独立法人单位"
+                        MsgBox("请先查询独立法人单位并点击相应的单位名称后再查询下属机构！", vbInformation + vbOKOnly, "提示")
                     End If
-                    MsgBox("请先查询独立法人单位并点击相应的单位名称后再查询下属机构！", vbInformation + vbOKOnly, "提示")
                 Case "场所"
                     If TextBox_BranchID.Text = "" Then
                         ComboBox_QueryType.Text = "下属机构"
+                        MsgBox("请先查询独立法人单位和下属机构后点相应的下属机构名称再查询场所！", vbInformation + vbOKOnly, "提示")
                     End If
-                    MsgBox("请先查询独立法人单位和下属机构后点相应的下属机构名称再查询场所！", vbInformation + vbOKOnly, "提示")
             End Select
 
         Catch ex As Exception
