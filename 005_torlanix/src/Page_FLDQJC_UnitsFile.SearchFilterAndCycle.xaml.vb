@@ -10,9 +10,10 @@ Partial Public Class Page_FLDQJC_UnitsFile
 
 
     Private Sub Button_Filter_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_Filter.Click
+        Dim proc_step As Class_Progress = Nothing
         Try
             Cursor = Cursors.Wait
-            Dim proc_step As New Class_Progress("加载进度", "正在查询分析数据...", 40)
+            proc_step = New Class_Progress("加载进度", "正在查询分析数据...", 40)
             proc_step.Start()
 
             Dim sql_str As String
@@ -197,6 +198,10 @@ Partial Public Class Page_FLDQJC_UnitsFile
             proc_step = Nothing
             Cursor = Cursors.Arrow
         Catch ex As System.Exception
+            If proc_step IsNot Nothing Then
+                proc_step.Sstop()
+                proc_step = Nothing
+            End If
             Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
         End Try
