@@ -175,7 +175,7 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
                 button_edit.IsEnabled = True '修改
             Else
                 If FLDQJC_UnitsFile_ChargeDataGrid.Items.Count > 0 Then
-                    FLDQJC_UnitsFile_ChargeDataGrid.SelectedItem = 0
+                    FLDQJC_UnitsFile_ChargeDataGrid.SelectedIndex = 0
 
                     daSet = the_svc.EXE_SQL_CAL("", "SELECT  * FROM      Limits_User WHERE   (DepartmentName IN (SELECT   DepartmentName FROM      BasicInfo_Department WHERE   (DepartmentType = '业务'))) and name='" + Replace(LoginName, "'", "''") + "'" + global_sql + " order by DepartmentName", txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     If txtAffectRows > 0 Then
