@@ -369,12 +369,12 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
                     global_sql = "select * FROM FLDQJC_UnitsFile_Charge where TestPopedom='" +
                                 SqlLiteral(Basic_Department.Tables(0).Rows(C1_for).Item("DepartmentName")) + "'  and( ReceiptsCost <> ReceivableCost or ReceiptsCost is null) " + sql_1 + MainModule.global_sql
 
-                    ' 欠款金额 adds each matching row's whole ReceivableCost, not the unpaid part. For
-                    ' example, a row with 500 receivable and 200 received adds 500. In SQL, a row
+                    ' 欠款金额 adds each matching row's unpaid part. For example, a row with 500
+                    ' receivable and 200 received adds 300. In SQL, a row
                     ' whose ReceivableCost is null and ReceiptsCost is set compares as unknown and
-                    ' is left out. An overpaid row is included.
+                    ' is left out. An overpaid row is left out.
                     daSet = the_svc.EXE_SQL_CAL("", "select * FROM FLDQJC_UnitsFile_Charge where TestPopedom='" +
-                                SqlLiteral(Basic_Department.Tables(0).Rows(C1_for).Item("DepartmentName")) + "'  and( ReceiptsCost <> ReceivableCost or ReceiptsCost is null) " + sql_1 +
+                                SqlLiteral(Basic_Department.Tables(0).Rows(C1_for).Item("DepartmentName")) + "'  and( ReceiptsCost < ReceivableCost or ReceiptsCost is null) " + sql_1 +
                                  MainModule.global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing,
                                  Province, DetectionUnit, LicenseNumber, sp1, True)
 
@@ -384,7 +384,9 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
                     ' the amount stays 0.
                     For c_li = 0 To txtAffectRows - 1
                         If Not IsDBNull(daSet.Tables(0).Rows(c_li).Item("ReceivableCost")) Then
-                            total_difference = total_difference + Double.Parse(daSet.Tables(0).Rows(c_li).Item("ReceivableCost").ToString)
+                            Dim received_cost As Double = 0
+                            If Not IsDBNull(daSet.Tables(0).Rows(c_li).Item("ReceiptsCost")) Then received_cost = Double.Parse(daSet.Tables(0).Rows(c_li).Item("ReceiptsCost").ToString)
+                            total_difference = total_difference + Double.Parse(daSet.Tables(0).Rows(c_li).Item("ReceivableCost").ToString) - received_cost
                         Else
                             MsgBox(daSet.Tables(0).Rows(c_li).Item("unitname").ToString & " 应收款异常！", MsgBoxStyle.Information, "警告")
 
