@@ -77,13 +77,13 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
             End If
 
             ' At position 1, First and Previous are off. The last-position test below compares
-            ' against the row count of the whole UFChange_Basic table, not the grid's item count.
+            ' against the grid's item count.
             If TextBox_dq.Text = 1 Then
                 button_last.IsEnabled = True
                 button_first.IsEnabled = False
                 Button_previous.IsEnabled = False
                 button_next.IsEnabled = True
-            ElseIf TextBox_dq.Text = UFChange_Basic.Tables(0).Rows.Count.ToString Then
+            ElseIf TextBox_dq.Text = FLDQJC_UnitsFile_ChargeDataGrid.Items.Count.ToString Then
                 button_last.IsEnabled = False
                 button_first.IsEnabled = True
                 Button_previous.IsEnabled = True
@@ -97,7 +97,7 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
 
             ' This must stay after the block above. It overrides it for the single-row case, where
             ' position 1 is also the last, so all four buttons go off.
-            If TextBox_dq.Text = 1 And TextBox_dq.Text = UFChange_Basic.Tables(0).Rows.Count Then
+            If TextBox_dq.Text = 1 And TextBox_dq.Text = FLDQJC_UnitsFile_ChargeDataGrid.Items.Count Then
                 button_last.IsEnabled = False
                 button_first.IsEnabled = False
                 Button_previous.IsEnabled = False
@@ -143,7 +143,7 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
                 ' matching rows, and the source table stays whole for the next filter.
                 dt2 = UnitsFile_Basic.Tables(0).Clone()
                 ' The %…% pattern matches anywhere in the name. An empty filter matches every row.
-                Dim dr() As DataRow = UnitsFile_Basic.Tables(0).Select("UnitName Like '%" & TextBox_UnitsFile_Filter.Text & "%'")
+                Dim dr() As DataRow = UnitsFile_Basic.Tables(0).Select("UnitName Like '%" & Replace(TextBox_UnitsFile_Filter.Text, "'", "''") & "%'")
                 Dim j As Integer = 0
                 ' For an empty match GetUpperBound returns -1, so the loop does not run and the
                 ' grid shows no rows.
@@ -164,7 +164,7 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
                 dt2 = UFChange_Basic.Tables(0).Clone()
                 ' The year must match exactly as text, unlike the Find button's year, which uses
                 ' LIKE.
-                Dim dr() As DataRow = UFChange_Basic.Tables(0).Select("unitname like '%" & TextBox_UnitsFile_Filter.Text & "%' and test_year = '" & TextBox_Year.Text & "'")
+                Dim dr() As DataRow = UFChange_Basic.Tables(0).Select("unitname like '%" & Replace(TextBox_UnitsFile_Filter.Text, "'", "''") & "%' and test_year = '" & TextBox_Year.Text & "'")
                 Dim j As Integer = 0
                 For j = 0 To dr.GetUpperBound(0)
                     dt2.ImportRow(dr(j))
