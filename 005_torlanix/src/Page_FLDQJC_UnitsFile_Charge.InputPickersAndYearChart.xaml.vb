@@ -285,11 +285,11 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
     '应收数
     Public Function Get_Requred_Number(ByVal TestPopedom As String, ByVal Year As String, ByVal Month As String) As Integer
         Try
-            Dim Result As Integer = 0
-            ' The month runs from day 1 to DaysInMonth. For example, 2012 and 2 give Feb 1 to Feb
-            ' 29.
+            Dim Result As Decimal = 0
+            ' The month runs from day 1 up to, but not including, day 1 of the next month. For
+            ' example, 2012 and 2 give Feb 1 up to Mar 1.
             Dim Dt_Begin As Date = New Date(Integer.Parse(Year), Integer.Parse(Month), 1)
-            Dim Dt_End As Date = New Date(Integer.Parse(Year), Integer.Parse(Month), Date.DaysInMonth(Integer.Parse(Year), Integer.Parse(Month)))
+            Dim Dt_End As Date = Dt_Begin.AddMonths(1)
             Dim dt_Change As DataTable
             Dim dr_Change As DataRow() = Nothing
             If UFChange_Basic.Tables(0) IsNot Nothing Then
@@ -297,7 +297,7 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
                 dt_Change = UFChange_Basic.Tables(0).Clone
                 ' TestPopedom is matched as a substring, so one scope name also picks up records
                 ' whose scope contains it.
-                dr_Change = UFChange_Basic.Tables(0).Select("TestPopedom like " + "'%" + TestPopedom + "%'" + " and " + "DataAddnew_Time>=" + "'" + Dt_Begin + "'" + " and " + " DataAddnew_Time<= " + "'" + Dt_End + "'")
+                dr_Change = UFChange_Basic.Tables(0).Select("TestPopedom like " + "'%" + TestPopedom + "%'" + " and " + "DataAddnew_Time>=" + "'" + Dt_Begin + "'" + " and " + " DataAddnew_Time< " + "'" + Dt_End + "'")
                 For m As Integer = 0 To dr_Change.GetUpperBound(0)
                     dt_Change.ImportRow(dr_Change(m))
                 Next
@@ -305,10 +305,10 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
             For n = 0 To (dr_Change.Length - 1)
                 ' Records with no ReceiptsCost are skipped rather than counted as zero.
                 If IsDBNull(dr_Change(n).Item("ReceiptsCost")) Then Continue For
-                ' Integer.Parse accepts whole numbers only.
-                Result = Result + Integer.Parse(dr_Change(n).Item("ReceiptsCost").ToString)
+                ' Decimal.Parse accepts fractional amounts as well as whole numbers.
+                Result = Result + Decimal.Parse(dr_Change(n).Item("ReceiptsCost").ToString)
             Next
-            Return Result
+            Return CInt(Result)
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -349,9 +349,9 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
             If ofd.ShowDialog() = True Then
                 ' The stream is closed by Using even when the export throws.
                 Using s As Stream = ofd.OpenFile()
-                    ' The extension check is case-sensitive. Any name not ending in lowercase
-                    ' ".jpg" is written as PNG.
-                    If ofd.SafeFileName.EndsWith(".jpg") Then
+                    ' The extension check ignores case. Any name not ending in ".jpg" is written
+                    ' as PNG.
+                    If ofd.SafeFileName.EndsWith(".jpg", StringComparison.OrdinalIgnoreCase) Then
                         C1.WPF.C1Chart.Extended.Export.SaveImage(chart.c1chart, s, C1.WPF.C1Chart.Extended.ImageFormat.Jpeg)
                     Else
                         C1.WPF.C1Chart.Extended.Export.SaveImage(chart.c1chart, s, C1.WPF.C1Chart.Extended.ImageFormat.Png)
