@@ -119,6 +119,10 @@ Class Page_FLSJSH_Main_sub
         End Try
     End Sub
 
+    Private Sub Page_SJSH_Main_Unloaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        ToDo_Timer.Stop()
+    End Sub
+
     Private Sub Border_SJSC_MouseDown(sender As Object, e As MouseButtonEventArgs) Handles Border_SJSC.MouseDown
         Try
 
