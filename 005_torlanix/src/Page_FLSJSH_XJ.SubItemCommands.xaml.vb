@@ -296,6 +296,7 @@ Partial Public Class Page_FLSJSH_XJ
                 sql = " SELECT * FROM SJSH_tblContent WHERE (SubItemID = '" & SJSH_SubItemID.ToString & "') " & global_sql & " order by TempLateID"
                 ' 创建数据库读写连接
                 Dim sqlConn As New OleDbConnection(the_svc.GetConnectionStrings(1, True, Read_The_Net_Type, Province, DetectionUnit, LicenseNumber, sp1, True))
+                Try
                 sqlConn.Open()
                 ' The adapter is reused, and its SelectCommand is replaced on every call.
                 adapter.SelectCommand = New OleDbCommand(sql, sqlConn)
@@ -303,6 +304,9 @@ Partial Public Class Page_FLSJSH_XJ
                 builder = New OleDbCommandBuilder(adapter)
                 ' 把数据添加到数据表
                 adapter.Fill(test_item)
+                Finally
+                    sqlConn.Close()
+                End Try
                 ' 将数据绑定到DataGrid
                 SJSH_tblContentDataGrid.ItemsSource = test_item.Tables(0).DefaultView
             Catch ex As OleDbException
