@@ -241,7 +241,8 @@ Partial Public Class Page_FLSJSH_XJ
                     UpdateBasicInfo_Flow()
 
                 Case Else
-
+                    Me.Cursor = Cursors.Arrow
+                    MsgBox("提交流程状态时出现错误，错误代码：" & txtMsg, MsgBoxStyle.Critical, SoftWare_Name)
             End Select
 
         Catch ex As Exception
