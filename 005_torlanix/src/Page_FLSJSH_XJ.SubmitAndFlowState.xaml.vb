@@ -52,8 +52,8 @@ Partial Public Class Page_FLSJSH_XJ
                     Flow_CurrentStatusTag = TextBox_CurrentStatusTag.Text
                     Flow_LoadType = "查看审批过程"
                     Dim wdlg_ApprovalFlow As New Window_ApprovalFlow
-                    wdlg_ApprovalFlow.ShowDialog()
                     wdlg_ApprovalFlow.Topmost = True
+                    wdlg_ApprovalFlow.ShowDialog()
                     Me.Cursor = Cursors.Arrow       ' 光标设置为默认形状
                     ClearVariable()
                     Return
@@ -132,7 +132,7 @@ Partial Public Class Page_FLSJSH_XJ
                     ExplicitUpdate(WrapPanel_FlowTime)
                     the_svc.EXE_SQL_CAL("", "update SJSH_tblItem set SubmitTime='" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',CurrentStatusTag='" & SqlText(TextBox_CurrentStatusTag.Text) & "',CurrentStatus='" & SqlText(TextBox_CurrentStatus.Text) & "',Operator='" & SqlText(TextBox_Operator.Text) & "',ApprovalStateName='" & SqlText(TextBox_ApprovalStateName.Text) & "',FlowName='" & SqlText(TextBox_FlowName.Text) & "',TimeLimit='" & SqlText(TextBox_TimeLimit.Text) & "',RemainingProgress='" & SqlText(TextBox_RemainingProgress.Text) & "',TestPopedom='" & SqlText(Department) & "' where ItemNo='" & SqlText(Label_ItemNo.Content) & "' and LicenseNumber='" & SqlText(LicenseNumber) & "'" & global_sql, txtMsg, txtAffectRows, blnreadonly, False, blnreadonly, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     MsgBox("发现错误已经修复，请以任务创建者身份进行登录，然后点击提交按钮，该任务将进入业务流程的第一个环节！", MsgBoxStyle.Information, "提示")
-                    OperationLog(TextBox_ItemID.Text.ToString, TextBox_ItemName.Text, TextBox_ItemID.Text.ToString, "FLDQJC_BasicInformation", "FLDQJC_BasicInformation", "定期检测", "报告管理", ReportType, "修复异常", "修复异常", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
+                    OperationLog(TextBox_ItemID.Text.ToString, TextBox_ItemName.Text, TextBox_ItemID.Text.ToString, "SJSH_tblItem", "SJSH_tblItem", "设计评价", "报告管理", ReportType, "修复异常", "修复异常", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
                 Else
                     DaSet = the_svc.EXE_SQL_CAL("", "select * from Public_FlowRecord where reportnumber='" & SqlText(TextBox_ItemNO.Text) & "' and isprocess='0' and LicenseNumber='" & SqlText(LicenseNumber) & "'" & global_sql, txtMsg, txtAffectRows, blnreadonly, False, blnreadonly, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     dt = DaSet.Tables(0)
@@ -146,7 +146,7 @@ Partial Public Class Page_FLSJSH_XJ
                             ExplicitUpdate(WrapPanel_FlowTime)
                             the_svc.EXE_SQL_CAL("", "update SJSH_tblItem set SubmitTime='" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',CurrentStatusTag='" & SqlText(TextBox_CurrentStatusTag.Text) & "',CurrentStatus='" & SqlText(TextBox_CurrentStatus.Text) & "',Operator='" & SqlText(TextBox_Operator.Text) & "',ApprovalStateName='" & SqlText(TextBox_ApprovalStateName.Text) & "',FlowName='" & SqlText(TextBox_FlowName.Text) & "',TimeLimit='" & SqlText(TextBox_TimeLimit.Text) & "',RemainingProgress='" & SqlText(TextBox_RemainingProgress.Text) & "',TestPopedom='" & SqlText(Department) & "' where ItemNo='" & SqlText(Label_ItemNo.Content) & "' and LicenseNumber='" & SqlText(LicenseNumber) & "'" & global_sql, txtMsg, txtAffectRows, blnreadonly, False, blnreadonly, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                             MsgBox("发现错误已经修复，请以任务创建者身份进行登录，然后点击提交按钮，该任务将进入业务流程的第一个环节！", MsgBoxStyle.Information, "提示")
-                            OperationLog(TextBox_ItemID.Text.ToString, TextBox_ItemName.Text, TextBox_ItemID.Text.ToString, "FLDQJC_BasicInformation", "FLDQJC_BasicInformation", "定期检测", "报告管理", ReportType, "修复异常", "删除未处理的流程", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
+                            OperationLog(TextBox_ItemID.Text.ToString, TextBox_ItemName.Text, TextBox_ItemID.Text.ToString, "SJSH_tblItem", "SJSH_tblItem", "设计评价", "报告管理", ReportType, "修复异常", "删除未处理的流程", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
                         Else
                             TextBox_CurrentStatus.Text = dt.Rows(0).Item("CurrentStatus")
                             TextBox_CurrentStatusTag.Text = dt.Rows(0).Item("CurrentStatusTag")
@@ -155,7 +155,7 @@ Partial Public Class Page_FLSJSH_XJ
                             ExplicitUpdate(WrapPanel_FlowTime)
                             the_svc.EXE_SQL_CAL("", "update SJSH_tblItem set SubmitTime='" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',CurrentStatusTag='" & SqlText(TextBox_CurrentStatusTag.Text) & "',CurrentStatus='" & SqlText(TextBox_CurrentStatus.Text) & "',Operator='" & SqlText(TextBox_Operator.Text) & "',ApprovalStateName='" & SqlText(TextBox_ApprovalStateName.Text) & "',FlowName='" & SqlText(TextBox_FlowName.Text) & "',TimeLimit='" & SqlText(TextBox_TimeLimit.Text) & "',RemainingProgress='" & SqlText(TextBox_RemainingProgress.Text) & "',TestPopedom='" & SqlText(Department) & "' where ItemNo='" & SqlText(Label_ItemNo.Content) & "' and LicenseNumber='" & SqlText(LicenseNumber) & "'" & global_sql, txtMsg, txtAffectRows, blnreadonly, False, blnreadonly, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                             MsgBox("异常流程状态修复成功！", MsgBoxStyle.Information, "提示")
-                            OperationLog(TextBox_ItemID.Text.ToString, TextBox_ItemName.Text, TextBox_ItemID.Text.ToString, "FLDQJC_BasicInformation", "FLDQJC_BasicInformation", "定期检测", "报告管理", ReportType, "修复异常", "修复异常", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
+                            OperationLog(TextBox_ItemID.Text.ToString, TextBox_ItemName.Text, TextBox_ItemID.Text.ToString, "SJSH_tblItem", "SJSH_tblItem", "设计评价", "报告管理", ReportType, "修复异常", "修复异常", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
                         End If
                     Else
                         MsgBox("没有发现异常流程状态！", MsgBoxStyle.Information, "提示")
