@@ -91,6 +91,7 @@ Partial Public Class Page_FLSJSH_XJ
                 Call ClearVariable()
 
             End If
+            Me.Cursor = Cursors.Arrow
 
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
@@ -130,7 +131,7 @@ Partial Public Class Page_FLSJSH_XJ
             the_svc.EXE_SQL_CAL("", strSQL_Insert, txtMsg, txtAffectRows, sp, False, False, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
 
             If txtMsg <> "执行成功！" Then
-                MsgBox("在业务流程返回重办过程中出现错误！" & vbCr & "错误原因：" & txtMsg)
+                Throw New Exception("在业务流程返回重办过程中出现错误！" & vbCr & "错误原因：" & txtMsg)
 
             End If
 
@@ -138,7 +139,7 @@ Partial Public Class Page_FLSJSH_XJ
             Call Sub_UpdateBasicInfo_Flow()
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("提交流程状态时出现错误，错误代码：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
+            Throw
         End Try
     End Sub
 
