@@ -200,7 +200,7 @@ Partial Public Class Page_FLSJSH_XJ
 
             sql = "SELECT  * FROM SJSH_tblContent" & _
                          " WHERE   (SubItemID = '" & SJSH_SubItemID.ToString & "')" & _
-                         " where 1=1 " & global_sql & _
+                         " AND 1=1 " & global_sql & _
                          " ORDER BY TempLateID"
 
             Dim ds_Content As DataSet = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
