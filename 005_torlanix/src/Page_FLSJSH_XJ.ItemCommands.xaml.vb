@@ -116,6 +116,9 @@ Partial Public Class Page_FLSJSH_XJ
                 Exit Sub
             End If
             If MsgBox("该记录被删除后也会保存为永久历史数据但是不参与统计查询，要删除这条记录会导致这个项目的所有子项目及数据信息同时删除，删除后不可恢复，真的要删除这条记录吗？", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "提示") = MsgBoxResult.Yes Then
+                Dim delItemID As String = TextBox_ItemID.Text.ToString
+                Dim delItemName As String = TextBox_ItemName.Text
+                Dim delItemNO As String = TextBox_ItemNO.Text
                 ' Quotes are doubled to keep the values inside the SQL string literals. global_sql
                 ' is appended to both the delete and the reload, so both see the same extra
                 ' condition.
@@ -134,7 +137,7 @@ Partial Public Class Page_FLSJSH_XJ
                 WrapPanel3.DataContext = Me.SJSH_tblItemDataGrid.SelectedItem
                 WrapPanel77.DataContext = Me.SJSH_tblItemDataGrid.SelectedItem
                 WrapPanel_tblItem.DataContext = Me.SJSH_tblItemDataGrid.SelectedItem
-                OperationLog(TextBox_ItemID.Text.ToString, TextBox_ItemName.Text, TextBox_ItemID.Text.ToString, "SJSH_tblItem", TextBox_ItemNO.Text, "设计评价", "项目基础信息", ReportTypeName, "删除", "删除", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
+                OperationLog(delItemID, delItemName, delItemID, "SJSH_tblItem", delItemNO, "设计评价", "项目基础信息", ReportTypeName, "删除", "删除", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
             End If
             is_edit1(False)
 
