@@ -319,12 +319,16 @@ Partial Public Class Page_FLSJSH_XJ
                     Dim strSql As String = " SELECT * FROM SJSH_tblContent WHERE (SubItemID = '" + SJSH_SubItemID.ToString + "') " + global_sql + "  order by TempLateID"
                     Dim conn As OleDbConnection = New OleDbConnection(the_svc.GetConnectionStrings(1, True, Read_The_Net_Type, Province, DetectionUnit, LicenseNumber, sp1, True))
                     conn.Open()
-                    adapter.SelectCommand = New OleDbCommand(strSql, conn)
-                    ' The command builder lets the adapter derive insert, update and delete
-                    ' commands from this single-table SELECT when changes are written back with
-                    ' it.
-                    builder = New OleDbCommandBuilder(adapter)
-                    adapter.Fill(test_item)
+                    Try
+                        adapter.SelectCommand = New OleDbCommand(strSql, conn)
+                        ' The command builder lets the adapter derive insert, update and delete
+                        ' commands from this single-table SELECT when changes are written back with
+                        ' it.
+                        builder = New OleDbCommandBuilder(adapter)
+                        adapter.Fill(test_item)
+                    Finally
+                        conn.Close()
+                    End Try
                     SJSH_tblContentDataGrid.ItemsSource = test_item.Tables(0).DefaultView
                     DataGrid_tblSubItem.Items.Refresh()
                     ' Height 28 leaves just the header row when there is no content.
@@ -392,13 +396,13 @@ Partial Public Class Page_FLSJSH_XJ
                         SJSH_SubItemID = TypeDescriptor.GetConverter(ConvertGuid).ConvertFrom(TextBox_SubItemID.Text)
                     End If
 
-                    sql = "SELECT  * FROM  SJSH_tblContent  WHERE    SubItemID = '" + SJSH_tblSubItemDataGrid.SelectedItem("SubItemID").ToString.Replace("'", "''") + "' " + global_sql + " ORDER BY TempLateID"
+                    sql = "SELECT  * FROM  SJSH_tblContent  WHERE    SubItemID = '" + DataGrid_tblSubItem.SelectedItem("SubItemID").ToString.Replace("'", "''") + "' " + global_sql + " ORDER BY TempLateID"
                     Dim ds As DataSet = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     If ds.Tables(0).Rows.Count > 0 Then
                         ' The content grid gets the rows as its data context only when the query
                         ' returned any.
                         SJSH_tblContentDataGrid.DataContext = ds.Tables(0).DefaultView
-                        WrapPanel_tblSubItem.DataContext = SJSH_tblSubItemDataGrid.SelectedItem
+                        WrapPanel_tblSubItem.DataContext = DataGrid_tblSubItem.SelectedItem
                     End If
                     DataGrid_tblSubItem.ItemsSource = sjsh_subbsic.Tables(0).DefaultView
                     DataGrid_tblSubItem.Items.Refresh()
