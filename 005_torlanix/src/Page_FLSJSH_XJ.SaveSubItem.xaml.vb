@@ -19,6 +19,7 @@ Partial Public Class Page_FLSJSH_XJ
             sql_IsSuccess = ""
             Dim dt As DateTime
             Me.Cursor = Cursors.Wait
+            Msg = ""
             If TextBox_SubItemName.Text = "" Then
                 MsgBox("项目名称不能为空！", MsgBoxStyle.Information, "提示")
                 TextBox_SubItemName.Focus()
@@ -127,7 +128,7 @@ Partial Public Class Page_FLSJSH_XJ
             If TextBox_RemainingProgress.Text = "" Or TextBox_RemainingProgress.Text = "--" Then
                 TextBox_RemainingProgress.Text = "1"
             End If
-            OrderBy_PublicStartDate = "0"
+            OrderBy_PublicStartDate = TextBox_RemainingProgress.Text.Replace("'", "''")
             If TextBox_RemainingProgress.Text = "0.00" Then
                 OrderBy_PublicStartDate = "0"
             End If
@@ -380,6 +381,8 @@ Partial Public Class Page_FLSJSH_XJ
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
             Return
+        Finally
+            Me.Cursor = Cursors.Arrow
         End Try
         Label_tblSubItem.Visibility = Windows.Visibility.Collapsed
     End Sub
