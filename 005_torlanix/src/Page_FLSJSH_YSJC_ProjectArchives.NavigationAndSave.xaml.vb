@@ -65,6 +65,7 @@ Partial Public Class Page_FLSJSH_YSJC_ProjectArchives
             ' "2" marks edit mode for Save and Cancel. The label tells the user which mode is
             ' active.
             isaddoredit_1 = "2"
+            strExist = TextBox_ItemName.Text
             is_edit1(True)
             Label_SJSH.Content = "正在修改项目档案信息..."
             Label_SJSH.Visibility = Windows.Visibility.Visible
@@ -143,9 +144,9 @@ Partial Public Class Page_FLSJSH_YSJC_ProjectArchives
             End If
 
             Dim sqlinsert As String
-            ' The mode is held as text ("1" add, "2" edit) and compared here with a number through
-            ' VB's implicit conversion.
-            If isaddoredit_1 = 1 Then
+            ' The mode is held as text ("1" add, "2" edit). In edit mode strExist holds the name the
+            ' record had when Edit was clicked.
+            If isaddoredit_1 = "1" Or isaddoredit_1 = "2" Then
                 IS_Exist_count = IS_Exist("项目档案", "SJSH_YSJC_ProjectArchives", "itemname", TextBox_ItemName.Text)
                 ' In add mode, any existing archive with the same item name blocks the insert.
                 If (IS_Exist_count >= 1 And isaddoredit_1 = "1") Or (strExist = TextBox_ItemName.Text And IS_Exist_count > 1 And isaddoredit_1 = "2") Or (strExist <> TextBox_ItemName.Text And IS_Exist_count >= 1 And isaddoredit_1 = "2") Then
@@ -160,8 +161,11 @@ Partial Public Class Page_FLSJSH_YSJC_ProjectArchives
                     ' again.
                     TextBox_ItemName.Text = ""
                     TextBox_ItemName.Focus()
+                    Me.Cursor = Cursors.Arrow
                     Exit Sub
                 End If
+            End If
+            If isaddoredit_1 = 1 Then
 
                 ' Blank numeric fields are sent as "0" and also shown as "0" in their boxes. Only
                 ' the insert path does this; the update sends these boxes as typed.
