@@ -172,6 +172,9 @@ Public Class Page_FLSJSH_YSJC_ProjectArchives_TrackRecord
 
             If returnValue = "执行成功！" Then
                 MsgBox("保存成功！", 64, "提示")
+            Else
+                MsgBox("错误：" & returnValue, 16 + 0, "提示")
+                Exit Sub
                 
             End If
 
