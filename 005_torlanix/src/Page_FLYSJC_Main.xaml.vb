@@ -23,8 +23,8 @@ Partial Public Class Page_FLYSJC_Main
         Public The_Info As String
     End Structure
     ''' <summary>
-    ''' Declared with upper bound 9, so the array holds ten entries (0 to 9); the loop in the Loaded
-    ''' handler fills one per permission row returned.
+    ''' Declared with upper bound 9, so the array holds ten entries (0 to 9); the Loaded handler
+    ''' enlarges it when more rows are returned and fills one per permission row.
     ''' </summary>
     Dim the_style_of_registertype(9) As style_of_registertype
     Dim the_style_of_daset As DataSet = Nothing
@@ -34,7 +34,7 @@ Partial Public Class Page_FLYSJC_Main
     ''' "" as leave to open its window.
     ''' </summary>
     Public Function the_fuc_of_registertype_is_on(ByVal control_name As String) As String
-        ' Walks all ten slots, including any that the permission query left unfilled.
+        ' Walks every slot, including any that the permission query left unfilled.
         For Each item In the_style_of_registertype
             If control_name = item.Controls_Name And item.Isenable = "FALSE" Then
                 Return item.The_Info
@@ -100,8 +100,9 @@ Partial Public Class Page_FLYSJC_Main
             the_style_of_daset = the_svc.SQL_UserRegister("", "select * from The_Style_Of_RegisterType where RegisterType= '" & Replace(RegisterType, "'", "''") & "' and Menu_Level='2' and Discribe_About like '%验收检测二级菜单%'", ErrSTR, the_count, True, False, True, Nothing)
             If the_count > 0 Then
                 Dim I As Integer
-                ' Rows are copied by index into the fixed array, so only the first ten rows fit.
+                ' Rows are copied by index into the array, which is enlarged to fit every row.
                 ' An exception raised here goes to the Catch below and skips starting the timer.
+                ReDim Preserve the_style_of_registertype(Math.Max(9, the_count - 1))
                 For I = 0 To the_count - 1
                     the_style_of_registertype(I).Controls_Name = the_style_of_daset.Tables(0).Rows(I)("Controls_Name").ToString()
                     the_style_of_registertype(I).Isvisible = the_style_of_daset.Tables(0).Rows(I)("Isvisible").ToString()
@@ -321,9 +322,8 @@ Partial Public Class Page_FLYSJC_Main
             the_class.WindowState = System.Windows.WindowState.Maximized
             the_class.MaxHeight = SystemParameters.WorkArea.Height
             the_class.Frame1.Source = New Uri("Page_FLYSJC_ReportStatistics.xaml", UriKind.Relative)
-            ' Show does not block, so further clicks can open more windows and overwrite the
-            ' Shared load_type and Page_Close while this one is still open.
-            the_class.Show()
+            ' ShowDialog blocks this page until the sub-window closes.
+            the_class.ShowDialog()
         Catch ex As Exception
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, "错误")
         End Try
