@@ -238,6 +238,10 @@ Class Page_FLYSJC_Main_sub
     End Sub
 
 
+    Private Sub Page_FLYSJC_Main_Unloaded(sender As Object, e As RoutedEventArgs) Handles MyBase.Unloaded
+        ToDo_Timer.Stop()
+    End Sub
+
     Private Sub Border_SJSC_MouseDown(sender As Object, e As MouseButtonEventArgs) Handles Border_SJSC.MouseDown
         Try
             Me.Cursor = Cursors.Wait
