@@ -45,7 +45,7 @@ Partial Public Class Page_FLYSJC_XJZH
             rownew("TempLateTag") = "0"
             rownew("LicenseNumber") = LicenseNumber
             ' InsertAt appends the row when the position is at or past the current row count.
-            test_item.Tables(0).Rows.InsertAt(rownew, FLDQJC_TestItemLastYearDataGrid.Items.Count)
+            test_item.Tables(0).Rows.InsertAt(rownew, test_item.Tables(0).Rows.Count)
             TextBox_TestItem_L.Focus()
             InputTextbox_Isedit1()
         Catch ex As Exception
@@ -343,7 +343,7 @@ Partial Public Class Page_FLYSJC_XJZH
             ' from is a template item.
             rownew("TempLateTag") = "0"
             rownew("LicenseNumber") = LicenseNumber
-            test_item.Tables(0).Rows.InsertAt(rownew, FLYSJC_TestItemDataGrid.Items.Count)
+            test_item.Tables(0).Rows.InsertAt(rownew, test_item.Tables(0).Rows.Count)
             TextBox_TestItem_M.Focus()
             EditTextbox_Isedit()
         Catch ex As Exception
