@@ -223,9 +223,9 @@ Partial Public Class Page_FLYSJC_XJZH
                 MsgBox("请导入上一次隐患内容后再添加隐患项目！", vbInformation, "提示")
                 Exit Sub
             End If
-            ' The new row goes into dada_item_yh, the table the previous-inspection grid is bound
-            ' to after a reload.
-            Dim dtrow0 As DataRow = dada_item_yh.Tables(0).NewRow()
+            ' The new row goes into the table the previous-inspection grid is currently bound
+            ' to.
+            Dim dtrow0 As DataRow = CType(FLYSJC_TestHiddenDangerDataGrid_Last.ItemsSource, DataView).Table.NewRow()
             dtrow0("HiddenDangerID") = Guid.NewGuid().ToString
             dtrow0("ItemID") = TextBox_ItemID.Text.ToString
             ' Numbered from the current grid, not the previous one: with 4 rows there, the new row
@@ -238,7 +238,7 @@ Partial Public Class Page_FLYSJC_XJZH
             dtrow0("RecheckDate") = "--"
             dtrow0("RecheckValue") = "--"
             dtrow0("LicenseNumber") = LicenseNumber
-            dada_item_yh.Tables(0).Rows.Add(dtrow0)
+            dtrow0.Table.Rows.Add(dtrow0)
 
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
@@ -374,9 +374,8 @@ Partial Public Class Page_FLYSJC_XJZH
 
                 RadioButton_TestHiddenDanger_Date.Focus()
                 TabItem1.Focus()
-            End If
-            ' This reload sits outside the confirmation block, so it also runs when the user
-            ' answers No.
+            ' This reload sits inside the confirmation block, so it runs only after a confirmed
+            ' save and answering No keeps the grid and its unsaved rows.
             dbcon = New OleDb.OleDbConnection(the_svc.GetConnectionStrings(1, True, Read_The_Net_Type, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True))
             dbcon.Open()
             ' OleDb binds "?" placeholders by position, so the parameter name below is ignored and
@@ -386,8 +385,11 @@ Partial Public Class Page_FLYSJC_XJZH
             ' The builder derives insert, update and delete commands from this single-table select
             ' for later updates through the adapter.
             builder = New OleDbCommandBuilder(adapter)
+            dada_item_yh.Clear()
             adapter.Fill(dada_item_yh)
+            dbcon.Close()
             FLYSJC_TestHiddenDangerDataGrid_Last.ItemsSource = dada_item_yh.Tables(0).DefaultView
+            End If
 
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
