@@ -168,6 +168,7 @@ Partial Public Class Page_FLYSJC_XJZH
                 Case "建筑塔吊"
             End Select
 
+            RemoveHandler ReportViewer.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH
             AddHandler ReportViewer.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH
             ReportViewer.RefreshReport()
         Catch ex As Exception
