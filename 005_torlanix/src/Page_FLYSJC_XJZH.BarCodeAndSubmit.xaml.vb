@@ -37,12 +37,16 @@ Partial Public Class Page_FLYSJC_XJZH
             ' six characters makes Substring throw, and the Catch shows the error.
             strBarCode = "Y" + TextBox_serinumber.Text.Substring(2, 4) + strReporttype + TextBox_serinumber.Text.Substring(Len(TextBox_serinumber.Text) - 6, 6)
             bmpBarCode = code39.CreateBarCode(strBarCode, strBarCode, strBarCode, 0, 0)
-            Objstream = New MemoryStream
-            bmpBarCode.Save(Objstream, System.Drawing.Imaging.ImageFormat.Jpeg)
-            Objstream.Position = 0
-            ReDim imgDatat(Objstream.Length)
-            Objstream.Read(imgDatat, 0, Objstream.Length)
-            Objstream.Flush()
+            Using bmpBarCode
+                Objstream = New MemoryStream
+                Using Objstream
+                    bmpBarCode.Save(Objstream, System.Drawing.Imaging.ImageFormat.Jpeg)
+                    Objstream.Position = 0
+                    ReDim imgDatat(Objstream.Length - 1)
+                    Objstream.Read(imgDatat, 0, Objstream.Length)
+                    Objstream.Flush()
+                End Using
+            End Using
             ' Single quotes in the serial are doubled so it can sit inside the SQL literal. The
             ' image bytes go in as the @imgDataT parameter, not as text.
             the_svc.EXE_SQL_CAL("", "Update FLYSJC_BasicInformation Set BarCodeImage=@imgDataT Where SerialNumber='" & TextBox_serinumber.Text.ToString.Replace("'", "''") & "'" & global_sql, _
@@ -162,8 +166,8 @@ Partial Public Class Page_FLYSJC_XJZH
                         Flow_CurrentStatusTag = TextBox_CurrentStatusTag.Text
                         Flow_LoadType = "查看审批过程"
                         Dim Dialog_View_ApprovalFlow As Window_ApprovalFlow = New Window_ApprovalFlow
-                        Dialog_View_ApprovalFlow.ShowDialog()
                         Dialog_View_ApprovalFlow.Topmost = True
+                        Dialog_View_ApprovalFlow.ShowDialog()
                         Me.Cursor = Input.Cursors.Arrow
                         Call ClearVariable()
                         Return
@@ -190,20 +194,26 @@ Partial Public Class Page_FLYSJC_XJZH
                     Case "审批通过"
                         '这里写审批通过的流程
                         bar.Start()
-                        '将工程编号、报告编号写入工序日志
-                        SubmitNextFlow("2", TextBox_CurrentStatusTag.Text) '修改报告
-                        OperationLog(TextBox_ItemID.Text.ToString, TextBox_UnitName.Text, TextBox_SubprojectID.Text.ToString, "FLYSJC_BasicInformation", "FLYSJC_BasicInformation", _
-                                     "验收检测", "报告管理", ReportType, "提交流程", Flow_CurrentStatus, LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
-                        Call refresh_todo() '刷新待办任务树->点工序树结点触发civiltreeview_mapsearch过程
-                        bar.Sstop()
+                        Try
+                            '将工程编号、报告编号写入工序日志
+                            SubmitNextFlow("2", TextBox_CurrentStatusTag.Text) '修改报告
+                            OperationLog(TextBox_ItemID.Text.ToString, TextBox_UnitName.Text, TextBox_SubprojectID.Text.ToString, "FLYSJC_BasicInformation", "FLYSJC_BasicInformation", _
+                                         "验收检测", "报告管理", ReportType, "提交流程", Flow_CurrentStatus, LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
+                            Call refresh_todo() '刷新待办任务树->点工序树结点触发civiltreeview_mapsearch过程
+                        Finally
+                            bar.Sstop()
+                        End Try
                     Case "审批未通过"
                         bar.Start()
-                        '将工程编号、报告编号写入工序日志
-                        SubmitBeforeFlow(Flow_CurrentStatusTag)
-                        OperationLog(TextBox_ItemID.Text.ToString, TextBox_UnitName.Text, TextBox_SubprojectID.Text.ToString, "FLYSJC_BasicInformation", "FLYSJC_BasicInformation", _
-                                     "验收检测", "报告管理", ReportType, "提交流程", Flow_CurrentStatus, LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
-                        Call refresh_todo() '刷新待办任务树->点工序树结点触发civiltreeview_mapsearch过程
-                        bar.Sstop()
+                        Try
+                            '将工程编号、报告编号写入工序日志
+                            SubmitBeforeFlow(Flow_CurrentStatusTag)
+                            OperationLog(TextBox_ItemID.Text.ToString, TextBox_UnitName.Text, TextBox_SubprojectID.Text.ToString, "FLYSJC_BasicInformation", "FLYSJC_BasicInformation", _
+                                         "验收检测", "报告管理", ReportType, "提交流程", Flow_CurrentStatus, LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
+                            Call refresh_todo() '刷新待办任务树->点工序树结点触发civiltreeview_mapsearch过程
+                        Finally
+                            bar.Sstop()
+                        End Try
                     ' Leaves without resetting Flow_OperateType or calling ClearVariable.
                     Case "未审批"
                         Me.Cursor = Input.Cursors.Arrow
