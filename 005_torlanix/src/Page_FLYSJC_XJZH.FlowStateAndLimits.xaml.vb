@@ -113,11 +113,12 @@ Partial Public Class Page_FLYSJC_XJZH
     Private Sub TextBox_ItemID_TextChanged(sender As System.Object, e As System.Windows.Controls.TextChangedEventArgs) Handles TextBox_ItemID.TextChanged
         Try
 
-            If TextBox_CurrentStatusTag.Text > "1" And TextBox_CurrentStatusTag.Text < "6" Then
+            If Val(TextBox_CurrentStatusTag.Text) > 1 And Val(TextBox_CurrentStatusTag.Text) < 6 Then
                 If Label73.Content = Label77.Content Then
                     TextBlock_fx.Text = "检测人员、审核人员、批准人员相同，存在质量和廉政风险！"
                     TextBlock_fx.Visibility = Visibility.Visible
                     Border_fx.Background = Brushes.Red
+                    Exit Sub
                 Else
                     TextBlock_fx.Text = "检测人员、审核人员、批准人员相同，存在质量和廉政风险！"
                     TextBlock_fx.Visibility = Visibility.Collapsed
@@ -133,6 +134,7 @@ Partial Public Class Page_FLYSJC_XJZH
                 TextBlock_fx.Text = "检测结论不完整！"
                 TextBlock_fx.Visibility = Visibility.Visible
                 Border_fx.Background = Brushes.Red
+                Exit Sub
             Else
                 TextBlock_fx.Text = "检测结论不完整！"
                 TextBlock_fx.Visibility = Visibility.Collapsed
