@@ -203,7 +203,7 @@ Partial Public Class Page_FLYSJC_XJZH
                     WrapPanel_BasicInfo_2.DataContext = FLYSJC_BasicInformationDataGrid.SelectedItem
             End If
             If FLYSJC_BasicInformationDataGrid.Items.Count <> 0 Then
-                FLYSJC_BasicInformationDataGrid.SelectedIndex = (FLYSJC_BasicInformationDataGrid.SelectedIndex = 0)
+                FLYSJC_BasicInformationDataGrid.SelectedIndex = 0
             End If
         Catch ex As Exception
             MsgBox("在refresh_todo()过程中出现错误：" + ex.Message, MsgBoxStyle.Critical, "提示")
@@ -384,6 +384,7 @@ Partial Public Class Page_FLYSJC_XJZH
                 ' LicenseNumber and sp1, as the other service calls on this page do.
                 Dim the_con As OleDbConnection = New OleDbConnection(the_svc.GetConnectionStrings(1, True, Read_The_Net_Type, Province, DetectionUnit, LicenseNumber, sp1, True))  '创建连接数据库的连接对象  
                 the_con.Open()
+                Try
                 ' OLE DB parameters are positional, so the "?" is filled by the single parameter
                 ' added below and its name is not used.
                 adapter.SelectCommand = New OleDbCommand(" SELECT   *  FROM      FLYSJC_TestItem WHERE   (SerialNumber = ?) " + global_sql + " ORDER BY SequenceNumber", the_con)
@@ -392,6 +393,9 @@ Partial Public Class Page_FLYSJC_XJZH
                 ' Update and delete need the table to have a primary key.
                 builder = New OleDbCommandBuilder(adapter)
                 adapter.Fill(test_item)
+                Finally
+                    the_con.Close()
+                End Try
                 FLYSJC_TestItemDataGrid.ItemsSource = test_item.Tables(0).DefaultView
                 ' the_times_item stays 1 afterwards, so a different serial number typed later is
                 ' not loaded by this handler.
