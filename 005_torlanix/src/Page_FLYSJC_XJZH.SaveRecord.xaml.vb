@@ -366,9 +366,11 @@ Partial Public Class Page_FLYSJC_XJZH
                 ' The stream must be rewound after Save, or Read would start at the end and copy
                 ' nothing.
                 stream.Position = 0
-                Dim imgDataT(stream.Length) As Byte
+                Dim imgDataT(stream.Length - 1) As Byte
                 stream.Read(imgDataT, 0, Convert.ToInt32(stream.Length))
                 stream.Flush()
+                stream.Dispose()
+                bm.Dispose()
 
                 '添加流程
                 SubmitNextFlow(1, 1)
