@@ -18,7 +18,7 @@ Partial Public Class Page_FLYSJC_XJZH
                 ' Clearing DataContext first makes WPF re-read every binding; assigning the same
                 ' value again would not refresh the fields.
                 WrapPanel_BasicInfo_Main.DataContext = Nothing
-                WrapPanel_BasicInfo_Main.DataContext = FLYSJC_BasicInformationDataGrid.SelectedIndex
+                WrapPanel_BasicInfo_Main.DataContext = FLYSJC_BasicInformationDataGrid.SelectedItem
             End If
 
             Button_map.IsEnabled = True
