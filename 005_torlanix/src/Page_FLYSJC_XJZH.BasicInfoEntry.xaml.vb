@@ -168,7 +168,8 @@ Partial Public Class Page_FLYSJC_XJZH
 
 
                 Catch ex As Exception
-
+                    Me.Cursor = System.Windows.Input.Cursors.Arrow
+                    MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
                 End Try
                 TextBox_dq.Text = FLYSJC_BasicInformationDataGrid.SelectedIndex + 1
                 TextBlock_zong.Text = "/" & FLYSJC_BasicInformationDataGrid.Items.Count.ToString
@@ -188,7 +189,7 @@ Partial Public Class Page_FLYSJC_XJZH
                 button_last.IsEnabled = False : button_first.IsEnabled = False : Button_previous.IsEnabled = False : button_next.IsEnabled = False
             End If
             ButtonEdit_Limits()
-            ItemName = ItemName = TextBox_UnitName.Text
+            ItemName = TextBox_UnitName.Text
         Catch ex As Exception
             Me.Cursor = System.Windows.Input.Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
