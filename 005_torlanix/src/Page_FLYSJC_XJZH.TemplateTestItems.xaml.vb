@@ -132,6 +132,7 @@ Partial Public Class Page_FLYSJC_XJZH
                         ' insert, update and delete commands from this select.
                         builder_yh = New System.Data.OleDb.OleDbCommandBuilder(adapter_yh)
                         adapter_yh.Fill(dada_item_yh)
+                        sqlconnetion_yh.Close()
                         FLYSJC_TestHiddenDangerDataGrid.ItemsSource = dada_item_yh.Tables(0).DefaultView
                         the_times_hiden = 1
                         TabItem_TestItemInput.Visibility = Windows.Visibility.Hidden
@@ -369,6 +370,7 @@ Partial Public Class Page_FLYSJC_XJZH
                 ' check button leaves it. A non-numeric value makes Integer.Parse throw, and the
                 ' catch below shows the error.
                 mm = Integer.Parse(TempLate_FLYSJC_DataGrid.SelectedItem("SequenceNumber").ToString)
+                Dim delRowView As DataRowView = CType(TempLate_FLYSJC_DataGrid.SelectedItem, DataRowView)
                 Dim ii As Integer
                 ' The selected row has SequenceNumber mm and sits at index mm - 1, so the rows
                 ' after it start at index mm. Example: selecting sequence 3 of 5 turns the rows at
@@ -383,6 +385,7 @@ Partial Public Class Page_FLYSJC_XJZH
                     rowView.EndEdit()
 
                 Next
+                delRowView.Delete()
                 MsgBox("当前项目删除成功！", vbInformation + vbOKOnly, "提示")
             End If
         Catch ex As Exception
