@@ -263,10 +263,10 @@ Partial Public Class Page_FLYSJC_XJZH
                     Dim drv As DataRowView = Nothing
                     drv = CType(FLDQJC_TestItemLastYearDataGrid.Items(i), System.Data.DataRowView)
 
-                    ' Only unit, standard and the MeasureValue_temp column are filled with "--".
+                    ' Only unit, standard and the MeasureValue column are filled with "--".
                     ' Category and item name cannot be filled, so the check stops at the first row
                     ' missing one. Rows before it keep the "--" already written.
-                    If (drv("MeasureValue_temp").ToString = "") Then drv("MeasureValue_temp") = "--"
+                    If (drv("MeasureValue").ToString = "") Then drv("MeasureValue") = "--"
                     If (drv("TestItemUnit").ToString = "") Then drv("TestItemUnit") = "--"
                     If (drv("TestStandard").ToString = "") Then drv("TestStandard") = "--"
                     If (drv("ItemCategory2").ToString = "") Then
@@ -283,10 +283,10 @@ Partial Public Class Page_FLYSJC_XJZH
                 seqRow = Nothing
                 Dim my_flag As String = "0"
 
-                ' Renumbering walks FLYSJC_TestItemDataGrid, not the grid checked above.
+                ' Renumbering walks the same grid checked above.
                 ' BeginEdit/EndEdit commits each row's new number as one edit.
-                For i = 0 To FLYSJC_TestItemDataGrid.Items.Count - 1
-                    seqRow = CType(FLYSJC_TestItemDataGrid.Items.Item(i), System.Data.DataRowView)
+                For i = 0 To FLDQJC_TestItemLastYearDataGrid.Items.Count - 1
+                    seqRow = CType(FLDQJC_TestItemLastYearDataGrid.Items.Item(i), System.Data.DataRowView)
                     seqRow.BeginEdit()
 
                     ' The + here adds numbers, not strings: "0" + 1 gives 1, so rows are
