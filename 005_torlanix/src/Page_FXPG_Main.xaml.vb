@@ -58,7 +58,7 @@ Partial Public Class Page_FXPG_Main
                 Catch ex As Exception
                     MsgBox(ex.ToString)
                 End Try
-                If myDataTable.Rows.Count > 0 Then
+                If myDataTable IsNot Nothing AndAlso myDataTable.Rows.Count > 0 Then
                     '功能设置定义
                     '第一步应该是二级菜单的
                     '现场勘察
@@ -68,7 +68,7 @@ Partial Public Class Page_FXPG_Main
                         Border_xckc.IsEnabled = True
                     End If
                     '评估报告
-                    If myDataTable.Rows(1)("menuisenabled") = False Then
+                    If myDataTable.Rows.Count < 2 OrElse myDataTable.Rows(1)("menuisenabled") = False Then
                         Border_pgbg.IsEnabled = False
                     Else
                         Border_pgbg.IsEnabled = True
