@@ -109,6 +109,8 @@ Partial Public Class Page_FZBG_CLGL
                         CLGL_Basic = the_svc.EXE_SQL_CAL("", "SELECT * FROM Vehicleinformation WHERE  DetectionUnit_Code ='" & DetectionUnit_Code & "' and LicenseNumber='" & LicenseNumber & "'" & global_sql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
 
                         If CLGL_Basic.Tables(0).Rows.Count = 0 Then
+                            Grid_Main.DataContext = CLGL_Basic.Tables(0).DefaultView
+                            VehicleinformationDataGrid.ItemsSource = CLGL_Basic.Tables(0).DefaultView
                             Exit Sub
                         End If
                         Grid_Main.DataContext = CLGL_Basic.Tables(0).DefaultView
@@ -379,6 +381,8 @@ Partial Public Class Page_FZBG_CLGL
 
         Catch ex As Exception
             MsgBox("保存失败！", MsgBoxStyle.Critical, "提示")
+        Finally
+            Me.Cursor = Cursors.Arrow
         End Try
     End Sub
 
