@@ -99,9 +99,13 @@ Partial Public Class Page_FZBG_Equipment
             dept_sql = "SELECT  * FROM      Equipment_Management where (DetectionUnit_Code = '" & DetectionUnit_Code & "') AND (State = '2') AND (Group_NO LIKE '%" & Replace(TextBox_DepartMent.Text, "'", "''") & "%') " & global_sql & " ORDER BY Group_NO, EquipmentName"
             Dim yq_Conn As New OleDbConnection(the_svc.GetConnectionStrings(1, True, Read_The_Net_Type, Province, DetectionUnit, LicenseNumber, sp1, True))
             yq_Conn.Open()
-            adapter_yq.SelectCommand = New OleDbCommand(dept_sql, yq_Conn)
-            builder_yq = New OleDbCommandBuilder(adapter_yq)
-            adapter_yq.Fill(daset_sl)
+            Try
+                adapter_yq.SelectCommand = New OleDbCommand(dept_sql, yq_Conn)
+                builder_yq = New OleDbCommandBuilder(adapter_yq)
+                adapter_yq.Fill(daset_sl)
+            Finally
+                yq_Conn.Close()
+            End Try
             Equipment_ManagementDataGrid.ItemsSource = Nothing
             Equipment_ManagementDataGrid.ItemsSource = daset_sl.Tables(0).DefaultView
             If Equipment_ManagementDataGrid.Items.Count <> 0 Then Equipment_ManagementDataGrid.SelectedIndex = 0 : WrapPanel6.DataContext = daset_sl.Tables(0).DefaultView
@@ -176,6 +180,8 @@ Partial Public Class Page_FZBG_Equipment
             newRow("LicenseNumber") = LicenseNumber
             daset_sl.Tables(0).Rows.Add(newRow)
         Catch ex As Exception
+            Me.Cursor = Input.Cursors.Arrow
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 
