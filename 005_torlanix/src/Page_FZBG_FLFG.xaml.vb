@@ -123,6 +123,7 @@ Public Class Page_FZBG_FLFG
             dr("DetectionUnit_Code") = SYS_DBConnection.DetectionUnit_Code
             FLFG_Basic.Tables(0).Rows.Add(dr)
             ' Selecting the appended row binds the form to it and lets the insert read its id.
+            Me.FL_FLFGDataGrid.ItemsSource = FLFG_Basic.Tables(0).DefaultView
             Me.FL_FLFGDataGrid.SelectedIndex = FL_FLFGDataGrid.Items.Count - 1
             isedit(False)
             Button_IsEnable(False)
@@ -293,8 +294,10 @@ Public Class Page_FZBG_FLFG
             FLFG_Basic.Tables(0).Rows(FLFG_Basic.Tables(0).Rows.Count - 1).Delete()
         End If
         If isaddoredit = "2" Then
+            Dim drv As System.Data.DataRowView = TryCast(Me.FL_FLFGDataGrid.SelectedItem, System.Data.DataRowView)
+            If drv IsNot Nothing Then drv.Row.RejectChanges()
             Me.Grid_main.DataContext = Nothing
-            Me.Grid_main.DataContext = Me.FL_FLFGDataGrid.SelectedIndex
+            Me.Grid_main.DataContext = Me.FL_FLFGDataGrid.SelectedItem
         End If
         Button_IsEnable(True)
         isedit(True)
