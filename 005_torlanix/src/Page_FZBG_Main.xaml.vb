@@ -317,6 +317,7 @@ Class Page_FZBG_Main
                     the_dt = the_dataset.Tables(0)
                 Catch ex As Exception
                     MsgBox(ex.ToString)
+                    the_dt = New DataTable
                 End Try
 
                 If the_dt.Rows.Count <= 0 Then
@@ -338,37 +339,37 @@ Class Page_FZBG_Main
                         Menu_Button2.IsEnabled = True
                         Menu_Button1.IsEnabled = True
                     End If
-                    If the_dt.Rows(1)("menuisenabled") = False Then
+                    If the_dt.Rows.Count <= 1 OrElse the_dt.Rows(1)("menuisenabled") = False Then
                         Menu_Button3.IsEnabled = False
                     Else
                         Menu_Button3.IsEnabled = True
                     End If
 
-                    If the_dt.Rows(2)("menuisenabled") = False Then
+                    If the_dt.Rows.Count <= 2 OrElse the_dt.Rows(2)("menuisenabled") = False Then
                         Menu_Button4.IsEnabled = False
                     Else
                         Menu_Button4.IsEnabled = True
                     End If
 
-                    If the_dt.Rows(3)("menuisenabled") = False Then
+                    If the_dt.Rows.Count <= 3 OrElse the_dt.Rows(3)("menuisenabled") = False Then
                         Menu_Button5.IsEnabled = False
                     Else
                         Menu_Button5.IsEnabled = True
                     End If
 
-                    If the_dt.Rows(4)("menuisenabled") = False Then
+                    If the_dt.Rows.Count <= 4 OrElse the_dt.Rows(4)("menuisenabled") = False Then
                         Menu_Button6.IsEnabled = False
                     Else
                         Menu_Button6.IsEnabled = True
                     End If
 
-                    If the_dt.Rows(5)("menuisenabled") = False Then
+                    If the_dt.Rows.Count <= 5 OrElse the_dt.Rows(5)("menuisenabled") = False Then
                         Menu_Button7.IsEnabled = False
                     Else
                         Menu_Button7.IsEnabled = True
                     End If
 
-                    If the_dt.Rows(6)("menuisenabled") = False Then
+                    If the_dt.Rows.Count <= 6 OrElse the_dt.Rows(6)("menuisenabled") = False Then
                         Menu_Button8.IsEnabled = False
                     Else
                         Menu_Button8.IsEnabled = True
