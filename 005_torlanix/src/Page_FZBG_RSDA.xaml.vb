@@ -31,6 +31,7 @@ Partial Public Class Page_FZBG_RSDA
             ZT_Style(StyleValue)
             Border1.Visibility = Windows.Visibility.Collapsed
             TabControl1.Margin = New Thickness(0)
+            Limits_Load()
             Data_Information("Select", "Personnel")
             Grid_Main.DataContext = Personnel_Basic.Tables(0).DefaultView
             Personal_infoDataGrid.ItemsSource = Personnel_Basic.Tables(0).DefaultView
@@ -432,11 +433,11 @@ Partial Public Class Page_FZBG_RSDA
     Private Sub Button_IsEnable1(ByVal Other_isenable As Boolean)
         Select Case AuthorizeMode
             Case "A1"
-                BZ_Add.IsEnabled = Other_isenable
-                BZ_Modify.IsEnabled = Other_isenable
+                BZ_Add.IsEnabled = Other_isenable And (IsAdmin Or Limits_Addnew)
+                BZ_Modify.IsEnabled = Other_isenable And (IsAdmin Or Limits_Edit)
                 BZ_Save.IsEnabled = Not Other_isenable
                 BZ_Cancel.IsEnabled = Not Other_isenable
-                BZ_Del.IsEnabled = Other_isenable
+                BZ_Del.IsEnabled = Other_isenable And (IsAdmin Or Limits_Delete)
                 Personal_infoDataGrid.IsHitTestVisible = Other_isenable
                 button_first.IsEnabled = Other_isenable
                 Button_previous.IsEnabled = Other_isenable
