@@ -64,6 +64,7 @@ Partial Public Class Page_LZDC_LZDC
         ' neither branch above.
         isaddoredit = ""
         Is_Edit(WrapPanel34, False)
+        is_edit1(False)
         Button_IsEnable(True)
         kcjl.IsEnabled = True
         dcfx.IsEnabled = True
@@ -103,6 +104,7 @@ Partial Public Class Page_LZDC_LZDC
         Button_IsEnable(True)
 
         Is_Edit(WrapPanel34, False)
+        is_edit1(False)
         kcjl.IsEnabled = True
         dcfx.IsEnabled = True
         lzls.IsEnabled = True

@@ -124,9 +124,9 @@ Partial Public Class Page_LZDC_LZDC
                         ' Success is recognised only by this exact message text in txtMsg. On any
                         ' other text nothing is bound and txtMsg keeps the service's message.
                         If txtMsg = "执行成功！" Then
-                            ' With zero rows the panel and grid keep whatever they were bound to
-                            ' before, even though LZDC_Basic now holds the empty result.
-                            If LZDC_Basic.Tables(0).Rows.Count <> 0 Then
+                            ' With zero rows the panel and grid are bound to the empty result as
+                            ' well, so they always show what LZDC_Basic now holds.
+                            If LZDC_Basic.Tables(0) IsNot Nothing Then
                                 WrapPanel34.DataContext = LZDC_Basic.Tables(0).DefaultView
                                 FL_LZDCDataGrid.ItemsSource = LZDC_Basic.Tables(0).DefaultView
                             End If
@@ -139,7 +139,7 @@ Partial Public Class Page_LZDC_LZDC
                         LZDC_Basic = the_svc.EXE_SQL_CAL("", SqlString, txtMsg,
                                               txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                         If txtMsg = "执行成功！" Then
-                            If LZDC_Basic.Tables(0).Rows.Count <> 0 Then
+                            If LZDC_Basic.Tables(0) IsNot Nothing Then
                                 WrapPanel2.DataContext = LZDC_Basic.Tables(0).DefaultView
                                 FL_LZDCDataGrid1.ItemsSource = LZDC_Basic.Tables(0).DefaultView
                             End If
@@ -150,7 +150,7 @@ Partial Public Class Page_LZDC_LZDC
                         LZDC_Basic = the_svc.EXE_SQL_CAL("", SqlString, txtMsg,
                                               txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                         If txtMsg = "执行成功！" Then
-                            If LZDC_Basic.Tables(0).Rows.Count <> 0 Then
+                            If LZDC_Basic.Tables(0) IsNot Nothing Then
                                 WrapPanel1.DataContext = LZDC_Basic.Tables(0).DefaultView
                                 FL_LZDCDataGrid2.ItemsSource = LZDC_Basic.Tables(0).DefaultView
                             End If
@@ -314,6 +314,7 @@ Partial Public Class Page_LZDC_LZDC
 
         ' This puts the page into editing mode, where only save and cancel are on, until one of
         ' them is pressed.
+        is_edit1(True)
         Button_IsEnable(False)
         Me.Cursor = Cursors.Arrow
     End Sub
