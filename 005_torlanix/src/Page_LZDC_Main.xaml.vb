@@ -92,6 +92,11 @@ Partial Public Class Page_LZDC_Main
                 mydatatable = ds.Tables(0)
             Catch ex As Exception
                 MsgBox(ex.ToString)
+                Border_XCKC.IsEnabled = False
+                Border_DCFX.IsEnabled = False
+                Border_LSDA.IsEnabled = False
+                Border_SJSC.IsEnabled = False
+                Exit Sub
             End Try
             If mydatatable.Rows.Count <= 0 Then
                 MsgBox("用户没有任何权限，请咨询管理员。", MsgBoxStyle.Exclamation, Title:="警告！")
