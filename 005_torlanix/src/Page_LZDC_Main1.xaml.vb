@@ -124,6 +124,10 @@ Public Class Page_LZDC_Main1
                     rs1 = ds.Tables(0)
                 Catch ex As Exception
                     MsgBox(ex.ToString)
+                    Border_XCKC.IsEnabled = False
+                    Border_DCFX.IsEnabled = False
+                    Border_LSDA.IsEnabled = False
+                    Exit Sub
                 End Try
             End If
             If rs1.Rows.Count <= 0 Then
