@@ -174,7 +174,12 @@ Partial Public Class Page_Site_Type
 #Region "--导航条  跳转  关闭模块域--"
 
     Private Sub Page_FLDQJC_ReportManage_Unloaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
-
+        If adapter_private.SelectCommand IsNot Nothing AndAlso adapter_private.SelectCommand.Connection IsNot Nothing Then
+            adapter_private.SelectCommand.Connection.Dispose()
+        End If
+        If adapter_public.SelectCommand IsNot Nothing AndAlso adapter_public.SelectCommand.Connection IsNot Nothing Then
+            adapter_public.SelectCommand.Connection.Dispose()
+        End If
     End Sub
 
 #End Region
@@ -436,11 +441,15 @@ Partial Public Class Page_Site_Type
 
         DataGrid_private.SelectedIndex = DataGrid_private.SelectedIndex
         ' With nothing selected, the last row is used as the copy source. An empty grid leaves no
-        ' source row for the reads below.
+        ' source row, and nothing is copied.
         If DataGrid_private.SelectedIndex = -1 Then
             DataGrid_private.SelectedIndex = DataGrid_private.Items.Count - 1
         Else
             DataGrid_private.SelectedIndex = DataGrid_private.SelectedIndex
+        End If
+
+        If Not TypeOf DataGrid_private.SelectedItem Is DataRowView Then
+            Return
         End If
 
         Dim mydr As DataRow = daset_private.Tables(0).NewRow
