@@ -10,14 +10,15 @@ Partial Public Class Page_Site_Type
         ' a new row placed at the end of daset_public's first table. Fields checked for DBNull
         ' become "0" when null. Fields copied without a check become an empty string when DBNull.
         DataGrid_public.SelectedIndex = DataGrid_public.SelectedIndex '表格内选择行
-        ' With nothing selected, the last row becomes the source. An empty grid gives index -1
-        ' again, leaving no item to copy from.
+        ' With nothing selected, the last row becomes the source. An empty grid leaves no row to
+        ' copy from, and nothing is copied.
         If DataGrid_public.SelectedIndex = -1 Then
             DataGrid_public.SelectedIndex = DataGrid_public.Items.Count - 1 '获取行数
         Else
             DataGrid_public.SelectedIndex = DataGrid_public.SelectedIndex '表格内选择行
         End If
-        Dim rowNew As DataRow = daset_private.Tables(0).NewRow
+        If Not TypeOf DataGrid_public.SelectedItem Is DataRowView Then Exit Sub
+        Dim rowNew As DataRow = daset_public.Tables(0).NewRow
         Dim rowViewFac As DataRowView = Nothing
         ' Stored as text with a 24-hour clock, so values sort in time order as strings.
         rowNew("GreatTime") = Format(Now, "yyyy-MM-dd HH:mm:ss")
