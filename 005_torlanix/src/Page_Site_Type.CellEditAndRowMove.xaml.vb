@@ -373,7 +373,9 @@ Partial Public Class Page_Site_Type
             ' those copies and not from any grid row.
             Button_TestItem_dele_M_Click(Nothing, Nothing)
 
-            the_to_DATAROWVIEW = CType(FLDQJC_TestItemDataGrid.Items(the_select_row_index - 1), DataRowView)
+            If the_select_row_index - 1 < FLDQJC_TestItemDataGrid.Items.Count Then
+                the_to_DATAROWVIEW = TryCast(FLDQJC_TestItemDataGrid.Items(the_select_row_index - 1), DataRowView)
+            End If
             the_datarow = daset_private.Tables("FLDQJC_TestItem").NewRow
 
             the_from_DATAROWVIEW = Nothing
@@ -431,6 +433,11 @@ Partial Public Class Page_Site_Type
             ' therefore keeps no old ID and can never become a template row.
             the_datarow("TestItemID") = System.Guid.NewGuid().ToString
             the_datarow("TemplateTag") = "0"
+            If source_UploadTag = "" Then
+                the_datarow("UploadTag") = "0"
+            Else
+                the_datarow("UploadTag") = source_UploadTag
+            End If
 
             ' DataRowCollection.InsertAt appends the row when the position is past the last row.
             daset_private.Tables("FLDQJC_TestItem").Rows.InsertAt(the_datarow, the_to_row_index)
