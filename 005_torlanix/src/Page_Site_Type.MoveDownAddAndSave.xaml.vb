@@ -243,9 +243,10 @@ Partial Public Class Page_Site_Type
     Private Sub TextBlock1_MouseEnter(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles TextBlock1.MouseEnter
         Me.Cursor = System.Windows.Input.Cursors.Hand
         ' The caption window is shown 150 to the left of and 100 above the pointer position taken
-        ' relative to this window.
-        caption_window.Left = System.Windows.Input.Mouse.GetPosition(Me).X - 150
-        caption_window.Top = System.Windows.Input.Mouse.GetPosition(Me).Y - 100
+        ' on the screen.
+        Dim pointer_pos As System.Windows.Point = Me.PointToScreen(System.Windows.Input.Mouse.GetPosition(Me))
+        caption_window.Left = pointer_pos.X - 150
+        caption_window.Top = pointer_pos.Y - 100
         caption_window.Show()
     End Sub
 
@@ -410,6 +411,7 @@ Partial Public Class Page_Site_Type
             ' below stops the save, they stay this way, and Edit must be pressed again.
             Button_TestItemEdit_M2.IsEnabled = True
             Button_TestItemAdd_M2.IsEnabled = False
+            Button_TestItem_dele_M2.IsEnabled = False
             Button_TestItemCancel_M2.IsEnabled = False
             Button_TestItemSave_M2.IsEnabled = False
             Dim myreader As SqlClient.SqlDataReader = Nothing
@@ -491,7 +493,7 @@ Partial Public Class Page_Site_Type
                         ' joined with "、". The warning only informs the user and does not stop the
                         ' save.
                         If DataRow_x("MeasureValue").ToString = "" Or DataRow_x("MeasureValue").ToString = "--" Then
-                            If meg_text.Length > 1 Then
+                            If meg_text.Length > 0 Then
                                 meg_text = meg_text & "、" & DataRow_x("TestItem").ToString
                             Else
                                 meg_text = DataRow_x("TestItem").ToString
@@ -499,7 +501,7 @@ Partial Public Class Page_Site_Type
                         End If
                     End If
                 Next
-                If meg_text.Length > 1 Then
+                If meg_text.Length > 0 Then
                     MsgBox("检测项目 " & meg_text & " 有要求，但未录入，可能存在风险！", vbInformation, "提示")
                 End If
                 ' The CommandBuilder generates the UPDATE statement from the adapter's SELECT.
@@ -518,6 +520,7 @@ Partial Public Class Page_Site_Type
             dataedit = 0
             Button_TestItemEdit_M2.IsEnabled = True
             Button_TestItemAdd_M2.IsEnabled = False
+            Button_TestItem_dele_M2.IsEnabled = False
             Button_TestItemCancel_M2.IsEnabled = False
             Button_TestItemSave_M2.IsEnabled = False
         Catch ex As Exception
