@@ -127,6 +127,8 @@ Partial Public Class Page_Site_Type
             Dim mybutton As Button
             Dim nn As String = ""
             Dim rowview As DataRowView
+            '   设置走项目删除按钮
+            Button_TestItem_dele_M22.IsEnabled = False
             '   设置走项目编辑按钮
             Button_TestItemEdit_M22.IsEnabled = True
             '   设置走项目单个添加按钮是否可用
@@ -213,7 +215,7 @@ Partial Public Class Page_Site_Type
                     ElseIf rowview("MeasureValue").ToString = "" Or rowview("MeasureValue").ToString = "--" Then
                         ' Names are joined with "、". Example: "接地电阻" and then "绝缘电阻" give
                         ' "接地电阻、绝缘电阻".
-                        If nn.Length > 1 Then
+                        If nn.Length > 0 Then
                             nn = nn & "、" & rowview("TestItem").ToString
                         Else
                             nn = rowview("TestItem").ToString
@@ -221,7 +223,7 @@ Partial Public Class Page_Site_Type
                     End If
                 Next
                 ' This is only a warning; the save still goes ahead.
-                If nn.Length > 1 Then
+                If nn.Length > 0 Then
                     MsgBox("检测项目 " & nn & " 有要求，但未录入，可能存在风险！", vbInformation, "提示")
                 End If
                 builder_public.GetUpdateCommand()
