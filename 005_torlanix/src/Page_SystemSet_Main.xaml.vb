@@ -424,7 +424,7 @@ Partial Public Class Page_SystemSet_Main
                     Exit Sub
                 End If
                 MsgBox("该功能可能与操作系统存在兼容性问题而无法启动！", MsgBoxStyle.Information, "提示")
-                System.Diagnostics.Process.Start(Directory.GetCurrentDirectory() & "\tool\msinfo32.exe")
+                System.Diagnostics.Process.Start(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "tool\msinfo32.exe"))
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
