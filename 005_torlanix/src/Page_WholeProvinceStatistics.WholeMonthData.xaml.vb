@@ -7,11 +7,11 @@ Partial Public Class Page_WholeProvinceStatistics
     Inherits System.Windows.Controls.Page
 
     Public Function getdata(ByVal strStartDate As String, ByVal strStopDate As String, ByVal Find_City As String, ByVal ss As String, ByVal unittype As String, ByVal Strsql As String, ByVal save As Boolean, ByVal nowtimes As String) As Boolean
+        Dim Progress As Class_Progress_list = Nothing
         Try
             Dim j As Integer
             Dim k As Integer
             Dim iCount As Integer
-            Dim Progress As Class_Progress_list
             Dim testtime As Date
             Dim Find_detectionunit_code As String
 
@@ -198,7 +198,7 @@ Partial Public Class Page_WholeProvinceStatistics
 
                                 FJ_number2 = FJ_number2 + Integer.Parse(datasetC.Tables(0).Rows(i1).Item("FJ_number").ToString)
                             End If
-                            If datasetC.Tables(0).Rows(i).Item("testresult").ToString = "合格" Then
+                            If datasetC.Tables(0).Rows(i1).Item("testresult").ToString = "合格" Then
                                 k = k + 1
                             End If
 
@@ -293,6 +293,9 @@ Partial Public Class Page_WholeProvinceStatistics
             Progress.Sstop()
             Return True
         Catch ex As Exception
+            If Progress IsNot Nothing Then
+                Progress.Sstop()
+            End If
             Me.Cursor = System.Windows.Input.Cursors.Arrow
             MsgBox("getdata()中出现错误！" & vbCr & "错误代码：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
             Return False
