@@ -7,6 +7,7 @@ Partial Public Class Page_WholeProvinceStatistics
 
 
     Public Function getdata_province(ByVal strStartDate As String, ByVal strStopDate As String, ByVal Find_City As String, ByVal ss As String, ByVal unittype As String, ByVal Strsql As String, ByVal save As Boolean, ByVal nowtimes As String) As Boolean
+        Dim Progress_list As Class_Progress_list = Nothing
         Try
             Dim strStartDate2 As String = strStartDate.Substring(0, 4) + "-" + strStartDate.Substring(4, 2) + "-" + strStartDate.Substring(6, 2)
             Dim strStopDate2 As String = strStopDate.Substring(0, 4) + "-" + strStopDate.Substring(4, 2) + "-" + strStopDate.Substring(6, 2)
@@ -26,7 +27,7 @@ Partial Public Class Page_WholeProvinceStatistics
                 Return False
             End If
 
-            Dim Progress_list As New Class_Progress_list("进度", "进度", 60)
+            Progress_list = New Class_Progress_list("进度", "进度", 60)
             Progress_list.Start()  '开始
             Progress_list.nowtimes = nowtimes
 
@@ -50,21 +51,25 @@ Partial Public Class Page_WholeProvinceStatistics
 
                 txtAffectRows = 0
                 the_svc.EXE_SQL_CAL("", "select distinct siteid from FLDQJC_UnitsFile_Site where  (BranchID IN   (SELECT     BranchID    FROM          FLDQJC_UnitsFile_Branch)) AND (UnitID IN   (SELECT     UnitID    FROM          FLDQJC_UnitsFile)) and detectionunit_code = '" + c_unit_code + "' and  siteisclosing <> 'true'    and DetectionCycle <> '半年'  " + Strsql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, SYS_DBConnection.DetectionUnit_Code, SP1, True)
+                If Not (txtMsg = "执行成功！") Then Throw New Exception(txtMsg)
                 n1 = txtAffectRows.ToString
                 list_int3 = 1
 
                 txtAffectRows = 0
                 the_svc.EXE_SQL_CAL("", "select distinct siteid from FLDQJC_UnitsFile_Site where  (BranchID IN   (SELECT     BranchID    FROM          FLDQJC_UnitsFile_Branch)) AND (UnitID IN   (SELECT     UnitID    FROM          FLDQJC_UnitsFile)) and detectionunit_code = '" + c_unit_code + "'  and  siteisclosing = 'true' and DetectionCycle <> '半年'  " + Strsql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, SYS_DBConnection.DetectionUnit_Code, SP1, True)
+                If Not (txtMsg = "执行成功！") Then Throw New Exception(txtMsg)
                 n2 = txtAffectRows.ToString
                 list_int3 = list_int3 + 1
 
                 txtAffectRows = 0
                 the_svc.EXE_SQL_CAL("", "select distinct siteid from View_FLDQJC_IndustryGroup where  detectionunit_code = '" + c_unit_code + "' and testmark = 1 and siteisclosing <> 'true' and testdate >= '" + strStartDate2 + "' and testdate <= '" + strStopDate2 + "' and DetectionCycle <> '半年'  " + Strsql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, SYS_DBConnection.DetectionUnit_Code, SP1, True)
+                If Not (txtMsg = "执行成功！") Then Throw New Exception(txtMsg)
                 n3 = txtAffectRows.ToString
                 list_int3 = list_int3 + 1
 
                 txtAffectRows = 0
                 the_svc.EXE_SQL_CAL("", "select distinct siteid from View_FLDQJC_IndustryGroup where  detectionunit_code = '" + c_unit_code + "' and testmark = 1 and testresult = '合格' and siteisclosing <> 'true' and testdate >= '" + strStartDate2 + "' and testdate <= '" + strStopDate2 + "' and DetectionCycle <> '半年'  " + Strsql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, SYS_DBConnection.DetectionUnit_Code, SP1, True)
+                If Not (txtMsg = "执行成功！") Then Throw New Exception(txtMsg)
                 n4 = txtAffectRows.ToString
                 list_int3 = list_int3 + 1
 
@@ -92,17 +97,20 @@ Partial Public Class Page_WholeProvinceStatistics
 
                 txtAffectRows = 0
                 the_svc.EXE_SQL_CAL("", "select distinct siteid from FLDQJC_UnitsFile_Site where  (BranchID IN   (SELECT     BranchID    FROM          FLDQJC_UnitsFile_Branch)) AND (UnitID IN   (SELECT     UnitID    FROM          FLDQJC_UnitsFile)) and detectionunit_code = '" + c_unit_code + "'   and siteisclosing <> 'true'  and DetectionCycle = '半年'" + Strsql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, SYS_DBConnection.DetectionUnit_Code, SP1, True)
+                If Not (txtMsg = "执行成功！") Then Throw New Exception(txtMsg)
                 n7 = txtAffectRows.ToString
                 list_int3 = list_int3 + 1
 
                 txtAffectRows = 0
                 the_svc.EXE_SQL_CAL("", "select distinct siteid from FLDQJC_UnitsFile_Site where   (BranchID IN   (SELECT     BranchID    FROM          FLDQJC_UnitsFile_Branch)) AND (UnitID IN   (SELECT     UnitID    FROM          FLDQJC_UnitsFile)) and detectionunit_code = '" + c_unit_code + "'   and siteisclosing = 'true' and DetectionCycle = '半年'" + Strsql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, SYS_DBConnection.DetectionUnit_Code, SP1, True)
+                If Not (txtMsg = "执行成功！") Then Throw New Exception(txtMsg)
                 n8 = txtAffectRows.ToString
                 list_int3 = list_int3 + 1
 
                 '实测 ＝ 动态（正常 ＋ 停用）   
                 txtAffectRows = 0
                 the_svc.EXE_SQL_CAL("", "select  distinct siteid  from View_FLDQJC_IndustryGroup where  detectionunit_code = '" + c_unit_code + "' and testmark = 1 and siteisclosing <> 'true' and testdate >= '" + strStartDate2 + "' and testdate <= '" + strStopDate2 + "' and DetectionCycle = '半年'  " + Strsql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, SYS_DBConnection.DetectionUnit_Code, SP1, True)
+                If Not (txtMsg = "执行成功！") Then Throw New Exception(txtMsg)
                 n9 = txtAffectRows.ToString
                 list_int3 = list_int3 + 1
 
@@ -145,7 +153,7 @@ Partial Public Class Page_WholeProvinceStatistics
                             If Not IsDBNull(Aset4.Tables(0).Rows(i_for1)("FJ_number")) Then
                                 next_fj = next_fj + Integer.Parse(Aset4.Tables(0).Rows(i_for1)("FJ_number").ToString)
                             End If
-                            If Aset4.Tables(0).Rows(n_for1)("testresult").ToString = "合格" Then
+                            If Aset4.Tables(0).Rows(i_for1)("testresult").ToString = "合格" Then
                                 next_pass = next_pass + 1
                             End If
 
@@ -185,18 +193,23 @@ Partial Public Class Page_WholeProvinceStatistics
                 '合格 ＝ 动态停用合格 ＋ 停用合格   
 
                 the_svc.EXE_SQL_CAL("", "select  distinct siteid  from FLDQJC_UnitsFile_Site where  detectionunit_code = '" + c_unit_code + "' and SiteClosingTime >= '" + strStartDate2 + "' and  siteisclosing = 'true'  and SiteClosingTime <= '" + strStopDate2 + "' and DetectionCycle = '半年'  and state=3 " + Strsql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, SYS_DBConnection.DetectionUnit_Code, SP1, True)
+                If Not (txtMsg = "执行成功！") Then Throw New Exception(txtMsg)
                 n18 = txtAffectRows.ToString()
                 the_svc.EXE_SQL_CAL("", "select  distinct siteid  from FLDQJC_UnitsFile_Site where  detectionunit_code = '" + c_unit_code + "' and CreateTime >= '" + strStartDate2 + "'   and CreateTime <= '" + strStopDate2 + "' and DetectionCycle = '半年'  and state=1  " + Strsql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, SYS_DBConnection.DetectionUnit_Code, SP1, True)
+                If Not (txtMsg = "执行成功！") Then Throw New Exception(txtMsg)
                 n19 = txtAffectRows.ToString()
                 the_svc.EXE_SQL_CAL("", "select  distinct siteid  from FLDQJC_UnitsFile_Site where  detectionunit_code = '" + c_unit_code + "' and SiteClosingTime >= '" + strStartDate2 + "' and  siteisclosing = 'true'  and SiteClosingTime <= '" + strStopDate2 + "' and DetectionCycle = '半年'  and state=4 " + Strsql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, SYS_DBConnection.DetectionUnit_Code, SP1, True)
+                If Not (txtMsg = "执行成功！") Then Throw New Exception(txtMsg)
                 n17 = txtAffectRows.ToString()
                 the_svc.EXE_SQL_CAL("", "select  distinct siteid  from FLDQJC_UnitsFile_Site where  detectionunit_code = '" + c_unit_code + "' and SiteClosingTime >= '" + strStartDate2 + "' and  siteisclosing = 'true'  and SiteClosingTime <= '" + strStopDate2 + "' and DetectionCycle = '半年'  and state=2 " + Strsql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, SYS_DBConnection.DetectionUnit_Code, SP1, True)
+                If Not (txtMsg = "执行成功！") Then Throw New Exception(txtMsg)
                 n20 = txtAffectRows.ToString()
 
 
                 txtAffectRows = 0
 
                 the_svc.EXE_SQL_CAL("", "SELECT DISTINCT SiteID FROM  View_FLDQJC_IndustryGroup WHERE (SiteID IN  (SELECT     SiteID  FROM          View_FLDQJC_IndustryGroup AS FLDQJC_AllData_1  WHERE      (DetectionUnit_Code = '" + c_unit_code + "') AND (TestDate >= '" + strStartDate2 + "') AND (DetectionCycle = '半年') AND (testdate<='" + strStopDate2 + "') AND (SiteIsClosing <> 'true') AND (TestMark = 1) GROUP BY SiteID  HAVING      (COUNT(SiteID) > 1)))" + Strsql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, SYS_DBConnection.DetectionUnit_Code, SP1, True)
+                If Not (txtMsg = "执行成功！") Then Throw New Exception(txtMsg)
                 n13 = txtAffectRows.ToString
                 list_int3 = list_int3 + 1
 
@@ -241,6 +254,7 @@ Partial Public Class Page_WholeProvinceStatistics
             Return True
 
         Catch ex As Exception
+            If Progress_list IsNot Nothing Then Progress_list.Sstop()
             Me.Cursor = Cursors.Arrow
             MsgBox("getdata()中出现错误！" & vbCr & "错误代码：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
             Return False
