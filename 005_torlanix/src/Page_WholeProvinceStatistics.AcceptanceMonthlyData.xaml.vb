@@ -216,6 +216,8 @@ Partial Public Class Page_WholeProvinceStatistics
                     MsgBox("Commit Exception Type: {0}" & ex2.GetType().ToString())
                     MsgBox("  Message: {0}" & ex2.Message)
                 End Try
+                pro.Sstop()
+                Return False
             End Try
 
             pro.Sstop()
