@@ -353,7 +353,9 @@ Partial Public Class Page_WholeProvinceStatistics
             ComboBox_建档_机构.ItemsSource = BasicInfo_Units.Tables(0).DefaultView
             WrapPanel482.DataContext = BasicInfo_Units.Tables(0).DefaultView
         Catch ex As Exception
-
+            sql = ""
+            Me.Cursor = System.Windows.Input.Cursors.Arrow
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 
@@ -391,7 +393,8 @@ Partial Public Class Page_WholeProvinceStatistics
             ComboBox_建档_机构.ItemsSource = BasicInfo_Units.Tables(0).DefaultView
             WrapPanel482.DataContext = BasicInfo_Units.Tables(0).DefaultView
         Catch ex As Exception
-
+            Me.Cursor = System.Windows.Input.Cursors.Arrow
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 
