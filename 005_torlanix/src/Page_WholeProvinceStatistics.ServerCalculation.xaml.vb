@@ -111,7 +111,7 @@ Partial Public Class Page_WholeProvinceStatistics
                 ' Total_Number is units times the end month, and the start month is ignored. For
                 ' example, 40 units with an end date of "2013-10-31" gives 40 * 10 = 400.
                 ' Current_Number and Get_Already restart at 0, and Call_Name records this machine.
-                cdo.ExecuteSQL("UPDATE FLDQJC_Statistics_CityDetailed_State SET Cal_State='1' ,Start_Time='" + sTime + "' ,End_Time='" + eTime + "' ,Current_Number='0',Total_Number='" + (txtAffectRows * Integer.Parse(TextBox_DQJC_EndDateTime.Text.Substring(5, 2))).ToString + "' , Call_Name ='" + System.Environment.MachineName + "' , Get_Already='0' , Call_Time='" + now_ + "' , Is_All_Date='0'", txtMsg, txtAffectRows)
+                cdo.ExecuteSQL("UPDATE FLDQJC_Statistics_CityDetailed_State SET Cal_State='1' ,Start_Time='" + sTime + "' ,End_Time='" + eTime + "' ,Current_Number='0',Total_Number='" + (txtAffectRows * Integer.Parse(TextBox_DQJC_EndDateTime.Text.Substring(5, 2))).ToString + "' , Call_Name ='" + System.Environment.MachineName + "' , Get_Already='0' , Call_Time='" + now_ + "' , The_All_Date='0'", txtMsg, txtAffectRows)
 
             End If
 
@@ -292,11 +292,11 @@ Partial Public Class Page_WholeProvinceStatistics
 
     Private Sub DatePicker_建档_起始时间2_CalendarClosed(sender As Object, e As RoutedEventArgs) Handles DatePicker_建档_起始时间2.CalendarClosed
         ' The picker text is converted to a Date and rewritten as yyyy-MM-dd.
-        TextBox_建档_起始时间2.Text = CType(DatePicker_建档_起始时间2.Text, Date).ToString("yyyy-MM-dd")
+        If DatePicker_建档_起始时间2.Text <> "" Then TextBox_建档_起始时间2.Text = CType(DatePicker_建档_起始时间2.Text, Date).ToString("yyyy-MM-dd")
     End Sub
 
     Private Sub DatePicker_建档_截止时间2_CalendarClosed(sender As Object, e As RoutedEventArgs) Handles DatePicker_建档_截止时间2.CalendarClosed
-        TextBox_建档_截止日期2.Text = CType(DatePicker_建档_截止时间2.Text, Date).ToString("yyyy-MM-dd")
+        If DatePicker_建档_截止时间2.Text <> "" Then TextBox_建档_截止日期2.Text = CType(DatePicker_建档_截止时间2.Text, Date).ToString("yyyy-MM-dd")
     End Sub
 
     Private Sub TabControl_定期检测统计类别_MouseLeftButtonUp(sender As Object, e As Input.MouseButtonEventArgs) Handles TabControl_定期检测统计类别.MouseLeftButtonUp
