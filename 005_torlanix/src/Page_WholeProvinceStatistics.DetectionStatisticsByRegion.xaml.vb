@@ -165,7 +165,7 @@ Partial Public Class Page_WholeProvinceStatistics
                             ' this run remain.
                             Local_cdo.ExecuteSQL("delete  from  FLDQJC_Statistics_CityDetailed", txtMsg, txtAffectRows)
                             Dim Row_Index As Integer
-                            For Row_Index = 0 To txtAffectRows - 1
+                            For Row_Index = 0 To dataset11.Tables(0).Rows.Count - 1
                                 ' Every value is sent as a quoted string with single quotes
                                 ' doubled. The column list and the value order must match one to
                                 ' one, and the same statement is repeated in the other branch, so
@@ -270,7 +270,7 @@ Partial Public Class Page_WholeProvinceStatistics
                         End Select
                         Local_cdo.ExecuteSQL("delete  from  FLDQJC_Statistics_CityDetailed", txtMsg, txtAffectRows)
                         Dim Row_Index1 As Integer
-                        For Row_Index1 = 0 To txtAffectRows - 1
+                        For Row_Index1 = 0 To dataset12.Tables(0).Rows.Count - 1
                             Local_cdo.ExecuteSQL("insert into FLDQJC_Statistics_CityDetailed (ID,CreateTime,Number,DetectionUnit_Code,City_Code,County_Code,City,DetectionUnit,IndustryType,Industry_Type,FindDate,ShouldDetection,CloseDown,Detection,Qualified,Hidden,Recheck,TwiceShouldDetection,TwiceCloseDown,TwiceDetection,TwiceQualified,TwiceHidden,TwiceRecheck,YearShouldDetection,YearCloseDown,YearDetection,YearQualified,YearHidden,YearRecheck,SecondShouldDetection,SecondClose,FirstDetection,FirstQualified,FirstHidden,FirstRecheck,SecondDetection,SecondQualified,SecondHidden,SecondRecheck,Z1,Z2,Z3,Z4) values ( '" &
                                 Replace(dataset12.Tables(0).Rows(Row_Index1)("ID").ToString, "'", "''") & "','" &
                                 Replace(dataset12.Tables(0).Rows(Row_Index1)("CreateTime").ToString, "'", "''") & "','" &
@@ -574,7 +574,7 @@ Partial Public Class Page_WholeProvinceStatistics
                                 ReportViewer.LocalReport.ReportPath = System.IO.Directory.GetCurrentDirectory() & "\report\Report_FLDQJC_检测_所有行业_直方图.rdlc"
                                 ReportViewer.LocalReport.SetParameters(New Microsoft.Reporting.WinForms.ReportParameter("Report_State_DateTime", State_DateTime))
                                 ReportViewer.LocalReport.SetParameters(New Microsoft.Reporting.WinForms.ReportParameter("Report_End_DateTime", End_DateTime))
-                                ReportViewer.LocalReport.SetParameters(New Microsoft.Reporting.WinForms.ReportParameter("title", Me.TextBox_IndustryType.Text & "防雷装置定期检测情况统计图"))
+                                ReportViewer.LocalReport.SetParameters(New Microsoft.Reporting.WinForms.ReportParameter("title", Me.TextBox_IndustryType1.Text & "防雷装置定期检测情况统计图"))
                                 ReportViewer.LocalReport.DataSources.Add(New Microsoft.Reporting.WinForms.ReportDataSource("DataSet1", c_ds.Tables(0)))
                                 ReportViewer.RefreshReport()
 
@@ -591,7 +591,7 @@ Partial Public Class Page_WholeProvinceStatistics
                                 ReportViewer.LocalReport.ReportPath = System.IO.Directory.GetCurrentDirectory() & "\report\Report_FLDQJC_检测_所有行业_按区域.rdlc"
                                 ReportViewer.LocalReport.SetParameters(New Microsoft.Reporting.WinForms.ReportParameter("Report_State_DateTime", State_DateTime))
                                 ReportViewer.LocalReport.SetParameters(New Microsoft.Reporting.WinForms.ReportParameter("Report_End_DateTime", End_DateTime))
-                                ReportViewer.LocalReport.SetParameters(New Microsoft.Reporting.WinForms.ReportParameter("title", Me.TextBox_IndustryType.Text & "防雷装置定期检测情况统计表"))
+                                ReportViewer.LocalReport.SetParameters(New Microsoft.Reporting.WinForms.ReportParameter("title", Me.TextBox_IndustryType1.Text & "防雷装置定期检测情况统计表"))
 
                                 If SYS_IsRegister.AuthorizeMode = "A1" Then
                                     ReportViewer.LocalReport.SetParameters(New Microsoft.Reporting.WinForms.ReportParameter("District_Tag", "1"))
