@@ -119,6 +119,8 @@ Partial Public Class Page_WholeProvinceStatistics
             WrapPanel482.DataContext = BasicInfo_Units.Tables(0).DefaultView
             '20200826-赋值检察机构明细中选择“建档管理”中“机构名称”的下拉菜单值，“机构名称”部分功能点，在DetectionUnit表中是存在的，因此表中的数据会在“检察机构名称”选择后进行过滤-End
         Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 
@@ -130,6 +132,7 @@ Partial Public Class Page_WholeProvinceStatistics
         End If
     End Sub
     Private Sub ComboBox_Unit1_DropDownOpened(sender As Object, e As EventArgs) Handles ComboBox_Unit1.DropDownOpened
+        Try
         If AuthorizeMode = "B2" Then '检察机构自身账号登陆
             sql = "SELECT * FROM BasicInfo_Units WHERE DetectionUnit LIKE '%" & "%" & "' and city LIKE '%" & Replace(City, "'", "''") & "%' " & " and Services_Tag=1 ORDER BY DetectionUnit_Code"
         Else '省级账号登录
@@ -139,6 +142,7 @@ Partial Public Class Page_WholeProvinceStatistics
         sql = ""
         ComboBox_City.ItemsSource = BasicInfo_Units.Tables(0).DefaultView
         ComboBox_Unit.ItemsSource = BasicInfo_Units.Tables(0).DefaultView
+        ComboBox_Unit1.ItemsSource = BasicInfo_Units.Tables(0).DefaultView
         '受疑区域检测纵向对比_City//////////////////////////////////
         WrapPanel40.DataContext = BasicInfo_Units.Tables(0).DefaultView '数据源
         '受疑区域检测纵向对比_REGION/////////////////////////////////
@@ -155,6 +159,10 @@ Partial Public Class Page_WholeProvinceStatistics
         ComboBox_建档_机构.ItemsSource = BasicInfo_Units.Tables(0).DefaultView
         WrapPanel482.DataContext = BasicInfo_Units.Tables(0).DefaultView
         '20200826-赋值检察机构明细中选择“建档管理”中“机构名称”的下拉菜单值，“机构名称”部分功能点，在DetectionUnit表中是存在的，因此表中的数据会在“检察机构名称”选择后进行过滤-End
+        Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
+        End Try
     End Sub
 #End Region
 
