@@ -38,9 +38,9 @@ Partial Public Class Page_WholeProvinceStatistics
 
             If RadioButton_统计范围_全省11.IsChecked = True And SYS_IsRegister.AuthorizeMode = "C3" Then
                 If RadioButton_具体行业类别11.IsChecked = True Then
-                    local_cdo.ExecuteSQL("select *  from FLDQJC_Statistics_CityDetailed_RE where type='" & TextBox_IndustryType1.Text.Replace("'", "''") & "' and date='" & (TextBox_DQJC_StartDateTime1.Text & TextBox_DQJC_EndDateTime1.Text).Replace("'", "''") & "' ", txtMsg, txtAffectRows)
+                    local_cdo.ExecuteSQL("select *  from FLDQJC_Statistics_CityDetailed_RE where type='" & TextBox_IndustryType11.Text.Replace("'", "''") & "' and date='" & (TextBox_DQJC_StartDateTime11.Text & TextBox_DQJC_EndDateTime11.Text).Replace("'", "''") & "' ", txtMsg, txtAffectRows)
                 Else
-                    local_cdo.ExecuteSQL("select *  from FLDQJC_Statistics_CityDetailed_RE where type='所有行业' and date='" & (TextBox_DQJC_StartDateTime1.Text & TextBox_DQJC_EndDateTime1.Text).Replace("'", "''") & "' ", txtMsg, txtAffectRows)
+                    local_cdo.ExecuteSQL("select *  from FLDQJC_Statistics_CityDetailed_RE where type='所有行业' and date='" & (TextBox_DQJC_StartDateTime11.Text & TextBox_DQJC_EndDateTime11.Text).Replace("'", "''") & "' ", txtMsg, txtAffectRows)
                 End If
                 If txtAffectRows <= 0 Or CheckBox_DQJC_JC_Clear11.IsChecked = True Then
                     '正要统计
@@ -327,9 +327,9 @@ Partial Public Class Page_WholeProvinceStatistics
                                                   & "')", txtMsg, txtAffectRows) '上传结果
                         Next
                         '固定时段的统计时间，如果数据库中缓存的时间和用户指定的不一样，那么使用用户指定的时间段
-                        TextBox_上次统计时段1.Text = TextBox_DQJC_StartDateTime1.Text & "至" & TextBox_DQJC_EndDateTime1.Text
+                        TextBox_上次统计时段11.Text = TextBox_DQJC_StartDateTime11.Text & "至" & TextBox_DQJC_EndDateTime11.Text
                         local_cdo.ExecuteSQL("UPDATE FLDQJC_Statistics_CityDetailed_RE SET date=NULL,type='" & Type & "'   where type<>'验收检测' and type<>'设计审核'", txtMsg, txtAffectRows)
-                        local_cdo.ExecuteSQL("UPDATE FLDQJC_Statistics_CityDetailed_RE SET date='" & (TextBox_DQJC_StartDateTime1.Text & TextBox_DQJC_EndDateTime1.Text).Replace("'", "''") & "'  where type='" & Type & "' ", txtMsg, txtAffectRows)
+                        local_cdo.ExecuteSQL("UPDATE FLDQJC_Statistics_CityDetailed_RE SET date='" & (TextBox_DQJC_StartDateTime11.Text & TextBox_DQJC_EndDateTime11.Text).Replace("'", "''") & "'  where type='" & Type & "' ", txtMsg, txtAffectRows)
                         local_cdo.ExecuteSQL("UPDATE FLDQJC_Statistics_CityDetailed_RE SET date=NULL where type<>'" & Type & "' and type<>'验收检测' and type<>'设计审核'", txtMsg, txtAffectRows)
                         myProgress.Sstop()
                         '直接显示查看
@@ -544,7 +544,7 @@ Partial Public Class Page_WholeProvinceStatistics
                                 Me.ReportViewer.LocalReport.ReportPath = System.IO.Directory.GetCurrentDirectory() & "\report\" & "Report_FLDQJC_检测_所有行业_直方图.rdlc"
                                 Me.ReportViewer.LocalReport.SetParameters(New ReportParameter("Report_State_DateTime", State_DateTime))
                                 Me.ReportViewer.LocalReport.SetParameters(New ReportParameter("Report_End_DateTime", End_DateTime))
-                                Me.ReportViewer.LocalReport.SetParameters(New ReportParameter("title", TextBox_IndustryType.Text & "防雷装置定期检测情况统计图"))
+                                Me.ReportViewer.LocalReport.SetParameters(New ReportParameter("title", TextBox_IndustryType11.Text & "防雷装置定期检测情况统计图"))
                                 Me.ReportViewer.LocalReport.DataSources.Add(New ReportDataSource("DataSet1", c_ds.Tables(0)))
                                 Me.ReportViewer.RefreshReport()
                             End If
@@ -559,7 +559,7 @@ Partial Public Class Page_WholeProvinceStatistics
                                 Me.ReportViewer.LocalReport.ReportPath = System.IO.Directory.GetCurrentDirectory() & "\report\" & "Report_FLDQJC_检测_所有行业_按检测机构.rdlc"
                                 Me.ReportViewer.LocalReport.SetParameters(New ReportParameter("Report_State_DateTime", State_DateTime))
                                 Me.ReportViewer.LocalReport.SetParameters(New ReportParameter("Report_End_DateTime", End_DateTime))
-                                Me.ReportViewer.LocalReport.SetParameters(New ReportParameter("title", TextBox_IndustryType.Text & "防雷装置定期检测情况统计表"))
+                                Me.ReportViewer.LocalReport.SetParameters(New ReportParameter("title", TextBox_IndustryType11.Text & "防雷装置定期检测情况统计表"))
                                 If SYS_IsRegister.AuthorizeMode = "A1" Then
                                     Me.ReportViewer.LocalReport.SetParameters(New ReportParameter("District_Tag", "1"))
                                 End If
