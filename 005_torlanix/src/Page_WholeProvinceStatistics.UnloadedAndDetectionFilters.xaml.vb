@@ -135,7 +135,7 @@ Partial Public Class Page_WholeProvinceStatistics
             If CDate(TextBox_DQJC_EndDateTime.Text) < CDate(TextBox_DQJC_StartDateTime.Text) And Month(CDate(TextBox_DQJC_StartDateTime.Text)) <> Month(CDate(TextBox_DQJC_EndDateTime.Text)) Then
                 TextBox_DQJC_StartDateTime.Text = Year(CDate(TextBox_DQJC_EndDateTime.Text)) & "-01-01"
             Else
-                TextBox_DQJC_StartDateTime.Text = Year(CDate(TextBox_DQJC_EndDateTime.Text)) & "-01-01"
+                TextBox_DQJC_StartDateTime.Text = Format(CDate(TextBox_DQJC_StartDateTime.Text), "yyyy-MM-dd")
             End If
         Catch ex As Exception
             ' Any text that CDate cannot read, including an empty box, ends up here. Fields
@@ -323,7 +323,8 @@ Partial Public Class Page_WholeProvinceStatistics
             WrapPanel482.DataContext = BasicInfo_Units.Tables(0).DefaultView
 
         Catch ex As Exception
-
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" + ex.Message, Microsoft.VisualBasic.MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
         End Try
     End Sub
 
@@ -370,7 +371,8 @@ Partial Public Class Page_WholeProvinceStatistics
             WrapPanel482.DataContext = BasicInfo_Units.Tables(0).DefaultView
 
         Catch ex As Exception
-
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" + ex.Message, Microsoft.VisualBasic.MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
         End Try
     End Sub
 
