@@ -44,7 +44,7 @@ Partial Public Class Page_WholeProvinceStatistics
                 ' The end date is kept only when it is the last day of its month, since adding one
                 ' day then moves to the next month. Otherwise it becomes the last day of the
                 ' previous month: 2023-03-15 becomes 2023-02-28, while 2023-03-31 stays.
-                If Month(Format(DateAdd("d", 1, CDate(Me.TextBox_建档_截止日期.Text)), "yyyy-MM-dd")) = Month(CDate(Me.TextBox_建档_截止日期.Text)) + 1 Then
+                If Month(Format(DateAdd("d", 1, CDate(Me.TextBox_建档_截止日期.Text)), "yyyy-MM-dd")) <> Month(CDate(Me.TextBox_建档_截止日期.Text)) Then
                     Me.TextBox_建档_截止日期.Text = Format(CDate(Me.TextBox_建档_截止日期.Text), "yyyy-MM-dd")
 
                 Else
@@ -129,7 +129,7 @@ Partial Public Class Page_WholeProvinceStatistics
                 If Me.RadioButton_建档按整月统计.IsChecked Then
                     ' Same month-end test as the whole-month handler. The " 23:59:59.000" suffix
                     ' makes the end value reach the last second of that day.
-                    If Month(Format(DateAdd("d", 1, CDate(Me.DatePicker_建档_截止时间.Text)), "yyyy-MM-dd")) = Month(CDate(Me.DatePicker_建档_截止时间.Text)) + 1 Then
+                    If Month(Format(DateAdd("d", 1, CDate(Me.DatePicker_建档_截止时间.Text)), "yyyy-MM-dd")) <> Month(CDate(Me.DatePicker_建档_截止时间.Text)) Then
 
                         Me.TextBox_建档_截止日期.Text = Format(CDate(Me.DatePicker_建档_截止时间.Text), "yyyy-MM-dd") & " 23:59:59.000"
 
