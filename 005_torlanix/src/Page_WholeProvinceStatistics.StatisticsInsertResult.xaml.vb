@@ -168,7 +168,7 @@ Partial Public Class Page_WholeProvinceStatistics
                     jhSTOPDEtect_NUM = jhSTOPDEtect_NUM + 1
                 End If
 
-                Me.DaSet2 = the_svc.EXE_SQL_CAL("", "select * from FLDQJC_AllData where siteid='" & Replace(DaSet1.Tables(0).Rows(ii1).Item("siteid").ToString, "'", "''") & "'", txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, SYS_DBConnection.DetectionUnit_Code, SP1, True)
+                Me.DaSet2 = the_svc.EXE_SQL_CAL("", "select * from FLDQJC_AllData where siteid='" & Replace(DaSet1.Tables(0).Rows(ii1).Item("siteid").ToString, "'", "''") & "'", txtMsg, txtAffectRows2, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, SYS_DBConnection.DetectionUnit_Code, SP1, True)
 
 
                 If txtAffectRows2 <= 0 Then
