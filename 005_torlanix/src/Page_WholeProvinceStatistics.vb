@@ -198,6 +198,7 @@ Partial Public Class Page_WholeProvinceStatistics
             End If
 
             ' The table report's subreports get their data from SubReportProcessingEH_XJYS.
+            RemoveHandler ReportViewer1.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
             AddHandler ReportViewer1.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
             ReportViewer1.RefreshReport()
 
@@ -271,6 +272,7 @@ Partial Public Class Page_WholeProvinceStatistics
                 ReportViewer1s.LocalReport.SetParameters(New ReportParameter("Report_End_DateTime", TextBox_XJYS_EndDateTime.Text))
                 TabItem2s.Focus()
 
+                RemoveHandler ReportViewer1s.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
                 AddHandler ReportViewer1s.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
                 ReportViewer1s.RefreshReport()
 
@@ -319,6 +321,7 @@ Partial Public Class Page_WholeProvinceStatistics
                 ReportViewer1s.LocalReport.SetParameters(New ReportParameter("Report_End_DateTime", TextBox_XJYS_EndDateTime.Text))
                 TabItem2s.Focus()
 
+                RemoveHandler ReportViewer1s.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
                 AddHandler ReportViewer1s.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
                 ReportViewer1s.RefreshReport()
 
@@ -366,6 +369,7 @@ Partial Public Class Page_WholeProvinceStatistics
                 ReportViewer1s.LocalReport.SetParameters(New ReportParameter("Report_End_DateTime", TextBox_XJYS_EndDateTime.Text))
                 TabItem2s.Focus()
 
+                RemoveHandler ReportViewer1s.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
                 AddHandler ReportViewer1s.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
                 ReportViewer1s.RefreshReport()
 
@@ -389,6 +393,7 @@ Partial Public Class Page_WholeProvinceStatistics
             ReportViewer1s.LocalReport.SetParameters(New ReportParameter("Report_End_DateTime", TextBox_XJYS_EndDateTime.Text))
             TabItem2s.Focus()
 
+            RemoveHandler ReportViewer1s.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
             AddHandler ReportViewer1s.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
             ReportViewer1s.RefreshReport()
         End If
