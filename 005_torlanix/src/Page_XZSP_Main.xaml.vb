@@ -67,6 +67,11 @@ Public Class Page_XZSP_Main
 
                 Catch ex As Exception
                     MsgBox(ex.ToString(), vbOKOnly)
+                    Border_SJSP.IsEnabled = False
+                    Border_YSSP.IsEnabled = False
+                    Border_TJ.IsEnabled = False
+                    Border_SJSC.IsEnabled = False
+                    Exit Sub
                 End Try
                 If myTable.Rows.Count <= 0 Then
                     MsgBox("用户没有任何权限，请咨询管理员。", vbExclamation, Title:="警告！")
