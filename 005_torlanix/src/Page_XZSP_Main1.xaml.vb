@@ -79,6 +79,11 @@ Class Page_XZSP_Main1
                 dts = ds.Tables(0)
             Catch ex As Exception
                 MsgBox(ex.ToString)
+                Me.Border_SJSP.IsEnabled = False
+                Me.Border_YSSP.IsEnabled = False
+                Me.Border_TJ.IsEnabled = False
+                Me.Border_SJSC.IsEnabled = False
+                Return
             End Try
             If dts.Rows.Count <= 0 Then
                 MsgBox("用户没有任何权限，请咨询管理员。", vbExclamation, "警告！")
