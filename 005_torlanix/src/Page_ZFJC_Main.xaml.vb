@@ -64,6 +64,9 @@ Partial Public Class Page_ZFJC_Main
 
                 Catch ex As Exception
                     MsgBox(ex.ToString)
+                    Border_ZFJC.IsEnabled = False
+                    Border_SJSC.IsEnabled = False
+                    Exit Sub
                 End Try
                 If _DT1.Rows.Count > 0 Then
                     If _DT1.Rows(0)("menuisenabled") = False Then
