@@ -153,7 +153,7 @@ Public Class The_News_Config
     End Sub
 
     Private Sub DataGrid_News_SelectionChanged(sender As Object, e As SelectionChangedEventArgs) Handles DataGrid_News.SelectionChanged
-        If DataGrid_News.Items.Count > 0 Then
+        If DataGrid_News.Items.Count > 0 AndAlso DataGrid_News.SelectedItem IsNot Nothing Then
             Dim obj As Object = DataGrid_News.SelectedItem
             ' A null Msg shows as an empty document, because DBNull converts to an empty string.
             Dim str As String = obj("Msg").ToString
@@ -184,9 +184,9 @@ Public Class The_News_Config
         End If
         Dim queryString As String = ""
         Dim affectedRows As Integer = 0
-        ' System announcements go to the central server; every other category goes to the local
+        ' System and province-wide announcements go to the central server; every other category goes to the local
         ' database. Quotes are doubled so each value stays inside its SQL literal.
-        If Me.ComboBox_type.Text = "系统公告" Then
+        If Me.ComboBox_type.Text = "系统公告" Or Me.ComboBox_type.Text = "全省公告" Then
             cdo_province.ExecuteSQL("insert into The_News (Title,msg,msg_type) values ('" + Me.TextBox_title.Text.Replace("'", "''") + "','" + Me.RichTextBox_msg2.Selection.Text.Replace("'", "''") + "','" + Me.ComboBox_type.Text.Replace("'", "''") + "') ", queryString, affectedRows)
         Else
             cdo.ExecuteSQL("insert into The_News (Title,msg,msg_type) values ('" + Me.TextBox_title.Text.Replace("'", "''") + "','" + Me.RichTextBox_msg2.Selection.Text.Replace("'", "''") + "','" + Me.ComboBox_type.Text.Replace("'", "''") + "') ", queryString, affectedRows)
