@@ -729,8 +729,10 @@ Public Class Title_Event
                         If X_Key = "{x:Type Label}" Then
                             Dim setter = listner.ChildNodes
                             For Each x As XmlNode In setter
-                                X_Key = x.Attributes("Value").Value.ToString
-                                x.Attributes("Value").Value = Node
+                                If x.Attributes("Property").Value = "Foreground" Then
+                                    X_Key = x.Attributes("Value").Value.ToString
+                                    x.Attributes("Value").Value = Node
+                                End If
                             Next
                             workDoc2.Save(Label_FilePath)
                         End If
