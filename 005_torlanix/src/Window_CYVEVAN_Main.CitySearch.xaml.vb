@@ -61,11 +61,11 @@ Partial Public Class Window_CYVEVAN_Main
     ''' positions.
     ''' </summary>
     Private Sub Search_ctiy_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Search_ctiy.Click
+        Dim ps_wbs As Class_Progress_list_CYVEVAN = Nothing
 
         Try
 
             Dim cy_start As Integer = 1
-            Dim ps_wbs As Class_Progress_list_CYVEVAN
             Dim num As Integer = 0
 
             Dim l As Integer
@@ -142,9 +142,9 @@ Partial Public Class Window_CYVEVAN_Main
             ps_wbs = New Class_Progress_list_CYVEVAN("", "", 60, "正在统计、分析闪电数据，请耐心等待。。。")
             ps_wbs.Start()
 
-            ' A range within one month gives 0, which is raised to 1 so the progress total is
-            ' never zero.
-            If cy_start = 0 Then cy_start = 1
+            ' Both ends count, so one is added; a range within one month gives 0, which is raised
+            ' to 1 so the progress total is never zero.
+            cy_start = cy_start + 1
             Class_Progress_list_CYVEVAN.per2 = cy_start
 
             '按月循环请求数据库
@@ -425,6 +425,8 @@ Partial Public Class Window_CYVEVAN_Main
                         End If
 
                         str_time = str_time.Substring(0, 5) + Me.getformat((Integer.Parse(str_time.Substring(5, 2)) + 1).ToString) + str_time.Substring(7)
+                        num = num + 1
+                        Class_Progress_list_CYVEVAN.per1 = num
 
                     Loop
                 End If
@@ -435,6 +437,7 @@ Partial Public Class Window_CYVEVAN_Main
             Loop
 
             ps_wbs.Sstop()
+            ps_wbs = Nothing
 
             '24小时频度趋势
             If RadioButton_H.IsChecked = True Then
@@ -467,6 +470,7 @@ Partial Public Class Window_CYVEVAN_Main
             ' Any failure, including a bad date text or a missing column, ends the whole search
             ' here.
             Me.Cursor = System.Windows.Input.Cursors.Arrow
+            If ps_wbs IsNot Nothing Then ps_wbs.Sstop()
             MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
         End Try
     End Sub
