@@ -19,9 +19,14 @@ Partial Public Class earth_msg
         Me.RegisterName("earthoffset", earthoffset)
         Me.RegisterName("cam", cam)
         ' Runs once per rendered frame, so the spin speed follows the frame rate.
+        RemoveHandler CompositionTarget.Rendering, AddressOf CompositionTarget_Rendering
         AddHandler CompositionTarget.Rendering, AddressOf CompositionTarget_Rendering
         Me.Width = 180
         Me.Height = 180
+    End Sub
+
+    Private Sub earth_msg_Unloaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        RemoveHandler CompositionTarget.Rendering, AddressOf CompositionTarget_Rendering
     End Sub
 
     Private Sub earthmodel_MouseLeftButtonDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs)
