@@ -19,16 +19,16 @@ Partial Public Class Window_FLDQJC_ReportManage
             End If
             '--------------------------------------------
             Dim newRow As DataRow
-            newRow = dada_item_yh.Tables(0).NewRow()
+            newRow = CType(FLDQJC_TestHiddenDangerDataGrid_Last.ItemsSource, DataView).Table.NewRow()
             newRow("HiddenDangerID") = System.Guid.NewGuid.ToString
             newRow("SiteYearID") = TextBox_SiteYearID.Text
             newRow("GreatTime") = Format(Now, "yyyy-MM-dd HH:mm:ss")
             newRow("SerialNumber") = Label_Serialnumber.Content
-            newRow("YHSequenceNumber") = FLDQJC_TestHiddenDangerDataGrid.Items.Count + 1
+            newRow("YHSequenceNumber") = FLDQJC_TestHiddenDangerDataGrid_Last.Items.Count + 1
             newRow("RecheckResult") = "不合格"
             newRow("RecheckDate") = "--"
             newRow("RecheckValue") = "--"
-            dada_item_yh.Tables(0).Rows.Add(newRow)
+            CType(FLDQJC_TestHiddenDangerDataGrid_Last.ItemsSource, DataView).Table.Rows.Add(newRow)
             '---------------------------------------------
             TextBox_HiddenDangerID_Last.Text = System.Guid.NewGuid.ToString
             TextBox_serialnumber_yh_Last.Text = Label_Serialnumber.Content
@@ -138,8 +138,6 @@ Partial Public Class Window_FLDQJC_ReportManage
                 RadioButton1.Focus()
                 TabItem1.Focus()
 
-            End If
-
             '上次隐患处理
             Dim sqlconnection1 As OleDbConnection =
                    New OleDbConnection(the_svc.GetConnectionStrings(1, True, Read_The_Net_Type, Province, DetectionUnit, LicenseNumber, sp1, True))
@@ -148,7 +146,9 @@ Partial Public Class Window_FLDQJC_ReportManage
             adapter.SelectCommand = New OleDbCommand("SELECT   *  FROM      FLDQJC_TestHiddenDanger  WHERE   SerialNumber= '" + Replace(CStr(Label_Serialnumber.Content), "'", "''") + "' " + global_sql + " order by YHSequenceNumber", sqlconnection1)
             builder = New OleDbCommandBuilder(adapter)
             adapter.Fill(dada_item_yh)
+            sqlconnection1.Close()
             FLDQJC_TestHiddenDangerDataGrid_Last.ItemsSource = dada_item_yh.Tables(0).DefaultView
+            End If
 
         Catch ex As Exception
             MsgBox(String.Concat("Commit Exception Type: {0}", ex.GetType.ToString))
