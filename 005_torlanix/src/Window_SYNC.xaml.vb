@@ -39,14 +39,14 @@ Public Class Window_SYNC
             Dim xmlDoc As New XmlDocument()
             xmlDoc.XmlResolver = Nothing
             '加载FLGL_DBMS2014.exe.config
-            xmlDoc.Load("FLGL_DBMS2014.exe.config")
+            xmlDoc.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
             Dim xmlNodeList As XmlNodeList = xmlDoc.GetElementsByTagName("endpoint")
             For Each node As XmlElement In xmlNodeList
                 Dim xmlAtt = node.GetAttribute("address")
                 node.SetAttribute("address", "http://" & Me.TextBox_IP.Text & ":9001/entry/Soap")
             Next
             '保存所作更改
-            xmlDoc.Save("FLGL_DBMS2014.exe.config")
+            xmlDoc.Save(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
 
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -78,14 +78,14 @@ Public Class Window_SYNC
             Dim xmlDoc As New XmlDocument()
             xmlDoc.XmlResolver = Nothing
             '加载FLGL_DBMS2014.exe.config
-            xmlDoc.Load("FLGL_DBMS2014.exe.config")
+            xmlDoc.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
             Dim xmlNodeList As XmlNodeList = xmlDoc.GetElementsByTagName("endpoint")
             For Each node As XmlElement In xmlNodeList
                 Dim xmlAtt = node.GetAttribute("address")
                 node.SetAttribute("address", "http://" & Me.TextBox_IP2.Text & ":9001/entry/Soap")
             Next
             '保存所作更改
-            xmlDoc.Save("FLGL_DBMS2014.exe.config")
+            xmlDoc.Save(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
 
         Catch ex As Exception
             MsgBox(ex.Message)
