@@ -53,7 +53,7 @@ Public Class Class_DataOpt
                 sqlDa.Fill(sqlDs)
                 ' A statement that yields no result set leaves Tables empty and throws here. Only
                 ' SqlException is caught, so that error reaches the caller.
-                intNo = sqlDs.Tables(0).Rows.Count
+                intNo = CShort(Math.Min(sqlDs.Tables(0).Rows.Count, Int16.MaxValue))
                 Return sqlDs                 'sql查询语句，返回数据集 
             End If
            
@@ -108,7 +108,7 @@ Public Class Class_DataOpt
                 sqlDs = New DataSet
                 msgString = "执行成功！"
                 sqlDa.Fill(sqlDs)
-                intNo = sqlDs.Tables(0).Rows.Count
+                intNo = CShort(Math.Min(sqlDs.Tables(0).Rows.Count, Int16.MaxValue))
                 Return sqlDs                 'sql查询语句，返回数据集 
             End If
 
