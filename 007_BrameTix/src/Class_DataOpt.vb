@@ -48,7 +48,7 @@ myDataset = New DataSet()
 msgString = "执行成功！"
 myAdapter.Fill(myDataset)
 ' Tables(0) assumes that the statement returned at least one result set.
-intNo = myDataset.Tables(0).Rows.Count
+intNo = CShort(Math.Min(myDataset.Tables(0).Rows.Count, Int16.MaxValue))
 Return myDataset
 End If
 Catch ex As SqlException
@@ -97,7 +97,7 @@ myAdapter = New OleDb.OleDbDataAdapter(myCommand)
 myDataset = New DataSet()
 msgString = "执行成功！"
 myAdapter.Fill(myDataset)
-intNo = myDataset.Tables(0).Rows.Count
+intNo = CShort(Math.Min(myDataset.Tables(0).Rows.Count, Int16.MaxValue))
 Return myDataset
 End If
 Catch ex As SqlException
