@@ -746,6 +746,7 @@ Module MainModule
             ' returns the image with no bars.
             If strCharList.IndexOf(strSource(i)) = -1 OrElse strSource(i) = "*" Then
                 g.DrawString("含有非法字元", System.Drawing.SystemFonts.DefaultFont, System.Drawing.Brushes.Red, intLeftBlank, intExtHeight)
+                g.Dispose()
                 Return img
             End If
             ' Each character adds a 10-element block, a narrow "0" gap plus 9 pattern elements.
@@ -769,6 +770,7 @@ Module MainModule
             g.FillRectangle(If(i Mod 2 = 0, System.Drawing.Brushes.Black, System.Drawing.Brushes.White), intLeftBlank, intExtHeight, intBarWidth, intBarHeight)
             intLeftBlank += intBarWidth
         Next
+        g.Dispose()
         Return img
     End Function
 
