@@ -28,6 +28,7 @@ Public Class LocalCacheTests
         Assert.Equal("a", ds.Tables(0).Rows(0)("ID"))
         Assert.Null(opt.ExecuteSQL("select * from NoSuchTable", msg, rows))
         Assert.Equal(-1, rows)
-        Assert.Equal("执行失败！", msg)
+        Assert.StartsWith("执行失败！", msg)
+        Assert.Contains("NoSuchTable", msg)
     End Sub
 End Class
