@@ -40,6 +40,12 @@ Public Class CoreTests
     End Sub
 
     <Fact>
+    Public Sub BeginOnAServerThatIsDownThrows()
+        Dim opt As New Class_DataOpt("Data Source=127.0.0.1,65535;Initial Catalog=x;Connect Timeout=1")
+        Assert.ThrowsAny(Of Exception)(Sub() opt._Begin())
+    End Sub
+
+    <Fact>
     Public Sub ServerConnectSeesOnlyAListeningPortBelow65535()
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
         listener.Start()
