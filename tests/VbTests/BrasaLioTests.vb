@@ -45,8 +45,8 @@ Public Class BrasaLioTests
         End Using
     End Function
 
-    ' Runs the monitor, SYNC_Config.txt naming a known user with pwd and a project, until
-    ' Sync_state reads want; gives the system_log rows of the sync service.
+    ' Runs the monitor, SYNC_Config.txt naming a known user with pwd and a project (no file when
+    ' pwd is Nothing), until Sync_state reads want; gives the system_log rows of the sync service.
     Shared Function Run(pwd As String, failed As Boolean, want As String) As String
         Using sql As New StandInServer, sync As New SyncService
             sql.Execute("CREATE TABLE Sever_State (Is_alive TEXT, Sync_state TEXT, Center_state TEXT); INSERT INTO Sever_State VALUES (NULL, 'x', NULL); CREATE TABLE system_log (type_name TEXT, the_time TEXT, discribe TEXT)")
@@ -54,7 +54,8 @@ Public Class BrasaLioTests
             Dim uid As Long = sync.AddProject("upload")
             sync.Start()
             Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
-            File.WriteAllLines(Path.Combine(dir, "SYNC_Config.txt"), {"monitor", pwd, CStr(uid)})
+            File.Delete(Path.Combine(dir, "SYNC_Config.txt"))
+            If pwd IsNot Nothing Then File.WriteAllLines(Path.Combine(dir, "SYNC_Config.txt"), {"monitor", pwd, CStr(uid)})
             Dim cfg As String = Path.GetTempFileName()
             File.WriteAllText(cfg, File.ReadAllText(Path.Combine(dir, "BrasaLio.exe.config")).Replace("http://127.0.0.1:9001/entry/Soap", sync.Address))
             Dim d As AppDomain = AppDomain.CreateDomain("BrasaLio", Nothing, New AppDomainSetup With {.ApplicationBase = dir, .ConfigurationFile = cfg})
@@ -82,5 +83,10 @@ Public Class BrasaLioTests
     <Fact>
     Public Sub After_maxfaletimes_failing_passes_the_failure_is_logged_once_and_Sync_state_is_0()
         Assert.Equal("数据库同步服务异常", Run("wrong", True, "0"))
+    End Sub
+
+    <Fact>
+    Public Sub Without_SYNC_Config_txt_the_monitor_keeps_running_and_logs_the_failure()
+        Assert.Equal("数据库同步服务连接失败", Run(Nothing, True, "0"))
     End Sub
 End Class
