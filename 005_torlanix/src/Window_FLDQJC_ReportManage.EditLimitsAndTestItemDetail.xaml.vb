@@ -66,8 +66,8 @@ Partial Public Class Window_FLDQJC_ReportManage
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub ButtonEdit_Limits()
-        ' If the status text is not an integer, CInt throws before any button changes. The empty
-        ' Catch then leaves every button in its previous state.
+        ' If the status text is not an integer, CInt throws before any button changes. The Catch
+        ' then turns edit and delete off.
         Try
             ' Status 1 or any even status (0, 2, 4 and so on) gives the user shown in Label77 full
             ' rights. Status 3 or 5 takes the restricted branch even for that same user. VB And
@@ -106,7 +106,10 @@ Partial Public Class Window_FLDQJC_ReportManage
             End If
 
         Catch ex As Exception
-
+            button_dele.IsEnabled = False
+            Button_TestItem_dele_M.IsEnabled = False
+            Button_YHdele.IsEnabled = False
+            button_edit.IsEnabled = False
         End Try
     End Sub
 
