@@ -363,16 +363,16 @@ Partial Public Class Window_FLDQJC_ReportManage
     Private Sub Button_TestItemAdd_T_Click(sender As Object, e As RoutedEventArgs) Handles Button_TestItemADD_T.Click
         Try
             TextBox_TemplateTag_T.Text = 0
-            ' The new sequence number is the grid's current item count. For example, a grid
-            ' showing 5 items gives the new item sequence number 5.
-            TextBox_ItemId_T.Text = TempLate_FLDQJC_DataGrid.Items.Count
+            ' The new sequence number follows the grid's current item count. For example, a grid
+            ' showing 5 items gives the new item sequence number 6.
+            TextBox_ItemId_T.Text = TempLate_FLDQJC_DataGrid.Items.Count + 1
             TextBox_ItemCategory2_T.Text = "等电位连接及接地"
             InputTextbox_Isedit()
             TextBox_TestItem_T.Focus()
             ' These repeat the values just written into the text boxes. The dialog's result is
             ' read back from the same shared fields after OK.
             TestItem_TemplateTag = 0                                '模板标识（0：模板记录；非0：检测记录
-            TestItem_SequenceNumber = TempLate_FLDQJC_DataGrid.Items.Count                             '序号
+            TestItem_SequenceNumber = TempLate_FLDQJC_DataGrid.Items.Count + 1                             '序号
             If Len(Trim(TextBox_ProtectionGrade.Text)) > 0 Then
                 TestItem_ProtectionGrade = TextBox_ProtectionGrade.Text
             Else
