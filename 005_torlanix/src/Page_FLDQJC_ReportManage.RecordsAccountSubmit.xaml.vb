@@ -186,7 +186,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             End If
 
 
-            If (TextBox_CurrentStatusTag.Text <= 13) Or ((TextBox_CurrentStatusTag.Text >= 13) And (Label5.Content <> "已办结")) Then
+            If (TextBox_CurrentStatusTag.Text < 13) Or ((TextBox_CurrentStatusTag.Text <= 13) And Limits_Pz) Or ((TextBox_CurrentStatusTag.Text >= 13) And (Label5.Content <> "已办结")) Then
 
                 Flow_LoadType = "提交任务"
                 Flow_ItemID = TextBox_SiteYearID.Text
