@@ -59,7 +59,7 @@ Partial Public Class Page_FLSJSH_XJ
                     Return
                 End If
             End If
-            If TextBox_CurrentStatusTag.Text <= 13 Or (TextBox_CurrentStatusTag.Text >= 13 And Label6.Content <> "已办结") Then
+            If TextBox_CurrentStatusTag.Text < 13 Or (TextBox_CurrentStatusTag.Text <= 13 And Limits_Pz) Or (TextBox_CurrentStatusTag.Text >= 13 And Label6.Content <> "已办结") Then
                 Flow_LoadType = "提交任务"
                 Flow_ItemID = TextBox_ItemID.Text
                 Flow_UnitID = TextBox_ItemID.Text
