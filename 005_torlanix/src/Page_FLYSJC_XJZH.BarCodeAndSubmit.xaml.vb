@@ -174,9 +174,9 @@ Partial Public Class Page_FLYSJC_XJZH
                     Case Else
                 End Select
             End If
-            ' A status of exactly 13 passes this test even when marked 已办结 and the history view
-            ' was cancelled. A status above 13 marked 已办结 never reaches submission.
-            If TextBox_CurrentStatusTag.Text <= 13 Or (TextBox_CurrentStatusTag.Text >= 13 And Label5.Content <> "已办结") Then '状态小于13任务正在进行中的
+            ' A status of 13 marked 已办结 reaches submission only with Limits_Pz, so a cancelled
+            ' history view submits nothing. A status above 13 marked 已办结 never reaches submission.
+            If TextBox_CurrentStatusTag.Text < 13 Or (TextBox_CurrentStatusTag.Text <= 13 And Limits_Pz) Or (TextBox_CurrentStatusTag.Text >= 13 And Label5.Content <> "已办结") Then '状态小于13任务正在进行中的
                 Flow_LoadType = "提交任务"
                 Flow_ItemID = TextBox_ItemID.Text
                 Flow_UnitID = TextBox_SubprojectID.Text
