@@ -368,6 +368,10 @@ Partial Public Class Page_FLDQJC_UnitsFile
             If MsgBox("删除这条记录将会导致这个机构下属的所有场所和检测报告都被删除，删除后不可恢复，真的要删除这条记录吗？", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "提示") = MsgBoxResult.Yes Then
                 OperationLog(TextBox_BranchID.Text.ToString, TextBox_BRName.Text, TextBox_BranchID.Text.ToString, "FLDQJC_UnitsFile_Branch", "UnitFile_001", "定期检测", "单位建档", "下属机构", "删除", "删除", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
                 DataInformation("FLDQJC_UnitsFile_Branch", "Delete")
+                If Msg = "2" Then
+                    Msg = ""
+                    Exit Sub
+                End If
                 DataInformation("FLDQJC_UnitsFile_Branch", "Select")
                 MsgBox("删除成功！", MsgBoxStyle.Information, "提示")
             End If
