@@ -199,6 +199,10 @@ Partial Public Class Page_FLDQJC_UnitsFile
             If MsgBox("删除这条记录将会导致这个单位下属的所有机构、场所和检测报告都被删除，删除后不可恢复，真的要删除这条记录吗？", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "提示") = MsgBoxResult.Yes Then
                 OperationLog(TextBox_UnitID.Text.ToString, TextBox_Unitname.Text, TextBox_UnitID.Text.ToString, "FLDQJC_UnitsFile", "UnitFile_001", "定期检测", "单位建档", "独立法人单位", "删除", "删除", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
                 DataInformation("FLDQJC_UnitsFile", "Delete")
+                If Msg = "2" Then
+                    Msg = ""
+                    Exit Sub
+                End If
                 DataInformation("FLDQJC_UnitsFile", "Select")
                 MsgBox("删除成功！", MsgBoxStyle.Information, "提示")
             End If
