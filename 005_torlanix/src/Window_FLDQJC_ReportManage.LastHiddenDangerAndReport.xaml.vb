@@ -277,6 +277,7 @@ Partial Public Class Window_FLDQJC_ReportManage
             ReportViewer.ShowExportButton = False
             ReportViewer.ZoomMode = ZoomMode.PageWidth
             ReportViewer.LocalReport.DataSources.Add(New ReportDataSource("DataSet1", dada_t1.Tables(0)))
+            RemoveHandler ReportViewer.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH
             AddHandler ReportViewer.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH
             ReportViewer.RefreshReport()
         Catch ex As Exception
