@@ -282,6 +282,7 @@ Partial Public Class Page_FLDQJC_ReportManage
                     ' Tables(0) is bound.
                     builder = New OleDb.OleDbCommandBuilder(adapter)
                     adapter.Fill(dada_item)
+                    connYH.Close()
                     FLDQJC_TestItemDataGrid_YH.ItemsSource = dada_item.Tables(0).DefaultView
 
                     FLDQJC_Account(True)
