@@ -186,6 +186,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                 ' have a primary key or unique column.
                 builder = New OleDbCommandBuilder(adapter)
                 adapter.Fill(dada_item)
+                DBConnection_.Close()
 
                 FLDQJC_TestItemDataGrid.ItemsSource = dada_item.Tables(0).DefaultView
                 the_times_item = 1
@@ -216,6 +217,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                 adapter_yh.SelectCommand.Parameters.AddWithValue("@SerialNumber", Convert.ToString(Label_Serialnumber.Content))
                 builder_yh = New OleDbCommandBuilder(adapter_yh)
                 adapter_yh.Fill(dada_item_yh)
+                DBConnection_.Close()
                 FLDQJC_TestHiddenDangerDataGrid.ItemsSource = dada_item_yh.Tables(0).DefaultView
 
                 the_times_hiden = 1
