@@ -251,6 +251,7 @@ Partial Public Class Window_FLDQJC_ReportManage
             builder = New OleDbCommandBuilder(adapter)
 
             adapter.Fill(dada_item)
+            the_conn.Close()
 
             FLDQJC_TestItemDataGrid_YH.ItemsSource = dada_item.Tables(0).DefaultView
 
