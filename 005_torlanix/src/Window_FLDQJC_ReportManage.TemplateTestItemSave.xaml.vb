@@ -325,6 +325,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                     Builder = New OleDbCommandBuilder(Adapter)
                     ' Fill adds to Dada_Item, and the grid shows its first table.
                     Adapter.Fill(Dada_Item)
+                    OleConn.Close()
                     FLDQJC_TestItemDataGrid_YH.ItemsSource = Dada_Item.Tables(0).DefaultView
                 Catch ex As Exception
                     MsgBox(String.Format("Commit Exception Type: {0}", ex.[GetType]))
