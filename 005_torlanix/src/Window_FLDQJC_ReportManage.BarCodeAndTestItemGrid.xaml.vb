@@ -91,12 +91,14 @@ Partial Public Class Window_FLDQJC_ReportManage
             barCode = code39.CreateBarCode(strBarCode, strBarCode, strBarCode, 0, 0)
             Dim stream As System.IO.MemoryStream = New System.IO.MemoryStream()
             barCode.Save(stream, ImageFormat.Jpeg)
+            barCode.Dispose()
             ' Rewind after Save. Otherwise Read starts at the end of the stream and copies
             ' nothing.
             stream.Position = 0
-            ReDim barByte(stream.Length)
+            ReDim barByte(stream.Length - 1)
             stream.Read(barByte, 0, Convert.ToInt32(stream.Length))
             stream.Flush()
+            stream.Dispose()
             '修改 插入到服务器的数据库
 
             the_svc.EXE_SQL_CAL("", "update fldqjc_basicinformation set BarCodeImage=@imgDatat where serialnumber ='" & Replace(Label_Serialnumber.Content.ToString(), "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, True, True, barByte, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
