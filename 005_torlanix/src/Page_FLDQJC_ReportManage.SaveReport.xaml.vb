@@ -440,10 +440,12 @@ Partial Public Class Page_FLDQJC_ReportManage
                 Dim img As Bitmap = code39.CreateBarCode(MainModule.strBarCode, MainModule.strBarCode, MainModule.strBarCode, 0, 0)
                 Dim ms As New MemoryStream()
                 img.Save(ms, System.Drawing.Imaging.ImageFormat.Jpeg)
+                img.Dispose()
                 ms.Position = 0
-                Dim ms1(ms.Length) As Byte
+                Dim ms1(ms.Length - 1) As Byte
                 ms.Read(ms1, 0, Convert.ToInt32(ms.Length))
                 ms.Flush()
+                ms.Dispose()
 
                 '强制生成编号
                 SerialNumber_Create("2", "定期检测")
