@@ -27,7 +27,7 @@ Partial Public Class Window_FLDQJC_ReportManage
             End If
             If isaddoredit = "2" Then
                 WrapPanel_BasicInfo_Main.DataContext = Nothing
-                WrapPanel_BasicInfo_Main.DataContext = FLJC_BasicInformationDataGrid.SelectedIndex
+                WrapPanel_BasicInfo_Main.DataContext = FLJC_BasicInformationDataGrid.SelectedItem
             End If
             isaddoredit = ""
             Is_Edit(WrapPanel_BasicInfo_1, False)
