@@ -219,7 +219,7 @@ Partial Public Class Window_FLDQJC_ReportManage
 
                 TextBox_HiddenDangerID_Last.Text = System.Guid.NewGuid.ToString
                 TextBox_serialnumber_yh_Last.Text = Label_Serialnumber.Content
-                TextBox_YHID_Last.Text = Me.FLDQJC_TestHiddenDangerDataGrid.Items.Count
+                TextBox_YHID_Last.Text = Me.FLDQJC_TestHiddenDangerDataGrid_Last.Items.Count
                 TextBox_YHItem_Last.Text = FLDQJC_TestItemDataGrid_YH.SelectedItem("TestItem").ToString
                 TextBox_YHStandard_Last.Text = FLDQJC_TestItemDataGrid_YH.SelectedItem("TestStandard").ToString
                 TextBox_YHResult_Last.Text = "不合格"
