@@ -256,7 +256,7 @@ Partial Public Class Window_FLDQJC_ReportManage
             End If
         Catch ex As Exception
             MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", 0 + 16 + 0, "错误")
-            TextBox_TestDate.Focus()
+            TextBox_LastRecheckDate.Focus()
         End Try
     End Sub
     Private Sub DatePicker_RegisterDate_CalendarClosed(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles DatePicker_RegisterDate.CalendarClosed
@@ -268,7 +268,7 @@ Partial Public Class Window_FLDQJC_ReportManage
             End If
         Catch ex As Exception
             MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", 0 + 16 + 0, "错误")
-            TextBox_TestDate.Focus()
+            TextBox_RegistryDate.Focus()
         End Try
     End Sub
 
