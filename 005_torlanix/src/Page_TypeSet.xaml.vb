@@ -616,9 +616,8 @@ Partial Public Class Page_TypeSet
                 If MsgBox("是否对‘" + Me.DD_ReportTypeDataGrid.SelectedItem("ReportTypeName").ToString + "’报告首页图片进行修改！", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "提示") = MsgBoxResult.Yes Then
                     ofd.DefaultExt = ".png"
                     ofd.Filter = "PNG图片文件|*.png|JPG图片文件|*.jpg"
-                    ' The code continues even if the dialog is cancelled. An empty FileName makes
-                    ' the FileStream constructor throw and exit with the button unchanged. A name
-                    ' kept from an earlier pick reopens that earlier file.
+                    ' A cancelled dialog leaves the handler with the button unchanged, even after
+                    ' an earlier pick.
                     If ofd.ShowDialog = True Then
                         Dim path3, filename3 As Object
                         path3 = ofd.FileName
@@ -626,6 +625,8 @@ Partial Public Class Page_TypeSet
                         Dim strFilePath As String = Nothing
                         Me.TextBox_JPGPath.Text = path3
                         strFilePath = filename3
+                    Else
+                        Exit Sub
                     End If
 
                     Try
@@ -686,6 +687,8 @@ Partial Public Class Page_TypeSet
                         Dim strFilePath As String = Nothing
                         Me.TextBox_JPGPath.Text = path3
                         strFilePath = filename3
+                    Else
+                        Exit Sub
                     End If
 
                     Try
@@ -742,6 +745,8 @@ Partial Public Class Page_TypeSet
                         Dim strFilePath As String = Nothing
                         Me.TextBox_JPGPath.Text = path3
                         strFilePath = filename3
+                    Else
+                        Exit Sub
                     End If
 
                     Try
