@@ -130,9 +130,10 @@ Partial Public Class Page_TypeSet
                 ' above, so it must be created after that assignment. The selected columns must
                 ' include a primary key or unique column, or Update will throw.
                 builder_dqjc = New OleDbCommandBuilder(adapter_dqjc)
-                ' The connection is already open, so Fill leaves it open. The builder's commands
-                ' later run on this same connection.
+                ' The connection is closed after Fill. The adapter and the builder open it again
+                ' when the builder's commands later run on it.
                 adapter_dqjc.Fill(dqjc_temp)
+                conn.Close()
                 ' Rebinding to a new DataSet discards any unsaved adds, edits or deletes in the
                 ' previous one.
                 DD_ReportTypeDataGrid.ItemsSource = dqjc_temp.Tables(0).DefaultView
@@ -147,6 +148,7 @@ Partial Public Class Page_TypeSet
                 adapter_ysjc.SelectCommand.Parameters.AddWithValue("@LicenseNumber", If(LicenseNumber, ""))
                 builder_ysjc = New OleDbCommandBuilder(adapter_ysjc)
                 adapter_ysjc.Fill(ysjc_temp)
+                conn.Close()
                 DD_ReportTypeDataGrid1.ItemsSource = ysjc_temp.Tables(0).DefaultView
                 If ysjc_temp.Tables(0).Rows.Count <> 0 Then DD_ReportTypeDataGrid1.SelectedIndex = 0
             Case "SJSH"
@@ -157,6 +159,7 @@ Partial Public Class Page_TypeSet
                 adapter_sjsh.SelectCommand.Parameters.AddWithValue("@LicenseNumber", If(LicenseNumber, ""))
                 builder_sjsh = New OleDbCommandBuilder(adapter_sjsh)
                 adapter_sjsh.Fill(sjsh_temp)
+                conn.Close()
                 DD_ReportTypeDataGrid11.ItemsSource = sjsh_temp.Tables(0).DefaultView
                 If sjsh_temp.Tables(0).Rows.Count <> 0 Then DD_ReportTypeDataGrid11.SelectedIndex = 0
         End Select
