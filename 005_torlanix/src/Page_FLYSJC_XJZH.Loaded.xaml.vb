@@ -338,7 +338,7 @@ Partial Public Class Page_FLYSJC_XJZH
                 End If
             Next
         Catch ex As Exception
-            Progress_1.Sstop()
+            If Progress_1 IsNot Nothing Then Progress_1.Sstop()
             Progress_1 = Nothing
             Me.Cursor = Input.Cursors.Arrow
             MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
