@@ -139,21 +139,23 @@ Partial Public Class Page_FLDQJC_UnitsFile
                 Exit Sub
             End If
             Me.Cursor = System.Windows.Input.Cursors.Wait
-            If isaddoredit_1 = 1 Then
+            If isaddoredit_1 = "1" Then
                 DataInformation("FLDQJC_UnitsFile", "Insert")
                 If Msg = "2" Then
                     Msg = ""
+                    Me.Cursor = System.Windows.Input.Cursors.Arrow
                     Exit Sub
                 End If
                 OperationLog(TextBox_UnitID.Text.ToString, TextBox_Unitname.Text, TextBox_UnitID.Text.ToString, "FLDQJC_UnitsFile", "UnitFile_001", "定期检测", "单位建档", "独立法人单位", "添加", "添加", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
             End If
-            If isaddoredit_1 = 2 Then
+            If isaddoredit_1 = "2" Then
                 If TextBox_Unitsfile_Uploadtag.Text = "1" Then
                     TextBox_Unitsfile_Uploadtag.Text = "-1"
                 End If
                 DataInformation("FLDQJC_UnitsFile", "Update")
                 If Msg = "2" Then
                     Msg = ""
+                    Me.Cursor = System.Windows.Input.Cursors.Arrow
                     Exit Sub
                 End If
                 OperationLog(TextBox_UnitID.Text.ToString, TextBox_Unitname.Text, TextBox_UnitID.Text.ToString, "FLDQJC_UnitsFile", "UnitFile_001", "定期检测", "单位建档", "独立法人单位", "修改", "修改", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
