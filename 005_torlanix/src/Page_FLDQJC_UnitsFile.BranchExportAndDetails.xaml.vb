@@ -224,11 +224,17 @@ Partial Public Class Page_FLDQJC_UnitsFile
                     End If
                     TabItem_UnitsFileBranch.Focus()
                 End If
+            Else
+                BR_TextBox_dq.Text = 0
+                BR_TextBlock_zong.Text = "/" + FLJC_UnitsFile_BranchDataGrid.Items.Count.ToString
+                TabItem_UnitsFileBranch.IsHitTestVisible = False
+                TabItem_UnitsFileBranch.Foreground = BackColor_set_F
+                TabItem_UnitsFileSite.IsHitTestVisible = False
+                TabItem_UnitsFileSite.Foreground = BackColor_set_F
             End If
 
             ' The button states are read back from the position text, not from SelectedIndex. When
-            ' nothing is selected the text keeps its previous value, so the buttons follow the
-            ' last shown position.
+            ' nothing is selected the text is 0.
             If BR_TextBox_dq.Text = 1 Then
 
                 BR_button_last.IsEnabled = True
