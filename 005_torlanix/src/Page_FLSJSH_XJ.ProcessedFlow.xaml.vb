@@ -172,7 +172,7 @@ Partial Public Class Page_FLSJSH_XJ
                             ExplicitUpdate(WrapPanel_SubFlowTime)
                             the_svc.EXE_SQL_CAL("", "update SJSH_tblSubItem set SubmitTime='" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',CurrentStatusTag='" & Replace(TextBox_Sub_CurrentStatusTag.Text, "'", "''") & "',CurrentStatus='" & Replace(TextBox_Sub_CurrentStatus.Text, "'", "''") & "',Operator='" & Replace(TextBox_SOperator1.Text, "'", "''") & "' where SubItemID='" & Replace(TextBox_SubItemID.Text, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                             MsgBox("异常流程状态修复成功！", MsgBoxStyle.Information, "提示")
-                            FUN_OperationLog.OperationLog(TextBox_ItemID.Text.ToString, TextBox_ItemName.Text, TextBox_SubItemID.Text.ToString, "SJSH_tblSubItem", "SJSH_tblSubItem", "定期检测", "报告管理", ReportTypeName, "修复异常", "修复异常", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
+                            FUN_OperationLog.OperationLog(TextBox_ItemID.Text.ToString, TextBox_ItemName.Text, TextBox_SubItemID.Text.ToString, "SJSH_tblSubItem", "SJSH_tblSubItem", "设计评价", "报告管理", ReportTypeName, "修复异常", "修复异常", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
                         End If
                     Else
                         MsgBox("没有发现异常流程状态！", MsgBoxStyle.Information, "提示")
