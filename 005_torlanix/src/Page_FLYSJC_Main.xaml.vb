@@ -181,6 +181,10 @@ Partial Public Class Page_FLYSJC_Main
         End Try
     End Sub
 
+    Private Sub Page_FLYSJC_Main_Unloaded(sender As Object, e As RoutedEventArgs) Handles Me.Unloaded
+        ToDo_Timer.Stop()
+    End Sub
+
     Private Sub Border_SJSC_MouseDown(sender As Object, e As MouseButtonEventArgs) Handles Border_SJSC.MouseDown
 
         Try
