@@ -118,6 +118,10 @@ Public Class Page_FLSJSH_Main
 
     End Sub
 
+    Private Sub Page_SJSH_Main_Unloaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        ToDo_Timer.Stop()
+    End Sub
+
     Private Sub Border_SJSC_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles Border_SJSC.MouseDown
         If e.ChangedButton = System.Windows.Input.MouseButton.Left And e.ClickCount = 1 Then
             MsgBox("没有要上传的数据！", MsgBoxStyle.Information, "提示")
