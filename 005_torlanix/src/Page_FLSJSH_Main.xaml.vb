@@ -64,6 +64,7 @@ Public Class Page_FLSJSH_Main
 
 
             If the_reurn_value > 0 Then
+                ReDim Preserve the_style_of_registertype(Math.Max(9, the_reurn_value - 1))
                 For k = 0 To the_reurn_value - 1
                     the_style_of_registertype(k).Controls_Name = the_style_of_daset.Tables(0).Rows(k)("Controls_Name").ToString
                     the_style_of_registertype(k).Isvisible = the_style_of_daset.Tables(0).Rows(k)("Isvisible").ToString
