@@ -46,9 +46,9 @@ Partial Public Class Page_FLYSJC_XJZH
             newrow("LicenseNumber") = LicenseNumber
 
             ' Add writes into test_item but counts rows from FLDQJC_TestItemLastYearDataGrid, so
-            ' test_item must stay the table bound to that grid. The new row goes in after the rows
-            ' the grid shows, matching its sequence number.
-            test_item.Tables(0).Rows.InsertAt(newrow, FLDQJC_TestItemLastYearDataGrid.Items.Count)
+            ' test_item must stay the table bound to that grid. The new row goes in after every row
+            ' of the table, deleted ones included, so it shows last, matching its sequence number.
+            test_item.Tables(0).Rows.InsertAt(newrow, test_item.Tables(0).Rows.Count)
             InputTextbox_Isedit1()
             TextBox_TestItem_L.Focus() '文本框聚焦
         Catch ex As Exception
