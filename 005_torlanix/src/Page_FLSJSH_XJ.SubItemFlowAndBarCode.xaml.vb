@@ -155,9 +155,11 @@ Partial Public Class Page_FLSJSH_XJ
                 Dim memstream As New System.IO.MemoryStream()
                 ImgBack.Save(memstream, System.Drawing.Imaging.ImageFormat.Jpeg)
                 memstream.Position = 0    'Position属性不等于0时赋值不完整
-                Dim imgData(memstream.Length) As Byte
+                Dim imgData(memstream.Length - 1) As Byte
                 memstream.Read(imgData, 0, Convert.ToInt32(memstream.Length))
                 memstream.Flush()
+                memstream.Dispose()
+                ImgBack.Dispose()
                 the_svc.EXE_SQL_CAL("", "update SJSH_tblItem set BarCodeImage=@imgDataT where ItemNo='" + Label_ItemNo.Content.ToString + "' and LicenseNumber='" + LicenseNumber + "'" + global_sql, txtMsg, txtAffectRows, sp, True, sp, imgData, province, DetectionUnit, LicenseNumber, sp, False)
             End If
             Me.Cursor = System.Windows.Input.Cursors.Arrow
