@@ -256,9 +256,11 @@ Partial Public Class Page_FLSJSH_XJ
                 memStream = New MemoryStream
                 bitmap.Save(memStream, System.Drawing.Imaging.ImageFormat.Jpeg)
                 memStream.Position = 0
-                imgData = New Byte(memStream.Length) {}
+                imgData = New Byte(memStream.Length - 1) {}
                 memStream.Read(imgData, 0, Convert.ToInt32(memStream.Length))
                 memStream.Flush()
+                memStream.Dispose()
+                bitmap.Dispose()
 
                 TextBox_DataAddnew_StopTime.Text = Format(Now, "yyyy-MM-dd HH:mm:ss")
                 TextBox_TheLastTime.Text = Format(Now, "yyyy年MM月dd日 HH:mm:ss")
