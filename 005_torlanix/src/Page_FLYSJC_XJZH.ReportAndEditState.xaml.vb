@@ -59,6 +59,7 @@ Partial Public Class Page_FLYSJC_XJZH
                 adapter_yh.SelectCommand = New OleDbCommand("SELECT   *  FROM      FLYSJC_TestHiddenDanger WHERE   SerialNumber= '" & Replace(TextBox_serinumber.Text, "'", "''") & "' " & global_sql & " order by YHSequenceNumber", tmpConn)
                 builder_yh = New OleDbCommandBuilder(adapter_yh)
                 adapter_yh.Fill(dada_item_yh)
+                tmpConn.Close()
                 FLYSJC_TestHiddenDangerDataGrid.ItemsSource = dada_item_yh.Tables(0).DefaultView
                 the_times_hiden = 1
             End If
