@@ -187,7 +187,7 @@ Partial Public Class Window_Feedback
         End If
         If isaddoredit = "2" Then
             Me.DataGrid_FB.DataContext = Nothing
-            Me.WrapPanel_Conent.DataContext = Me.DataGrid_FB.SelectedIndex
+            Me.WrapPanel_Conent.DataContext = Me.DataGrid_FB.SelectedItem
         End If
     End Sub
 
