@@ -203,6 +203,8 @@ Public Class Page_FZBG_SFBZ
         If isaddoredit = "2" Then
             ' Clearing first makes the bindings refresh, because assigning the same item again
             ' raises no change.
+            Dim drv As System.Data.DataRowView = TryCast(FL_SFBZDataGrid.SelectedItem, System.Data.DataRowView)
+            If drv IsNot Nothing Then drv.Row.RejectChanges()
             Grid1.DataContext = Nothing
             Grid1.DataContext = FL_SFBZDataGrid.SelectedItem
         End If
@@ -267,6 +269,7 @@ Public Class Page_FZBG_SFBZ
             SFBZ_Basic.Tables(0).Rows.Add(newrow)
             ' The appended row is last in the unsorted view. Selecting it rebinds the form to the
             ' new row.
+            FL_SFBZDataGrid.ItemsSource = SFBZ_Basic.Tables(0).DefaultView
             FL_SFBZDataGrid.SelectedIndex = FL_SFBZDataGrid.Items.Count - 1
             isedit(False)
             Button_IsEnable(False)
