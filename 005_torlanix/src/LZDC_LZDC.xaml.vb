@@ -210,6 +210,7 @@ Partial Public Class Page_LZDC_LZDC
         ' the form.
         FL_LZDCDataGrid1.SelectedIndex = FL_LZDCDataGrid1.Items.Count - 1
 
+        is_edit2(True)
         Button_IsEnable1(False)
         Me.Cursor = Cursors.Arrow
 
@@ -252,6 +253,7 @@ Partial Public Class Page_LZDC_LZDC
 
         isaddoredit = ""
         Is_Edit(WrapPanel2, False)
+        is_edit2(False)
         Button_IsEnable1(True)
 
         MsgBox("保存成功！", MsgBoxStyle.Information, "提示")
@@ -284,6 +286,7 @@ Partial Public Class Page_LZDC_LZDC
         lzls.IsEnabled = True
 
         Is_Edit(WrapPanel2, False)
+        is_edit2(False)
         Button_IsEnable1(True)
 
     End Sub
@@ -432,6 +435,7 @@ Partial Public Class Page_LZDC_LZDC
         kcjl.IsEnabled = False
         dcfx.IsEnabled = False
         lzls.IsEnabled = True
+        is_edit3(True)
         Button_IsEnable2(False)
         Me.Cursor = Cursors.Arrow
 
@@ -483,6 +487,7 @@ Partial Public Class Page_LZDC_LZDC
         dcfx.IsEnabled = True
         lzls.IsEnabled = True
         Is_Edit(WrapPanel1, False)
+        is_edit3(False)
         Button_IsEnable2(True)
         ' The table is reloaded after the save so the grid lists the stored rows.
         Data_Information("FL_LZDC", "Select_lzls")
@@ -505,6 +510,7 @@ Partial Public Class Page_LZDC_LZDC
         lzls.IsEnabled = True
         Button_IsEnable2(True)
         Is_Edit(WrapPanel1, False)
+        is_edit3(False)
     End Sub
     ''删除
     Private Sub button_dele2_Click(sender As Object, e As RoutedEventArgs) Handles button_dele2.Click
