@@ -32,6 +32,7 @@ Partial Public Class Page_Site_Type
         Else
             Me.DataGrid_private.SelectedIndex = Me.DataGrid_private.SelectedIndex
         End If
+        If Not TypeOf Me.DataGrid_private.SelectedItem Is DataRowView Then Exit Sub
         Dim newrow0 As System.Data.DataRow = daset_private.Tables(0).NewRow()
         Dim drview As DataRowView = Nothing
         ' SequenceNumber is stored as text and parsed on every use, so a value that is not a whole
@@ -133,6 +134,7 @@ Partial Public Class Page_Site_Type
         Else
             Me.DataGrid_public.SelectedIndex = Me.DataGrid_public.SelectedIndex
         End If
+        If Not TypeOf Me.DataGrid_public.SelectedItem Is DataRowView Then Exit Sub
         Dim newrow0 As System.Data.DataRow = daset_public.Tables(0).NewRow()
         Dim drview As DataRowView = Nothing
         newrow0("SequenceNumber") = (Integer.Parse(Me.DataGrid_public.SelectedItem("SequenceNumber").ToString()) + 1).ToString
