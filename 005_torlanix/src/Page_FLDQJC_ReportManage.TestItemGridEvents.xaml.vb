@@ -475,6 +475,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             row("TestItemID") = Guid.NewGuid.ToString
             row("Serialnumber") = Label_Serialnumber.Content
             row("TemplateTag") = "0"
+            If UploadTag = "" Then row("UploadTag") = "0" Else row("UploadTag") = UploadTag
             row("LicenseNumber") = LicenseNumber
 
             ' InsertAt places the row at moveto in the table, or at the end when moveto is past
