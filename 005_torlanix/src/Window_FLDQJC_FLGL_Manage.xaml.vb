@@ -181,7 +181,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                         ' The collected items only produce a warning, and the save still goes
                         ' ahead.
                         If dv("MeasureValue").ToString() = "" Or dv("MeasureValue").ToString() = "--" Then
-                            If mystr.Length > 1 Then
+                            If mystr.Length > 0 Then
                                 mystr = mystr & "、" & dv("TestItem").ToString()
                             Else
                                 mystr = dv("TestItem").ToString()
@@ -191,7 +191,7 @@ Partial Public Class Window_FLDQJC_ReportManage
 
                 Next
 
-                If mystr.Length > 1 Then
+                If mystr.Length > 0 Then
                     MsgBox("检测项目 " & mystr & " 有要求，但未录入，可能存在风险！", vbInformation + vbOKOnly, "提示")
                 End If
 
