@@ -143,7 +143,7 @@ Partial Public Class Page_FLDQJC_ReportManage
                         ' An empty value has already stopped the save above, so only "--" adds the
                         ' item to the warning.
                         If x("MeasureValue").ToString() = "" Or x("MeasureValue").ToString() = "--" Then
-                            If item_cont.Length > 1 Then
+                            If item_cont.Length > 0 Then
                                 item_cont = item_cont & "、" & x("TestItem").ToString()
                             Else
                                 item_cont = x("TestItem").ToString()
@@ -155,7 +155,7 @@ Partial Public Class Page_FLDQJC_ReportManage
 
 
                 ' This warning does not stop the save.
-                If item_cont.Length > 1 Then
+                If item_cont.Length > 0 Then
                     MsgBox("检测项目 " & item_cont & " 有要求，但未录入，可能存在风险！", MsgBoxStyle.Information, "提示")
                 End If
 
