@@ -333,9 +333,9 @@ Partial Public Class Page_FLYSJC_XJZH
 
             Me.Cursor = Cursors.Hand
             ' The caption window sits 150 to the left of and 100 above the pointer position
-            ' relative to this page. If caption_window was never created, the Catch reports it.
-            caption_window.Left = Mouse.GetPosition(Me).X - 150
-            caption_window.Top = Mouse.GetPosition(Me).Y - 100
+            ' on the screen. If caption_window was never created, the Catch reports it.
+            caption_window.Left = Me.PointToScreen(Mouse.GetPosition(Me)).X - 150
+            caption_window.Top = Me.PointToScreen(Mouse.GetPosition(Me)).Y - 100
             caption_window.Show()
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
