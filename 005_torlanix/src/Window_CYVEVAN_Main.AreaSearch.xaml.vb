@@ -44,6 +44,7 @@ Partial Public Class Window_CYVEVAN_Main
     ''' </summary>
     Private Sub Search_area_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Search_area.Click
         '搜索闪电数据
+        Dim jdt As Class_Progress_list_CYVEVAN = Nothing
         Try
             Dim month As Integer = 1
             Dim multi_thread As Integer = 0
@@ -119,17 +120,15 @@ Partial Public Class Window_CYVEVAN_Main
                     ' year, before any row is binned.
                     IniXdata(Data24, bar_time_type, X_number, Start_Time.Text.Substring(0, 4))
 
-                    ' Months spanned, e.g. 2013-11 to 2014-02 gives 2 - 11 + 12 = 3. A range
-                    ' inside one month gives 0, which is raised to 1 below so the progress total
-                    ' per2 is never zero.
+                    ' Months spanned, e.g. 2013-11 to 2014-02 gives 2 - 11 + 12 = 3. Both ends are
+                    ' read, so one is added below; a range inside one month gives 1, so the
+                    ' progress total per2 is never zero.
                     month = CType(End_Time.Text, Date).Month - CType(Start_Time.Text, Date).Month + (CType(End_Time.Text, Date).Year - CType(Start_Time.Text, Date).Year) * 12
 
                     '显示时长较长进度条,60表示60S,进度条显示60秒。
-                    Dim jdt As New Class_Progress_list_CYVEVAN("", "", 60, "正在统计、分析闪电数据，请耐心等待。。。")
+                    jdt = New Class_Progress_list_CYVEVAN("", "", 60, "正在统计、分析闪电数据，请耐心等待。。。")
                     jdt.Start()
-                    If month = 0 Then
-                        month = 1
-                    End If
+                    month = month + 1
                     ' per2 is the progress total. per1 is raised after each monthly table is read.
                     Class_Progress_list_CYVEVAN.per2 = month
                     ' Each pass reads one or more monthly tables. Only one of the two blocks runs
@@ -388,6 +387,7 @@ Partial Public Class Window_CYVEVAN_Main
                     ' The progress display is stopped before the charts and the result window
                     ' open.
                     jdt.Sstop()
+                    jdt = Nothing
                     If RadioButton_H.IsChecked = True Then
                         ShowBar("24小时闪电频度", Data24, 48)
                     End If
@@ -448,14 +448,11 @@ Partial Public Class Window_CYVEVAN_Main
                     IniXdata(Data24, bar_time_type, X_number, Start_Time.Text.Substring(0, 4))
 
 
-                    ' Same month count as the circle search. Here the zero guard runs before
-                    ' jdt.Start.
+                    ' Same month count as the circle search, with one added before jdt.Start.
                     month = CType(End_Time.Text, Date).Month - CType(Start_Time.Text, Date).Month + (CType(End_Time.Text, Date).Year - CType(Start_Time.Text, Date).Year) * 12
                     '显示时长较长进度条,60表示60S,进度条显示60秒。
-                    Dim jdt As New Class_Progress_list_CYVEVAN("", "", 60, "正在统计、分析闪电数据，请耐心等待。。。")
-                    If month = 0 Then
-                        month = 1
-                    End If
+                    jdt = New Class_Progress_list_CYVEVAN("", "", 60, "正在统计、分析闪电数据，请耐心等待。。。")
+                    month = month + 1
                     jdt.Start()
                     Class_Progress_list_CYVEVAN.per2 = month
                     While (Integer.Parse(s1Strsearch.Substring(0, 4)) <= Integer.Parse(s1Stredsearch.Substring(0, 4)))
@@ -671,6 +668,7 @@ Partial Public Class Window_CYVEVAN_Main
                         s1Strsearch = (Integer.Parse(s1Strsearch.Substring(0, 4)) + 1).ToString() + "-01" + s1Strsearch.Substring(7)
                     End While
                     jdt.Sstop()
+                    jdt = Nothing
                     If RadioButton_H.IsChecked = True Then
                         ShowBar("24小时闪电频度", Data24, 48)
                     End If
@@ -705,6 +703,7 @@ Partial Public Class Window_CYVEVAN_Main
             ' short, an invalid month passed to DaysInMonth, or a service error. The message box
             ' is titled with SoftWare_Name.
             Me.Cursor = System.Windows.Input.Cursors.Arrow
+            If jdt IsNot Nothing Then jdt.Sstop()
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
             Exit Sub
 
