@@ -305,13 +305,14 @@ Public Class Page_FZBG_Main1
 
             Try
                 Dim ds As New DataSet
-                ' If this call fails, the error is shown and tb stays Nothing, so the row count
-                ' check below throws into the outer handler.
+                ' If this call fails, the error is shown and tb is left empty, so the check below
+                ' disables every permission-controlled tile.
                 ds = the_svc.EXE_SQL_CAL("", cur_sql, msg, err_num, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                 tb = ds.Tables(0)
 
             Catch ex As Exception
                 MsgBox(ex.ToString)
+                tb = New DataTable
             End Try
 
             ' With no permission rows, every permission-controlled tile is disabled. Without this
