@@ -125,10 +125,10 @@ Public Class Page_FZBG_Main1
     Private Sub Border_nots_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles Border_nots.MouseDown
         Try
             If e.ChangedButton = MouseButton.Left And e.ClickCount = 1 Then
-                ' The path is built from the current working directory, not the executable's
-                ' folder. Any launch failure, not only a missing file, shows the "tool missing"
+                ' The path is built from the executable's folder, not the current working
+                ' directory. Any launch failure, not only a missing file, shows the "tool missing"
                 ' message.
-                Process.Start(Directory.GetCurrentDirectory & "\tool\notepad.exe")
+                Process.Start(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "tool\notepad.exe"))
             End If
 
         Catch ex As Exception
@@ -140,9 +140,9 @@ Public Class Page_FZBG_Main1
     Private Sub Border_computer_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles Border_computer.MouseDown
         Try
             If e.ChangedButton = MouseButton.Left And e.ClickCount = 1 Then
-                ' Same working-directory rule as the notepad launcher. Every exception is reported
+                ' Same folder rule as the notepad launcher. Every exception is reported
                 ' as a missing calculator.
-                Process.Start(Directory.GetCurrentDirectory & "\tool\calc.exe")
+                Process.Start(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "tool\calc.exe"))
             End If
 
         Catch ex As Exception
