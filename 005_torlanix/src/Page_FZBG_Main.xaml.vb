@@ -49,7 +49,7 @@ Class Page_FZBG_Main
                     Exit Sub
                 End If
 
-                System.Diagnostics.Process.Start(System.IO.Directory.GetCurrentDirectory & "\tool\notepad.exe")
+                System.Diagnostics.Process.Start(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "tool\notepad.exe"))
 
             End If
         Catch ex As Exception
@@ -71,7 +71,7 @@ Class Page_FZBG_Main
                     Exit Sub
                 End If
 
-                System.Diagnostics.Process.Start(System.IO.Directory.GetCurrentDirectory & "\tool\calc.exe")
+                System.Diagnostics.Process.Start(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "tool\calc.exe"))
             End If
         Catch ex As Exception
             MsgBox("计算器工具不存在，该文件可能被删除！", MsgBoxStyle.Critical, "错误")
