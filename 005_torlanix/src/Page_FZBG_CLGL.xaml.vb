@@ -457,7 +457,7 @@ Partial Public Class Page_FZBG_CLGL
         Try
             If RadioButton_Form.IsChecked Then
                 Me.Cursor = Cursors.Wait
-                Process.Start(IO.Directory.GetCurrentDirectory & "\tool\CarGPS_Client\GPS_Client.exe")
+                Process.Start(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "tool\CarGPS_Client\GPS_Client.exe"))
                 Me.Cursor = Cursors.Arrow
             End If
         Catch ex As Exception
