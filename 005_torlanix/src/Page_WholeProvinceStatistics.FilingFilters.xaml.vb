@@ -54,11 +54,12 @@ Partial Public Class Page_WholeProvinceStatistics
                 Me.TextBox_建档_截止日期.Text = Format(CDate(Me.TextBox_建档_截止日期.Text), "yyyy-MM-dd")
             End If
 
-            ' The start becomes January 1 of the end date's year whichever branch runs.
+            ' The start becomes January 1 of the end date's year only when the end falls before
+            ' the start and in a different month; otherwise the start is kept.
             If ((CDate(Me.TextBox_建档_截止日期.Text) < CDate(Me.TextBox_建档_起始时间.Text)) And Month(CDate(Me.TextBox_建档_起始时间.Text)) <> Month(CDate(Me.TextBox_建档_截止日期.Text))) = True Then
                 Me.TextBox_建档_起始时间.Text = Year(CDate(Me.TextBox_建档_截止日期.Text)) & "-01-01"
             Else
-                Me.TextBox_建档_起始时间.Text = Year(CDate(Me.TextBox_建档_截止日期.Text)) & "-01-01"
+                Me.TextBox_建档_起始时间.Text = Format(CDate(Me.TextBox_建档_起始时间.Text), "yyyy-MM-dd")
             End If
         Catch ex As Exception
             MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-M", MsgBoxStyle.Critical, "错误")
