@@ -218,6 +218,8 @@ Partial Public Class Page_WholeProvinceStatistics
             Me.WrapPanel482.DataContext = BasicInfo_Units.Tables(0).DefaultView
 
         Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
 
     End Sub
@@ -246,8 +248,8 @@ Partial Public Class Page_WholeProvinceStatistics
                 sql = "SELECT DISTINCT DetectionUnit, DetectionUnit_Code FROM BasicInfo_Units WHERE Services_Tag = 1 and detectionunit_code<>'210103' ORDER BY DetectionUnit_Code"
             End If
 
-            ' A failed load is swallowed by the empty Catch, and the controls keep whatever source
-            ' they had before.
+            ' A failed load is reported by the Catch, and the controls keep whatever source they
+            ' had before.
             BasicInfo_Units = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, SP1, True)
             sql = ""
 
@@ -265,6 +267,8 @@ Partial Public Class Page_WholeProvinceStatistics
             Me.ComboBox_建档_机构.ItemsSource = BasicInfo_Units.Tables(0).DefaultView
             Me.WrapPanel482.DataContext = BasicInfo_Units.Tables(0).DefaultView
         Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 
