@@ -269,7 +269,7 @@ Partial Public Class Page_WholeProvinceStatistics
             sql = "SELECT DISTINCT DetectionUnit,DetectionUnit_Code FROM BasicInfo_Units WHERE Services_Tag = 1 and detectionunit_code<>'210103' ORDER BY DetectionUnit_Code"
             ' The unit list is queried again each time the drop-down opens, and its table's
             ' default view is bound to every unit and city list on the page. Any failure is
-            ' swallowed, so the lists keep their previous items.
+            ' reported, and the lists keep their previous items.
             BasicInfo_Units = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, SP1, True)
 
             ComboBox_City.ItemsSource = BasicInfo_Units.Tables(0).DefaultView
@@ -284,7 +284,8 @@ Partial Public Class Page_WholeProvinceStatistics
             ComboBox_建档_机构.ItemsSource = BasicInfo_Units.Tables(0).DefaultView
             WrapPanel482.DataContext = BasicInfo_Units.Tables(0).DefaultView
         Catch ex As Exception
-
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 
@@ -322,7 +323,8 @@ Partial Public Class Page_WholeProvinceStatistics
             ComboBox_建档_机构.ItemsSource = BasicInfo_Units.Tables(0).DefaultView
             WrapPanel482.DataContext = BasicInfo_Units.Tables(0).DefaultView
         Catch ex As Exception
-
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 
