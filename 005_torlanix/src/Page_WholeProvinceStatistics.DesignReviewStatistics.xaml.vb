@@ -197,6 +197,7 @@ Partial Public Class Page_WholeProvinceStatistics
             If SYS_IsRegister.AuthorizeMode = "A1" Then
                 ReportViewer5.LocalReport.SetParameters(New ReportParameter("District_Tag", "1"))
             End If
+            RemoveHandler ReportViewer5.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
             AddHandler ReportViewer5.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
             ReportViewer5.RefreshReport()
         ElseIf RadioButton_SJSH_Histogram.IsChecked = True Then '直方图
@@ -269,6 +270,7 @@ Partial Public Class Page_WholeProvinceStatistics
                 ReportViewer5ss.ZoomMode = ZoomMode.PageWidth
                 ReportViewer5ss.LocalReport.DataSources.Clear()
                 TabItem1ss.Focus()
+                RemoveHandler ReportViewer5ss.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
                 AddHandler ReportViewer5ss.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
                 TabItem1ss.Focus()
                 ReportViewer5ss.RefreshReport()
@@ -318,6 +320,7 @@ Partial Public Class Page_WholeProvinceStatistics
                 ReportViewer5ss.ZoomMode = ZoomMode.PageWidth
                 ReportViewer5ss.LocalReport.DataSources.Clear()
                 TabItem1ss.Focus()
+                RemoveHandler ReportViewer5ss.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
                 AddHandler ReportViewer5ss.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
                 TabItem1ss.Focus()
                 ReportViewer5ss.RefreshReport()
@@ -366,6 +369,7 @@ Partial Public Class Page_WholeProvinceStatistics
                 ReportViewer5ss.ZoomMode = ZoomMode.PageWidth
                 ReportViewer5ss.LocalReport.DataSources.Clear()
                 TabItem1ss.Focus()
+                RemoveHandler ReportViewer5ss.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
                 AddHandler ReportViewer5ss.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
                 TabItem1ss.Focus()
                 ReportViewer5ss.RefreshReport()
@@ -386,6 +390,7 @@ txtMsg, txtAffectRows, sp, False, True, Nothing, MainModule.Province, SYS_DBConn
             ReportViewer5ss.ZoomMode = ZoomMode.PageWidth
             ReportViewer5ss.LocalReport.DataSources.Clear()
             TabItem1ss.Focus()
+            RemoveHandler ReportViewer5ss.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
             AddHandler ReportViewer5ss.LocalReport.SubreportProcessing, AddressOf SubReportProcessingEH_XJYS
             TabItem1ss.Focus()
             ReportViewer5ss.RefreshReport()
