@@ -130,6 +130,7 @@ Partial Public Class Page_WholeProvinceStatistics
                         ' Earlier data sources are cleared before RefreshReport renders the report
                         ' again. Subreports are served by SubReportProcessingEH11.
                         ReportViewer3.LocalReport.DataSources.Clear()
+                        RemoveHandler Me.ReportViewer3.LocalReport.SubreportProcessing, New SubreportProcessingEventHandler(AddressOf Me.SubReportProcessingEH11)
                         AddHandler Me.ReportViewer3.LocalReport.SubreportProcessing, New SubreportProcessingEventHandler(AddressOf Me.SubReportProcessingEH11)
                         ReportViewer3.RefreshReport()
                     End If
@@ -200,6 +201,7 @@ Partial Public Class Page_WholeProvinceStatistics
                         ReportViewer4.SetDisplayMode(DisplayMode.PrintLayout)
                         ReportViewer4.ZoomMode = ZoomMode.PageWidth
                         ReportViewer4.LocalReport.DataSources.Clear()
+                        RemoveHandler Me.ReportViewer4.LocalReport.SubreportProcessing, New SubreportProcessingEventHandler(AddressOf Me.SubReportProcessingEH11)
                         AddHandler Me.ReportViewer4.LocalReport.SubreportProcessing, New SubreportProcessingEventHandler(AddressOf Me.SubReportProcessingEH11)
                         ReportViewer4.RefreshReport()
                     End If
@@ -312,6 +314,7 @@ Partial Public Class Page_WholeProvinceStatistics
                         ReportViewer3.SetDisplayMode(DisplayMode.PrintLayout)
                         ReportViewer3.ZoomMode = ZoomMode.PageWidth
                         ReportViewer3.LocalReport.DataSources.Clear()
+                        RemoveHandler Me.ReportViewer3.LocalReport.SubreportProcessing, New SubreportProcessingEventHandler(AddressOf Me.SubReportProcessingEH11)
                         AddHandler Me.ReportViewer3.LocalReport.SubreportProcessing, New SubreportProcessingEventHandler(AddressOf Me.SubReportProcessingEH11)
                         ReportViewer3.RefreshReport()
                     End If
@@ -372,6 +375,7 @@ Partial Public Class Page_WholeProvinceStatistics
                         ReportViewer4.SetDisplayMode(DisplayMode.PrintLayout)
                         ReportViewer4.ZoomMode = ZoomMode.PageWidth
                         ReportViewer4.LocalReport.DataSources.Clear()
+                        RemoveHandler Me.ReportViewer4.LocalReport.SubreportProcessing, New SubreportProcessingEventHandler(AddressOf Me.SubReportProcessingEH11)
                         AddHandler Me.ReportViewer4.LocalReport.SubreportProcessing, New SubreportProcessingEventHandler(AddressOf Me.SubReportProcessingEH11)
                         ReportViewer4.RefreshReport()
                     End If
@@ -483,6 +487,7 @@ Partial Public Class Page_WholeProvinceStatistics
                         ReportViewer3.SetDisplayMode(DisplayMode.PrintLayout)
                         ReportViewer3.ZoomMode = ZoomMode.PageWidth
                         ReportViewer3.LocalReport.DataSources.Clear()
+                        RemoveHandler Me.ReportViewer3.LocalReport.SubreportProcessing, New SubreportProcessingEventHandler(AddressOf Me.SubReportProcessingEH11)
                         AddHandler Me.ReportViewer3.LocalReport.SubreportProcessing, New SubreportProcessingEventHandler(AddressOf Me.SubReportProcessingEH11)
                         ' Export is hidden only for the province-level register. The other modes
                         ' never set ShowExportButton, so the viewer keeps whatever value it
@@ -547,6 +552,7 @@ Partial Public Class Page_WholeProvinceStatistics
                         ReportViewer4.SetDisplayMode(DisplayMode.PrintLayout)
                         ReportViewer4.ZoomMode = ZoomMode.PageWidth
                         ReportViewer4.LocalReport.DataSources.Clear()
+                        RemoveHandler Me.ReportViewer4.LocalReport.SubreportProcessing, New SubreportProcessingEventHandler(AddressOf Me.SubReportProcessingEH11)
                         AddHandler Me.ReportViewer4.LocalReport.SubreportProcessing, New SubreportProcessingEventHandler(AddressOf Me.SubReportProcessingEH11)
                         ReportViewer4.RefreshReport()
                     End If
