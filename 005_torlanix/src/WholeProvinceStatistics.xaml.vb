@@ -280,6 +280,8 @@ Partial Public Class Page_WholeProvinceStatistics
                     MsgBox(String.Concat("Commit Exception Type: {0}", ex2.GetType().ToString()))
                     MsgBox(String.Concat("  Message: {0}", ex2.Message))
                 End Try
+                progressList.Sstop()
+                Return False
             End Try
 
             progressList.Sstop()
