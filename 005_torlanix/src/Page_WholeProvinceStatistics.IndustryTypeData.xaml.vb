@@ -22,6 +22,7 @@ Partial Public Class Page_WholeProvinceStatistics
         Dim sp1 As New Class_Progress_list("进度", "进度", 60)
         sp1.Start()
         sp1.nowtimes = nowtimes
+        Try
         Dim d1 As String
         Dim d2 As String
         Dim Www1 As String
@@ -302,6 +303,10 @@ Partial Public Class Page_WholeProvinceStatistics
         sp1.Sstop()
         Return True
 
+        Catch ex As Exception
+            sp1.Sstop()
+            Throw
+        End Try
     End Function
     Function finaldata(ByVal i As Integer, ByVal number As String, ByVal detectionunit_code As String, ByVal city_code As String, ByVal county_code As String, ByVal city As String, ByVal detectionunit As String, ByVal industrytype As String, ByVal industry_type As String, ByVal finddate As String, ByVal Singel_industry_type As Boolean) As Boolean
 
