@@ -92,7 +92,7 @@ Public Class Page_FLDQJC_ParameterSet
     Private Sub CommunicationLine()
         Try
             Dim doc As New Xml.XmlDocument
-            doc.Load("FLGL_DBMS2014.exe.config")
+            doc.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
             Dim temp_string As String = ""
             Dim c = doc.SelectSingleNode("configuration")
             Dim c1 = c.SelectSingleNode("applicationSettings")

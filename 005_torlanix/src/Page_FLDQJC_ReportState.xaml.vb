@@ -99,7 +99,7 @@ Public Class Page_FLDQJC_ReportState
     Private Sub CommunicationLine()
         Try
             Dim xmlDoc As XmlDocument = New XmlDocument()
-            xmlDoc.Load("FLGL_DBMS2014.exe.config") '加载XML文件
+            xmlDoc.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config")) '加载XML文件
             Dim Read_Setting As String = ""
             Dim xmlObj As Object = xmlDoc.SelectSingleNode("configuration")
             Dim xmlNode_1 As Object = xmlObj.SelectSingleNode("applicationSettings")

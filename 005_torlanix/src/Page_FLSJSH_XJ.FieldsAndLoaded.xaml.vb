@@ -299,7 +299,7 @@ Partial Public Class Page_FLSJSH_XJ
 
         Try
             Dim xmlDoc As Xml.XmlDocument = New Xml.XmlDocument
-            xmlDoc.Load("FLGL_DBMS2014.exe.config")
+            xmlDoc.Load(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
             Dim str As String = ""
             Dim root As Object = xmlDoc.SelectSingleNode("configuration")
 

@@ -137,7 +137,7 @@ Partial Public Class Page_Site_Type
     Private Sub CommunicationLine()
 
         Dim XX As New System.Xml.XmlDocument
-        XX.Load("FLGL_DBMS2014.exe.config")
+        XX.Load(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
         Dim the_value As String = ""
         Dim list1 = XX.SelectSingleNode("configuration").SelectSingleNode("applicationSettings").SelectSingleNode("torlanix.MySettings").SelectSingleNode("setting").ChildNodes
         For Each SN1 As System.Xml.XmlElement In list1

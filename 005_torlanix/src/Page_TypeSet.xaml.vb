@@ -94,9 +94,8 @@ Partial Public Class Page_TypeSet
     Private Sub CommunicationLine()
         Dim document As New XmlDocument()
 
-        ' The file name is relative, so it resolves against the process's current directory, not
-        ' the executable's folder.
-        document.Load("FLGL_DBMS2014.exe.config")
+        ' The config file is read from the program folder, whatever the current directory is.
+        document.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
         Dim ID As String = ""
         ' Only the first "setting" element of the section is read. When there are several "value"
         ' children, the last one wins.

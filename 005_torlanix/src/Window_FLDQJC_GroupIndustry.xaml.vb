@@ -87,8 +87,8 @@ Public Class Window_FLDQJC_GroupIndustry
     End Function
     Private Sub CommunicationLine()
         Dim xd As New Xml.XmlDocument
-        ' The relative path is resolved against the process's current directory.
-        xd.Load("FLGL_DBMS2014.exe.config")
+        ' The config file is read from the program folder, whatever the current directory is.
+        xd.Load(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
         Dim xs As Xml.XmlNodeList
         Dim xn, xe As Xml.XmlElement
         Dim StrXml As String = ""

@@ -249,9 +249,8 @@ Partial Public Class Window_FLDQJC_ReportManage
     Friend Shared Sub CommunicationLine(ByRef Read_The_Net_Type As String)  '设置一个隐藏的窗体显示当前所处的通信线路
         Dim xml As New XmlDocument
         Dim node As XmlElement
-        ' The relative path resolves against the current working directory, not the executable's
-        ' folder.
-        xml.Load("FLGL_DBMS2014.exe.config")
+        ' The config file is read from the program folder, whatever the current directory is.
+        xml.Load(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
         Dim WebRead As String = ""
         ' Only the first "setting" element under torlanix.MySettings is read, and if it has
         ' several "value" children, the last one decides Read_The_Net_Type. A missing element

@@ -139,7 +139,7 @@ Public Class Window_FLSJSH_FGGF
     Private Sub CommunicationLine()
         Dim xmlDoc As System.Xml.XmlDocument
         xmlDoc = New System.Xml.XmlDocument
-        xmlDoc.Load("FLGL_DBMS2014.exe.config")
+        xmlDoc.Load(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
         Dim root As Object = xmlDoc.SelectSingleNode("configuration")
         Dim node, node2
         Dim nodes As System.Xml.XmlNodeList

@@ -137,7 +137,7 @@ Partial Public Class Window_FLSJSH_ItemComments
     Private Sub CommunicationLine()
         Dim doc As XmlDocument = New XmlDocument()
         doc.XmlResolver = Nothing
-        doc.Load("FLGL_DBMS2014.exe.config")
+        doc.Load(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
         Dim value As String = ""
         Dim nodes As XmlNodeList
         Dim node As XmlElement

@@ -140,8 +140,8 @@ Partial Public Class Window_FZBG_RYBM
         all_node_xml = New XmlDocument
         ' With no resolver, DTDs or entities referenced by the config file are not fetched.
         all_node_xml.XmlResolver = Nothing
-        ' The relative path resolves against the current working directory.
-        all_node_xml.Load("FLGL_DBMS2014.exe.config")
+        ' The config file is read from the program folder, whatever the current directory is.
+        all_node_xml.Load(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
 
         Dim a As String = ""
         For Each x As Xml.XmlElement In all_node_xml.SelectSingleNode("configuration").SelectSingleNode("applicationSettings").SelectSingleNode("torlanix.MySettings").SelectSingleNode("setting").ChildNodes

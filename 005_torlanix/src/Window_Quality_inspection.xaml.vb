@@ -124,8 +124,8 @@ Public Class Window_Quality_inspection
         Try
             Dim xmldoc As System.Xml.XmlDocument
             xmldoc = New System.Xml.XmlDocument()
-            ' The relative path is resolved against the current working directory.
-            xmldoc.Load("FLGL_DBMS2014.exe.config")
+            ' The config file is read from the program folder, whatever the current directory is.
+            xmldoc.Load(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
             Dim I_DataSoureStr As String
             I_DataSoureStr = ""
             Dim xmlnode, xmlnode2, xmlnode3 As Object

@@ -116,7 +116,7 @@ Partial Public Class Window_Record_P
     Private Sub CommunicationLine()
         Try
             Dim oXmlDoc As New XmlDocument
-            oXmlDoc.Load("FLGL_DBMS2014.exe.config")
+            oXmlDoc.Load(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
             Dim LinkType As String = ""
             Dim oTopElement As Object, oConfigNode As Object, oSettingNode As Object
             oTopElement = oXmlDoc.SelectSingleNode("configuration")

@@ -109,7 +109,7 @@ Public Class Window_Safety_Set
     Private Sub CommunicationLine()
         Try
             Dim xDoc As New XmlDocument()
-            xDoc.Load("FLGL_DBMS2014.exe.config")
+            xDoc.Load(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
             Dim masterPwd As String = ""
             Dim node As Object = xDoc.SelectSingleNode("configuration")
             Dim node2 As Object = node.SelectSingleNode("applicationSettings")

@@ -134,9 +134,8 @@ Public Class Window_Sitetype_View
     Private Sub CommunicationLine()
         Dim strPath As String
         Dim doc As XmlDocument = New XmlDocument()
-        ' A relative path resolves against the current working directory, not the executable's
-        ' folder.
-        doc.Load("FLGL_DBMS2014.exe.config")
+        ' The config file is read from the program folder, whatever the current directory is.
+        doc.Load(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
         strPath = ""
         For Each element As XmlElement In doc.SelectSingleNode("configuration").SelectSingleNode("applicationSettings").
             SelectSingleNode("torlanix.MySettings").SelectSingleNode("setting").ChildNodes

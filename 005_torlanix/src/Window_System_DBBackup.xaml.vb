@@ -29,7 +29,7 @@ Partial Public Class Window_System_DBBackup
     Private Sub CommunicationLine()
         Dim xmlfile As XmlDocument
         xmlfile = New XmlDocument
-        xmlfile.Load("FLGL_DBMS2014.exe.config")
+        xmlfile.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
         Dim server_add As String = ""
         ' Only the first setting element under the settings section is read, and only its value
         ' children decide the line type.

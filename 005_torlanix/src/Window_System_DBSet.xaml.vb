@@ -45,7 +45,7 @@ Public Class Window_System_DBSet
             TextBox6.Visibility = Windows.Visibility.Collapsed
             Border2.Visibility = Windows.Visibility.Collapsed
             Dim xmlAPP As New XmlDocument
-            xmlAPP.Load("FLGL_DBMS2014.exe.config")
+            xmlAPP.Load(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
             Dim Connections As String = ""
             Dim xnlRoot As Object = xmlAPP.SelectSingleNode("configuration")
             Dim xnlDB As Object = xnlRoot.SelectSingleNode("applicationSettings")
@@ -376,7 +376,7 @@ Public Class Window_System_DBSet
 
     Private Sub Buttonx4_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Buttonx4.Click
         Dim xmlAPP As New XmlDocument
-        xmlAPP.Load("FLGL_DBMS2014.exe.config")
+        xmlAPP.Load(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
         Dim Connections As String = ""
         If ComboBoxx.SelectedIndex = 0 Then
             Connections = "http://www.platform-host.example/download/flgldbms2.24/ab/Service1.svc"
@@ -393,7 +393,7 @@ Public Class Window_System_DBSet
         For Each xndKey As XmlElement In xndValue
             If xndKey.Name = "value" Then
                 xndKey.InnerText = Connections
-                xmlAPP.Save("FLGL_DBMS2014.exe.config")
+                xmlAPP.Save(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
             End If
         Next
         MsgBox("线路已更改成功，重启平台后生效！", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, SoftWare_Name)

@@ -58,8 +58,8 @@ Public Class Window_System_ReportCounter
     Private Sub CommunicationLine()
         Dim Reg_read_value As String
         Dim xml_dco As New Xml.XmlDocument
-        ' This relative path is resolved against the current working directory.
-        xml_dco.Load("FLGL_DBMS2014.exe.config")
+        ' The config file is read from the program folder, whatever the current directory is.
+        xml_dco.Load(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
         Reg_read_value = ""
         For Each child_node As Xml.XmlElement In xml_dco.SelectSingleNode("configuration").SelectSingleNode("applicationSettings").SelectSingleNode("torlanix.MySettings").SelectSingleNode("setting").ChildNodes
             If (child_node.Name = "value") Then

@@ -26,7 +26,7 @@ Public Class Window_System_DBSet
             CreateWindowTitleBar(Me, grid_main, Nothing, Nothing, "", 0, 2, 35, "SQL Server 数据库服务器连接设置", Nothing)
 
             Dim configdoc As XmlDocument = New XmlDocument()
-            configdoc.Load("FLGL_DBMS2014.exe.config")
+            configdoc.Load(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
             Dim str_path As String = ""
             Dim xNod_configuration As Object = configdoc.SelectSingleNode("configuration")
             Dim xNod_ApplicationSettings As Object = xNod_configuration.SelectSingleNode("applicationSettings")
@@ -340,7 +340,7 @@ Public Class Window_System_DBSet
 
     Private Sub Buttonx4_Click(sender As Object, e As RoutedEventArgs) Handles Buttonx4.Click
         Dim configdoc As XmlDocument = New XmlDocument()
-        configdoc.Load("BrameTix.exe.config")
+        configdoc.Load(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BrameTix.exe.config"))
         Dim str_path As String = ""
         If ComboBoxx.SelectedIndex = 0 Then
             str_path = "http://www.lightning-portal.example/download/flgldbms2.24/ab/Service1.svc"
@@ -354,7 +354,7 @@ Public Class Window_System_DBSet
         For Each xNod As XmlElement In xNod_MySettings.SelectSingleNode("setting").ChildNodes
             If xNod.Name = "value" Then
                 xNod.InnerText = str_path
-                configdoc.Save("BrameTix.exe.config")
+                configdoc.Save(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BrameTix.exe.config"))
             End If
         Next
 
