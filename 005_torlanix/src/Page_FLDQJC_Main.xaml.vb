@@ -32,8 +32,8 @@ Partial Public Class Page_FLDQJC_Main
         Dim The_Info As String
     End Structure
     ''' <summary>
-    ''' Upper bound 9 gives ten slots. The load loop fills one slot per returned row in query order.
-    ''' Any slots left over keep Nothing in every field.
+    ''' Upper bound 9 gives ten slots. The load loop enlarges it when more rows are returned and
+    ''' fills one slot per returned row in query order. Any slots left over keep Nothing in every field.
     ''' </summary>
     Dim the_style_of_registertype(9) As style_of_registertype
     Dim the_style_of_daset As DataSet = Nothing
@@ -91,9 +91,8 @@ Partial Public Class Page_FLDQJC_Main
             ' ends the program.
             If the_record_count > 0 Then
                 Dim record_1 As Integer = 0
-                ' Each row is copied into the array, so a twelfth row (index 11) goes past the ten
-                ' slots. The resulting exception lands in the Catch below and skips the rest of
-                ' the setup, including the timer and the icons.
+                ' Each row is copied into the array, which is enlarged first to fit every row.
+                ReDim Preserve the_style_of_registertype(Math.Max(9, the_record_count - 1))
                 For record_1 = 0 To the_record_count - 1
                     '赋值到预设表单变量中
                     the_style_of_registertype(record_1).Controls_Name = the_style_of_daset.Tables(0).Rows(record_1).Item("Controls_Name").ToString()
@@ -207,6 +206,10 @@ Partial Public Class Page_FLDQJC_Main
         '业务权限控制
         Call Limits_Load()
 
+    End Sub
+
+    Private Sub Page_FLDQJC_Main_Unloaded(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles MyBase.Unloaded
+        ToDo_Timer.Stop()
     End Sub
     ''' <summary>
     ''' Only the modes named here are handled. Any other AuthorizeMode leaves the buttons as the
@@ -411,6 +414,15 @@ Partial Public Class Page_FLDQJC_Main
             ' Puts the cursor back in case a caller set a wait cursor before the rights queries.
             Me.Cursor = System.Windows.Input.Cursors.Arrow
             MsgBox("权限加载时出现错误！" + Chr(13) + "错误原因：" + ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
+            Me.Menu_Button1.IsEnabled = False
+            Me.Menu_Button2.IsEnabled = False
+            Me.Menu_Button3.IsEnabled = False
+            Me.Menu_Button4.IsEnabled = False
+            Me.Menu_Button5.IsEnabled = False
+            Me.Menu_Button6.IsEnabled = False
+            Me.Menu_Button7.IsEnabled = False
+            Me.Menu_Button8.IsEnabled = False
+            Me.Menu_Button9.IsEnabled = False
         End Try
 
     End Sub
