@@ -260,6 +260,15 @@ Public Class Page_FLDQJC_Main1
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox("权限加载时出现错误！" & vbCr & "错误原因：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
+            Me.Border_DAJL.IsEnabled = False
+            Me.Border_JCJH.IsEnabled = False
+            Me.Border_JCYY.IsEnabled = False
+            Me.Border_JCBG.IsEnabled = False
+            Me.Border_BGLQ.IsEnabled = False
+            Me.Border_SFGL.IsEnabled = False
+            Me.Border_LCJK.IsEnabled = False
+            Me.Border_TestState.IsEnabled = False
+            Me.Border_TJHZ.IsEnabled = False
         End Try
     End Sub
     '单位建档
