@@ -71,6 +71,7 @@ Public Class Page_FLDQJC_ReportMain
             the_style_of_daset = the_svc.SQL_UserRegister("", "select * from The_Style_Of_RegisterType where RegisterType= '" & Replace(MainModule.RegisterType, "'", "''") & "' and Menu_Level='3' and Discribe_About like '%定期检测三级菜单%'", txtMsg, txtAffectRows, True, False, True, Nothing)
             If txtAffectRows > 0 Then
                 Dim i As Integer
+                ReDim Preserve the_style_of_registertype(Math.Max(16, txtAffectRows - 1))
                 For i = 0 To txtAffectRows - 1
                     the_style_of_registertype(i).Controls_Name = the_style_of_daset.Tables(0).Rows(i).Item("Controls_Name").ToString()
                     the_style_of_registertype(i).Isvisible = the_style_of_daset.Tables(0).Rows(i).Item("Isvisible").ToString()
@@ -150,6 +151,10 @@ Public Class Page_FLDQJC_ReportMain
             MsgBox("加载资源文件时出现错误！原因：" & ex.Message, MsgBoxStyle.Information, Title:="提示")
         End Try
 
+    End Sub
+
+    Private Sub Page_FLDQJC_ReportMain_Unloaded(sender As Object, e As RoutedEventArgs) Handles Me.Unloaded
+        ToDo_Timer.Stop()
     End Sub
 
 End Class
