@@ -37,6 +37,7 @@ Partial Public Class Page_SystemSet_Main
         Dim error_info As String = ""
         the_style_of_daset = the_svc.SQL_UserRegister("", "select * from The_Style_Of_RegisterType where RegisterType= '" & Replace(RegisterType, "'", "''") & "' and Menu_Level='2' and Discribe_About like '%系统管理二级菜单%'", error_info, the_the_style_of_daset_count, True, False, True, Nothing)
         If the_the_style_of_daset_count > 0 Then
+            ReDim Preserve the_style_of_registertype(Math.Max(14, the_the_style_of_daset_count - 1))
             For s = 0 To the_the_style_of_daset_count - 1
                 the_style_of_registertype(s).Controls_Name = the_style_of_daset.Tables(0).Rows(s).Item("Controls_Name").ToString
                 the_style_of_registertype(s).Isvisible = the_style_of_daset.Tables(0).Rows(s).Item("Isvisible").ToString
@@ -655,6 +656,18 @@ Partial Public Class Page_SystemSet_Main
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox("权限加载时出现错误！" & vbCr & "错误原因：" & ex.Message, 0 + 16, SoftWare_Name)
+            Border_unitset.IsEnabled = False
+            Me.Menu_Button1.IsEnabled = False
+            Me.Menu_Button2.IsEnabled = False
+            Me.Menu_Button3.IsEnabled = False
+            Me.Menu_Button4.IsEnabled = False
+            Me.Menu_Button5.IsEnabled = False
+            Me.Menu_Button6.IsEnabled = False
+            Me.Border_BGMB.IsEnabled = False
+            Me.Menu_Button7.IsEnabled = False
+            Me.Menu_Button8.IsEnabled = False
+            Me.Menu_Button12.IsEnabled = False
+            Me.Menu_Button11.IsEnabled = False
 
         End Try
     End Sub
