@@ -392,6 +392,7 @@ Class Page_FZBG_Main
         the_style_of_daset = the_svc.SQL_UserRegister("", "select * from The_Style_Of_RegisterType where RegisterType= '" & Replace(RegisterType, "'", "''") & "' and Menu_Level='2' and Discribe_About like '%辅助办公二级菜单%'", the_error_info, the_size_of_the_styleset, True, False, True, Nothing)
         Dim i As Integer
         If the_size_of_the_styleset > 0 Then
+            ReDim Preserve the_style_of_registertype(Math.Max(12, the_size_of_the_styleset - 1))
             For i = 0 To the_size_of_the_styleset - 1
                 the_style_of_registertype(i).Controls_Name = the_style_of_daset.Tables(0).Rows(i).Item("Controls_Name").ToString
                 the_style_of_registertype(i).Isvisible = the_style_of_daset.Tables(0).Rows(i).Item("Isvisible").ToString
