@@ -33,8 +33,8 @@ Partial Public Class Window_Main
             the_style_of_daset = the_svc.SQL_UserRegister("", "select * from The_Style_Of_RegisterType where RegisterType= '" & Replace(RegisterType, "'", "''") & "' and Menu_Level='1'", txtMsg, txtAffectRows, True, False, True, Nothing)
             If txtAffectRows > 0 Then
                 ' The loop indexes both the result table and the_style_of_registertype up to
-                ' txtAffectRows - 1. Both must hold that many entries, or the exception reaches
-                ' the Catch and the window closes.
+                ' txtAffectRows - 1; the array is enlarged first to fit every row.
+                ReDim Preserve the_style_of_registertype(Math.Max(9, txtAffectRows - 1))
                 For i = 0 To txtAffectRows - 1
                     the_style_of_registertype(i).Controls_Name = the_style_of_daset.Tables(0).Rows(i).Item("Controls_Name").ToString
                     the_style_of_registertype(i).Isvisible = the_style_of_daset.Tables(0).Rows(i).Item("Isvisible").ToString
