@@ -36,6 +36,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             ' txtAffectRows as the row count of this result.
             the_style_of_daset = the_svc.SQL_UserRegister("", "select * from The_Style_Of_RegisterType where RegisterType= '" & Replace(RegisterType, "'", "''") & "' and Menu_Level='3' and Discribe_About like '%定期检测三级菜单%'", txtMsg, txtAffectRows, True, False, True, Nothing)
             If txtAffectRows > 0 Then
+                ReDim Preserve the_style_of_registertype(Math.Max(16, txtAffectRows - 1))
                 For i = 0 To txtAffectRows - 1
                     the_style_of_registertype(i).Controls_Name = the_style_of_daset.Tables(0).Rows(i)("Controls_Name").ToString
                     the_style_of_registertype(i).Isvisible = the_style_of_daset.Tables(0).Rows(i)("Isvisible").ToString
