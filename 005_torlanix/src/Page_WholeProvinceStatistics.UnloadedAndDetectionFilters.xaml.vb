@@ -84,6 +84,7 @@ Partial Public Class Page_WholeProvinceStatistics
     Private Sub Page_WholeProvinceStatistics_Unloaded(sender As Object, e As RoutedEventArgs) Handles Me.Unloaded
         '解决操作页面关闭后，仪器检定误差统计报表无法更新问题
         Try
+            If timer_show IsNot Nothing Then timer_show.Stop()
             '关闭报表的同时一定得销毁本地报表对象
             ReportViewer.LocalReport.Dispose()
             ReportViewer1.LocalReport.Dispose()
