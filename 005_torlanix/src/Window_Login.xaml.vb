@@ -396,7 +396,7 @@ Partial Public Class Window_Login
             TextBlock_Title.Foreground = scb1
             TextBlock_Title1.Foreground = scb1
         Catch ex As Exception
-            pgs.Sstop()
+            If pgs IsNot Nothing Then pgs.Sstop()
             pgs = Nothing
             Me.Cursor = Cursors.Arrow
             MsgBox("无法连接SQL数据库，请检查服务器是否运行正常并正确设置SQL数据库名称、用户名及密码！" & vbCr & vbCr & "错误原因及代码：" & ex.Message, MsgBoxStyle.Information, SoftWare_Name)
@@ -667,7 +667,7 @@ Partial Public Class Window_Login
             End If
 
         Catch ex As Exception
-            pg.Sstop()
+            If pg IsNot Nothing Then pg.Sstop()
             pg = Nothing
             Me.Cursor = Cursors.Arrow
             MsgBox("登录失败！" & vbCr & "原因：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
