@@ -123,8 +123,8 @@ Partial Public Class Page_FLDQJC_ReportManage
             ' ActualWidth and ActualHeight are 0 until the caption window has been rendered once.
             ' On the first show its corner therefore sits at the pointer; after that, its
             ' bottom-right corner does.
-            caption_window.Left = Mouse.GetPosition(Me).X - caption_window.ActualWidth
-            caption_window.Top = Mouse.GetPosition(Me).Y - caption_window.ActualHeight
+            caption_window.Left = Me.PointToScreen(Mouse.GetPosition(Me)).X - caption_window.ActualWidth
+            caption_window.Top = Me.PointToScreen(Mouse.GetPosition(Me)).Y - caption_window.ActualHeight
             caption_window.Show()
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
