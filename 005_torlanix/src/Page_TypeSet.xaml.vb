@@ -649,7 +649,7 @@ Partial Public Class Page_TypeSet
             ElseIf Me.Button_DQReportImage.Content = "保存" Then
                 If MsgBox("是否保存对‘" + Me.DD_ReportTypeDataGrid.SelectedItem("ReportTypeName").ToString + "’报告首页图片进行保存！", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "提示") = MsgBoxResult.Yes Then
                     Dim imgDataT As Byte()
-                    ReDim imgDataT(fs.Length)
+                    ReDim imgDataT(fs.Length - 1)
                     fs.Read(imgDataT, 0, fs.Length)
                     Dim sqlString As String = "UPDATE DD_ReportType SET ReportTypeImages = @imgDataT where ReportTypeID='" + SqlLiteral(Me.DD_ReportTypeDataGrid.SelectedItem("ReportTypeID").ToString) + "' and LicenseNumber='" + SqlLiteral(LicenseNumber) + "'" + global_sql
 
@@ -714,7 +714,7 @@ Partial Public Class Page_TypeSet
                     '---------------------取得相关数据的输入流------------------
 
                     Dim imgDataT As Byte()
-                    ReDim imgDataT(fs.Length)
+                    ReDim imgDataT(fs.Length - 1)
                     fs.Read(imgDataT, 0, fs.Length)
                     Dim sqlString As String = "UPDATE DD_ReportType SET ReportTypeImages = @imgDataT where ReportTypeID='" + SqlLiteral(Me.DD_ReportTypeDataGrid1.SelectedItem("ReportTypeID").ToString) + "' and LicenseNumber='" + SqlLiteral(LicenseNumber) + "'" + global_sql
 
@@ -772,7 +772,7 @@ Partial Public Class Page_TypeSet
                     '---------------------取得相关数据的输入流------------------
 
                     Dim imgDataT As Byte()
-                    ReDim imgDataT(fs.Length)
+                    ReDim imgDataT(fs.Length - 1)
                     fs.Read(imgDataT, 0, fs.Length)
                     Dim sqlString As String = "UPDATE DD_ReportType SET ReportTypeImages = @imgDataT where ReportTypeID='" + SqlLiteral(Me.DD_ReportTypeDataGrid11.SelectedItem("ReportTypeID").ToString) + "' and LicenseNumber='" + SqlLiteral(LicenseNumber) + "'" + global_sql
 
