@@ -367,7 +367,7 @@ Public Class Window_Public_CAD
                 Dim ms As New MemoryStream()
                 imsmall.Save(ms, System.Drawing.Imaging.ImageFormat.Jpeg)
                 ms.Position = 0
-                Dim smallimage(CInt(ms.Length)) As Byte
+                Dim smallimage(CInt(ms.Length) - 1) As Byte
                 ms.Read(smallimage, 0, Convert.ToInt32(ms.Length))
                 Dim imgs As BitmapImage = New BitmapImage
                 imgs.BeginInit()
@@ -380,7 +380,7 @@ Public Class Window_Public_CAD
                 Return rts
             End If
             Dim fs1 As New FileStream(pathName, FileMode.Open, FileAccess.Read)  ''  创建操作文件对象
-            Dim byImageBuffer1(fs1.Length) As Byte                              ''  创建指定大小的字节数组
+            Dim byImageBuffer1(fs1.Length - 1) As Byte                          ''  创建指定大小的字节数组
             fs1.Read(byImageBuffer1, 0, fs1.Length)                             ''  将文件流中的二进制数据 "读入" 字节数组。
             fs1.Close()
             fs1 = Nothing
