@@ -109,7 +109,7 @@ Public Class Window_System_Uploadhead
                     ' Saving leaves the position at the end of the stream. Without rewinding, Read
                     ' would copy nothing.
                     ms.Position = 0
-                    Dim byteS As Byte() = New Byte(ms.Length) {}
+                    Dim byteS As Byte() = New Byte(ms.Length - 1) {}
                     ms.Read(byteS, 0, Convert.ToInt32(ms.Length))
                     If the_update_name <> "" Then
                         Dim sql As String = "UPDATE Limits_User SET Logo_back = @imgDataT where name='" & Replace(the_update_name, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql
@@ -135,7 +135,7 @@ Public Class Window_System_Uploadhead
                     Dim ms As New MemoryStream
                     the_image.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
                     ms.Position = 0
-                    Dim byteS As Byte() = New Byte(ms.Length) {}
+                    Dim byteS As Byte() = New Byte(ms.Length - 1) {}
                     ms.Read(byteS, 0, Convert.ToInt32(ms.Length))
                     If the_update_name <> "" Then
                         Dim sql As String = "UPDATE DD_ReportType SET Site_Logo = @imgDataT where ReportTypeID='" & Replace(the_update_name, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql
