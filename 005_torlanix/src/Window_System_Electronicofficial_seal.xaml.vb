@@ -172,19 +172,19 @@ Partial Public Class Window_System_Electronicofficial_seal
                 Dim byImage1() As Byte
                 Select Case _idcode
                     Case 1
-                        ReDim byImage1(m.Length)
+                        ReDim byImage1(m.Length - 1)
                         _ElectronicSignature_Image(1) = byImage1
                         m.Read(_ElectronicSignature_Image(1), 0, Convert.ToInt32(m.Length))
                     Case 2
-                        ReDim byImage1(m.Length)
+                        ReDim byImage1(m.Length - 1)
                         _ElectronicSignature_Image(2) = byImage1
                         m.Read(_ElectronicSignature_Image(2), 0, Convert.ToInt32(m.Length))
                     Case 3
-                        ReDim byImage1(m.Length)
+                        ReDim byImage1(m.Length - 1)
                         _ElectronicSignature_Image(3) = byImage1
                         m.Read(_ElectronicSignature_Image(3), 0, Convert.ToInt32(m.Length))
                     Case 4
-                        ReDim byImage1(m.Length)
+                        ReDim byImage1(m.Length - 1)
                         _ElectronicSignature_Image(4) = byImage1
                         m.Read(_ElectronicSignature_Image(4), 0, Convert.ToInt32(m.Length))
                     Case Else
