@@ -161,19 +161,19 @@ Public Class Window_System_ElectronicSignature
                 inStream.Position = 0
                 Select Case _idcode
                     Case 1
-                        ReDim _ElectronicSignature_Image(1)(inStream.Length)
+                        ReDim _ElectronicSignature_Image(1)(inStream.Length - 1)
                         inStream.Read(_ElectronicSignature_Image(1), 0, Convert.ToInt32(inStream.Length))
                     Case 2
-                        ReDim _ElectronicSignature_Image(2)(inStream.Length)
+                        ReDim _ElectronicSignature_Image(2)(inStream.Length - 1)
                         inStream.Read(_ElectronicSignature_Image(2), 0, Convert.ToInt32(inStream.Length))
                     Case 3
-                        ReDim _ElectronicSignature_Image(3)(inStream.Length)
+                        ReDim _ElectronicSignature_Image(3)(inStream.Length - 1)
                         inStream.Read(_ElectronicSignature_Image(3), 0, Convert.ToInt32(inStream.Length))
                     Case 4
-                        ReDim _ElectronicSignature_Image(4)(inStream.Length)
+                        ReDim _ElectronicSignature_Image(4)(inStream.Length - 1)
                         inStream.Read(_ElectronicSignature_Image(4), 0, Convert.ToInt32(inStream.Length))
                     Case 5
-                        ReDim _ElectronicSignature_Image(5)(inStream.Length)
+                        ReDim _ElectronicSignature_Image(5)(inStream.Length - 1)
                         inStream.Read(_ElectronicSignature_Image(5), 0, Convert.ToInt32(inStream.Length))
 
                 End Select
