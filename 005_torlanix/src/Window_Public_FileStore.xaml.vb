@@ -1268,7 +1268,7 @@ Public Class Window_Public_FileStore
                 Dim stream As MemoryStream = New MemoryStream
                 thumbnailImage.Save(stream, System.Drawing.Imaging.ImageFormat.Jpeg)
                 stream.Position = 0
-                ReDim imageData(stream.Length)
+                ReDim imageData(stream.Length - 1)
                 stream.Read(imageData, 0, Convert.ToInt32(stream.Length))
 
                 Dim bmp2 As BitmapImage = New BitmapImage
@@ -1287,7 +1287,7 @@ Public Class Window_Public_FileStore
 
             Else
                 Dim FS1 As New System.IO.FileStream(pathName, System.IO.FileMode.Open, IO.FileAccess.Read)
-                Dim imageData1(FS1.Length) As Byte    ' 将利用文件流读出的内容都放到数组imageData中  
+                Dim imageData1(FS1.Length - 1) As Byte    ' 将利用文件流读出的内容都放到数组imageData中  
 
                 FS1.Read(imageData1, 0, FS1.Length)
                 FS1.Close()
