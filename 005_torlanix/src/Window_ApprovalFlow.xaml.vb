@@ -661,7 +661,7 @@ Public Class Window_ApprovalFlow
             QM_img.Save(ms, System.Drawing.Imaging.ImageFormat.Jpeg)
 
             ms.Position = 0
-            Dim bytImage(ms.Length) As Byte
+            Dim bytImage(ms.Length - 1) As Byte
             ms.Read(bytImage, 0, Convert.ToInt32(ms.Length))
 
             Return bytImage
