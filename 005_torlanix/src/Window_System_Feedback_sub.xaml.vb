@@ -123,7 +123,7 @@ Public Class Window_System_Feedback_sub
                 Dim oinventory_stream1 As New System.IO.MemoryStream
                 rich1.SaveFile(oinventory_stream1, System.Windows.Forms.RichTextBoxStreamType.RichText)
                 oinventory_stream1.Position = 0
-                Dim binary_data1(oinventory_stream1.Length) As Byte
+                Dim binary_data1(oinventory_stream1.Length - 1) As Byte
                 oinventory_stream1.Read(binary_data1, 0, oinventory_stream1.Length)
 
                 Dim connection2st As New System.Data.SqlClient.SqlConnection(SYS_DBConnection.ConntionString_CenterServer)
@@ -152,7 +152,7 @@ Public Class Window_System_Feedback_sub
             Dim oinventory_stream As New System.IO.MemoryStream
             rich1.SaveFile(oinventory_stream, System.Windows.Forms.RichTextBoxStreamType.RichText)
             oinventory_stream.Position = 0
-            Dim binary_data(oinventory_stream.Length) As Byte
+            Dim binary_data(oinventory_stream.Length - 1) As Byte
             oinventory_stream.Read(binary_data, 0, oinventory_stream.Length)
 
             Dim connection2 As New System.Data.SqlClient.SqlConnection(SYS_DBConnection.ConntionString_CenterServer)
@@ -194,7 +194,7 @@ Public Class Window_System_Feedback_sub
             Dim oinventory_stream As New System.IO.MemoryStream
             rich2.SaveFile(oinventory_stream, System.Windows.Forms.RichTextBoxStreamType.RichText)
             oinventory_stream.Position = 0
-            Dim binary_data(oinventory_stream.Length) As Byte
+            Dim binary_data(oinventory_stream.Length - 1) As Byte
             oinventory_stream.Read(binary_data, 0, oinventory_stream.Length)
 
             Dim connection2 As New System.Data.SqlClient.SqlConnection(SYS_DBConnection.ConntionString_CenterServer)
