@@ -64,6 +64,7 @@ Partial Public Class Page_LZDC_LZDC
         ' neither branch above.
         isaddoredit = ""
         Is_Edit(WrapPanel34, False)
+        is_edit1(False)
         Button_IsEnable(True)
         kcjl.IsEnabled = True
         dcfx.IsEnabled = True
@@ -93,7 +94,7 @@ Partial Public Class Page_LZDC_LZDC
             ' Clearing the DataContext before setting it again makes the panel re-read its
             ' bindings instead of keeping the edited values on screen.
             WrapPanel34.DataContext = Nothing
-            WrapPanel34.DataContext = FL_LZDCDataGrid.SelectedIndex
+            WrapPanel34.DataContext = FL_LZDCDataGrid.SelectedItem
         End If
 
         isaddoredit = ""
@@ -103,6 +104,7 @@ Partial Public Class Page_LZDC_LZDC
         Button_IsEnable(True)
 
         Is_Edit(WrapPanel34, False)
+        is_edit1(False)
         kcjl.IsEnabled = True
         dcfx.IsEnabled = True
         lzls.IsEnabled = True
@@ -208,6 +210,7 @@ Partial Public Class Page_LZDC_LZDC
         ' the form.
         FL_LZDCDataGrid1.SelectedIndex = FL_LZDCDataGrid1.Items.Count - 1
 
+        is_edit2(True)
         Button_IsEnable1(False)
         Me.Cursor = Cursors.Arrow
 
@@ -250,6 +253,7 @@ Partial Public Class Page_LZDC_LZDC
 
         isaddoredit = ""
         Is_Edit(WrapPanel2, False)
+        is_edit2(False)
         Button_IsEnable1(True)
 
         MsgBox("保存成功！", MsgBoxStyle.Information, "提示")
@@ -270,7 +274,7 @@ Partial Public Class Page_LZDC_LZDC
         ''修改
         If isaddoredit = "2" Then
             WrapPanel2.DataContext = Nothing
-            WrapPanel2.DataContext = FL_LZDCDataGrid1.SelectedIndex
+            WrapPanel2.DataContext = FL_LZDCDataGrid1.SelectedItem
         End If
 
         isaddoredit = ""
@@ -282,6 +286,7 @@ Partial Public Class Page_LZDC_LZDC
         lzls.IsEnabled = True
 
         Is_Edit(WrapPanel2, False)
+        is_edit2(False)
         Button_IsEnable1(True)
 
     End Sub
@@ -430,6 +435,7 @@ Partial Public Class Page_LZDC_LZDC
         kcjl.IsEnabled = False
         dcfx.IsEnabled = False
         lzls.IsEnabled = True
+        is_edit3(True)
         Button_IsEnable2(False)
         Me.Cursor = Cursors.Arrow
 
@@ -481,6 +487,7 @@ Partial Public Class Page_LZDC_LZDC
         dcfx.IsEnabled = True
         lzls.IsEnabled = True
         Is_Edit(WrapPanel1, False)
+        is_edit3(False)
         Button_IsEnable2(True)
         ' The table is reloaded after the save so the grid lists the stored rows.
         Data_Information("FL_LZDC", "Select_lzls")
@@ -492,14 +499,18 @@ Partial Public Class Page_LZDC_LZDC
     End Sub
     ''取消
     Private Sub button_cancel2_Click(sender As Object, e As RoutedEventArgs) Handles button_cancel2.Click
-        ' Only the mode and the button states are reset here; the form is left bound to the
-        ' current row.
+        ' An added row is removed; otherwise only the mode and the button states are reset here,
+        ' and the form is left bound to the current row.
+        If isaddoredit = "1" Then
+            LZDC_Basic.Tables(0).Rows(LZDC_Basic.Tables(0).Rows.Count - 1).Delete()
+        End If
         isaddoredit = ""
         kcjl.IsEnabled = True
         dcfx.IsEnabled = True
         lzls.IsEnabled = True
         Button_IsEnable2(True)
         Is_Edit(WrapPanel1, False)
+        is_edit3(False)
     End Sub
     ''删除
     Private Sub button_dele2_Click(sender As Object, e As RoutedEventArgs) Handles button_dele2.Click

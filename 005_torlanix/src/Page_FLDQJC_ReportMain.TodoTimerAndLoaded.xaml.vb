@@ -55,7 +55,6 @@ Public Class Page_FLDQJC_ReportMain
     Private Sub Page_FLDQJC_ReportMain_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
         Try
             ToDo_Timer.Interval = TimeSpan.FromMilliseconds(500)
-            ToDo_Timer.Start()
             WrapPanel8.Margin = New Thickness(29, 80 + top_rule, 12, 0)
             The_Resource = Me.FindResource("shortcutItemStyle")
             Dim Authorize_info As String '权限内容
@@ -72,6 +71,7 @@ Public Class Page_FLDQJC_ReportMain
             the_style_of_daset = the_svc.SQL_UserRegister("", "select * from The_Style_Of_RegisterType where RegisterType= '" & Replace(MainModule.RegisterType, "'", "''") & "' and Menu_Level='3' and Discribe_About like '%定期检测三级菜单%'", txtMsg, txtAffectRows, True, False, True, Nothing)
             If txtAffectRows > 0 Then
                 Dim i As Integer
+                ReDim Preserve the_style_of_registertype(Math.Max(16, txtAffectRows - 1))
                 For i = 0 To txtAffectRows - 1
                     the_style_of_registertype(i).Controls_Name = the_style_of_daset.Tables(0).Rows(i).Item("Controls_Name").ToString()
                     the_style_of_registertype(i).Isvisible = the_style_of_daset.Tables(0).Rows(i).Item("Isvisible").ToString()
@@ -146,10 +146,15 @@ Public Class Page_FLDQJC_ReportMain
                     End If
                 Next
             Next
+            ToDo_Timer.Start()
         Catch ex As Exception
             MsgBox("加载资源文件时出现错误！原因：" & ex.Message, MsgBoxStyle.Information, Title:="提示")
         End Try
 
+    End Sub
+
+    Private Sub Page_FLDQJC_ReportMain_Unloaded(sender As Object, e As RoutedEventArgs) Handles Me.Unloaded
+        ToDo_Timer.Stop()
     End Sub
 
 End Class

@@ -143,7 +143,7 @@ Partial Public Class Page_FLDQJC_ReportManage
                         ' An empty value has already stopped the save above, so only "--" adds the
                         ' item to the warning.
                         If x("MeasureValue").ToString() = "" Or x("MeasureValue").ToString() = "--" Then
-                            If item_cont.Length > 1 Then
+                            If item_cont.Length > 0 Then
                                 item_cont = item_cont & "、" & x("TestItem").ToString()
                             Else
                                 item_cont = x("TestItem").ToString()
@@ -155,7 +155,7 @@ Partial Public Class Page_FLDQJC_ReportManage
 
 
                 ' This warning does not stop the save.
-                If item_cont.Length > 1 Then
+                If item_cont.Length > 0 Then
                     MsgBox("检测项目 " & item_cont & " 有要求，但未录入，可能存在风险！", MsgBoxStyle.Information, "提示")
                 End If
 
@@ -170,9 +170,11 @@ Partial Public Class Page_FLDQJC_ReportManage
                 btn.IsEnabled = False
                 Call Is_Edit(WrapPanel_M, False)
                 Call FLDQJC_Account(True)
+            Else
+                Exit Sub
             End If
-            ' Everything from here runs whether or not the user confirmed. A "No" still reloads
-            ' from the database, dropping unsaved grid edits, and still writes the log entry.
+            ' Everything from here runs only after the user confirmed. A "No" leaves unsaved
+            ' grid edits in place and writes no log entry.
             btn = Resources("good")
             btn.IsEnabled = False
             dataedit = 0
@@ -191,6 +193,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             ' select command changed.
             dada_item.Tables.Clear()
             adapter.Fill(dada_item)
+            conn_E.Close()
             ' Both grids share one view, so they always show the same rows and edits.
             FLDQJC_TestItemDataGrid_YH.ItemsSource = dada_item.Tables(0).DefaultView
             FLDQJC_TestItemDataGrid.ItemsSource = dada_item.Tables(0).DefaultView

@@ -49,7 +49,7 @@ Class Page_FZBG_Main
                     Exit Sub
                 End If
 
-                System.Diagnostics.Process.Start(System.IO.Directory.GetCurrentDirectory & "\tool\notepad.exe")
+                System.Diagnostics.Process.Start(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "tool\notepad.exe"))
 
             End If
         Catch ex As Exception
@@ -71,7 +71,7 @@ Class Page_FZBG_Main
                     Exit Sub
                 End If
 
-                System.Diagnostics.Process.Start(System.IO.Directory.GetCurrentDirectory & "\tool\calc.exe")
+                System.Diagnostics.Process.Start(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "tool\calc.exe"))
             End If
         Catch ex As Exception
             MsgBox("计算器工具不存在，该文件可能被删除！", MsgBoxStyle.Critical, "错误")
@@ -317,6 +317,7 @@ Class Page_FZBG_Main
                     the_dt = the_dataset.Tables(0)
                 Catch ex As Exception
                     MsgBox(ex.ToString)
+                    the_dt = New DataTable
                 End Try
 
                 If the_dt.Rows.Count <= 0 Then
@@ -338,37 +339,37 @@ Class Page_FZBG_Main
                         Menu_Button2.IsEnabled = True
                         Menu_Button1.IsEnabled = True
                     End If
-                    If the_dt.Rows(1)("menuisenabled") = False Then
+                    If the_dt.Rows.Count <= 1 OrElse the_dt.Rows(1)("menuisenabled") = False Then
                         Menu_Button3.IsEnabled = False
                     Else
                         Menu_Button3.IsEnabled = True
                     End If
 
-                    If the_dt.Rows(2)("menuisenabled") = False Then
+                    If the_dt.Rows.Count <= 2 OrElse the_dt.Rows(2)("menuisenabled") = False Then
                         Menu_Button4.IsEnabled = False
                     Else
                         Menu_Button4.IsEnabled = True
                     End If
 
-                    If the_dt.Rows(3)("menuisenabled") = False Then
+                    If the_dt.Rows.Count <= 3 OrElse the_dt.Rows(3)("menuisenabled") = False Then
                         Menu_Button5.IsEnabled = False
                     Else
                         Menu_Button5.IsEnabled = True
                     End If
 
-                    If the_dt.Rows(4)("menuisenabled") = False Then
+                    If the_dt.Rows.Count <= 4 OrElse the_dt.Rows(4)("menuisenabled") = False Then
                         Menu_Button6.IsEnabled = False
                     Else
                         Menu_Button6.IsEnabled = True
                     End If
 
-                    If the_dt.Rows(5)("menuisenabled") = False Then
+                    If the_dt.Rows.Count <= 5 OrElse the_dt.Rows(5)("menuisenabled") = False Then
                         Menu_Button7.IsEnabled = False
                     Else
                         Menu_Button7.IsEnabled = True
                     End If
 
-                    If the_dt.Rows(6)("menuisenabled") = False Then
+                    If the_dt.Rows.Count <= 6 OrElse the_dt.Rows(6)("menuisenabled") = False Then
                         Menu_Button8.IsEnabled = False
                     Else
                         Menu_Button8.IsEnabled = True
@@ -391,6 +392,7 @@ Class Page_FZBG_Main
         the_style_of_daset = the_svc.SQL_UserRegister("", "select * from The_Style_Of_RegisterType where RegisterType= '" & Replace(RegisterType, "'", "''") & "' and Menu_Level='2' and Discribe_About like '%辅助办公二级菜单%'", the_error_info, the_size_of_the_styleset, True, False, True, Nothing)
         Dim i As Integer
         If the_size_of_the_styleset > 0 Then
+            ReDim Preserve the_style_of_registertype(Math.Max(12, the_size_of_the_styleset - 1))
             For i = 0 To the_size_of_the_styleset - 1
                 the_style_of_registertype(i).Controls_Name = the_style_of_daset.Tables(0).Rows(i).Item("Controls_Name").ToString
                 the_style_of_registertype(i).Isvisible = the_style_of_daset.Tables(0).Rows(i).Item("Isvisible").ToString

@@ -94,9 +94,8 @@ Partial Public Class Page_TypeSet
     Private Sub CommunicationLine()
         Dim document As New XmlDocument()
 
-        ' The file name is relative, so it resolves against the process's current directory, not
-        ' the executable's folder.
-        document.Load("FLGL_DBMS2014.exe.config")
+        ' The config file is read from the program folder, whatever the current directory is.
+        document.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
         Dim ID As String = ""
         ' Only the first "setting" element of the section is read. When there are several "value"
         ' children, the last one wins.
@@ -130,9 +129,10 @@ Partial Public Class Page_TypeSet
                 ' above, so it must be created after that assignment. The selected columns must
                 ' include a primary key or unique column, or Update will throw.
                 builder_dqjc = New OleDbCommandBuilder(adapter_dqjc)
-                ' The connection is already open, so Fill leaves it open. The builder's commands
-                ' later run on this same connection.
+                ' The connection is closed after Fill. The adapter and the builder open it again
+                ' when the builder's commands later run on it.
                 adapter_dqjc.Fill(dqjc_temp)
+                conn.Close()
                 ' Rebinding to a new DataSet discards any unsaved adds, edits or deletes in the
                 ' previous one.
                 DD_ReportTypeDataGrid.ItemsSource = dqjc_temp.Tables(0).DefaultView
@@ -147,6 +147,7 @@ Partial Public Class Page_TypeSet
                 adapter_ysjc.SelectCommand.Parameters.AddWithValue("@LicenseNumber", If(LicenseNumber, ""))
                 builder_ysjc = New OleDbCommandBuilder(adapter_ysjc)
                 adapter_ysjc.Fill(ysjc_temp)
+                conn.Close()
                 DD_ReportTypeDataGrid1.ItemsSource = ysjc_temp.Tables(0).DefaultView
                 If ysjc_temp.Tables(0).Rows.Count <> 0 Then DD_ReportTypeDataGrid1.SelectedIndex = 0
             Case "SJSH"
@@ -157,6 +158,7 @@ Partial Public Class Page_TypeSet
                 adapter_sjsh.SelectCommand.Parameters.AddWithValue("@LicenseNumber", If(LicenseNumber, ""))
                 builder_sjsh = New OleDbCommandBuilder(adapter_sjsh)
                 adapter_sjsh.Fill(sjsh_temp)
+                conn.Close()
                 DD_ReportTypeDataGrid11.ItemsSource = sjsh_temp.Tables(0).DefaultView
                 If sjsh_temp.Tables(0).Rows.Count <> 0 Then DD_ReportTypeDataGrid11.SelectedIndex = 0
         End Select
@@ -616,9 +618,8 @@ Partial Public Class Page_TypeSet
                 If MsgBox("是否对‘" + Me.DD_ReportTypeDataGrid.SelectedItem("ReportTypeName").ToString + "’报告首页图片进行修改！", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "提示") = MsgBoxResult.Yes Then
                     ofd.DefaultExt = ".png"
                     ofd.Filter = "PNG图片文件|*.png|JPG图片文件|*.jpg"
-                    ' The code continues even if the dialog is cancelled. An empty FileName makes
-                    ' the FileStream constructor throw and exit with the button unchanged. A name
-                    ' kept from an earlier pick reopens that earlier file.
+                    ' A cancelled dialog leaves the handler with the button unchanged, even after
+                    ' an earlier pick.
                     If ofd.ShowDialog = True Then
                         Dim path3, filename3 As Object
                         path3 = ofd.FileName
@@ -626,6 +627,8 @@ Partial Public Class Page_TypeSet
                         Dim strFilePath As String = Nothing
                         Me.TextBox_JPGPath.Text = path3
                         strFilePath = filename3
+                    Else
+                        Exit Sub
                     End If
 
                     Try
@@ -646,7 +649,7 @@ Partial Public Class Page_TypeSet
             ElseIf Me.Button_DQReportImage.Content = "保存" Then
                 If MsgBox("是否保存对‘" + Me.DD_ReportTypeDataGrid.SelectedItem("ReportTypeName").ToString + "’报告首页图片进行保存！", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "提示") = MsgBoxResult.Yes Then
                     Dim imgDataT As Byte()
-                    ReDim imgDataT(fs.Length)
+                    ReDim imgDataT(fs.Length - 1)
                     fs.Read(imgDataT, 0, fs.Length)
                     Dim sqlString As String = "UPDATE DD_ReportType SET ReportTypeImages = @imgDataT where ReportTypeID='" + SqlLiteral(Me.DD_ReportTypeDataGrid.SelectedItem("ReportTypeID").ToString) + "' and LicenseNumber='" + SqlLiteral(LicenseNumber) + "'" + global_sql
 
@@ -686,6 +689,8 @@ Partial Public Class Page_TypeSet
                         Dim strFilePath As String = Nothing
                         Me.TextBox_JPGPath.Text = path3
                         strFilePath = filename3
+                    Else
+                        Exit Sub
                     End If
 
                     Try
@@ -709,7 +714,7 @@ Partial Public Class Page_TypeSet
                     '---------------------取得相关数据的输入流------------------
 
                     Dim imgDataT As Byte()
-                    ReDim imgDataT(fs.Length)
+                    ReDim imgDataT(fs.Length - 1)
                     fs.Read(imgDataT, 0, fs.Length)
                     Dim sqlString As String = "UPDATE DD_ReportType SET ReportTypeImages = @imgDataT where ReportTypeID='" + SqlLiteral(Me.DD_ReportTypeDataGrid1.SelectedItem("ReportTypeID").ToString) + "' and LicenseNumber='" + SqlLiteral(LicenseNumber) + "'" + global_sql
 
@@ -742,6 +747,8 @@ Partial Public Class Page_TypeSet
                         Dim strFilePath As String = Nothing
                         Me.TextBox_JPGPath.Text = path3
                         strFilePath = filename3
+                    Else
+                        Exit Sub
                     End If
 
                     Try
@@ -765,7 +772,7 @@ Partial Public Class Page_TypeSet
                     '---------------------取得相关数据的输入流------------------
 
                     Dim imgDataT As Byte()
-                    ReDim imgDataT(fs.Length)
+                    ReDim imgDataT(fs.Length - 1)
                     fs.Read(imgDataT, 0, fs.Length)
                     Dim sqlString As String = "UPDATE DD_ReportType SET ReportTypeImages = @imgDataT where ReportTypeID='" + SqlLiteral(Me.DD_ReportTypeDataGrid11.SelectedItem("ReportTypeID").ToString) + "' and LicenseNumber='" + SqlLiteral(LicenseNumber) + "'" + global_sql
 

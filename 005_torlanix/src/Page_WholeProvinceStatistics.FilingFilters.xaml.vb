@@ -44,7 +44,7 @@ Partial Public Class Page_WholeProvinceStatistics
                 ' The end date is kept only when it is the last day of its month, since adding one
                 ' day then moves to the next month. Otherwise it becomes the last day of the
                 ' previous month: 2023-03-15 becomes 2023-02-28, while 2023-03-31 stays.
-                If Month(Format(DateAdd("d", 1, CDate(Me.TextBox_建档_截止日期.Text)), "yyyy-MM-dd")) = Month(CDate(Me.TextBox_建档_截止日期.Text)) + 1 Then
+                If Month(Format(DateAdd("d", 1, CDate(Me.TextBox_建档_截止日期.Text)), "yyyy-MM-dd")) <> Month(CDate(Me.TextBox_建档_截止日期.Text)) Then
                     Me.TextBox_建档_截止日期.Text = Format(CDate(Me.TextBox_建档_截止日期.Text), "yyyy-MM-dd")
 
                 Else
@@ -54,11 +54,12 @@ Partial Public Class Page_WholeProvinceStatistics
                 Me.TextBox_建档_截止日期.Text = Format(CDate(Me.TextBox_建档_截止日期.Text), "yyyy-MM-dd")
             End If
 
-            ' The start becomes January 1 of the end date's year whichever branch runs.
+            ' The start becomes January 1 of the end date's year only when the end falls before
+            ' the start and in a different month; otherwise the start is kept.
             If ((CDate(Me.TextBox_建档_截止日期.Text) < CDate(Me.TextBox_建档_起始时间.Text)) And Month(CDate(Me.TextBox_建档_起始时间.Text)) <> Month(CDate(Me.TextBox_建档_截止日期.Text))) = True Then
                 Me.TextBox_建档_起始时间.Text = Year(CDate(Me.TextBox_建档_截止日期.Text)) & "-01-01"
             Else
-                Me.TextBox_建档_起始时间.Text = Year(CDate(Me.TextBox_建档_截止日期.Text)) & "-01-01"
+                Me.TextBox_建档_起始时间.Text = Format(CDate(Me.TextBox_建档_起始时间.Text), "yyyy-MM-dd")
             End If
         Catch ex As Exception
             MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-M", MsgBoxStyle.Critical, "错误")
@@ -129,7 +130,7 @@ Partial Public Class Page_WholeProvinceStatistics
                 If Me.RadioButton_建档按整月统计.IsChecked Then
                     ' Same month-end test as the whole-month handler. The " 23:59:59.000" suffix
                     ' makes the end value reach the last second of that day.
-                    If Month(Format(DateAdd("d", 1, CDate(Me.DatePicker_建档_截止时间.Text)), "yyyy-MM-dd")) = Month(CDate(Me.DatePicker_建档_截止时间.Text)) + 1 Then
+                    If Month(Format(DateAdd("d", 1, CDate(Me.DatePicker_建档_截止时间.Text)), "yyyy-MM-dd")) <> Month(CDate(Me.DatePicker_建档_截止时间.Text)) Then
 
                         Me.TextBox_建档_截止日期.Text = Format(CDate(Me.DatePicker_建档_截止时间.Text), "yyyy-MM-dd") & " 23:59:59.000"
 
@@ -217,6 +218,8 @@ Partial Public Class Page_WholeProvinceStatistics
             Me.WrapPanel482.DataContext = BasicInfo_Units.Tables(0).DefaultView
 
         Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
 
     End Sub
@@ -245,8 +248,8 @@ Partial Public Class Page_WholeProvinceStatistics
                 sql = "SELECT DISTINCT DetectionUnit, DetectionUnit_Code FROM BasicInfo_Units WHERE Services_Tag = 1 and detectionunit_code<>'210103' ORDER BY DetectionUnit_Code"
             End If
 
-            ' A failed load is swallowed by the empty Catch, and the controls keep whatever source
-            ' they had before.
+            ' A failed load is reported by the Catch, and the controls keep whatever source they
+            ' had before.
             BasicInfo_Units = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, SP1, True)
             sql = ""
 
@@ -264,6 +267,8 @@ Partial Public Class Page_WholeProvinceStatistics
             Me.ComboBox_建档_机构.ItemsSource = BasicInfo_Units.Tables(0).DefaultView
             Me.WrapPanel482.DataContext = BasicInfo_Units.Tables(0).DefaultView
         Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 

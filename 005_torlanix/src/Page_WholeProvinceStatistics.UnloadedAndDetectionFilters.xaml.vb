@@ -84,6 +84,7 @@ Partial Public Class Page_WholeProvinceStatistics
     Private Sub Page_WholeProvinceStatistics_Unloaded(sender As Object, e As RoutedEventArgs) Handles Me.Unloaded
         '解决操作页面关闭后，仪器检定误差统计报表无法更新问题
         Try
+            If timer_show IsNot Nothing Then timer_show.Stop()
             '关闭报表的同时一定得销毁本地报表对象
             ReportViewer.LocalReport.Dispose()
             ReportViewer1.LocalReport.Dispose()
@@ -135,7 +136,7 @@ Partial Public Class Page_WholeProvinceStatistics
             If CDate(TextBox_DQJC_EndDateTime.Text) < CDate(TextBox_DQJC_StartDateTime.Text) And Month(CDate(TextBox_DQJC_StartDateTime.Text)) <> Month(CDate(TextBox_DQJC_EndDateTime.Text)) Then
                 TextBox_DQJC_StartDateTime.Text = Year(CDate(TextBox_DQJC_EndDateTime.Text)) & "-01-01"
             Else
-                TextBox_DQJC_StartDateTime.Text = Year(CDate(TextBox_DQJC_EndDateTime.Text)) & "-01-01"
+                TextBox_DQJC_StartDateTime.Text = Format(CDate(TextBox_DQJC_StartDateTime.Text), "yyyy-MM-dd")
             End If
         Catch ex As Exception
             ' Any text that CDate cannot read, including an empty box, ends up here. Fields
@@ -323,7 +324,8 @@ Partial Public Class Page_WholeProvinceStatistics
             WrapPanel482.DataContext = BasicInfo_Units.Tables(0).DefaultView
 
         Catch ex As Exception
-
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" + ex.Message, Microsoft.VisualBasic.MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
         End Try
     End Sub
 
@@ -370,7 +372,8 @@ Partial Public Class Page_WholeProvinceStatistics
             WrapPanel482.DataContext = BasicInfo_Units.Tables(0).DefaultView
 
         Catch ex As Exception
-
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" + ex.Message, Microsoft.VisualBasic.MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
         End Try
     End Sub
 

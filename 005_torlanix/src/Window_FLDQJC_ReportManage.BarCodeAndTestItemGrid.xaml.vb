@@ -91,12 +91,14 @@ Partial Public Class Window_FLDQJC_ReportManage
             barCode = code39.CreateBarCode(strBarCode, strBarCode, strBarCode, 0, 0)
             Dim stream As System.IO.MemoryStream = New System.IO.MemoryStream()
             barCode.Save(stream, ImageFormat.Jpeg)
+            barCode.Dispose()
             ' Rewind after Save. Otherwise Read starts at the end of the stream and copies
             ' nothing.
             stream.Position = 0
-            ReDim barByte(stream.Length)
+            ReDim barByte(stream.Length - 1)
             stream.Read(barByte, 0, Convert.ToInt32(stream.Length))
             stream.Flush()
+            stream.Dispose()
             '修改 插入到服务器的数据库
 
             the_svc.EXE_SQL_CAL("", "update fldqjc_basicinformation set BarCodeImage=@imgDatat where serialnumber ='" & Replace(Label_Serialnumber.Content.ToString(), "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, True, True, barByte, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
@@ -186,6 +188,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                 ' have a primary key or unique column.
                 builder = New OleDbCommandBuilder(adapter)
                 adapter.Fill(dada_item)
+                DBConnection_.Close()
 
                 FLDQJC_TestItemDataGrid.ItemsSource = dada_item.Tables(0).DefaultView
                 the_times_item = 1
@@ -216,6 +219,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                 adapter_yh.SelectCommand.Parameters.AddWithValue("@SerialNumber", Convert.ToString(Label_Serialnumber.Content))
                 builder_yh = New OleDbCommandBuilder(adapter_yh)
                 adapter_yh.Fill(dada_item_yh)
+                DBConnection_.Close()
                 FLDQJC_TestHiddenDangerDataGrid.ItemsSource = dada_item_yh.Tables(0).DefaultView
 
                 the_times_hiden = 1
@@ -349,6 +353,8 @@ Partial Public Class Window_FLDQJC_ReportManage
     Private Sub FLDQJC_TestItemDataGrid_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles FLDQJC_TestItemDataGrid.MouseDoubleClick
         If FLDQJC_TestItemDataGrid.SelectedIndex = -1 Then '选择的时候是-1
         Else
+            Dim clicked As Integer = ClickedColumnIndex(e.OriginalSource)
+            If clicked <> -1 Then col = clicked + 1
 
             ' IsReadOnly applies to the whole grid and is set on each click, so it governs
             ' whichever cell is edited next. Any col value not listed keeps the previous state.
@@ -425,6 +431,8 @@ Partial Public Class Window_FLDQJC_ReportManage
     End Sub
     Private Sub FLDQJC_TestItemDataGrid_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles FLDQJC_TestItemDataGrid.MouseLeftButtonDown
         Try
+            Dim clicked As Integer = ClickedColumnIndex(e.OriginalSource)
+            If clicked <> -1 Then col = clicked
             ' Here the col values are one lower than in the double-click handler. For template
             ' rows, only col 3 and 4 are editable. For other rows, everything except col 0 is
             ' editable.
@@ -479,6 +487,15 @@ Partial Public Class Window_FLDQJC_ReportManage
             MsgBox("当前没有检测项目，错误：" & ex.Message.ToString, MsgBoxStyle.Exclamation, SYS_IsRegister.SoftWare_Name)
         End Try
     End Sub
+
+    Private Function ClickedColumnIndex(source As Object) As Integer
+        Dim d As DependencyObject = TryCast(source, DependencyObject)
+        While d IsNot Nothing AndAlso Not TypeOf d Is System.Windows.Controls.DataGridCell
+            If TypeOf d Is System.Windows.Media.Visual Then d = System.Windows.Media.VisualTreeHelper.GetParent(d) Else d = LogicalTreeHelper.GetParent(d)
+        End While
+        If d Is Nothing OrElse CType(d, System.Windows.Controls.DataGridCell).Column Is Nothing Then Return -1
+        Return CType(d, System.Windows.Controls.DataGridCell).Column.DisplayIndex
+    End Function
 
 #End Region
 End Class

@@ -66,8 +66,8 @@ Partial Public Class Window_FLDQJC_ReportManage
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub ButtonEdit_Limits()
-        ' If the status text is not an integer, CInt throws before any button changes. The empty
-        ' Catch then leaves every button in its previous state.
+        ' If the status text is not an integer, CInt throws before any button changes. The Catch
+        ' then turns edit and delete off.
         Try
             ' Status 1 or any even status (0, 2, 4 and so on) gives the user shown in Label77 full
             ' rights. Status 3 or 5 takes the restricted branch even for that same user. VB And
@@ -106,7 +106,10 @@ Partial Public Class Window_FLDQJC_ReportManage
             End If
 
         Catch ex As Exception
-
+            button_dele.IsEnabled = False
+            Button_TestItem_dele_M.IsEnabled = False
+            Button_YHdele.IsEnabled = False
+            button_edit.IsEnabled = False
         End Try
     End Sub
 
@@ -360,16 +363,16 @@ Partial Public Class Window_FLDQJC_ReportManage
     Private Sub Button_TestItemAdd_T_Click(sender As Object, e As RoutedEventArgs) Handles Button_TestItemADD_T.Click
         Try
             TextBox_TemplateTag_T.Text = 0
-            ' The new sequence number is the grid's current item count. For example, a grid
-            ' showing 5 items gives the new item sequence number 5.
-            TextBox_ItemId_T.Text = TempLate_FLDQJC_DataGrid.Items.Count
+            ' The new sequence number follows the grid's current item count. For example, a grid
+            ' showing 5 items gives the new item sequence number 6.
+            TextBox_ItemId_T.Text = TempLate_FLDQJC_DataGrid.Items.Count + 1
             TextBox_ItemCategory2_T.Text = "等电位连接及接地"
             InputTextbox_Isedit()
             TextBox_TestItem_T.Focus()
             ' These repeat the values just written into the text boxes. The dialog's result is
             ' read back from the same shared fields after OK.
             TestItem_TemplateTag = 0                                '模板标识（0：模板记录；非0：检测记录
-            TestItem_SequenceNumber = TempLate_FLDQJC_DataGrid.Items.Count                             '序号
+            TestItem_SequenceNumber = TempLate_FLDQJC_DataGrid.Items.Count + 1                             '序号
             If Len(Trim(TextBox_ProtectionGrade.Text)) > 0 Then
                 TestItem_ProtectionGrade = TextBox_ProtectionGrade.Text
             Else
