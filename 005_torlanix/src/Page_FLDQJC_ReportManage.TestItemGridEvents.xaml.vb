@@ -500,7 +500,7 @@ Partial Public Class Page_FLDQJC_ReportManage
 
     End Sub
 
-    Private Function ClickedColumnIndex(source As Object) As Integer
+    Friend Shared Function ClickedColumnIndex(source As Object) As Integer
         Dim d As DependencyObject = TryCast(source, DependencyObject)
         While d IsNot Nothing AndAlso Not TypeOf d Is DataGridCell
             If TypeOf d Is Visual Then d = VisualTreeHelper.GetParent(d) Else d = LogicalTreeHelper.GetParent(d)

@@ -353,7 +353,7 @@ Partial Public Class Window_FLDQJC_ReportManage
     Private Sub FLDQJC_TestItemDataGrid_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles FLDQJC_TestItemDataGrid.MouseDoubleClick
         If FLDQJC_TestItemDataGrid.SelectedIndex = -1 Then '选择的时候是-1
         Else
-            Dim clicked As Integer = ClickedColumnIndex(e.OriginalSource)
+            Dim clicked As Integer = Page_FLDQJC_ReportManage.ClickedColumnIndex(e.OriginalSource)
             If clicked <> -1 Then col = clicked + 1
 
             ' IsReadOnly applies to the whole grid and is set on each click, so it governs
@@ -431,7 +431,7 @@ Partial Public Class Window_FLDQJC_ReportManage
     End Sub
     Private Sub FLDQJC_TestItemDataGrid_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles FLDQJC_TestItemDataGrid.MouseLeftButtonDown
         Try
-            Dim clicked As Integer = ClickedColumnIndex(e.OriginalSource)
+            Dim clicked As Integer = Page_FLDQJC_ReportManage.ClickedColumnIndex(e.OriginalSource)
             If clicked <> -1 Then col = clicked
             ' Here the col values are one lower than in the double-click handler. For template
             ' rows, only col 3 and 4 are editable. For other rows, everything except col 0 is
@@ -487,15 +487,6 @@ Partial Public Class Window_FLDQJC_ReportManage
             MsgBox("当前没有检测项目，错误：" & ex.Message.ToString, MsgBoxStyle.Exclamation, SYS_IsRegister.SoftWare_Name)
         End Try
     End Sub
-
-    Private Function ClickedColumnIndex(source As Object) As Integer
-        Dim d As DependencyObject = TryCast(source, DependencyObject)
-        While d IsNot Nothing AndAlso Not TypeOf d Is System.Windows.Controls.DataGridCell
-            If TypeOf d Is System.Windows.Media.Visual Then d = System.Windows.Media.VisualTreeHelper.GetParent(d) Else d = LogicalTreeHelper.GetParent(d)
-        End While
-        If d Is Nothing OrElse CType(d, System.Windows.Controls.DataGridCell).Column Is Nothing Then Return -1
-        Return CType(d, System.Windows.Controls.DataGridCell).Column.DisplayIndex
-    End Function
 
 #End Region
 End Class
