@@ -15,7 +15,7 @@ Partial Public Class Window_CYVEVAN_Main
         Try
             ' The first seven characters name the monthly table, e.g. "2016-08-13" reads from
             ' [2016-08]. The full value is matched against the date column.
-            Dim str_Data As String = "2016-08-13"
+            Dim str_Data As String = Now.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture)
             Dim d_benxi_max As Double = 0
             d_mingshanAAA_Max = 0.0 : d_pingshanBBB_Max = 0.0 : d_xihuCCC_Max = 0.0 : d_nanfenDDD_Max = 0.0 : d_huanrenEEE_Max = 0.0 : d_benxiFFF_Max = 0.0
             s_benxi = "" : s_mignshanAAA = "" : s_pingshanBBB = "" : s_xihuCCC = "" : s_nanfenDDD = "" : s_huanrenEEE = "" : s_benxiFFF = ""
