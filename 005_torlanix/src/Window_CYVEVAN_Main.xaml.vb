@@ -80,6 +80,8 @@ Partial Public Class Window_CYVEVAN_Main
     ''' the map.
     ''' </summary>
     Private Sub timer_tick(ByVal sender As Object, ByVal e As EventArgs) Handles timer.Tick
+        Dim timerWasRunning As Boolean = timer.IsEnabled
+        timer.Stop()
         Try
             '*************************************************************************************
             Dim SQL As String = "select * from  flash_show_table_heaer"
@@ -109,9 +111,9 @@ Partial Public Class Window_CYVEVAN_Main
 
 
                     UserControl_ShowMaps.AxMap1.Map.Layers.Add(lyr_lightning_warning)
-                    ' Tick runs on the dispatcher thread, so this pause holds the window for 700
-                    ' ms per page. Five header rows make one tick last about 3.5 s.
-                    System.Threading.Thread.Sleep(700)
+                    ' This pause keeps each page on screen for 700 ms while the window keeps
+                    ' processing messages. Five header rows make one tick last about 3.5 s.
+                    WaitWithMessages(700)
 
                 Next
             End If
@@ -119,7 +121,20 @@ Partial Public Class Window_CYVEVAN_Main
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
+        Finally
+            If timerWasRunning Then timer.Start()
         End Try
+    End Sub
+    Private Sub WaitWithMessages(ByVal ms As Integer)
+        Dim frame As New DispatcherFrame()
+        Dim waitTimer As New DispatcherTimer()
+        waitTimer.Interval = TimeSpan.FromMilliseconds(ms)
+        AddHandler waitTimer.Tick, Sub(s2 As Object, e2 As EventArgs)
+                                       waitTimer.Stop()
+                                       frame.Continue = False
+                                   End Sub
+        waitTimer.Start()
+        System.Windows.Threading.Dispatcher.PushFrame(frame)
     End Sub
     Private WithEvents timers As New System.Windows.Threading.DispatcherTimer '加入定时器--3.14---
     Dim slight As Integer = 0, SSE As String = "0", SSN As String = "0"
@@ -321,7 +336,7 @@ Partial Public Class Window_CYVEVAN_Main
                 x = y
                 y = temp
 
-                Dim pi As Double = 3.14
+                Dim pi As Double = Math.PI
                 cir_x = x * pi / 180
                 cir_y = y * pi / 180
                 ' Angular radius in radians is the distance divided by 6371, the Earth's mean
