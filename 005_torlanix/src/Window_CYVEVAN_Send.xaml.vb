@@ -146,7 +146,7 @@ Public Class Window_CYVEVAN_Send
         Dim mt As Integer = 0
         Dim ErrM As String = ""
         Dim c As CheckBox = e.Source
-        sql = "UPDATE   Pre_send_People_about_flash set IsChecked='" + c.IsChecked.ToString() + "' where UnitID ='" + Replace(Datagrid_Prepare_Send.SelectedItem("UnitID").ToString(), "'", "''") + "'"
+        sql = "UPDATE   Pre_send_People_about_flash set IsChecked='" + c.IsChecked.ToString() + "' where UnitID ='" + Replace(c.DataContext("UnitID").ToString(), "'", "''") + "'"
 
         the_svc.EXE_SQL_CAL("", sql, ErrM, mt, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
     End Sub
