@@ -44,12 +44,13 @@ Partial Public Class Window_FLDQJC_Map2
                 Next
 
 
+                Dim writer As XmlTextWriter = Nothing
                 Try
                     ' With Nothing as the encoding the writer uses UTF-8. It creates or overwrites
                     ' GPS.xml under the process's current directory, which is not necessarily the
                     ' folder of the executable. If database\GPS_MultiplePoint does not exist
                     ' there, the constructor throws and the inner Catch reports it.
-                    Dim writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                    writer = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                     Dim k As Integer
                     writer.WriteStartDocument()
                     writer.Formatting = Formatting.Indented
@@ -91,6 +92,8 @@ Partial Public Class Window_FLDQJC_Map2
                     ' handler then still refreshes the map and rebinds the grid.
                     Me.Cursor = Cursors.Arrow
                     MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
+                Finally
+                    If writer IsNot Nothing Then writer.Close()
                 End Try
 
                 ' This runs whether or not the write above succeeded.
@@ -132,7 +135,7 @@ Partial Public Class Window_FLDQJC_Map2
 
 
                 Try
-                    Dim writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                    Using writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                     Dim k As Integer
                     writer.WriteStartDocument()
                     writer.Formatting = Formatting.Indented
@@ -158,6 +161,7 @@ Partial Public Class Window_FLDQJC_Map2
                     writer.WriteEndElement()
                     writer.WriteEndDocument()
                     writer.Close()
+                    End Using
                 Catch ex As Exception
                     Me.Cursor = Cursors.Arrow
                     MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -205,7 +209,7 @@ Partial Public Class Window_FLDQJC_Map2
 
 
                 Try
-                    Dim writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                    Using writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                     Dim k As Integer
                     writer.WriteStartDocument()
                     writer.Formatting = Formatting.Indented
@@ -231,6 +235,7 @@ Partial Public Class Window_FLDQJC_Map2
                     writer.WriteEndElement()
                     writer.WriteEndDocument()
                     writer.Close()
+                    End Using
                 Catch ex As Exception
                     Me.Cursor = Cursors.Arrow
                     MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -267,7 +272,7 @@ Partial Public Class Window_FLDQJC_Map2
 
 
                 Try
-                    Dim writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                    Using writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                     Dim k As Integer
                     writer.WriteStartDocument()
                     writer.Formatting = Formatting.Indented
@@ -293,6 +298,7 @@ Partial Public Class Window_FLDQJC_Map2
                     writer.WriteEndElement()
                     writer.WriteEndDocument()
                     writer.Close()
+                    End Using
                 Catch ex As Exception
                     Me.Cursor = Cursors.Arrow
                     MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -333,7 +339,7 @@ Partial Public Class Window_FLDQJC_Map2
 
 
                     Try
-                        Dim writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         Dim k As Integer
                         writer.WriteStartDocument()
                         writer.Formatting = Formatting.Indented
@@ -359,6 +365,7 @@ Partial Public Class Window_FLDQJC_Map2
                         writer.WriteEndElement()
                         writer.WriteEndDocument()
                         writer.Close()
+                        End Using
                     Catch ex As Exception
                         Me.Cursor = Cursors.Arrow
                         MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -420,7 +427,7 @@ Partial Public Class Window_FLDQJC_Map2
 
 
                     Try
-                        Dim writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         Dim k As Integer
                         writer.WriteStartDocument()
                         writer.Formatting = Formatting.Indented
@@ -446,6 +453,7 @@ Partial Public Class Window_FLDQJC_Map2
                         writer.WriteEndElement()
                         writer.WriteEndDocument()
                         writer.Close()
+                        End Using
                     Catch ex As Exception
                         Me.Cursor = Cursors.Arrow
                         MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -508,7 +516,7 @@ Partial Public Class Window_FLDQJC_Map2
 
 
                     Try
-                        Dim writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         Dim k As Integer
                         writer.WriteStartDocument()
                         writer.Formatting = Formatting.Indented
@@ -534,6 +542,7 @@ Partial Public Class Window_FLDQJC_Map2
                         writer.WriteEndElement()
                         writer.WriteEndDocument()
                         writer.Close()
+                        End Using
                     Catch ex As Exception
                         Me.Cursor = Cursors.Arrow
                         MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -569,6 +578,7 @@ Partial Public Class Window_FLDQJC_Map2
         ' CheckBox3 with CheckBox6: district text and expiry date text, limited to TestMark '0'.
         If CheckBox3.IsChecked = True And CheckBox4.IsChecked = False And CheckBox5.IsChecked = False And CheckBox6.IsChecked = True And CheckBox7.IsChecked = False Then
             Dim i As Integer
+            Try
             ' Both LIKE filters match substrings. TestMark '0' is fixed in the SQL and does not
             ' depend on ComboBox2.
             ds1 = the_svc.EXE_SQL_CAL("", "select UnitName,BrName,SiteName,District,SiteGPS_E,SiteGPS_N,IndustryType,BrAddress,GPSTag,ValidDate,TestMark,BrContactPerson,BrContactPerson_TEL,BrContactPerson_TEL1 from View_FLDQJC_SiteYear where District like '%" + TextBox3.Text.Replace("'", "''") + "%' and ValidDate like '%" + ComboBox3.Text.Replace("'", "''") + "%' and TestMark='0'" + notcontain, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
@@ -585,7 +595,7 @@ Partial Public Class Window_FLDQJC_Map2
 
 
                 Try
-                    Dim writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                    Using writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                     Dim k As Integer
                     writer.WriteStartDocument()
                     writer.Formatting = Formatting.Indented
@@ -611,6 +621,7 @@ Partial Public Class Window_FLDQJC_Map2
                     writer.WriteEndElement()
                     writer.WriteEndDocument()
                     writer.Close()
+                    End Using
                 Catch ex As Exception
                     Me.Cursor = Cursors.Arrow
                     MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -640,6 +651,9 @@ Partial Public Class Window_FLDQJC_Map2
             View_FLDQJC_SiteYearDataGrid.ItemsSource = ds1.Tables(0).DefaultView
             Label3.Content = ds1.Tables(0).Rows.Count
             Label12.Content = ds2.Tables(0).Rows.Count
+            Catch ex As Exception
+                MsgBox("无符合此查询条件单位")
+            End Try
         End If
 
         ' CheckBox3, CheckBox4 and CheckBox5: district, industry and test status together.
@@ -672,7 +686,7 @@ Partial Public Class Window_FLDQJC_Map2
 
 
                     Try
-                        Dim writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         Dim k As Integer
                         writer.WriteStartDocument()
                         writer.Formatting = Formatting.Indented
@@ -698,6 +712,7 @@ Partial Public Class Window_FLDQJC_Map2
                         writer.WriteEndElement()
                         writer.WriteEndDocument()
                         writer.Close()
+                        End Using
                     Catch ex As Exception
                         Me.Cursor = Cursors.Arrow
                         MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -754,7 +769,7 @@ Partial Public Class Window_FLDQJC_Map2
 
 
                     Try
-                        Dim writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using writer As XmlTextWriter = New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         Dim k As Integer
                         writer.WriteStartDocument()
                         writer.Formatting = Formatting.Indented
@@ -780,6 +795,7 @@ Partial Public Class Window_FLDQJC_Map2
                         writer.WriteEndElement()
                         writer.WriteEndDocument()
                         writer.Close()
+                        End Using
                     Catch ex As Exception
                         Me.Cursor = Cursors.Arrow
                         MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
