@@ -59,7 +59,7 @@ Partial Public Class Window_FLDQJC_Map2
                     & "and BrContactPerson is not null and BrContactPerson != '--' and BrContactPerson != '' " _
                     & "and BrContactPerson_TEL is not null and BrContactPerson_TEL != ''"
             Me.DQJC_Map = Me.the_svc.EXE_SQL_CAL("", "SELECT * FROM View_FLDQJC_SiteYear WHERE  DetectionUnit_Code ='" & Replace(DetectionUnit_Code, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
-            If Me.View_FLDQJC_SiteYearDataGrid.Items.Count <> 0 Then
+            If Me.DQJC_Map IsNot Nothing AndAlso Me.DQJC_Map.Tables.Count <> 0 Then
                 Me.View_FLDQJC_SiteYearDataGrid.ItemsSource = DQJC_Map.Tables(0).DefaultView
                 Me.View_FLDQJC_SiteYearDataGrid.SelectedIndex = 0
             End If
@@ -68,7 +68,7 @@ Partial Public Class Window_FLDQJC_Map2
                 ds2 = the_svc.EXE_SQL_CAL("", "select UnitName,BrName,SiteName,District,SiteGPS_E,SiteGPS_N,IndustryType,BrAddress,GPSTag,ValidDate,TestMark,BrContactPerson,BrContactPerson_TEL,BrContactPerson_TEL1 from View_FLDQJC_SiteYear " + Maps_Filter, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                 dt = ds1.Tables(0)
                 Try
-                    Dim objWrite As New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                    Using objWrite As New XmlTextWriter(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                     objWrite.WriteStartDocument()
                     objWrite.Formatting = System.Xml.Formatting.Indented
                     objWrite.WriteStartElement("NewDataSet")
@@ -93,6 +93,7 @@ Partial Public Class Window_FLDQJC_Map2
                     objWrite.WriteEndElement()
                     objWrite.WriteEndDocument()
                     objWrite.Close()
+                    End Using
                     Me.WebBrowser1.Navigate(System.IO.Directory.GetCurrentDirectory + "\database\GPS_MultiplePoint\GPS_FLDQJC.html")
                 Catch ex As Exception
                     Me.Cursor = Cursors.Arrow
@@ -122,6 +123,7 @@ Partial Public Class Window_FLDQJC_Map2
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
+            Me.Show()
         End Try
     End Sub
 End Class
