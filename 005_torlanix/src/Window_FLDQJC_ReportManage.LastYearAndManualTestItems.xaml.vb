@@ -250,6 +250,7 @@ Partial Public Class Window_FLDQJC_ReportManage
             ' FLDQJC_TestItem.
             builder = New OleDbCommandBuilder(adapter)
 
+            dada_item.Clear()
             adapter.Fill(dada_item)
             the_conn.Close()
 
@@ -259,6 +260,8 @@ Partial Public Class Window_FLDQJC_ReportManage
             Me.Cursor = System.Windows.Input.Cursors.Arrow
             MsgBox("错误：" & ex.Message(), Microsoft.VisualBasic.MsgBoxStyle.Critical, SoftWare_Name)
             Exit Sub
+        Finally
+            If the_conn IsNot Nothing Then the_conn.Close()
         End Try
     End Sub
     Private Sub FLDQJC_TestItemLastYearDataGrid_SelectionChanged_1(ByVal sender As System.Object, ByVal e As System.Windows.Controls.SelectionChangedEventArgs) Handles FLDQJC_TestItemLastYearDataGrid.SelectionChanged
