@@ -15,6 +15,7 @@ Partial Public Class Window_FLDQJC_ReportManage
     Private Sub Menu_FLDQJC_INPUTMenu_Add1(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs)
         FLDQJC_TestItemDataGrid.SelectedIndex = FLDQJC_TestItemDataGrid.SelectedIndex
         If FLDQJC_TestItemDataGrid.SelectedIndex = -1 Then
+            If FLDQJC_TestItemDataGrid.Items.Count = 0 Then Exit Sub
             ' With nothing selected, the last row is used as the copy source.
             FLDQJC_TestItemDataGrid.SelectedIndex = FLDQJC_TestItemDataGrid.Items.Count - 1
         Else
