@@ -69,6 +69,7 @@ Partial Public Class Window_FLDQJC_ReportManage
 
                 Else
                     MsgBox(txtMsg, vbInformation, "写入流程信息时出现错误")
+                    Exit Sub
                 End If
                 '更新报检委托单基本信息表的流程内容
                 UpdateBasicInfo_Flow()
@@ -305,6 +306,7 @@ Partial Public Class Window_FLDQJC_ReportManage
 
             Else
                 MsgBox("在业务流程返回重办过程中出现错误！" & Chr(13) & "错误原因：" & txtMsg)
+                Exit Sub
             End If
 
 
