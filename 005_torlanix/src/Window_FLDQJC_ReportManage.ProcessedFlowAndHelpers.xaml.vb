@@ -146,9 +146,9 @@ Partial Public Class Window_FLDQJC_ReportManage
                 Border_fx.Background = Brushes.Red
                 TextBlock_fx.Text = "没有检测示意图和原始记录，存在质量和廉政风险！"
                 TextBlock_fx.Visibility = Windows.Visibility.Visible
+                Originalrecords = False
             Else
-                ' Originalrecords is set only in these two branches. When both files exist it
-                ' keeps its previous value.
+                ' Originalrecords is set in every branch to whether an original record exists.
                 Originalrecords = True
             End If
         Else
@@ -161,6 +161,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                 Border_fx.Background = Brushes.Green
                 TextBlock_fx.Text = "没有检测示意图，存在质量和廉政风险！"
                 TextBlock_fx.Visibility = Windows.Visibility.Collapsed
+                Originalrecords = True
             End If
         End If
 
