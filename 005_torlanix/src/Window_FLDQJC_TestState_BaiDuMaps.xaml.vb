@@ -147,11 +147,12 @@ Public Class Window_FLDQJC_TestState_BaiDuMaps
 
     '百度地图展示
     Private Sub Window_FLDQJC_TestState_BaiDuMaps_Loaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
+        Dim ProgressBox As Class_Progress = Nothing
         Try
             MainModule.StyleValue = Me
             MainModule.ZT_Style(MainModule.StyleValue)
             '1.开始加载动态等待提示
-            Dim ProgressBox As New Class_Progress("加载进度", "正在加载地图，请稍后...", 40)
+            ProgressBox = New Class_Progress("加载进度", "正在加载地图，请稍后...", 40)
             Dim DataRowView_New As DataRowView = Nothing
             ' Each grid row becomes at most one entry, in either markerArr or markerArr2.
             For i As Integer = 0 To Call_Window.FLDQJC_BasicInformationDataGrid.Items.Count - 1
@@ -228,6 +229,10 @@ Public Class Window_FLDQJC_TestState_BaiDuMaps
             ProgressBox.Sstop()
             ProgressBox = Nothing
         Catch ex As Exception
+            If ProgressBox IsNot Nothing Then
+                ProgressBox.Sstop()
+                ProgressBox = Nothing
+            End If
             Me.Cursor = Cursors.Arrow
             Call_Window.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
