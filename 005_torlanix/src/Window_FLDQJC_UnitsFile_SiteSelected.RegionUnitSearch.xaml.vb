@@ -202,6 +202,9 @@ Partial Public Class Window_FLDQJC_UnitsFile_SiteSelected
         Dim ThisLevelCode As Boolean
         ThisLevelCode = True
 
+        If ComboBox_Pro.SelectedItem Is Nothing Then
+            Return
+        End If
         dada_t = the_svc.SQL_UserRegister("", "SELECT * FROM DD_City Where ProID='" & ComboBox_Pro.SelectedItem("ProID").ToString & "' ", txtMsg, txtAffectRows, ThisLevelCode, False, ThisLevelCode, Nothing)
         ComboBox_City.ItemsSource = dada_t.Tables(0).DefaultView
     End Sub
