@@ -222,7 +222,7 @@ Public Class Window_FLDQJC_TestItemDetail
             DaSet = Nothing
             DaSet = New DataSet
 
-            sql = "SELECT SequenceNumber, min(ID) AS b FROM " & TableName & " " & global_sql & " GROUP BY SequenceNumber ORDER BY b"
+            sql = "SELECT SequenceNumber, min(ID) AS b FROM " & TableName & " where 1=1" & global_sql & " GROUP BY SequenceNumber ORDER BY b"
             DaSet = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
 
             If txtMsg = "执行成功！" Then
