@@ -188,6 +188,8 @@ Public Class Window_FLSJSH_AddNew
             Else
                 ' Preselecting the first row gives the OK handler a row to read.
                 SJSH_tblSubItemDataGrid.SelectedIndex = 0
+                ' 300 matches the height set in the XAML, so the grid shows again after new-add shrank it.
+                Me.Height = 300
             End If
         Catch ex As Exception
             Me.Cursor = Input.Cursors.Arrow
