@@ -60,12 +60,16 @@ Public Class Window_FLSJSH_FGGF
             connString = the_svc.GetConnectionStrings(1, True, Read_The_Net_Type, Province, DetectionUnit, LicenseNumber, sp1, True)
             conn = New OleDbConnection(connString)
             conn.Open()
-            sql = "select * from SJSH_tblBasis where ItemID='" & SJSH_ItemID.ToString & "' " & global_sql & " order by SequenceNo"
-            dada_tblb = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
-            dada_tblb.Tables(0).Rows.Clear()
-            adapter_tblb.SelectCommand = New OleDbCommand(sql, conn)
-            builder_tblb = New OleDbCommandBuilder(adapter_tblb)
-            adapter_tblb.Fill(dada_tblb)
+            Try
+                sql = "select * from SJSH_tblBasis where ItemID='" & SJSH_ItemID.ToString & "' " & global_sql & " order by SequenceNo"
+                dada_tblb = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                dada_tblb.Tables(0).Rows.Clear()
+                adapter_tblb.SelectCommand = New OleDbCommand(sql, conn)
+                builder_tblb = New OleDbCommandBuilder(adapter_tblb)
+                adapter_tblb.Fill(dada_tblb)
+            Finally
+                conn.Close()
+            End Try
             Me.SJSH_tblBasisDataGrid_GF.ItemsSource = dada_tblb.Tables(0).DefaultView
             Me.WrapPanel1.DataContext = dada_tblb.Tables(0).DefaultView
 
@@ -165,7 +169,7 @@ Public Class Window_FLSJSH_FGGF
             '输入赋值
             Dim drb_flfg As DataRow
             drb_flfg = dada_tblb.Tables(0).NewRow()
-            drb_flfg("BasisID") = TextBox_BasisID.Text
+            drb_flfg("BasisID") = System.Guid.NewGuid().ToString()
             drb_flfg("SequenceNumber") = Me.SJSH_tblBasisDataGrid_GF.Items.Count
             drb_flfg("BasisName") = FL_FLFGDataGrid.SelectedItem("FG_Name").ToString
             drb_flfg("SequenceNo") = Me.SJSH_tblBasisDataGrid_GF.Items.Count
@@ -324,6 +328,7 @@ Public Class Window_FLSJSH_FGGF
     End Sub
     Private Sub GF_AddMenu(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
 
+        If FL_GFBZDataGrid.SelectedItem Is Nothing Then Exit Sub
         If MsgBox("确定把当前<" & FL_GFBZDataGrid.SelectedItem("GF_NO").ToString & "  " & FL_GFBZDataGrid.SelectedItem.Item("GF_Name").ToString & ">设置为默认加载项吗？", vbYesNo + vbQuestion, "辽宁省防雷业务综合管理平台") = MsgBoxResult.Yes Then
             TextBox_GFTag.Text = "1"
 
@@ -342,7 +347,7 @@ Public Class Window_FLSJSH_FGGF
             drb_gfbz("DetectionUnit_Code") = DetectionUnit_Code
             drb_gfbz("LicenseNumber") = LicenseNumber
             If IsDBNull(FL_GFBZDataGrid.SelectedItem("GF_ShiXingDate")) Then
-                drb_gfbz("ExecutionDate") = "NULL"
+                drb_gfbz("ExecutionDate") = System.DBNull.Value
             Else
                 drb_gfbz("ExecutionDate") = Format(CDate(FL_GFBZDataGrid.SelectedItem("GF_ShiXingDate")), "yyy-MM-dd HH:mm:ss")
             End If
@@ -352,6 +357,7 @@ Public Class Window_FLSJSH_FGGF
         End If
     End Sub
     Private Sub GF_CancelMenu(ByVal SENDER As System.Object, ByVal E As System.Windows.RoutedEventArgs)
+        If FL_GFBZDataGrid.SelectedItem Is Nothing Then Exit Sub
         If FL_GFBZDataGrid.SelectedItem("Backup_1").ToString = "" Or FL_GFBZDataGrid.SelectedItem("Backup_1").ToString < Nothing Then
             MsgBox("当前<" & FL_GFBZDataGrid.SelectedItem("GF_NO").ToString & "  " & FL_GFBZDataGrid.SelectedItem.Item("GF_Name").ToString & ">已经不是默认加载项请重新确认加载项", vbInformation + vbOKOnly, "提示")
             Exit Sub
@@ -367,6 +373,7 @@ Public Class Window_FLSJSH_FGGF
     End Sub
     Private Sub FG_AddMenu(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
 
+        If FL_FLFGDataGrid.SelectedItem Is Nothing Then Exit Sub
         If MsgBox("确定把当前<" & FL_FLFGDataGrid.SelectedItem("FG_Name").ToString & ">设置为默认加载项吗？", vbYesNo + vbQuestion, "辽宁省防雷业务综合管理平台") = MsgBoxResult.Yes Then
             TextBox_FGTag.Text = "1"
 
@@ -384,19 +391,24 @@ Public Class Window_FLSJSH_FGGF
             drb_gfbz("BasisName") = FL_FLFGDataGrid.SelectedItem("FG_Name").ToString
             drb_gfbz("DetectionUnit_Code") = DetectionUnit_Code
             drb_gfbz("SequenceNo") = FL_FLFGDataGrid.SelectedItem("FG_SequenceNumber").ToString
-            drb_gfbz("ExecutionDate") = FL_FLFGDataGrid.SelectedItem("FG_ShiXingDate").ToString
+            If Len(FL_FLFGDataGrid.SelectedItem("FG_ShiXingDate").ToString) < 1 Then
+                drb_gfbz("ExecutionDate") = System.DBNull.Value
+            Else
+                drb_gfbz("ExecutionDate") = FL_FLFGDataGrid.SelectedItem("FG_ShiXingDate").ToString
+            End If
             drb_gfbz("LicenseNumber") = LicenseNumber
             dada_tblb.Tables(0).Rows.Add(drb_gfbz)
             MsgBox("设置成功！", vbInformation + vbOKOnly, "提示")
         End If
     End Sub
     Private Sub FG_CancelMenu(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
+        If FL_FLFGDataGrid.SelectedItem Is Nothing Then Exit Sub
         If FL_FLFGDataGrid.SelectedItem("Backup_1").ToString = "" Or FL_FLFGDataGrid.SelectedItem("Backup_1").ToString < Nothing Then
             MsgBox("当前<" & FL_FLFGDataGrid.SelectedItem("FG_NO").ToString & "  " & FL_FLFGDataGrid.SelectedItem.Item("FG_Name").ToString & ">已经不是默认加载项请重新确认加载项", vbInformation + vbOKOnly, "提示")
             Exit Sub
         End If
         If MsgBox("确定把当前<" & FL_FLFGDataGrid.SelectedItem("FG_Name").ToString & ">取消为默认加载项吗？", vbYesNo + vbQuestion, "辽宁省防雷业务综合管理平台") = MsgBoxResult.Yes Then
-            TextBox_GFTag.Text = Nothing
+            TextBox_FGTag.Text = Nothing
 
             Dim sql As String
             sql = "Update FL_FLFG Set Backup_1='null' Where FG_Name ='" & FL_FLFGDataGrid.SelectedItem("FG_Name").ToString.Replace("'", "''") & "' and LicenseNumber='" & LicenseNumber & "'" & global_sql
