@@ -110,7 +110,7 @@ Partial Public Class Window_FLSJSH_ItemComments
                     Title = "查看评价意见"
 
                     Dim ds As DataSet
-                    Dim sql_GridName As String = "SELECT   * FROM SJSH_tblAdditionalMaterial WHERE  ItemID = '" + SJSH_ItemID.ToString + "' " + global_sql + " ORDER BY SequenceNumber"
+                    Dim sql_GridName As String = "SELECT   * FROM SJSH_tblComments WHERE  ItemID = '" + SJSH_ItemID.ToString + "' " + global_sql + " ORDER BY SequenceNumber"
                     Dim sql As String = ""
                     ds = the_svc.EXE_SQL_CAL(sql, sql_GridName, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                     Me.DataGrid_tblComments.ItemsSource = ds.Tables(0).DefaultView
@@ -189,8 +189,8 @@ Partial Public Class Window_FLSJSH_ItemComments
     Private Sub Button_Add_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_Add.Click
         Dim row As DataRow = Nothing
         row = pjyj.Tables(0).NewRow
-        Me.TextBox_CommentsID.Text = Guid.NewGuid.ToString()
-        Me.TextBox_SequenceNumber.Text = Me.SJSH_tblCommentsDataGrid.Items.Count
+        row("CommentsID") = Guid.NewGuid.ToString()
+        row("SequenceNumber") = Me.SJSH_tblCommentsDataGrid.Items.Count + 1
         row("LicenseNumber") = LicenseNumber
         pjyj.Tables(0).Rows.Add(row)
     End Sub
@@ -295,7 +295,7 @@ Partial Public Class Window_FLSJSH_ItemComments
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message & "请手动填写日期，日期格式为：yyyy-MM-dd！", MsgBoxStyle.Critical, SoftWare_Name)
-            Me.TextBox_CommentsDate.Focus()
+            Me.TextBox_ModifyDate.Focus()
         End Try
     End Sub
     '**在双击后，把子项目内容加到第一个表里并把子项目的相关内容带入到到第一个表的子项目内容、评价意见、评价结论等相关的表格中。
