@@ -113,6 +113,7 @@ Partial Public Class Window_FZBG_RYBM
                 ' commands from this select for Button1.
                 builder_yq = New OleDbCommandBuilder(adapter_yq)
                 adapter_yq.Fill(PersonnelXB1_DaSet)
+                Connec_yq.Close()
                 DataGrid_HTCD.ItemsSource = PersonnelXB1_DaSet.Tables(0).DefaultView
                 If DataGrid_HTCD.Items.Count > 0 Then
                     DataGrid_HTCD.SelectedIndex = 0
@@ -182,9 +183,9 @@ Partial Public Class Window_FZBG_RYBM
                 If TextBox_PersonnelXB.Text = Nothing Then
                     TextBox_PersonnelXB.Text = DataGrid_PersonnelXB.SelectedItem("name").ToString()
                 Else
-                    ' Contains is a substring test, so a name already inside a longer listed name
-                    ' is not appended.
-                    If Not TextBox_PersonnelXB.Text.Contains(DataGrid_PersonnelXB.SelectedItem("name").ToString()) Then
+                    ' Names are compared whole after splitting on "、", so a name inside a longer
+                    ' listed name is still appended.
+                    If Array.IndexOf(TextBox_PersonnelXB.Text.Split("、"c), DataGrid_PersonnelXB.SelectedItem("name").ToString()) < 0 Then
                         ' The removal branch depends on "、" being exactly one character between
                         ' names.
                         TextBox_PersonnelXB.Text = TextBox_PersonnelXB.Text + "、" & DataGrid_PersonnelXB.SelectedItem("name")
@@ -206,10 +207,9 @@ Partial Public Class Window_FZBG_RYBM
                     End If
                 Next
                 If foundFlag = "1" Then
-                    ' RemoveAt drops the row from the DataTable instead of marking it deleted, so
-                    ' Update has nothing to send for it. The index comes from the grid's view
-                    ' order, which must match the table's row order.
-                    PersonnelXB1_DaSet.Tables(0).Rows.RemoveAt(RowCountRe)
+                    ' Delete marks the row as deleted, so Update sends a delete for it. The index
+                    ' comes from the grid's view order, so the row is taken from the view.
+                    CType(DataGrid_HTCD.Items(RowCountRe), DataRowView).Delete()
                     Dim nameAll As String = TextBox_PersonnelXB.Text
                     Dim name As String = DataGrid_PersonnelXB.SelectedItem("name").ToString()
                     Dim nameS As String = ""
@@ -255,8 +255,8 @@ Partial Public Class Window_FZBG_RYBM
         ' Builds the commands from the DwTaskHelper select. This throws if that select returns no
         ' key column. It needs builder_yq and PersonnelXB1_DaSet, which only case "3" assigns.
         builder_yq.GetUpdateCommand()
-        ' New rows go out as inserts through adapter_yq. Its select connection was opened in case
-        ' "3".
+        ' New rows go out as inserts through adapter_yq. Its select connection was created in case
+        ' "3"; Update opens and closes it.
         adapter_yq.Update(PersonnelXB1_DaSet)
         Window_FZBG_WorkPlan.Name_XBRY = TextBox_PersonnelXB.Text
         '更新数据源
@@ -268,6 +268,7 @@ Partial Public Class Window_FZBG_RYBM
         adapter_yq.SelectCommand.Parameters.AddWithValue("@TaskId", Window_FZBG_WorkPlan.TeskID.ToString())
         builder_yq = New OleDbCommandBuilder(adapter_yq)
         adapter_yq.Fill(PersonnelXB1_DaSet)
+        Connec_yq.Close()
         DataGrid_HTCD.ItemsSource = PersonnelXB1_DaSet.Tables(0).DefaultView
         '-----------------------------------------------------------------------------------------------
         Me.Close()
