@@ -449,7 +449,7 @@ Partial Public Class Window_FZBG_WorkPlan
         Button_DTPCancel.IsEnabled = False  '取消按钮设置为不可用
         Button_DTPSave.IsEnabled = False    '保存按钮设置为不可用
         If isaddoredit_1 = "1" Then
-            DaSet.Tables(0).Rows(DaSet.Tables(0).Rows.Count - 1).Delete()
+            Daset_DTP.Tables(0).RejectChanges()
             WrapPanel_Content.DataContext = Nothing
             WrapPanel_Content.DataContext = DataGrid_DwTaskProgress.SelectedIndex
         End If
