@@ -46,9 +46,9 @@ Partial Public Class Window_FZBG_WorkPlan
             Me.Style = Me.FindResource("NoResize_Window")
             CreateWindowTitleBar1(Me, Grid_Main, Grid_Name, Nothing, Nothing, 0, 2, Rectangle_Root, bg_Img, 0, 30, Nothing, False, "0")
 
-            ' This overwrites any value set before the window loads, so only the "2" branch below
+            ' When no value was set before the window loads, the "2" branch below
             ' runs here.
-            Tab_Number = "2"
+            If String.IsNullOrEmpty(Tab_Number) Then Tab_Number = "2"
 
             Dim b As New ImageBrush
             b.ImageSource = New BitmapImage(New Uri("Images/黑色背景.jpg", UriKind.Relative))
