@@ -74,7 +74,7 @@ Partial Public Class Window_IndustryType
                 dt1 = dt.Clone()
 
                 Dim dv() As DataRow
-                dv = dt.Select("Industry_Type like '%" & TextBox_IndustryType_Group_Find.Text.Replace("'", "''") & "%'")
+                dv = dt.Select("Industry_Type like '%" & EscapeLikeValue(TextBox_IndustryType_Group_Find.Text) & "%'")
                 Dim i As Integer
                 For i = 0 To dv.GetUpperBound(0)
                     dt1.ImportRow(dv(i))
@@ -136,7 +136,7 @@ Partial Public Class Window_IndustryType
                 dt1 = dt.Clone()
 
                 Dim dv() As DataRow
-                dv = dt.Select("IndustryType like '%" & TextBox_IndustryType_Find.Text.Replace("'", "''") & "%'")
+                dv = dt.Select("IndustryType like '%" & EscapeLikeValue(TextBox_IndustryType_Find.Text) & "%'")
                 Dim i As Integer
                 For i = 0 To dv.GetUpperBound(0)
                     dt1.ImportRow(dv(i))
@@ -176,5 +176,19 @@ Partial Public Class Window_IndustryType
         End Try
     End Sub
 
+    Private Function EscapeLikeValue(value As String) As String
+        Dim sb As New System.Text.StringBuilder()
+        For Each c As Char In value
+            Select Case c
+                Case "["c, "]"c, "*"c, "%"c
+                    sb.Append("[").Append(c).Append("]")
+                Case "'"c
+                    sb.Append("''")
+                Case Else
+                    sb.Append(c)
+            End Select
+        Next
+        Return sb.ToString()
+    End Function
 
 End Class
