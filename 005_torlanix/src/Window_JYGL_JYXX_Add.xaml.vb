@@ -144,10 +144,10 @@ Public Class Window_FZBG_GFBZGroup
                 state = state.Substring(0, 12) + "1" + state.Substring(13, 2)
             End If
             If CheckBox8.IsChecked = True Then
-                state = state.Substring(0, 13) + "1" + state.Substring(14, 1)
+                state = state.Substring(0, 13) + "0" + state.Substring(14, 1)
             End If
             If CheckBox9.IsChecked = True Then
-                state = state.Substring(0, 14) + "1"
+                state = state.Substring(0, 14) + "0"
             End If
 
             sql = "select * from FL_GFBZ where GF_NO='" + ListBox1.SelectedItem.ToString.Replace("'", "''") + "' and LicenseNumber='" + LicenseNumber + "'" + global_sql
