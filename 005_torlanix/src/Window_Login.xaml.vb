@@ -46,9 +46,9 @@ Partial Public Class Window_Login
         Dim webreq As System.Net.WebRequest
         webreq = System.Net.WebRequest.Create(My.Settings.Portal_Url)
         webreq.Credentials = System.Net.CredentialCache.DefaultCredentials
-        Dim resp As System.Net.HttpWebResponse
-        Dim sr As System.IO.StreamReader
-        Dim receiveStream As System.IO.Stream
+        Dim resp As System.Net.HttpWebResponse = Nothing
+        Dim sr As System.IO.StreamReader = Nothing
+        Dim receiveStream As System.IO.Stream = Nothing
         Dim webcontent As String
         Try
             resp = CType(webreq.GetResponse(), System.Net.HttpWebResponse)
@@ -67,6 +67,10 @@ Partial Public Class Window_Login
             MsgBox("无法连接远程服务器！" & vbCr & vbCr & "错误原因及代码：" & ex.Message, MsgBoxStyle.Information, SoftWare_Name)
             Me.Close()
             Exit Sub
+        Finally
+            If sr IsNot Nothing Then sr.Close()
+            If receiveStream IsNot Nothing Then receiveStream.Close()
+            If resp IsNot Nothing Then resp.Close()
         End Try
 
         Me.Style = TryCast(Me.FindResource("NoResize_Window"), Style)
@@ -126,7 +130,7 @@ Partial Public Class Window_Login
         If File.Exists("sync_set.txt") = False Then
             Try
                 Dim sync_set_file As New FileInfo("sync_set.txt")
-                sync_set_file.Create()
+                sync_set_file.Create().Close()
             Catch ex As Exception
                 MsgBox("Create Sync_set.txt时失败，业务平台程序所在文件夹没有访问权限，请更改权限后重试！", MsgBoxStyle.Exclamation, "提示")
                 End
@@ -460,7 +464,7 @@ Partial Public Class Window_Login
                 End If
             Next
 
-            If PasswordBox1.Password = "" Or LoginNameComboBox.Text = "" Or LoginNameComboBox.Text = "请选择操作员" Then
+            If PasswordBox1.Password = "" Or LoginNameComboBox.Text = "" Or LoginNameComboBox.Text = "请选择操作员" Or LoginNameComboBox.SelectedItem Is Nothing Then
                 MsgBox("请选择操作员并输入密码！", MsgBoxStyle.Information, "提示")
                 Me.Cursor = Cursors.Arrow
                 Exit Sub
@@ -592,7 +596,7 @@ Partial Public Class Window_Login
                 End Try
 
                 If AuthorizeMode = "A1" Then
-                    If Da_department.Tables(0).Rows.Count = 0 Then
+                    If Da_department Is Nothing OrElse Da_department.Tables(0).Rows.Count = 0 Then
                         MsgBox("请您在单位信息管理中设置部门，否则可能影响正常业务流程！", MsgBoxStyle.Information, "提示")
                     Else
                         If IsDBNull(Da_department.Tables(0).Rows(0)("DepartmentGroup")) = False Then
