@@ -43,6 +43,7 @@ Public Class Window_Login_select1
     Dim Province_Str As String
     Dim Read_The_Net_Type As String
     Public Shared windows_main As Window
+    Dim next_window_opened As Boolean = False
     Private Sub Window_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
         StyleValue = Me
         ZT_Style(StyleValue)
@@ -112,7 +113,7 @@ Public Class Window_Login_select1
         If File.Exists("sync_set.txt") = False Then
             Try
                 Dim mysyncfile As New FileInfo("sync_set.txt")
-                mysyncfile.Create()
+                mysyncfile.Create().Close()
             Catch ex As Exception
                 MsgBox("Create Sync_set.txt时失败，业务平台程序所在文件夹没有访问权限，请更改权限后重试！", MsgBoxStyle.Exclamation, "提示")
                 End
@@ -204,7 +205,7 @@ Public Class Window_Login_select1
             Dim verdoc As New StreamReader(AppDomain.CurrentDomain.BaseDirectory & "/" & "ver.txt")
             Dim str_ver As Double = 0.0
             If verdoc.EndOfStream = False Then
-                str_ver = Double.Parse(verdoc.ReadLine())
+                str_ver = Double.Parse(verdoc.ReadLine(), System.Globalization.CultureInfo.InvariantCulture)
             Else
                 str_ver = 0.0
             End If
@@ -307,6 +308,7 @@ Public Class Window_Login_select1
     End Sub
 
     Private Sub Window_Login_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
+        If next_window_opened Then Return
         Dim T_Window As New Window_Login_select()
         T_Window.Show()
     End Sub
@@ -406,6 +408,7 @@ Public Class Window_Login_select1
 
         windows_main.Style = Me.FindResource("NoResize_Window")
         windows_main.Show()
+        next_window_opened = True
         Me.Close()
     End Sub
     Public Sub b_all2()
@@ -413,6 +416,7 @@ Public Class Window_Login_select1
         Dim window_main1 As New Window_Main_Select()
         window_main1.Style = Me.FindResource("NoResize_Window")
         window_main1.Show()
+        next_window_opened = True
         Me.Close()
     End Sub
 
