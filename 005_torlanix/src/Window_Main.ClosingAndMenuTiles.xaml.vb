@@ -132,7 +132,7 @@ Partial Public Class Window_Main
         Dim mytest As WebRequest = WebRequest.Create(My.Settings.Center_Url)
         mytest.Credentials = CredentialCache.DefaultCredentials
         Try
-            Dim myhttp As HttpWebResponse = CType(mytest.GetResponse(), HttpWebResponse)
+            Using myhttp As HttpWebResponse = CType(mytest.GetResponse(), HttpWebResponse)
             Console.WriteLine(myhttp.StatusDescription)
             Dim mystream As IO.Stream = myhttp.GetResponseStream()
             Dim sm As New IO.StreamReader(mystream)
@@ -148,6 +148,7 @@ Partial Public Class Window_Main
                 Me.Border_Server1State.Background = Brushes.Red
                 Me.Border_Server1State.ToolTip = "与本地区服务器连接异常，可能会造成未保存的数据丢失！"
             End If
+            End Using
             If Not Window_Load Is Nothing Then
                 Window_Load.Data_Table()
             End If
