@@ -102,7 +102,7 @@ Public Class Window_Maps_SinglePoint
                                                     "tel: """ & JsText(WebUtility.HtmlEncode(the_tel)) & """ }"
             ' StreamWriter writes UTF-8 without a byte order mark, which matches the charset
             ' declared in the page.
-            Using sw As New StreamWriter("Maps\Map\test.html")
+            Using sw As New StreamWriter(System.AppDomain.CurrentDomain.BaseDirectory & "Maps\Map\test.html")
                 ' Write, not WriteLine: top_html ends inside the array, and middle_html starts
                 ' with its own line break.
                 sw.Write(Encoding.UTF8.GetString(Encoding.UTF8.GetBytes(Me.top_html)))
