@@ -22,6 +22,7 @@ Public Class Window_PrintView
 
         Dim mstream As New MemoryStream()
         _c1chart.SaveImage(mstream, ImageFormat.Png)
+        mstream.Position = 0
         Dim bmsource As New BitmapImage()
         bmsource.BeginInit()
         bmsource.StreamSource = mstream
