@@ -66,6 +66,12 @@ Public Class Window_Quality_inspection
         Me.Close()
     End Sub
 
+    Private Sub Window_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Closed
+        If adapter_FlowStatus_Basic.SelectCommand IsNot Nothing AndAlso adapter_FlowStatus_Basic.SelectCommand.Connection IsNot Nothing Then
+            adapter_FlowStatus_Basic.SelectCommand.Connection.Dispose()
+        End If
+    End Sub
+
 
     Private Sub Button_Save_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_Save.Click
         Try
