@@ -53,6 +53,12 @@ Partial Public Class Window_Record_P
         Me.Close()
     End Sub
 
+    Private Sub Window_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+        If adapter_FlowStatus_Basic.SelectCommand IsNot Nothing AndAlso adapter_FlowStatus_Basic.SelectCommand.Connection IsNot Nothing Then
+            adapter_FlowStatus_Basic.SelectCommand.Connection.Dispose()
+        End If
+    End Sub
+
     '保存当前资料
     Private Sub Button_Save_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_Save.Click
         Try
@@ -146,6 +152,8 @@ Partial Public Class Window_Record_P
             If Limits_Pz = False Then
                 del.IsEnabled = False '不是校内人员无法：删除当前隐患
                 DD_FlowStatusDataGrid.IsEnabled = False
+            Else
+                del.IsEnabled = True
             End If
             Dim drv As Object = DD_FlowStatusDataGrid.SelectedItem
             ' The grid is re-enabled when the selected entry belongs to the logged-in user, even
@@ -154,7 +162,6 @@ Partial Public Class Window_Record_P
                 del.IsEnabled = False
                 DD_FlowStatusDataGrid.IsEnabled = True
             End If
-            del.IsEnabled = False
         End If
 
     End Sub
