@@ -267,13 +267,13 @@ Public Class Window_SMS
                 ' it. Outside it, only rows with time_to_time='1' are sent.
                 If System.DateTime.Now.Hour > 8 And System.DateTime.Now.Hour < 17 Then
 
-                    ' DayOfWeek gives Monday=1 through Saturday=6. It selects the matching
+                    ' The weekday is mapped to Monday=1 through Sunday=7. It selects the matching
                     ' character of cycle, where SQL substring is 1-based. A row is picked only
                     ' while its state compares below stoptime.
-                    sql = "select * from SMS_Sent where  substring(cycle," & Convert.ToInt32(System.DateTime.Now.DayOfWeek).ToString & ",1)='1' and state<stoptime" & global_sql
+                    sql = "select * from SMS_Sent where  substring(cycle," & ((Convert.ToInt32(System.DateTime.Now.DayOfWeek) + 6) Mod 7 + 1).ToString & ",1)='1' and state<stoptime" & global_sql
                     DaSet = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                 Else
-                    sql = "select * from SMS_Sent where time_to_time='1'" & global_sql
+                    sql = "select * from SMS_Sent where time_to_time='1' and substring(cycle," & ((Convert.ToInt32(System.DateTime.Now.DayOfWeek) + 6) Mod 7 + 1).ToString & ",1)='1' and state<stoptime" & global_sql
                     DaSet = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                 End If
                 sql = "select * from SMS_Vip"
