@@ -45,7 +45,7 @@ Public Class Window_SMS_VIP
             Next
 
 
-            sql = "select * from SMS_BusinessType"
+            sql = "select * from SMS_BusinessType order by state_bit"
 
             DaSet = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
             Dim str As String
@@ -473,6 +473,10 @@ Public Class Window_SMS_VIP
                 Else
                     CheckBox9.IsChecked = True
                 End If
+            Else
+                For Each cb As CheckBox In New CheckBox() {CheckBox1, CheckBox2, CheckBox3, CheckBox4, CheckBox5, CheckBox6, CheckBox7, CheckBox8, CheckBox9}
+                    cb.IsChecked = False
+                Next
             End If
         End If
     End Sub
