@@ -5,7 +5,9 @@ Public Class Window_SYNC
 
 
     Private Sub Window_Loaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
-        Dim PreADDS As StreamReader = New StreamReader(AppDomain.CurrentDomain.BaseDirectory & "/ver.txt")
+        Dim configPath As String = AppDomain.CurrentDomain.BaseDirectory & "/SYNC_Config.txt"
+        If Not File.Exists(configPath) Then Exit Sub
+        Dim PreADDS As StreamReader = New StreamReader(configPath)
 
         If PreADDS.EndOfStream = False Then Me.textBox_user.Text = PreADDS.ReadLine()
         If PreADDS.EndOfStream = False Then Me.passwordBox1.Password = PreADDS.ReadLine()
