@@ -63,7 +63,7 @@ Public Class Window_Safety_Set
             If txtAffectRows > 0 Then
                 Dim drnewrow As DataRow
                 For i = 0 To txtAffectRows - 1
-                    drnewrow = dada_item.Tables(0).NewRow
+                    drnewrow = dt.NewRow
                     drnewrow.Item("personal_id") = dada_item.Tables(0).Rows(i).Item("personal_id").ToString
                     drnewrow.Item("name") = dada_item.Tables(0).Rows(i).Item("name").ToString
                     If dada_item.Tables(0).Rows(i).Item("Turn_On_Safety").ToString = "1" Then
@@ -75,8 +75,9 @@ Public Class Window_Safety_Set
                     drnewrow.Item("The_Computer_Name") = dada_item.Tables(0).Rows(i).Item("The_Computer_Name").ToString
                     drnewrow.Item("Start_Time") = dada_item.Tables(0).Rows(i).Item("Start_Time").ToString
                     drnewrow.Item("End_Time") = dada_item.Tables(0).Rows(i).Item("End_Time").ToString
+                    dt.Rows.Add(drnewrow)
                 Next
-                Me.DD_FlowStatusDataGrid.ItemsSource = dada_item.Tables(0).DefaultView
+                Me.DD_FlowStatusDataGrid.ItemsSource = dt.DefaultView
             End If
 
         Catch ex As Exception
