@@ -113,6 +113,8 @@ Public Class Window_Sitetype_View
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox("用户帐户及权限加载时出现错误！" + vbCr + "错误原因及代码：" + ex.Message, MsgBoxStyle.Information, SoftWare_Name)
+        Finally
+            If adapter_index.SelectCommand IsNot Nothing AndAlso adapter_index.SelectCommand.Connection IsNot Nothing Then adapter_index.SelectCommand.Connection.Close()
         End Try
 
     End Sub
@@ -158,7 +160,7 @@ Public Class Window_Sitetype_View
         ' there appear here.
         Page_Site_Type1.ShowDialog()
         daset_private = Load_Private_Items()
-        If daset_private.Tables.Count > 0 AndAlso daset_private.Tables(0).Rows.Count > 0 Then
+        If daset_private.Tables.Count > 0 Then
             DataGrid_private.ItemsSource = daset_private.Tables(0).DefaultView
         End If
     End Sub
@@ -224,10 +226,10 @@ Public Class Window_Sitetype_View
                 mRow4_1("Is_Group") = "否"
                 mRow4_1("ItemCategory2") = DataGrid_private.SelectedItem("ItemCategory2").ToString
 
-                ' The selected row's sequence (2 in that example) becomes the table position,
-                ' which is directly after it. A non-numeric SequenceNumber throws
-                ' InvalidCastException.
-                daset_index.Tables(0).Rows.InsertAt(mRow4_1, DataGrid_index.SelectedItem("SequenceNumber").ToString())
+                ' The new row goes into the table directly after the selected row, counting rows
+                ' still marked Deleted. A non-numeric SequenceNumber throws
+                ' FormatException.
+                daset_index.Tables(0).Rows.InsertAt(mRow4_1, daset_index.Tables(0).Rows.IndexOf(CType(DataGrid_index.SelectedItem, DataRowView).Row) + 1)
                 temp = Integer.Parse(DataGrid_index.SelectedItem("SequenceNumber").ToString()) + 1
                 ' This shifts the rows after the new one. In the example, the old sequences 3, 4
                 ' and 5 become 4, 5 and 6.
@@ -320,7 +322,7 @@ Public Class Window_Sitetype_View
 
                 ' Same insertion and renumbering as Button_AddGroup_Click, but the row is marked
                 ' as a group.
-                daset_index.Tables(0).Rows.InsertAt(mRow4_1, DataGrid_index.SelectedItem("SequenceNumber").ToString())
+                daset_index.Tables(0).Rows.InsertAt(mRow4_1, daset_index.Tables(0).Rows.IndexOf(CType(DataGrid_index.SelectedItem, DataRowView).Row) + 1)
                 temp = Integer.Parse(DataGrid_index.SelectedItem("SequenceNumber").ToString()) + 1
                 For i As Integer = temp To DataGrid_index.Items.Count - 1
                     dataRow = DataGrid_index.Items(i)
