@@ -98,7 +98,7 @@ Partial Public Class Window_System_DBBackup
                     IO.Directory.CreateDirectory(BackupsPath)
                 End If
             End If
-            Dim connection As New SqlClient.SqlConnection(connectionString)
+            Using connection As New SqlClient.SqlConnection(connectionString)
             connection.Open()
             ' BACKUP accepts variables for both the database name and the target file, so both are
             ' passed as parameters.
@@ -115,6 +115,7 @@ Partial Public Class Window_System_DBBackup
             Else
                 MessageBox.Show("数据备份失败！", "信息提示", MessageBoxButton.OK, MessageBoxImage.Information)
             End If
+            End Using
         Catch ex As Exception
             MessageBox.Show(ex.Message, ToString())
 
@@ -125,9 +126,9 @@ Partial Public Class Window_System_DBBackup
     Private Sub Button4_Click(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles Button4.Click
         Dim BackupsPath As String = ""
         If txtPath.Text <> "" AndAlso txtPath.Text IsNot Nothing Then
-            Dim connection As SqlConnection = New SqlConnection(connectionString)
+            Using connection As SqlConnection = New SqlConnection(connectionString)
             connection.Open()
-            Dim str As String = "select spid from master..sysprocesses where dbid=db_id(@db)"
+            Dim str As String = "select spid from master..sysprocesses where dbid=db_id(@db) and spid<>@@spid"
             Dim dad As New SqlDataAdapter(str, connection)
             dad.SelectCommand.Parameters.AddWithValue("@db", SYS_DBConnection.Database)
             Dim dt As New DataTable
@@ -136,10 +137,10 @@ Partial Public Class Window_System_DBBackup
             sqlcmd.CommandType = CommandType.Text
             sqlcmd.Connection = connection
             Dim i As Integer
-            ' The last spid returned is never killed, so with zero or one session nothing is
-            ' killed at all.
-            If dt.Rows.Count > 1 Then
-                For i = 0 To dt.Rows.Count - 2
+            ' This connection's own spid is left out of the list, and every other session is
+            ' killed.
+            If dt.Rows.Count > 0 Then
+                For i = 0 To dt.Rows.Count - 1
                     sqlcmd.CommandText = "kill " & dt.Rows(i)(0).ToString
                     sqlcmd.ExecuteNonQuery()
                 Next
@@ -148,11 +149,12 @@ Partial Public Class Window_System_DBBackup
             ' own open on the target database.
             connection.Close()
             connection.Dispose()
+            End Using
             Try
                 ' Switching to master keeps the restoring connection itself off the database being
                 ' replaced. RESTORE needs exclusive use of it.
                 Dim sql As String = "use master restore database @db from disk=@disk"
-                Dim thConn As New SqlConnection(connectionString)
+                Using thConn As New SqlConnection(connectionString)
                 thConn.Open()
                 Dim sqlComm As New SqlCommand(sql, thConn)
                 sqlComm.Parameters.AddWithValue("@db", SYS_DBConnection.Database)
@@ -162,6 +164,7 @@ Partial Public Class Window_System_DBBackup
                 If result = MessageBoxResult.OK Then
                     Me.Close()
                 End If
+                End Using
 
 
             Catch ex As Exception
