@@ -257,7 +257,8 @@ Public Class Window_System_DBSet
 
 
             Me.Cursor = Cursors.Arrow
-        Catch ex As SqlException
+        Catch ex As Exception
+            conn.Close()
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, SoftWare_Name)
             Exit Sub
