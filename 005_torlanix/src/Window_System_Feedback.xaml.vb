@@ -44,7 +44,7 @@ Public Class Window_System_Feedback
             ' WHERE clause.
             daSet = cdo_province.ExecuteSQL("select ID, DetectionUnit_Code, DetectionUnit_Name, Feedback_People, Feedback_Time, Feedback_Title,Result_Title, Result_Time, Dispose_People, state FROM SoftWare_ProblemFeedback where LicenseNumber='" + Replace(LicenseNumber, "'", "''") + "'" & global_sql, txtMsg, txtAffectRows)
             ' ExecuteSQL reports the row count through txtAffectRows, and -1 is treated as a
-            ' connection failure. With 0 rows nothing is added, and the grid is neither bound nor
+            ' connection failure. With 0 rows nothing is added, but the grid is still bound and
             ' given headers.
             If txtAffectRows > 0 Then
                 For i As Integer = 0 To txtAffectRows - 1
@@ -76,6 +76,8 @@ Public Class Window_System_Feedback
                     End If
                     The_News_Table.Rows.Add(dr)
                 Next
+            End If
+            If txtAffectRows >= 0 Then
                 ' The grid is bound here only. Later refreshes clear and refill The_News_Table in
                 ' place, so they rely on this binding to the same DefaultView.
                 C1DataGrid1.ItemsSource = The_News_Table.DefaultView
