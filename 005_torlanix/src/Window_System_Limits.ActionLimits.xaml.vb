@@ -230,6 +230,7 @@ Partial Public Class Window_System_Limits
     End Function
 
     Private Sub Button_uploadhead_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles Button_uploadhead.Click
+        If Me.Limits_UserDataGrid.SelectedItem Is Nothing Then Exit Sub
         Dim win_setting As New Window_System_Uploadhead(1)
         win_setting.the_update_name = Me.Limits_UserDataGrid.SelectedItem("Name").ToString
         win_setting.ShowDialog()
