@@ -11,8 +11,9 @@ Imports System.Windows
 Imports System.Windows.Forms
 
 ''' <summary>
-''' Appearance settings window. Each Font/Color handler follows the same pattern: write a scheme
-''' flag into set.xml, ask for a color, write it into one style resource file, then call ZT_Style.
+''' Appearance settings window. Each Font/Color handler follows the same pattern: ask for a color,
+''' write a scheme flag into set.xml, write the color into one style resource file, then call
+''' ZT_Style. Cancelling the color dialog changes nothing.
 ''' </summary>
 Public Class Window_System_Style
 
@@ -128,6 +129,12 @@ Public Class Window_System_Style
         Dim FilePathChange As String = Button_FilePath
         Dim Style_ChangeNumber As String = ""
 
+        Dim CorDialog = New ColorDialog()
+        CorDialog.ShowHelp = False
+        Dim colorResult As System.Windows.Forms.DialogResult = CorDialog.ShowDialog
+        If colorResult <> System.Windows.Forms.DialogResult.OK Then
+            Exit Sub
+        End If
         ' With no resolver, external DTDs and entities in the file are not fetched while loading.
         memoryRecordDoc.XmlResolver = Nothing
         ' The relative path resolves against the process's current directory, not the executable's
@@ -145,11 +152,9 @@ Public Class Window_System_Style
                 memoryRecordDoc.Save(FilePath)    '// 保存样式文件
             End If
         Next
-        ' set.xml has already been saved at this point. Cancelling the dialog leaves the flag
-        ' changed and the style file as it was.
-        Dim CorDialog = New ColorDialog()
-        CorDialog.ShowHelp = False
-        If (CorDialog.ShowDialog = System.Windows.Forms.DialogResult.OK) Then
+        ' The color was confirmed before set.xml was changed. Cancelling the dialog leaves both
+        ' files as they were.
+        If (colorResult = System.Windows.Forms.DialogResult.OK) Then
             rColor = CorDialog.Color.R
             gColor = CorDialog.Color.G
             bColor = CorDialog.Color.B
@@ -178,9 +183,10 @@ Public Class Window_System_Style
                                     Style_ChangeNumber = elem.InnerXml.ToString
                                     Dim childnodes As XmlNodeList = elem.ChildNodes
                                     For Each cNode As XmlNode In childnodes
-                                        ' Every child of the Button style must carry a Property
-                                        ' attribute. A comment or an element such as
-                                        ' Style.Triggers makes this line throw.
+                                        ' Children without a Property attribute, such as a
+                                        ' comment or an element such as Style.Triggers, are
+                                        ' skipped.
+                                        If cNode.Attributes Is Nothing OrElse cNode.Attributes.Item("Property") Is Nothing Then Continue For
                                         Style_ChangeNumber = cNode.Attributes.Item("Property").Value.ToString
                                         Select Case Style_ChangeNumber
                                             Case "Foreground"
@@ -198,8 +204,7 @@ Public Class Window_System_Style
                 End Select
             Next
         End If
-        ' This runs whether or not a color was confirmed, so the success message also appears
-        ' after Cancel.
+        ' This runs only after a color was confirmed, since Cancel leaves the handler earlier.
         ZT_Style(MainModule.StyleValue)
         MsgBox("设置成功！请重新进行当前页面", MsgBoxStyle.Information, "提示！")
     End Sub
@@ -228,6 +233,12 @@ Public Class Window_System_Style
         Dim FilePathChange As String = Label_FilePath
         Dim Style_ChangeNumber As String = ""
 
+        Dim CorDialog = New ColorDialog()
+        CorDialog.ShowHelp = False
+        Dim colorResult As System.Windows.Forms.DialogResult = CorDialog.ShowDialog
+        If colorResult <> System.Windows.Forms.DialogResult.OK Then
+            Exit Sub
+        End If
         memoryRecordDoc.XmlResolver = Nothing
         memoryRecordDoc.Load(FilePath)    '// 加载文件
         Dim nodes As XmlNodeList = memoryRecordDoc.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
@@ -238,9 +249,7 @@ Public Class Window_System_Style
                 memoryRecordDoc.Save(FilePath)    '// 保存样式文件
             End If
         Next
-        Dim CorDialog = New ColorDialog()
-        CorDialog.ShowHelp = False
-        If (CorDialog.ShowDialog = System.Windows.Forms.DialogResult.OK) Then
+        If (colorResult = System.Windows.Forms.DialogResult.OK) Then
             rColor = CorDialog.Color.R
             gColor = CorDialog.Color.G
             bColor = CorDialog.Color.B
@@ -265,11 +274,14 @@ Public Class Window_System_Style
                                     Style_ChangeNumber = elem.InnerXml.ToString
                                     Dim childnodes As XmlNodeList = elem.ChildNodes
                                     For Each cNode As XmlNode In childnodes
-                                        Style_ChangeNumber = cNode.Attributes.Item("Value").Value.ToString
-                                        ' Every setter in the Label style gets the chosen color,
-                                        ' whatever its Property. Each child must have a Value
+                                        ' Only the setter whose Property is Foreground gets the
+                                        ' chosen color. Each child must have a Property
                                         ' attribute, or this line throws.
-                                        cNode.Attributes.Item("Value").Value = colorValue.ToString
+                                        Select Case cNode.Attributes.Item("Property").Value
+                                            Case "Foreground"
+                                                Style_ChangeNumber = cNode.Attributes.Item("Value").Value.ToString
+                                                cNode.Attributes.Item("Value").Value = colorValue.ToString
+                                        End Select
                                     Next
                                     '————————————保存修改后文档
                                     doc.Save(FilePathChange)
@@ -325,6 +337,12 @@ Public Class Window_System_Style
         Dim FilePathChange As String = Tab_FilePath
         Dim Style_ChangeNumber As String
 
+        Dim CorDialog = New ColorDialog()
+        CorDialog.ShowHelp = False
+        Dim colorResult As System.Windows.Forms.DialogResult = CorDialog.ShowDialog
+        If colorResult <> System.Windows.Forms.DialogResult.OK Then
+            Exit Sub
+        End If
         memoryRecordDoc.XmlResolver = Nothing
         memoryRecordDoc.Load(FilePath)    '// 加载文件
         Dim nodes As XmlNodeList = memoryRecordDoc.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
@@ -335,9 +353,7 @@ Public Class Window_System_Style
                 memoryRecordDoc.Save(FilePath)    '// 保存样式文件
             End If
         Next
-        Dim CorDialog = New ColorDialog()
-        CorDialog.ShowHelp = False
-        If (CorDialog.ShowDialog = System.Windows.Forms.DialogResult.OK) Then
+        If (colorResult = System.Windows.Forms.DialogResult.OK) Then
             rColor = CorDialog.Color.R
             gColor = CorDialog.Color.G
             bColor = CorDialog.Color.B
@@ -391,6 +407,12 @@ Public Class Window_System_Style
         Dim FilePathChange As String = Tab_FilePath
         Dim Style_ChangeNumber As String = ""
 
+        Dim CorDialog = New ColorDialog()
+        CorDialog.ShowHelp = False
+        Dim colorResult As System.Windows.Forms.DialogResult = CorDialog.ShowDialog
+        If colorResult <> System.Windows.Forms.DialogResult.OK Then
+            Exit Sub
+        End If
         memoryRecordDoc.XmlResolver = Nothing
         memoryRecordDoc.Load(FilePath)    '// 加载文件
         Dim nodes As XmlNodeList = memoryRecordDoc.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
@@ -403,9 +425,7 @@ Public Class Window_System_Style
             End If
         Next
         '——————————判断属性
-        Dim CorDialog = New ColorDialog()
-        CorDialog.ShowHelp = False
-        If (CorDialog.ShowDialog = System.Windows.Forms.DialogResult.OK) Then
+        If (colorResult = System.Windows.Forms.DialogResult.OK) Then
             rColor = CorDialog.Color.R
             gColor = CorDialog.Color.G
             bColor = CorDialog.Color.B
@@ -517,6 +537,12 @@ Public Class Window_System_Style
         Dim FilePathChange As String = Text_FilePath
         Dim Style_ChangeNumber As String = ""
 
+        Dim CorDialog = New ColorDialog()
+        CorDialog.ShowHelp = False
+        Dim colorResult As System.Windows.Forms.DialogResult = CorDialog.ShowDialog
+        If colorResult <> System.Windows.Forms.DialogResult.OK Then
+            Exit Sub
+        End If
         memoryRecordDoc.XmlResolver = Nothing
         memoryRecordDoc.Load(FilePath)    '// 加载文件
         Dim nodes As XmlNodeList = memoryRecordDoc.SelectSingleNode("MemoryRecord").ChildNodes '// 检索任意数目的节点
@@ -529,9 +555,7 @@ Public Class Window_System_Style
                 memoryRecordDoc.Save(FilePath)    '// 保存样式文件
             End If
         Next
-        Dim CorDialog = New ColorDialog()
-        CorDialog.ShowHelp = False
-        If (CorDialog.ShowDialog = System.Windows.Forms.DialogResult.OK) Then
+        If (colorResult = System.Windows.Forms.DialogResult.OK) Then
             rColor = CorDialog.Color.R
             gColor = CorDialog.Color.G
             bColor = CorDialog.Color.B
@@ -557,7 +581,7 @@ Public Class Window_System_Style
                                     Style_ChangeNumber = elem.InnerXml.ToString
                                     Dim childnodes As XmlNodeList = elem.ChildNodes
                                     For Each cNode As XmlNode In childnodes
-                                        ' Unlike the Label handler, only the setter whose Property
+                                        ' As in the Label handler, only the setter whose Property
                                         ' is Foreground is changed. Every child still needs a
                                         ' Property attribute, or this throws.
                                         Select Case cNode.Attributes.Item("Property").Value
