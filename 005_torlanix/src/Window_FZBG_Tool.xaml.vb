@@ -258,11 +258,11 @@ Public Class Window_FZBG_Tool
         Isnumber(L)
     End Sub
     Private Sub Isnumber(ByVal abc As TextBox)
-        ' Only the last character typed is checked. A trailing "." and empty text are let through,
-        ' so partial input like "12." and a cleared box pass. Clearing the box raises TextChanged
-        ' again, and that call passes on the empty case.
-        If Char.IsNumber(Microsoft.VisualBasic.Right(abc.Text, 1)) = False Then
-            If Microsoft.VisualBasic.Right(abc.Text, 1) = "." Or abc.Text = "" Then
+        ' The last character typed and the whole text are checked. A trailing "." that still forms
+        ' a number and empty text are let through, so partial input like "12." and a cleared box
+        ' pass. Clearing the box raises TextChanged again, and that call passes on the empty case.
+        If Char.IsNumber(Microsoft.VisualBasic.Right(abc.Text, 1)) = False Or (abc.Text <> "" And Not IsNumeric(abc.Text)) Then
+            If (Microsoft.VisualBasic.Right(abc.Text, 1) = "." And IsNumeric(abc.Text)) Or abc.Text = "" Then
             Else
                 MsgBox("您输入了非数字的字符，请重新输入！", MsgBoxStyle.Critical, "提示")
                 abc.Text = ""
