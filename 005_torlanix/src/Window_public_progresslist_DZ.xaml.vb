@@ -44,7 +44,7 @@ Partial Public Class Window_public_progresslist1
                 End If
 
                 If time2 <= 0 Then
-                    time1 = 100
+                    time2 = 100
                 End If
 
                 ' For example, 25 of 50 gives 50 on a 0–100 bar.
@@ -69,6 +69,10 @@ Partial Public Class Window_public_progresslist1
         timer = New System.Windows.Threading.DispatcherTimer()
         timer.Interval = TimeSpan.FromSeconds(1)
         timer.Start()
+    End Sub
+
+    Private Sub province_wait_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+        If timer IsNot Nothing Then timer.Stop()
     End Sub
 
 End Class
