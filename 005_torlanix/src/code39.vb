@@ -68,7 +68,7 @@ Public Class Code39
         Decode.Add("F", "001011000")
         Decode.Add("G", "000001101")
         Decode.Add("H", "100001100")
-        Decode.Add("I", "001001101")
+        Decode.Add("I", "001001100")
         Decode.Add("J", "000011100")
         Decode.Add("K", "100000011")
         Decode.Add("L", "001000011")
@@ -95,8 +95,8 @@ Public Class Code39
         Decode.Add("+", "010001010")
         Decode.Add("%", "000101010")
 
-        ' Values run 0 to 43 in the same order as the Decode table, so a sum taken Mod 43 always
-        ' maps back to exactly one key.
+        ' Values run 0 to 42 in the order of the Decode table without "*", so a sum taken Mod 43
+        ' always maps back to exactly one key. "*" is never summed and holds 43, which no remainder reaches.
         CheckCode = New Hashtable()
         CheckCode.Add("0", "0")
         CheckCode.Add("1", "1")
@@ -137,11 +137,11 @@ Public Class Code39
         CheckCode.Add("-", "36")
         CheckCode.Add(".", "37")
         CheckCode.Add(" ", "38")
-        CheckCode.Add("*", "39")
-        CheckCode.Add("$", "40")
-        CheckCode.Add("/", "41")
-        CheckCode.Add("+", "42")
-        CheckCode.Add("%", "43")
+        CheckCode.Add("*", "43")
+        CheckCode.Add("$", "39")
+        CheckCode.Add("/", "40")
+        CheckCode.Add("+", "41")
+        CheckCode.Add("%", "42")
     End Sub
     ''' <summary>
     ''' Returns False when encoding fails or no file name is chosen.
@@ -152,8 +152,9 @@ Public Class Code39
 
             Dim bitmap As Bitmap = New Bitmap(Width, Height)
             Dim g As Graphics = Graphics.FromImage(bitmap)
-            g.FillRectangle(New SolidBrush(Color.White), 0, 0, Width, Height)
+            g.FillRectangle(Brushes.White, 0, 0, Width, Height)
             DrawBarCode39(strCode39, "Title", "title1", g)
+            g.Dispose()
             ''选择Sava图片的位置。
             Dim s As String = [String].Empty
             Dim dialog As New SaveFileDialog()
@@ -164,6 +165,8 @@ Public Class Code39
             If Not (dialog.FileName.Equals("")) Then
                 s = dialog.FileName
             Else
+                bitmap.Dispose()
+                dialog.Dispose()
                 Return False
             End If
 
@@ -171,6 +174,7 @@ Public Class Code39
             ' Written as JPEG whichever extension the file name has.
             bitmap.Save(path, ImageFormat.Jpeg)
             bitmap.Dispose()
+            dialog.Dispose()
             Return True
         End If
         Return False
@@ -208,7 +212,7 @@ Public Class Code39
         If UseCheck = 1 Then
             checkCodes = 0
             For i As Integer = 0 To Code.Length - 1
-                checkCodes += Integer.Parse(CStr(CheckCode(Code.Substring(i, 1))))
+                If Code.Substring(i, 1) <> "*" Then checkCodes += Integer.Parse(CStr(CheckCode(Code.Substring(i, 1))))
             Next
             checkCodes = (checkCodes Mod 43)
             If ValidateCode = 1 Then '是否添加校验码
@@ -216,7 +220,11 @@ Public Class Code39
                 ' of the Hashtable does not matter.
                 For Each entry As DictionaryEntry In CheckCode
                     If CStr(entry.Value) = checkCodes.ToString() Then
-                        Code = (Code & CStr(entry.Key))
+                        If Code.EndsWith("*") Then
+                            Code = Code.Insert(Code.Length - 1, CStr(entry.Key))
+                        Else
+                            Code = (Code & CStr(entry.Key))
+                        End If
                         Exit For
                     End If
                 Next
@@ -228,7 +236,7 @@ Public Class Code39
             '添加起始符保止符
             If Code.Substring(0, 1) <> "*" Then '原文不含起始符
                 ' The asterisks are added only when missing, so input already framed by * is not
-                ' framed twice. The check sum above includes any * the caller typed.
+                ' framed twice. The check sum above skips any * the caller typed.
                 Code = ("*" & Code)
             End If
 
@@ -269,7 +277,7 @@ Public Class Code39
     ''' </summary>
     ''' <param name="g">图片画板</param>
     Public Sub DrawBarCode39(ByVal Code39 As String, ByVal Title As String, ByVal g As Graphics)
-        ' Draws the title in red at y = 25, centred on the Width from the last Encode39 call.
+        ' Draws the title in red 5 px below the bars, centred on the Width from the last Encode39 call.
         Dim addTitle As Integer = 1
         If Title.Trim().Equals("") Then
             addTitle = 0
@@ -282,7 +290,8 @@ Public Class Code39
             '添加标题
             Dim font As New Font("宋体", sizeFont, FontStyle.Bold)
             Dim size As SizeF = g.MeasureString(Title, font)
-            g.DrawString(Title, font, Brushes.Red, (Width - size.Width) / 2, 25)
+            g.DrawString(Title, font, Brushes.Red, (Width - size.Width) / 2, LineHeight + 5)
+            font.Dispose()
         End If
         Dim i As Integer = 0
         ' Steps two elements at a time. The even index is a bar and is drawn; the odd index is a
@@ -295,14 +304,14 @@ Public Class Code39
                 ' A bar WidthXI or WidthCU pixels wide is drawn as that many one-pixel vertical
                 ' lines.
                 Do While (j < WidthXI)
-                    g.DrawLine(blackboard, (X + j), 0, (X + j), ((0 + LineHeight) - 30))
+                    g.DrawLine(blackboard, (X + j), 0, (X + j), (0 + LineHeight))
                     j += 1
                 Loop
                 X = (X + WidthXI)
             Else
                 k = 0
                 Do While (k < WidthCU)
-                    g.DrawLine(blackboard, (X + k), 0, (X + k), ((0 + LineHeight) - 30))
+                    g.DrawLine(blackboard, (X + k), 0, (X + k), (0 + LineHeight))
 
                     k += 1
                 Loop
@@ -318,6 +327,8 @@ Public Class Code39
 
             i += 1
         Loop
+        whiteboard.Dispose()
+        blackboard.Dispose()
 
     End Sub
     '新增添加标题，其中Title1为条码上面的，Title为标准的标题
@@ -340,11 +351,11 @@ Public Class Code39
             Dim font As New Font("宋体", sizeFont, FontStyle.Bold)
             size = g.MeasureString(Title, font)
             g.DrawString(Title1, font, Brushes.Black, (Width - size.Width) / 2, 2)
+            font.Dispose()
         End If
 
-        ' With no measured title, LineHeight is reset to 20. This changes the public field for
-        ' every later call on this instance.
-        If size.Height = 0 Then
+        ' With no measured title and no positive LineHeight, LineHeight falls back to 20.
+        If size.Height = 0 AndAlso LineHeight <= 0 Then
             LineHeight = 20
         End If
 
@@ -380,6 +391,8 @@ Public Class Code39
 
             i += 1
         Loop
+        whiteboard.Dispose()
+        blackboard.Dispose()
 
     End Sub
     ''' <summary>
@@ -389,10 +402,11 @@ Public Class Code39
         Dim strCode39 As String = Encode39(Code, UseCheck, ValidateCode)
         If strCode39 IsNot Nothing Then
 
-            Dim bitmap As Bitmap = New Bitmap(Width, Height)
+            Dim bitmap As Bitmap = New Bitmap(Width, If(Title.Trim().Equals(""), Height, Height + 30))
             Dim g As Graphics = Graphics.FromImage(bitmap)
-            g.FillRectangle(New SolidBrush(Color.White), 0, 0, Width, Height)
+            g.FillRectangle(Brushes.White, 0, 0, bitmap.Width, bitmap.Height)
             DrawBarCode39(strCode39, Title, g)
+            g.Dispose()
             Return bitmap
         End If
         Return Nothing
@@ -403,8 +417,9 @@ Public Class Code39
 
             Dim bitmap As Bitmap = New Bitmap(Width, Height)
             Dim g As Graphics = Graphics.FromImage(bitmap)
-            g.FillRectangle(New SolidBrush(Color.White), 0, 0, Width, Height)
+            g.FillRectangle(Brushes.White, 0, 0, Width, Height)
             DrawBarCode39(strCode39, Title, Title1, g)
+            g.Dispose()
             Return bitmap
         End If
         Return Nothing
