@@ -32,7 +32,7 @@ Public Class control_show
             If txtMsg = "执行成功！" Then
                 ' Zero affected rows adds nothing.
                 For i As Integer = 0 To txtAffectRows - 1
-                    Me.ListBox1.Items.Add(ds.Tables(0).Rows(i)("controls_name").ToString)
+                    Me.ListBox1.Items.Add(New System.Windows.Controls.CheckBox With {.Content = ds.Tables(0).Rows(i)("controls_name").ToString})
                     ' Only exact uppercase "TRUE" ticks; Items(i) is row i because each pass adds
                     ' one item.
                     If ds.Tables(0).Rows(i)("isvisible").ToString = "TRUE" Then
