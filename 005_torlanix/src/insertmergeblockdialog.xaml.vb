@@ -28,15 +28,15 @@ Public Class InsertMergeBlockDialog
         _textControl = textControl
         _dbCon = dbCon
 
+        ' Checked and Unchecked fire only on a change, so the checkbox's initial state is copied
+        ' here once.
+        Me.AddTableHeaderRow = (_cbHeaderRow.IsChecked = True)
+
         Dim mergeBlock As DataTable = _dbCon.GetTable(strBlockName)
 
         If (mergeBlock Is Nothing) Then
             Return
         End If
-
-        ' Checked and Unchecked fire only on a change, so the checkbox's initial state is copied
-        ' here once.
-        Me.AddTableHeaderRow = (_cbHeaderRow.IsChecked = True)
 
         For Each column As DataColumn In mergeBlock.Columns
             Me._checkedListBox.Items.Add(New CheckedListItem() With {.Name = column.ColumnName})
