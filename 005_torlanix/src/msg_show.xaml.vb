@@ -64,6 +64,11 @@ Public Class msg_show
         Movetext_Timer.Change(0, 100)
     End Sub
 
+    Private Sub msg_show_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles MyBase.Unloaded
+        ' Stops the timer while unloaded; Loaded starts it again.
+        Movetext_Timer.Change(-1, 0)
+    End Sub
+
     Private Sub lbTest_MouseMove(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles lbTest.MouseMove
         ' A due time of -1 stops the timer, and the text keeps its position until the mouse
         ' leaves.
