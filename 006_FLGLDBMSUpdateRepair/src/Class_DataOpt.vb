@@ -112,7 +112,7 @@ Public Class Class_DataOpt
                 Return sqlDs                 'sql查询语句，返回数据集 
             End If
 
-        Catch sqlH As SqlException
+        Catch sqlH As OleDbException
             msgString = sqlH.ToString()
             Return Nothing
         Finally
