@@ -29,7 +29,7 @@ Public Class Class_Progress_Update
     '新线程运行函数
     Public Sub DoSome()
 
-        If (Registry.GetValue("HKEY_CURRENT_USER\Software\LPMS\Preferences\UserData", "UnitName", 0) = "本溪市防雷中心") Then
+        If (Registry.GetValue("HKEY_CURRENT_USER\Software\LPMS\Preferences\UserData", "UnitName", "") = "本溪市防雷中心") Then
             isnative = 1
         End If
 
