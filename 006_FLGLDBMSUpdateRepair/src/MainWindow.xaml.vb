@@ -108,7 +108,7 @@ Class MainWindow
                     ds_newdata = dbconnection.ExecuteSQL("SELECT DISTINCT filename,filepath,name FROM SoftWareupdate_Ver where ver >'" & Class_Progress_Update.src_ver & "'", message, lastrowcount)
                     For i As Integer = 0 To lastrowcount - 1 Step 1
 
-                        If (ds_newdata.Tables(0).Rows(i)("name").ToString.Substring(ds_newdata.Tables(0).Rows(i)("name").ToString.LastIndexOf(".")) = ".sql") Then   '更新数据库文件
+                        If (ds_newdata.Tables(0).Rows(i)("name").ToString.EndsWith(".sql", System.StringComparison.Ordinal)) Then   '更新数据库文件
 
                             '0.初始化  目标数据库连接 
                             ExecuteSqlFile.DBAccess.iniconstr(SYS_DBConnection.ServerName, SYS_DBConnection.Database, SYS_DBConnection.User, SYS_DBConnection.DBPassword)   '数据库名用户名密码
