@@ -62,13 +62,13 @@ Public Class Class_Progress_Update
             Dim the_ftp_user As String = ""
             Dim the_ftp_pass As String = ""
             Dim the_sql_message As String
-            Dim s As New System.IO.StreamReader(System.AppDomain.CurrentDomain.BaseDirectory + "/ver.txt")
+            Using s As New System.IO.StreamReader(System.AppDomain.CurrentDomain.BaseDirectory + "/ver.txt")
             If s.EndOfStream = False Then
                 src_ver = Double.Parse(s.ReadLine)
             Else
                 src_ver = 0
             End If
-            s.Close()
+            End Using
             the_sql_message = ""
             Dim rowscount As Integer = 0
             If isnative = 0 Then
@@ -150,6 +150,7 @@ Public Class Class_Progress_Update
                     End If
 
                     Dim p As Integer = 100 / updateFilesNumbers_L '计算每个文件的进度增量
+                    pp = 0
                     If isnative = 0 Then
 
 
@@ -172,7 +173,7 @@ Public Class Class_Progress_Update
                                 Exit Sub
                             End If
                             the_ftp_sdk.Download(System.AppDomain.CurrentDomain.BaseDirectory + "/UpdateDownLoaded", the_dataset_update_files.Tables(0).Rows(the_update_file_number)("name").ToString)
-                            pp = pp + p
+                            pp = CInt(100 * (the_update_file_number + 1) / rowscount)
                         Next
                     Else
 
@@ -201,7 +202,7 @@ Public Class Class_Progress_Update
                                 Exit Sub
                             End If
                             the_ftp_sdk.Download(System.AppDomain.CurrentDomain.BaseDirectory + "/UpdateDownLoaded", the_dataset_update_files.Tables(0).Rows(the_update_file_number)("name").ToString)
-                            pp = pp + p
+                            pp = CInt(100 * (the_update_file_number + 1) / rowscount)
                         Next
                     End If
 
@@ -218,10 +219,10 @@ Public Class Class_Progress_Update
                     Dim myIPHostEntry As New System.Net.IPHostEntry
                     myIPHostEntry = System.Net.Dns.GetHostByName(System.Net.Dns.GetHostName)
                     If isnative = 0 Then
-                        the_svc.EXE_SQL_CAL("", "insert into SoftWareupdate_Record (UniteName,UniteCode,ComputerName,ComputeCode,Ver,UpdateTime) VALUES ('" & Replace(MainWindow.The_Unit_Name, "'", "''") & "','','" & myIPHostEntry.HostName.ToString & "','" & System.Runtime.InteropServices.Marshal.PtrToStringAnsi(ReturnID).ToUpper & "','" & dst_ver.ToString & "','" & Format(Now(), "yyyy-MM-dd hh:mm::ss") & "')", the_sql_message, rowscount, sp, False, sp, Nothing,
+                        the_svc.EXE_SQL_CAL("", "insert into SoftWareupdate_Record (UniteName,UniteCode,ComputerName,ComputeCode,Ver,UpdateTime) VALUES ('" & Replace(MainWindow.The_Unit_Name, "'", "''") & "','','" & myIPHostEntry.HostName.ToString & "','" & System.Runtime.InteropServices.Marshal.PtrToStringAnsi(ReturnID).ToUpper & "','" & dst_ver.ToString & "','" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "')", the_sql_message, rowscount, sp, False, sp, Nothing,
                                                              "辽宁省", SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, True, True)
                     Else
-                        the_svc.EXE_SQL_CAL("", "insert into SoftWareupdate_Record_N (UniteName,UniteCode,ComputerName,ComputeCode,Ver,UpdateTime) VALUES ('" & Replace(unitname, "'", "''") & "','','" & myIPHostEntry.HostName.ToString & "','" & System.Runtime.InteropServices.Marshal.PtrToStringAnsi(ReturnID).ToUpper & "','" & dst_ver.ToString & "','" & Format(Now(), "yyyy-MM-dd hh:mm::ss") & "')", the_sql_message, rowscount, sp, False, sp, Nothing,
+                        the_svc.EXE_SQL_CAL("", "insert into SoftWareupdate_Record_N (UniteName,UniteCode,ComputerName,ComputeCode,Ver,UpdateTime) VALUES ('" & Replace(unitname, "'", "''") & "','','" & myIPHostEntry.HostName.ToString & "','" & System.Runtime.InteropServices.Marshal.PtrToStringAnsi(ReturnID).ToUpper & "','" & dst_ver.ToString & "','" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "')", the_sql_message, rowscount, sp, False, sp, Nothing,
                                                             "辽宁省", SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, True, True)
                     End If
 
