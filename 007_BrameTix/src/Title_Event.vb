@@ -45,8 +45,8 @@ Public Class Title_Event
 
     ''' <summary> 定义窗体标题栏按钮事件-最大化 </summary>
     Private Sub Button_Maximized_Click(ByVal sender As Object, ByVal e As RoutedEventArgs) Handles Button_Maximized.Click
-        ' The button restores with a border of 2, but a double-click restores with 3, so the two
-        ' restore paths leave different borders.
+        ' The button and a double-click both restore with a border of 2, so the two restore paths
+        ' leave the same border.
         If main_window.WindowState = WindowState.Maximized Then
             main_window.WindowState = WindowState.Normal
             main_window.WindowStartupLocation = WindowStartupLocation.CenterScreen
@@ -100,7 +100,7 @@ Public Class Title_Event
                 '主窗体最大高度，此属性有用哦，最大化时，不会出边哦
                 main_window.MaxHeight = System.Windows.SystemParameters.WorkArea.Height
                 main_window.WindowStartupLocation = WindowStartupLocation.CenterScreen
-                main_window.BorderThickness = New Thickness(3)
+                main_window.BorderThickness = New Thickness(2)
                 '定义外层阴影宽窗体的效果
                 Dim dse1 As Media.Effects.DropShadowEffect = New Media.Effects.DropShadowEffect()
                 dse1.BlurRadius = "6"
@@ -134,10 +134,10 @@ Public Class Title_Event
         Try
             If GridDesktop Is Nothing Then Exit Sub
             ' Example widths: a window of 1100 gives 1060, a window of 1200 gives 1160, anything
-            ' above 1200 gives 1150, and 1040 or less gives 1020.
+            ' above 1200 gives 1160, and 1040 or less gives 1020.
             If main_window.ActualWidth > 1040 Then
                 If main_window.ActualWidth > 1200 Then
-                    GridDesktop.Width = 1150
+                    GridDesktop.Width = 1160
                 Else
                     GridDesktop.Width = main_window.ActualWidth - 40
                 End If
