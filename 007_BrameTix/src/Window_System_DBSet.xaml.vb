@@ -229,9 +229,11 @@ Public Class Window_System_DBSet
             MsgBox("远程数据库连接配置保存成功！", MsgBoxStyle.Information, SoftWare_Name)
             Me.Cursor = Cursors.Arrow
 
-        Catch ex As System.Data.SqlClient.SqlException
+        Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
+        Finally
+            conn.Close()
         End Try
     End Sub
 
