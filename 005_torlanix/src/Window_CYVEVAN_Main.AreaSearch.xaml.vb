@@ -84,8 +84,8 @@ Partial Public Class Window_CYVEVAN_Main
 
             End If
             If FLAG = 1 Then
-                ' Summary totals are cleared once here, before either mode runs. The area names
-                ' and times are captured now for the result text.
+                ' Summary totals are cleared here and again before the rectangle mode runs. The
+                ' area names and times are captured now for the result text.
                 Clear_SQL_Result()
                 SQL_Start_Time = Start_Time.Text
                 SQL_End_Time = End_Time.Text
@@ -191,9 +191,9 @@ Partial Public Class Window_CYVEVAN_Main
                                         linshi2 = 1
                                     Else
                                         ' After the first query linshi2 is 1. The lower bound then
-                                        ' moves to day 01 of the current month at the start's
-                                        ' clock time, e.g. "2014-06-01 08:00:00".
-                                        DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM " & QuoteSqlName(the_start.Substring(0, 7)) & vbTab & "WHERE  time>= '" & QuoteSqlText(the_start.Substring(0, 8)) & "01 " & QuoteSqlText(the_start.Substring(11)) & "' AND time<='" & QuoteSqlText(the_end.Substring(0, 8)) & "31 " & QuoteSqlText(the_start.Substring(11)) & "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
+                                        ' moves to the start of day 01 of the current month, e.g.
+                                        ' "2014-06-01".
+                                        DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM " & QuoteSqlName(the_start.Substring(0, 7)) & vbTab & "WHERE  time>= '" & QuoteSqlText(the_start.Substring(0, 8)) & "01' AND time<='" & QuoteSqlText(the_end.Substring(0, 8)) & "31 " & QuoteSqlText(the_start.Substring(11)) & "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
 
                                         For na = 0 To txtAffectRows - 1
                                             Dim lng As Object = DaSet.Tables(0).Rows(na)("longitude")
@@ -262,9 +262,9 @@ Partial Public Class Window_CYVEVAN_Main
                                         Next
                                     Else
                                         ' This is the end month reached from an earlier month: it
-                                        ' runs from day 01 at the start's clock time up to the
-                                        ' exact end timestamp.
-                                        DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM " & QuoteSqlName(the_start.Substring(0, 7)) & vbTab & "WHERE  time>= '" & QuoteSqlText(the_start.Substring(0, 8)) & "01 " & QuoteSqlText(the_start.Substring(11)) & "' AND time<='" & QuoteSqlText(the_end) & "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
+                                        ' runs from the start of day 01 up to the exact end
+                                        ' timestamp.
+                                        DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM " & QuoteSqlName(the_start.Substring(0, 7)) & vbTab & "WHERE  time>= '" & QuoteSqlText(the_start.Substring(0, 8)) & "01' AND time<='" & QuoteSqlText(the_end) & "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
 
                                         For ne = 0 To txtAffectRows - 1
                                             Dim lng As Object = DaSet.Tables(0).Rows(ne)("longitude")
@@ -343,7 +343,7 @@ Partial Public Class Window_CYVEVAN_Main
                                     Next
                                     linshi2 = 1
                                 Else
-                                    DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM " & QuoteSqlName(the_start.Substring(0, 7)) & vbTab & "WHERE  time>= '" & QuoteSqlText(the_start.Substring(0, 8)) & "01 " & QuoteSqlText(the_start.Substring(11)) & "' AND time<='" & QuoteSqlText(the_end.Substring(0, 8)) & "31 " & QuoteSqlText(the_start.Substring(11)) & "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
+                                    DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM " & QuoteSqlName(the_start.Substring(0, 7)) & vbTab & "WHERE  time>= '" & QuoteSqlText(the_start.Substring(0, 8)) & "01' AND time<='" & QuoteSqlText(the_end.Substring(0, 8)) & "31 " & QuoteSqlText(the_start.Substring(11)) & "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
 
                                     For ng = 0 To txtAffectRows - 1
                                         Dim lng As Object = DaSet.Tables(0).Rows(ng)("longitude")
@@ -417,7 +417,11 @@ Partial Public Class Window_CYVEVAN_Main
 
                 End If
                 If CheckBox_WE.IsChecked = True Then
-
+                    SQL_Negative_flash_times = "0"
+                    SQL_The_Max_Negative_flash = "0"
+                    SQL_Are_flash_times = "0"
+                    SQL_The_Max_Are_flash = "0"
+                    SQL_Total_flash_times = "0"
 
                     ' The rectangle is the map centre sx, sy plus and minus the entered offsets.
                     ' For example, sx 113 with E_area 0.5 gives longitudes 112.5 to 113.5. The SQL
@@ -497,7 +501,7 @@ Partial Public Class Window_CYVEVAN_Main
                                         linshi2 = 1
                                     Else
 
-                                        DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM " & QuoteSqlName(s1Strsearch.Substring(0, 7)) & vbTab & "WHERE (latitude > '" + downy.ToString + "') AND (latitude < '" + upy.ToString + "') AND (longitude > '" + lefx.ToString + "') AND (longitude < '" + ritx.ToString + "') AND time>= '" & QuoteSqlText(s1Strsearch.Substring(0, 8)) & "01 " & QuoteSqlText(s1Strsearch.Substring(11)) & "' AND time<='" & QuoteSqlText(s1Stredsearch.Substring(0, 8)) & "31 " & QuoteSqlText(s1Strsearch.Substring(11)) & "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
+                                        DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM " & QuoteSqlName(s1Strsearch.Substring(0, 7)) & vbTab & "WHERE (latitude > '" + downy.ToString + "') AND (latitude < '" + upy.ToString + "') AND (longitude > '" + lefx.ToString + "') AND (longitude < '" + ritx.ToString + "') AND time>= '" & QuoteSqlText(s1Strsearch.Substring(0, 8)) & "01' AND time<='" & QuoteSqlText(s1Stredsearch.Substring(0, 8)) & "31 " & QuoteSqlText(s1Strsearch.Substring(11)) & "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
 
                                         For i = 0 To txtAffectRows - 1
                                             Dim lefx1 As Object = DaSet.Tables(0).Rows(i)("longitude")
@@ -558,7 +562,7 @@ Partial Public Class Window_CYVEVAN_Main
                                             showbmp(lefx1, downy1, s1StrsearchMap, "")
                                         Next
                                     Else
-                                        DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM " & QuoteSqlName(s1Strsearch.Substring(0, 7)) & vbTab & "WHERE (latitude > '" + downy.ToString + "') AND (latitude < '" + upy.ToString + "') AND (longitude > '" + lefx.ToString + "') AND (longitude < '" + ritx.ToString + "') AND time>= '" & QuoteSqlText(s1Strsearch.Substring(0, 8)) & "01 " & QuoteSqlText(s1Strsearch.Substring(11)) & "' AND time<='" & QuoteSqlText(s1Stredsearch) & "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
+                                        DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM " & QuoteSqlName(s1Strsearch.Substring(0, 7)) & vbTab & "WHERE (latitude > '" + downy.ToString + "') AND (latitude < '" + upy.ToString + "') AND (longitude > '" + lefx.ToString + "') AND (longitude < '" + ritx.ToString + "') AND time>= '" & QuoteSqlText(s1Strsearch.Substring(0, 8)) & "01' AND time<='" & QuoteSqlText(s1Stredsearch) & "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
 
                                         For i = 0 To txtAffectRows - 1
                                             Dim lefx1 As Object = DaSet.Tables(0).Rows(i)("longitude")
@@ -630,7 +634,7 @@ Partial Public Class Window_CYVEVAN_Main
                                     Next
                                     linshi2 = 1
                                 Else
-                                    DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM " & QuoteSqlName(s1Strsearch.Substring(0, 7)) & vbTab & "WHERE (latitude > '" + downy.ToString + "') AND (latitude < '" + upy.ToString + "') AND (longitude > '" + lefx.ToString + "') AND (longitude < '" + ritx.ToString + "') AND time>= '" & QuoteSqlText(s1Strsearch.Substring(0, 8)) & "01 " & QuoteSqlText(s1Strsearch.Substring(11)) & "' AND time<='" & QuoteSqlText(s1Stredsearch.Substring(0, 8)) & "31 " & QuoteSqlText(s1Strsearch.Substring(11)) & "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
+                                    DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM " & QuoteSqlName(s1Strsearch.Substring(0, 7)) & vbTab & "WHERE (latitude > '" + downy.ToString + "') AND (latitude < '" + upy.ToString + "') AND (longitude > '" + lefx.ToString + "') AND (longitude < '" + ritx.ToString + "') AND time>= '" & QuoteSqlText(s1Strsearch.Substring(0, 8)) & "01' AND time<='" & QuoteSqlText(s1Stredsearch.Substring(0, 8)) & "31 " & QuoteSqlText(s1Strsearch.Substring(11)) & "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
 
                                     For i = 0 To txtAffectRows - 1
                                         Dim lefx1 As Object = DaSet.Tables(0).Rows(i)("longitude")
