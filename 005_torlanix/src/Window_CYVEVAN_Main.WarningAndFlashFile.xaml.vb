@@ -109,7 +109,7 @@ Partial Public Class Window_CYVEVAN_Main
                                 nrows = 1
                             Else
                                 DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM [" + begin_time.Substring(0, 7) + "]" +
-                                                            "	WHERE  time>= '" + begin_time.Substring(0, 8) + "01 " + begin_time.Substring(11) + "' AND time<='" +
+                                                            "	WHERE  time>= '" + begin_time.Substring(0, 8) + "01' AND time<='" +
                                                             finish_time.Substring(0, 8) + "31 " + begin_time.Substring(11) + "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
                                 For i = 0 To txtAffectRows - 1
                                     val_E_TEMP = DaSet.Tables(0).Rows(i)("longitude")
@@ -146,7 +146,7 @@ Partial Public Class Window_CYVEVAN_Main
                                 Next
                             Else
                                 DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM [" + begin_time.Substring(0, 7) + "]" +
-                                                            "	WHERE  time>= '" + begin_time.Substring(0, 8) + "01 " + begin_time.Substring(11) + "' AND time<='" +
+                                                            "	WHERE  time>= '" + begin_time.Substring(0, 8) + "01' AND time<='" +
                                                             finish_time + "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
                                 For i = 0 To txtAffectRows - 1
                                     val_E_TEMP = DaSet.Tables(0).Rows(i)("longitude")
@@ -195,7 +195,7 @@ Partial Public Class Window_CYVEVAN_Main
                             nrows = 1
                         Else
                             DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM [" + begin_time.Substring(0, 7) + "]" +
-                                                        "	WHERE  time>= '" + begin_time.Substring(0, 8) + "01 " + begin_time.Substring(11) + "' AND time<='" +
+                                                        "	WHERE  time>= '" + begin_time.Substring(0, 8) + "01' AND time<='" +
                                                         finish_time.Substring(0, 8) + "31 " + begin_time.Substring(11) + "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
                             For i = 0 To txtAffectRows - 1
                                 val_E_TEMP = DaSet.Tables(0).Rows(i)("longitude")
