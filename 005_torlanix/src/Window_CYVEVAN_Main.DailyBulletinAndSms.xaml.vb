@@ -85,7 +85,7 @@ Partial Public Class Window_CYVEVAN_Main
             ' The first seven characters name the monthly table, and the full string filters the
             ' date column. For example, "2016-07-31" reads table [2016-07] where
             ' date='2016-07-31'.
-            Dim month As String = "2016-07-31"
+            Dim month As String = Now.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture)
 
 #Region "天津"
 
@@ -328,7 +328,7 @@ Partial Public Class Window_CYVEVAN_Main
             hhm = num - tlnm - ttjm - hym - gwm - cyjm - dcwm - dlm - sczm - jns - jhm
             hhmaxfd = jhmaxfd
             ' The map window is built here but only shown after the bulletin text is set. Its text
-            ' uses Now, not the queried date.
+            ' uses Now, the date queried.
             Dim mywindow As New MainWindow("", False, "    据全国闪电定位监测显示，从" + Now.Day.ToString + " 日 0 时 至 " + Now.Day.ToString + "日 " + Now.Hour.ToString + " 时，全市共发生闪电" + num.ToString + "次，其中明山区" + ttjm.ToString + "次，平山区" + hym.ToString + "次，溪湖区" + tlnm.ToString + "次，南芬区" + gwm.ToString + "次，桓仁满族自治县" + cyjm.ToString + "次，本溪满族自治县" + dcwm.ToString + "次。(闪电分布图如下图所示)")
 
             txt = "天津地区共发生闪电" + num.ToString + "次,闪电次数与雷电流强度如下："
