@@ -154,7 +154,7 @@ Partial Public Class Window_CYVEVAN_Main
             Dim longitude_A As Double
             Dim longitude_B As Double
             Dim radius As Integer = 6371
-            Dim PI As Double = 3.14
+            Dim PI As Double = Math.PI
 
             longitude_A = (center_E * PI) / 180.0
             longitude_B = (center_N * PI) / 180.0
