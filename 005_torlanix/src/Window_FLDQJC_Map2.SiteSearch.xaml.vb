@@ -51,7 +51,7 @@ Partial Public Class Window_FLDQJC_Map2
                         ' declaration. The path follows the process working directory, not the
                         ' executable's folder, so anything that changes the current directory
                         ' changes where the file lands.
-                        Dim writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         writer.WriteStartDocument()
                         writer.Formatting = Formatting.Indented '缩进方式
                         writer.WriteStartElement("NewDataSet")
@@ -83,6 +83,7 @@ Partial Public Class Window_FLDQJC_Map2
                         writer.WriteEndElement()
                         writer.WriteEndDocument()
                         writer.Close()
+                        End Using
                     Catch exp As Exception
                         Me.Cursor = Cursors.Arrow
                         MsgBox("错误：" & exp.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -124,7 +125,7 @@ Partial Public Class Window_FLDQJC_Map2
 
 
                     Try
-                        Dim writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         writer.WriteStartDocument()
                         writer.Formatting = Formatting.Indented '缩进方式
                         writer.WriteStartElement("NewDataSet")
@@ -151,6 +152,7 @@ Partial Public Class Window_FLDQJC_Map2
                         writer.WriteEndElement()
                         writer.WriteEndDocument()
                         writer.Close()
+                        End Using
                     Catch exp As Exception
                         Me.Cursor = Cursors.Arrow
                         MsgBox("错误：" & exp.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -196,7 +198,7 @@ Partial Public Class Window_FLDQJC_Map2
 
 
                     Try
-                        Dim writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         writer.WriteStartDocument()
                         writer.Formatting = Formatting.Indented '缩进方式
                         writer.WriteStartElement("NewDataSet")
@@ -226,6 +228,7 @@ Partial Public Class Window_FLDQJC_Map2
                         writer.WriteEndElement()
                         writer.WriteEndDocument()
                         writer.Close()
+                        End Using
                     Catch exp As Exception
                         Me.Cursor = Cursors.Arrow
                         MsgBox("错误：" & exp.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -254,7 +257,7 @@ Partial Public Class Window_FLDQJC_Map2
 
 
                     Try
-                        Dim writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         writer.WriteStartDocument()
                         writer.Formatting = Formatting.Indented '缩进方式
                         writer.WriteStartElement("NewDataSet")
@@ -281,6 +284,7 @@ Partial Public Class Window_FLDQJC_Map2
                         writer.WriteEndElement()
                         writer.WriteEndDocument()
                         writer.Close()
+                        End Using
                     Catch exp As Exception
                         Me.Cursor = Cursors.Arrow
                         MsgBox("错误：" & exp.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -310,7 +314,7 @@ Partial Public Class Window_FLDQJC_Map2
 
 
                     Try
-                        Dim writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         writer.WriteStartDocument()
                         writer.Formatting = Formatting.Indented '缩进方式
                         writer.WriteStartElement("NewDataSet")
@@ -337,6 +341,7 @@ Partial Public Class Window_FLDQJC_Map2
                         writer.WriteEndElement()
                         writer.WriteEndDocument()
                         writer.Close()
+                        End Using
                     Catch exp As Exception
                         Me.Cursor = Cursors.Arrow
                         MsgBox("错误：" & exp.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -390,7 +395,7 @@ Partial Public Class Window_FLDQJC_Map2
 
 
                     Try
-                        Dim writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         writer.WriteStartDocument()
                         writer.Formatting = Formatting.Indented '缩进方式
                         writer.WriteStartElement("NewDataSet")
@@ -417,6 +422,7 @@ Partial Public Class Window_FLDQJC_Map2
                         writer.WriteEndElement()
                         writer.WriteEndDocument()
                         writer.Close()
+                        End Using
                     Catch exp As Exception
                         Me.Cursor = Cursors.Arrow
                         MsgBox("错误：" & exp.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -473,7 +479,7 @@ Partial Public Class Window_FLDQJC_Map2
 
 
                     Try
-                        Dim writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         writer.WriteStartDocument()
                         writer.Formatting = Formatting.Indented '缩进方式
                         writer.WriteStartElement("NewDataSet")
@@ -500,6 +506,7 @@ Partial Public Class Window_FLDQJC_Map2
                         writer.WriteEndElement()
                         writer.WriteEndDocument()
                         writer.Close()
+                        End Using
                     Catch exp As Exception
                         Me.Cursor = Cursors.Arrow
                         MsgBox("错误：" & exp.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -551,7 +558,7 @@ Partial Public Class Window_FLDQJC_Map2
 
 
                     Try
-                        Dim writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         writer.WriteStartDocument()
                         writer.Formatting = Formatting.Indented '缩进方式
                         writer.WriteStartElement("NewDataSet")
@@ -578,6 +585,7 @@ Partial Public Class Window_FLDQJC_Map2
                         writer.WriteEndElement()
                         writer.WriteEndDocument()
                         writer.Close()
+                        End Using
                     Catch exp As Exception
                         Me.Cursor = Cursors.Arrow
                         MsgBox("错误：" & exp.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -638,7 +646,7 @@ Partial Public Class Window_FLDQJC_Map2
 
 
                     Try
-                        Dim writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         writer.WriteStartDocument()
                         writer.Formatting = Formatting.Indented '缩进方式
                         writer.WriteStartElement("NewDataSet")
@@ -665,6 +673,7 @@ Partial Public Class Window_FLDQJC_Map2
                         writer.WriteEndElement()
                         writer.WriteEndDocument()
                         writer.Close()
+                        End Using
                     Catch exp As Exception
                         Me.Cursor = Cursors.Arrow
                         MsgBox("错误：" & exp.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -713,7 +722,7 @@ Partial Public Class Window_FLDQJC_Map2
 
 
                     Try
-                        Dim writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using writer As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() & "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         writer.WriteStartDocument()
                         writer.Formatting = Formatting.Indented '缩进方式
                         writer.WriteStartElement("NewDataSet")
@@ -740,6 +749,7 @@ Partial Public Class Window_FLDQJC_Map2
                         writer.WriteEndElement()
                         writer.WriteEndDocument()
                         writer.Close()
+                        End Using
                     Catch exp As Exception
                         Me.Cursor = Cursors.Arrow
                         MsgBox("错误：" & exp.Message, MsgBoxStyle.Critical, SoftWare_Name)
