@@ -55,7 +55,7 @@ Class Window_FLYSJC_Map
                 dt = ds1.Tables(0)
                 Try
                     '如果不这样写，解析XML时程序会报错－“没有数据被转换为XML ”
-                    Dim w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                    Using w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                     w.WriteStartDocument()
                     w.Formatting = System.Xml.Formatting.Indented
                     w.WriteStartElement("NewDataSet") '写入XML关键字
@@ -81,6 +81,7 @@ Class Window_FLYSJC_Map
                     w.WriteEndElement()
                     w.WriteEndDocument()
                     w.Close()
+                    End Using
                     WebBrowser1.Navigate(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS_FLYSJC.html") '导航至此网址
                 Catch ex As Exception
                     Me.Cursor = System.Windows.Input.Cursors.Arrow
@@ -117,6 +118,7 @@ Class Window_FLYSJC_Map
             Me.Cursor = System.Windows.Input.Cursors.Arrow
             '弹出异常
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
+            Me.Show()
         End Try
     End Sub
 
@@ -132,7 +134,7 @@ Class Window_FLYSJC_Map
                 If ds1.Tables(0).Rows.Count <> 0 Then
                     Try
                         '如果不这样写，解析XML时程序会报错－“没有数据被转换为XML ”
-                        Dim w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         w.WriteStartDocument()
                         w.Formatting = System.Xml.Formatting.Indented
                         w.WriteStartElement("NewDataSet") '写入XML关键字
@@ -158,6 +160,7 @@ Class Window_FLYSJC_Map
                         w.WriteEndElement()
                         w.WriteEndDocument()
                         w.Close()
+                        End Using
                     Catch ex As Exception
                         Me.Cursor = System.Windows.Input.Cursors.Arrow
                         '弹出异常
@@ -184,7 +187,7 @@ Class Window_FLYSJC_Map
                 If ds1.Tables(0).Rows.Count <> 0 Then
                     Try
                         '如果不这样写，解析XML时程序会报错－“没有数据被转换为XML ”
-                        Dim w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         w.WriteStartDocument()
                         w.Formatting = System.Xml.Formatting.Indented
                         w.WriteStartElement("NewDataSet") '写入XML关键字
@@ -210,6 +213,7 @@ Class Window_FLYSJC_Map
                         w.WriteEndElement()
                         w.WriteEndDocument()
                         w.Close()
+                        End Using
                     Catch ex As Exception
                         Me.Cursor = System.Windows.Input.Cursors.Arrow
                         '弹出异常
@@ -236,7 +240,7 @@ Class Window_FLYSJC_Map
                 If ds1.Tables(0).Rows.Count <> 0 Then
                     Try
                         '如果不这样写，解析XML时程序会报错－“没有数据被转换为XML ”
-                        Dim w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         w.WriteStartDocument()
                         w.Formatting = System.Xml.Formatting.Indented
                         w.WriteStartElement("NewDataSet") '写入XML关键字
@@ -262,6 +266,7 @@ Class Window_FLYSJC_Map
                         w.WriteEndElement()
                         w.WriteEndDocument()
                         w.Close()
+                        End Using
                     Catch ex As Exception
                         Me.Cursor = System.Windows.Input.Cursors.Arrow
                         '弹出异常
@@ -286,7 +291,7 @@ Class Window_FLYSJC_Map
                 If ds1.Tables(0).Rows.Count <> 0 Then
                     Try
                         '如果不这样写，解析XML时程序会报错－“没有数据被转换为XML ”
-                        Dim w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         w.WriteStartDocument()
                         w.Formatting = System.Xml.Formatting.Indented
                         w.WriteStartElement("NewDataSet") '写入XML关键字
@@ -312,6 +317,7 @@ Class Window_FLYSJC_Map
                         w.WriteEndElement()
                         w.WriteEndDocument()
                         w.Close()
+                        End Using
                     Catch ex As Exception
                         Me.Cursor = System.Windows.Input.Cursors.Arrow
                         '弹出异常
@@ -354,7 +360,7 @@ Class Window_FLYSJC_Map
                 If ds1.Tables(0).Rows.Count <> 0 Then
                     Try
                         '如果不这样写，解析XML时程序会报错－“没有数据被转换为XML ”
-                        Dim w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         w.WriteStartDocument()
                         w.Formatting = System.Xml.Formatting.Indented
                         w.WriteStartElement("NewDataSet") '写入XML关键字
@@ -380,6 +386,7 @@ Class Window_FLYSJC_Map
                         w.WriteEndElement()
                         w.WriteEndDocument()
                         w.Close()
+                        End Using
                     Catch ex As Exception
                         Me.Cursor = System.Windows.Input.Cursors.Arrow
                         '弹出异常
@@ -431,7 +438,7 @@ Class Window_FLYSJC_Map
                 Next
                 Try
                     '如果不这样写，解析XML时程序会报错－“没有数据被转换为XML ”
-                    Dim w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                    Using w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                     w.WriteStartDocument()
                     w.Formatting = System.Xml.Formatting.Indented
                     w.WriteStartElement("NewDataSet") '写入XML关键字
@@ -457,6 +464,7 @@ Class Window_FLYSJC_Map
                     w.WriteEndElement()
                     w.WriteEndDocument()
                     w.Close()
+                    End Using
                 Catch ex As Exception
                     Me.Cursor = System.Windows.Input.Cursors.Arrow
                     '弹出异常
@@ -484,7 +492,7 @@ Class Window_FLYSJC_Map
                 Next
                 Try
                     '如果不这样写，解析XML时程序会报错－“没有数据被转换为XML ”
-                    Dim w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                    Using w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                     w.WriteStartDocument()
                     w.Formatting = System.Xml.Formatting.Indented
                     w.WriteStartElement("NewDataSet") '写入XML关键字
@@ -510,6 +518,7 @@ Class Window_FLYSJC_Map
                     w.WriteEndElement()
                     w.WriteEndDocument()
                     w.Close()
+                    End Using
                 Catch ex As Exception
                     Me.Cursor = System.Windows.Input.Cursors.Arrow
                     '弹出异常
@@ -537,7 +546,7 @@ Class Window_FLYSJC_Map
                 Next
                 Try
                     '如果不这样写，解析XML时程序会报错－“没有数据被转换为XML ”
-                    Dim w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                    Using w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                     w.WriteStartDocument()
                     w.Formatting = System.Xml.Formatting.Indented
                     w.WriteStartElement("NewDataSet") '写入XML关键字
@@ -563,6 +572,7 @@ Class Window_FLYSJC_Map
                     w.WriteEndElement()
                     w.WriteEndDocument()
                     w.Close()
+                    End Using
                 Catch ex As Exception
                     Me.Cursor = System.Windows.Input.Cursors.Arrow
                     '弹出异常
@@ -591,7 +601,7 @@ Class Window_FLYSJC_Map
                     Next
                     Try
                         '如果不这样写，解析XML时程序会报错－“没有数据被转换为XML ”
-                        Dim w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         w.WriteStartDocument()
                         w.Formatting = System.Xml.Formatting.Indented
                         w.WriteStartElement("NewDataSet") '写入XML关键字
@@ -617,6 +627,7 @@ Class Window_FLYSJC_Map
                         w.WriteEndElement()
                         w.WriteEndDocument()
                         w.Close()
+                        End Using
                     Catch ex As Exception
                         Me.Cursor = System.Windows.Input.Cursors.Arrow
                         '弹出异常
@@ -665,7 +676,7 @@ Class Window_FLYSJC_Map
                     Next
                     Try
                         '如果不这样写，解析XML时程序会报错－“没有数据被转换为XML ”
-                        Dim w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
+                        Using w As XmlTextWriter = New XmlTextWriter(Directory.GetCurrentDirectory() + "\database\GPS_MultiplePoint\GPS.xml", Nothing)
                         w.WriteStartDocument()
                         w.Formatting = System.Xml.Formatting.Indented
                         w.WriteStartElement("NewDataSet") '写入XML关键字
@@ -691,6 +702,7 @@ Class Window_FLYSJC_Map
                         w.WriteEndElement()
                         w.WriteEndDocument()
                         w.Close()
+                        End Using
                     Catch ex As Exception
                         Me.Cursor = System.Windows.Input.Cursors.Arrow
                         '弹出异常
