@@ -327,9 +327,9 @@ Partial Public Class Page_FLDQJC_ReportManage
             ' The command builder derives insert, update and delete commands from this SELECT. A
             ' later Update on dada_item can then write grid changes back.
             builder = New OleDbCommandBuilder(adapter)
-            ' Fill adds to the existing Tables(0) of dada_item. If that table has a primary key,
-            ' matching rows are refreshed; otherwise each reload appends copies. adapter and
+            ' dada_item is emptied first, so the reload does not append copies. adapter and
             ' dada_item must already exist here.
+            Me.dada_item.Clear()
             Me.adapter.Fill(Me.dada_item)
             Finally
                 ChargeuniType.Close()
