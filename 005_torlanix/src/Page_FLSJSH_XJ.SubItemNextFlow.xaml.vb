@@ -55,6 +55,7 @@ Partial Public Class Page_FLSJSH_XJ
                     If txtMsg = "执行成功！" Then
                     Else
                         MsgBox(txtMsg, MsgBoxStyle.Information, "写入流程信息时出现错误")
+                        Exit Sub
                     End If
 
                 Call Sub_UpdateBasicInfo_Flow()
