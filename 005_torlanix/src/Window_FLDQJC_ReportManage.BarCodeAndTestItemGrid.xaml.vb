@@ -235,9 +235,10 @@ Partial Public Class Window_FLDQJC_ReportManage
 
 #Region "删除行的时候顺序号加1"
     Private Sub View_PP(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
+        If dada_item.Tables.Count = 0 OrElse FLDQJC_TestItemDataGrid.Items.Count = 0 Then Exit Sub
         FLDQJC_TestItemDataGrid.SelectedIndex = FLDQJC_TestItemDataGrid.SelectedIndex
-        ' With no selection, the copy is taken from the last row. On an empty grid the index stays
-        ' -1, SelectedItem is Nothing, and the field reads below throw.
+        ' With no selection, the copy is taken from the last row. An empty or unloaded grid
+        ' returns above without copying.
         If FLDQJC_TestItemDataGrid.SelectedIndex = -1 Then '实现判断的语句
             FLDQJC_TestItemDataGrid.SelectedIndex = FLDQJC_TestItemDataGrid.Items.Count - 1
         Else
