@@ -131,8 +131,8 @@ Partial Public Class Page_WholeProvinceStatistics
                 If RadioButton_设计评价统计范围_地区.IsChecked = True Then
                     com_dw = "  and   City= '" & TextBox_SJPJ_City.Text.Replace("'", "''") & "'"
                 End If
-                SJSH_getdata(TextBox_XJYS_StateDateTime.Text, _
-                                            TextBox_XJYS_EndDateTime.Text, _
+                SJSH_getdata(TextBox_SJSH_StateDateTime.Text, _
+                                            TextBox_SJSH_EndDateTime.Text, _
                                             "", _
                                             com_dw, _
                                             "", "", True, "正在统计" & TextBox_SJSH_StateDateTime.Text & "至" & TextBox_SJSH_EndDateTime.Text & "数据，由于数据量较大可能导致耗时较长，请耐心等待。。。")
@@ -146,8 +146,8 @@ Partial Public Class Page_WholeProvinceStatistics
                 If RadioButton_设计评价统计范围_地区.IsChecked = True Then
                     com_dw = "  and   City= '" & TextBox_SJPJ_City.Text.Replace("'", "''") & "'"
                 End If
-                SJSH_getdata(TextBox_XJYS_StateDateTime.Text, _
-                                            TextBox_XJYS_EndDateTime.Text, _
+                SJSH_getdata(TextBox_SJSH_StateDateTime.Text, _
+                                            TextBox_SJSH_EndDateTime.Text, _
                                             "", _
                                             com_dw, _
                                             "", "", True, "正在统计" & TextBox_SJSH_StateDateTime.Text & "至" & TextBox_SJSH_EndDateTime.Text & "数据，由于数据量较大可能导致耗时较长，请耐心等待。。。")
@@ -159,8 +159,8 @@ Partial Public Class Page_WholeProvinceStatistics
                 Me.Expander_YSJC_FW.Visibility = Windows.Visibility.Collapsed
 
                 com_dw = ""
-                SJSH_getdata(TextBox_XJYS_StateDateTime.Text, _
-                                            TextBox_XJYS_EndDateTime.Text, _
+                SJSH_getdata(TextBox_SJSH_StateDateTime.Text, _
+                                            TextBox_SJSH_EndDateTime.Text, _
                                             "", _
                                             com_dw, _
                                             "", "", True, "正在统计" & TextBox_SJSH_StateDateTime.Text & "至" & TextBox_SJSH_EndDateTime.Text & "数据，由于数据量较大可能导致耗时较长，请耐心等待。。。")
