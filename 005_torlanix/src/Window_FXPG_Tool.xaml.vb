@@ -354,12 +354,13 @@ Public Class Window_FXPG_Tool
     End Sub
 
     ''' <summary>
-    ''' Checks only the last character: a digit, ".", or an empty box passes. Anything else clears
-    ''' the box, and the re-raised TextChanged exits at the empty check.
+    ''' Checks the last character and the whole text: a number, a number ending in ".", or an empty
+    ''' box passes. Anything else clears the box, and the re-raised TextChanged exits at the empty
+    ''' check.
     ''' </summary>
     Private Sub zf(ByVal box As TextBox)
-        If Char.IsNumber(Right(box.Text, 1)) Then Exit Sub
-        If Right(box.Text, 1) = "." Or box.Text = "" Then Exit Sub
+        If Char.IsNumber(Right(box.Text, 1)) And IsNumeric(box.Text) Then Exit Sub
+        If (Right(box.Text, 1) = "." And IsNumeric(box.Text)) Or box.Text = "" Then Exit Sub
         MsgBox("您输入了非数字的字符，请重新输入！", MsgBoxStyle.Critical, "提示")
         box.Text = "" : box.Focus()
     End Sub
