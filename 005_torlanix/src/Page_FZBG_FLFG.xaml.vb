@@ -420,7 +420,7 @@ Public Class Page_FZBG_FLFG
             dt1 = dt.Clone ''复制表结构
             ' Matching rows are copied into a new table, so the grid now shows copies rather than
             ' FLFG_Basic's rows.
-            drbets = dt.Select("FG_Name like '%" & Me.TextBox_cx.Text.Replace("'", "''") & "%'")
+            drbets = dt.Select("FG_Name like '%" & System.Text.RegularExpressions.Regex.Replace(Me.TextBox_cx.Text, "[\[\]*%]", "[$0]").Replace("'", "''") & "%'")
             For i = 0 To drbets.GetUpperBound(0)
                 dt1.ImportRow(drbets(i))
             Next
