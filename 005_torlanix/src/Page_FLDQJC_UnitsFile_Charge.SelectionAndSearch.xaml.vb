@@ -143,7 +143,7 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
                 ' matching rows, and the source table stays whole for the next filter.
                 dt2 = UnitsFile_Basic.Tables(0).Clone()
                 ' The %…% pattern matches anywhere in the name. An empty filter matches every row.
-                Dim dr() As DataRow = UnitsFile_Basic.Tables(0).Select("UnitName Like '%" & Replace(TextBox_UnitsFile_Filter.Text, "'", "''") & "%'")
+                Dim dr() As DataRow = UnitsFile_Basic.Tables(0).Select("UnitName Like '%" & Replace(System.Text.RegularExpressions.Regex.Replace(TextBox_UnitsFile_Filter.Text, "[\[\]*%]", "[$0]"), "'", "''") & "%'")
                 Dim j As Integer = 0
                 ' For an empty match GetUpperBound returns -1, so the loop does not run and the
                 ' grid shows no rows.
@@ -164,7 +164,7 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
                 dt2 = UFChange_Basic.Tables(0).Clone()
                 ' The year must match exactly as text, unlike the Find button's year, which uses
                 ' LIKE.
-                Dim dr() As DataRow = UFChange_Basic.Tables(0).Select("unitname like '%" & Replace(TextBox_UnitsFile_Filter.Text, "'", "''") & "%' and test_year = '" & TextBox_Year.Text & "'")
+                Dim dr() As DataRow = UFChange_Basic.Tables(0).Select("unitname like '%" & Replace(System.Text.RegularExpressions.Regex.Replace(TextBox_UnitsFile_Filter.Text, "[\[\]*%]", "[$0]"), "'", "''") & "%' and test_year = '" & TextBox_Year.Text & "'")
                 Dim j As Integer = 0
                 For j = 0 To dr.GetUpperBound(0)
                     dt2.ImportRow(dr(j))
