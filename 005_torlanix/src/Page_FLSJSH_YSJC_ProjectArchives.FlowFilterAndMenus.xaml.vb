@@ -103,7 +103,7 @@ Partial Public Class Page_FLSJSH_YSJC_ProjectArchives
                         Dim tbNew As New DataTable("t2")
                         mNewds = New DataSet
                         tbNew = basic.Tables(0).Clone
-                        Dim mdr() As DataRow = basic.Tables(0).Select("ItemName like '%" + Replace(TextBox_Filter.Text, "'", "''") + "%'")
+                        Dim mdr() As DataRow = basic.Tables(0).Select("ItemName like '%" + Replace(System.Text.RegularExpressions.Regex.Replace(TextBox_Filter.Text, "[\[\]*%]", "[$0]"), "'", "''") + "%'")
                         Dim i As Integer
                         For i = 0 To mdr.GetUpperBound(0)
                             tbNew.ImportRow(mdr(i))
