@@ -335,7 +335,7 @@ Public Class Page_FLDQJC_ReportState
                         DaSet = New DataSet()
                         dataTable_2 = New DataTable("t2")
                         dataTable_2 = FLDQJC_Basic.Tables(0).Clone()
-                        dr2 = FLDQJC_Basic.Tables(0).[Select]("SerialNumber Like '%" + TextBox_UnitFile_Name.Text.Replace("'", "''") + "%'")
+                        dr2 = FLDQJC_Basic.Tables(0).[Select]("SerialNumber Like '%" + System.Text.RegularExpressions.Regex.Replace(TextBox_UnitFile_Name.Text, "[\[\]*%]", "[$0]").Replace("'", "''") + "%'")
 
                         Dim i As Integer = 0
                         While (i <= dr2.GetUpperBound(0))
