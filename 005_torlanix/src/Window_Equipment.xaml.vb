@@ -136,7 +136,7 @@ Public Class Window_Equipment
                 newds = New DataSet
                 newdt = New DataTable("t2")
                 newdt = Equipment_Basic.Tables(0).Clone
-                rows = Equipment_Basic.Tables(0).Select("name like '%" & Replace(TextBox_Find.Text, "'", "''") & "%'")
+                rows = Equipment_Basic.Tables(0).Select("name like '%" & Replace(System.Text.RegularExpressions.Regex.Replace(TextBox_Find.Text, "[\[\]*%]", "[$0]"), "'", "''") & "%'")
                 Dim i As Integer
                 For i = 0 To rows.GetUpperBound(0)
                     newdt.ImportRow(rows(i))
@@ -207,7 +207,7 @@ Public Class Window_Equipment
                 newds = New DataSet
                 newdt = New DataTable("t2")
                 newdt = GFBZ_Basic.Tables(0).Clone
-                rows = GFBZ_Basic.Tables(0).Select("GF_NO like '%" & Replace(TextBox_Standard_Find.Text, "'", "''") & "%'")
+                rows = GFBZ_Basic.Tables(0).Select("GF_NO like '%" & Replace(System.Text.RegularExpressions.Regex.Replace(TextBox_Standard_Find.Text, "[\[\]*%]", "[$0]"), "'", "''") & "%'")
                 Dim i As Integer
                 For i = 0 To rows.GetUpperBound(0)
                     newdt.ImportRow(rows(i))
