@@ -57,6 +57,7 @@ Partial Public Class Window_FLSJSH_ItemComments
                     builder = New OleDb.OleDbCommandBuilder(adapter)
 
                     adapter.Fill(pjyj)
+                    conn.Close()
                     Me.SJSH_tblCommentsDataGrid.ItemsSource = pjyj.Tables(0).DefaultView
 
                     If SJSH_tblCommentsDataGrid.Items.Count = 0 Then
@@ -96,6 +97,7 @@ Partial Public Class Window_FLSJSH_ItemComments
                     builder = New OleDb.OleDbCommandBuilder(adapter)
 
                     adapter.Fill(dada2)
+                    conn.Close()
                     Me.WrapPanel4.DataContext = dada2.Tables(0).DefaultView
                     Me.SJSH_tblAdditionalMaterialDataGrid.ItemsSource = dada2.Tables(0).DefaultView
 
