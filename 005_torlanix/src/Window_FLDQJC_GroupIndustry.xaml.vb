@@ -44,6 +44,7 @@ Public Class Window_FLDQJC_GroupIndustry
             IndustryTypeGroup_adapter.SelectCommand.Parameters.AddWithValue("@LicenseNumber", If(LicenseNumber, ""))
             IndustryTypeGroup_builder = New OleDb.OleDbCommandBuilder(IndustryTypeGroup_adapter)
             IndustryTypeGroup_adapter.Fill(IndustryTypeGroup_Basic)
+            conn.Close()
             If IndustryTypeGroup_Basic.Tables(0).Rows.Count = 0 Then
             Else
                 Grid_IndustryTypeGroup.DataContext = IndustryTypeGroup_Basic.Tables(0).DefaultView
