@@ -281,7 +281,7 @@ Partial Public Class Window_Login
             Dim re_ver As New StreamReader(AppDomain.CurrentDomain.BaseDirectory & "/ver.txt")
             Dim version As Double = 0
             If re_ver.EndOfStream = False Then
-                version = Double.Parse(re_ver.ReadLine)
+                version = Double.Parse(re_ver.ReadLine, System.Globalization.CultureInfo.InvariantCulture)
             Else
                 version = 0
             End If
