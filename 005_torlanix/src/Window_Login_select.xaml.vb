@@ -123,7 +123,7 @@ Public Class Window_Login_select
                 MsgBox("ver.txt 文件丢失，试图创建该文件！", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "错误")
 
                 ' The file holds only the version number and no newline. It is read back below
-                ' with Double.Parse, so its text must be a number in the current culture's format.
+                ' with Double.Parse in the invariant culture, so its text is a dot-formatted number.
                 Dim sw1 As StreamWriter = New StreamWriter((System.AppDomain.CurrentDomain.BaseDirectory + "/ver.txt"))
                 'Write a line of text  
                 sw1.Write("1.10", False)
@@ -139,7 +139,7 @@ Public Class Window_Login_select
             Try
                 '创建文本文件
                 Dim fso As New FileInfo("sync_set.txt")
-                fso.Create()
+                fso.Create().Close()
 
             Catch ex As Exception
                 MsgBox("Create Sync_set.txt时失败，业务平台程序所在文件夹没有访问权限，请更改权限后重试！", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "提示")
@@ -261,7 +261,7 @@ Public Class Window_Login_select
             Dim ver As New System.IO.StreamReader(AppDomain.CurrentDomain.BaseDirectory + "/ver.txt")
             Dim ver_Num As Double = 0.0
             If ver.EndOfStream = False Then
-                ver_Num = Double.Parse(ver.ReadLine())
+                ver_Num = Double.Parse(ver.ReadLine(), System.Globalization.CultureInfo.InvariantCulture)
             Else
                 ver_Num = 0.0
             End If
