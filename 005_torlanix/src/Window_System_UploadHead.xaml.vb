@@ -23,6 +23,7 @@ Public Class Window_System_Uploadhead
     Dim sp As Boolean = True
     Dim txtMsg As String = ""
     Dim txtAffectRows As Integer = 0
+    Private Declare Function DeleteObject Lib "gdi32.dll" (ByVal hObject As IntPtr) As Boolean
     ''' <summary>
     ''' type 1 works on Limits_User.Logo_back keyed by user name, and type 2 on
     ''' DD_ReportType.Site_Logo keyed by ReportTypeID. Any other value shows nothing and saves
@@ -74,6 +75,7 @@ Public Class Window_System_Uploadhead
                             ' through an HBITMAP to build an ImageSource.
                             Dim ptr As IntPtr = bitmap.GetHbitmap()
                             Dim bitmapSource As System.Windows.Media.ImageSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(ptr, IntPtr.Zero, Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
+                            DeleteObject(ptr)
                             Image1.Source = bitmapSource
                         End If
                     End If
@@ -93,6 +95,7 @@ Public Class Window_System_Uploadhead
                             bitmap = New System.Drawing.Bitmap(System.Drawing.Image.FromStream(stream))
                             Dim ptr As IntPtr = bitmap.GetHbitmap()
                             Dim bitmapSource As System.Windows.Media.ImageSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(ptr, IntPtr.Zero, Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
+                            DeleteObject(ptr)
                             Image1.Source = bitmapSource
                         End If
                     End If
@@ -175,10 +178,13 @@ Public Class Window_System_Uploadhead
                 Dim tHeight As Integer = Image1.Height
                 Dim bmpimage As System.Drawing.Image = System.Drawing.Image.FromFile(sImagePath)
                 the_image = ZoomPicture(bmpimage, tWith, tHeight)
+                bmpimage.Dispose()
                 Dim bitmap As System.Drawing.Bitmap = New System.Drawing.Bitmap(the_image)
                 Dim hbmp As IntPtr = bitmap.GetHbitmap()
                 Dim src As ImageSource
                 src = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(hbmp, IntPtr.Zero, System.Windows.Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions())
+                DeleteObject(hbmp)
+                bitmap.Dispose()
                 Image1.Source = src
                 ' DownOnly keeps the 200x200 result from being enlarged beyond its pixel size.
                 Image1.StretchDirection = StretchDirection.DownOnly
@@ -205,6 +211,7 @@ Public Class Window_System_Uploadhead
             g_Draw.Clear(System.Drawing.Color.Transparent)
             '开始绘制加相框图片到mapMap
             g_Draw.DrawImage(SourceImage, 0, 0, TargetWidth, TargetHeight)
+            g_Draw.Dispose()
             ZoomPicture = mapCanvas
         Catch ex As Exception
             Throw ex
