@@ -23,6 +23,7 @@ Public Class Window_System_UploadR1
     Private sp As Boolean = True
     Private txtMsg As String = ""
     Private txtAffectRows As Integer = 0
+    Private Declare Function DeleteObject Lib "gdi32.dll" (ByVal hObject As IntPtr) As Boolean
     Sub New(ByVal type As Integer)
         InitializeComponent() 'initialize' 
 
@@ -41,18 +42,21 @@ Public Class Window_System_UploadR1
                 Dim the_map As New System.Drawing.Bitmap(Window_Register.the_image1)
                 Dim the_phbmp As IntPtr = the_map.GetHbitmap
                 Dim the_image As ImageSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(the_phbmp, IntPtr.Zero, System.Windows.Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
+                DeleteObject(the_phbmp)
                 Me.Image1.Source = the_image
             End If
             If the_type = 2 And Window_Register.the_image2 Is Nothing = False Then
                 Dim the_map As New System.Drawing.Bitmap(Window_Register.the_image2)
                 Dim the_phbmp As IntPtr = the_map.GetHbitmap
                 Dim the_image As ImageSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(the_phbmp, IntPtr.Zero, System.Windows.Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
+                DeleteObject(the_phbmp)
                 Me.Image1.Source = the_image
             End If
             If the_type = 3 And Window_Register_personal.the_image3 Is Nothing = False Then
                 Dim the_map As New System.Drawing.Bitmap(Window_Register_personal.the_image3)
                 Dim the_phbmp As IntPtr = the_map.GetHbitmap
                 Dim the_image As ImageSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(the_phbmp, IntPtr.Zero, System.Windows.Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
+                DeleteObject(the_phbmp)
                 Me.Image1.Source = the_image
             End If
 
@@ -145,10 +149,13 @@ Public Class Window_System_UploadR1
                 Dim the_height = bmp.Height
 
                 the_image = ZoomPicture(bmp, the_width, the_height)
+                bmp.Dispose()
 
                 Dim the_map As New System.Drawing.Bitmap(the_image)
                 Dim the_phbmp As IntPtr = the_map.GetHbitmap
                 Dim myimage As ImageSource = System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(the_phbmp, IntPtr.Zero, System.Windows.Int32Rect.Empty, System.Windows.Media.Imaging.BitmapSizeOptions.FromEmptyOptions())
+                DeleteObject(the_phbmp)
+                the_map.Dispose()
                 Me.Image1.Source = myimage  'image' 
                 Me.Image1.StretchDirection = Controls.StretchDirection.DownOnly  '保证图片不会被拉伸； 
             End If
@@ -168,6 +175,7 @@ Public Class Window_System_UploadR1
             Dim myGraph As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(myBitmap)
             myGraph.Clear(System.Drawing.Color.Transparent)
             myGraph.DrawImage(SourceImage, New System.Drawing.Rectangle(0, 0, TargetWidth, TargetHeight))
+            myGraph.Dispose()
             Return myBitmap
         Catch ex As Exception
             Throw ex
