@@ -47,8 +47,12 @@ myDataset = New DataSet()
 ' This success message is replaced by the exception text if Fill fails.
 msgString = "执行成功！"
 myAdapter.Fill(myDataset)
-' Tables(0) assumes that the statement returned at least one result set.
+' A statement that returns no result set reports a count of zero.
+If myDataset.Tables.Count > 0 Then
 intNo = CShort(Math.Min(myDataset.Tables(0).Rows.Count, Int16.MaxValue))
+Else
+intNo = 0
+End If
 Return myDataset
 End If
 Catch ex As SqlException
@@ -97,12 +101,16 @@ myAdapter = New OleDb.OleDbDataAdapter(myCommand)
 myDataset = New DataSet()
 msgString = "执行成功！"
 myAdapter.Fill(myDataset)
+If myDataset.Tables.Count > 0 Then
 intNo = CShort(Math.Min(myDataset.Tables(0).Rows.Count, Int16.MaxValue))
+Else
+intNo = 0
+End If
 Return myDataset
 End If
-Catch ex As SqlException
+Catch ex As OleDb.OleDbException
 
-' Only SqlException is handled, so OleDb errors reach the caller.
+' Only OleDbException is handled; other exception types reach the caller.
 msgString = ex.ToString()
 Return Nothing
 Finally
