@@ -655,9 +655,9 @@ Module MainModule
         strLine = "<?xml version=""1.0"" encoding=""utf-8""?>"
         sw.WriteLine(strLine)
         sw.WriteLine("<maps_info>")
-        sw.WriteLine("<gps_n>" & GPS_N & "</gps_n>")
-        sw.WriteLine("<gps_e>" & GPS_E & "</gps_e>")
-        sw.WriteLine("<gps_unitname>" & GPS_Unitname & "</gps_unitname>")
+        sw.WriteLine("<gps_n>" & System.Security.SecurityElement.Escape(GPS_N) & "</gps_n>")
+        sw.WriteLine("<gps_e>" & System.Security.SecurityElement.Escape(GPS_E) & "</gps_e>")
+        sw.WriteLine("<gps_unitname>" & System.Security.SecurityElement.Escape(GPS_Unitname) & "</gps_unitname>")
         sw.WriteLine("</maps_info>")
         sw.Flush()
         sw.Close()
@@ -831,7 +831,7 @@ Module MainModule
                 Case 7
                     Theme_Path = "resources/RainierOrange/Theme.xaml"
                 Case 8
-                    Theme_Path = "RainierPurple/Theme.xaml"
+                    Theme_Path = "resources/RainierPurple/Theme.xaml"
                 Case 9
                     Theme_Path = "resources/RainierRadialBlue/Theme.xaml"
                 Case 10
