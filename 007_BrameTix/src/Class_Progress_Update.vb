@@ -46,7 +46,7 @@ Public Class Class_Progress_Update
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub DoSome()
-        If Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\LPMS\Preferences\UserData", "UnitName", 0) = "本溪市防雷中心" Or Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\LPMS\Preferences\UserData", "UnitName", 0) = "本溪市防雷装置检测所" Then isnative = 1
+        If Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\LPMS\Preferences\UserData", "UnitName", "") = "本溪市防雷中心" Or Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\LPMS\Preferences\UserData", "UnitName", "") = "本溪市防雷装置检测所" Then isnative = 1
         Dim the_counter_ordinal As Integer = 0
 
         Dim the_ip1 As String = "203.0.113.85"
