@@ -219,7 +219,7 @@ Class MainWindow
                         If dr.Tables(0).Rows(i)("name").ToString = "BrameTix.exe" Then
                             presentb = presentb + xi
                         Else
-                            If dr.Tables(0).Rows(i)("name").ToString.Substring(dr.Tables(0).Rows(i)("name").ToString.LastIndexOf(".")) = ".sql" Then
+                            If dr.Tables(0).Rows(i)("name").ToString.EndsWith(".sql", System.StringComparison.Ordinal) Then
                                 If SYS_IsRegister.AuthorizeMode = "A1" Then
                                     If flg_sql_updated = True Then
                                         Me.Setup_Bar.Value = (presentb / maxbarnumbers) * 100
