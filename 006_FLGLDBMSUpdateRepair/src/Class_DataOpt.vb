@@ -51,9 +51,12 @@ Public Class Class_DataOpt
                 ' Fill opens and closes the connection itself, so no explicit Open is needed on
                 ' this path.
                 sqlDa.Fill(sqlDs)
-                ' A statement that yields no result set leaves Tables empty and throws here. Only
-                ' SqlException is caught, so that error reaches the caller.
-                intNo = CShort(Math.Min(sqlDs.Tables(0).Rows.Count, Int16.MaxValue))
+                ' A statement that yields no result set leaves Tables empty and reports a count of zero.
+                If sqlDs.Tables.Count > 0 Then
+                    intNo = CShort(Math.Min(sqlDs.Tables(0).Rows.Count, Int16.MaxValue))
+                Else
+                    intNo = 0
+                End If
                 Return sqlDs                 'sql查询语句，返回数据集 
             End If
            
@@ -108,7 +111,11 @@ Public Class Class_DataOpt
                 sqlDs = New DataSet
                 msgString = "执行成功！"
                 sqlDa.Fill(sqlDs)
-                intNo = CShort(Math.Min(sqlDs.Tables(0).Rows.Count, Int16.MaxValue))
+                If sqlDs.Tables.Count > 0 Then
+                    intNo = CShort(Math.Min(sqlDs.Tables(0).Rows.Count, Int16.MaxValue))
+                Else
+                    intNo = 0
+                End If
                 Return sqlDs                 'sql查询语句，返回数据集 
             End If
 
