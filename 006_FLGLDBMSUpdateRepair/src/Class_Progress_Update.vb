@@ -93,7 +93,7 @@ Public Class Class_Progress_Update
                                     ftp1.GotoDirectory("/" & newver_file.Tables(0).Rows(Index)("filepath").ToString, False)   '切换目录
 
                                     ftp1.Download(AppDomain.CurrentDomain.BaseDirectory & "/UpdateDownLoaded", newver_file.Tables(0).Rows(Index)("name").ToString)
-                                    pp = pp + ProgressValue
+                                    pp = CInt(100 * (Index + 1) / lastrowcount)
                                 Next
 
 
@@ -104,7 +104,7 @@ Public Class Class_Progress_Update
                                     ftp1.GotoDirectory("/" & newver_file.Tables(0).Rows(Index)("filepath").ToString, False)   '切换目录
 
                                     ftp1.Download(AppDomain.CurrentDomain.BaseDirectory & "/UpdateDownLoaded", newver_file.Tables(0).Rows(Index)("name").ToString)
-                                    pp = pp + ProgressValue
+                                    pp = CInt(100 * (Index + 1) / lastrowcount)
                                 Next
 
                             End If
@@ -122,9 +122,9 @@ Public Class Class_Progress_Update
                             CompterNameInfo = System.Net.Dns.GetHostByName(System.Net.Dns.GetHostName())
 
                             If (isnative = 0) Then
-                                dbconnection.ExecuteSQL("insert into SoftWareupdate_Record (UniteName,UniteCode,ComputerName,ComputeCode,Ver,UpdateTime) VALUES ('" & localcompany.Replace("'", "''") & "','','" & CompterNameInfo.HostName.ToString().Replace("'", "''") & "','" & Marshal.PtrToStringAnsi(ReturnID()).ToUpper().Replace("'", "''") & "','" & dst_ver.ToString & "','" & Format(Now(), "yyyy-MM-dd hh:mm::ss") & "')", message, lastrowcount)    '插入记录
+                                dbconnection.ExecuteSQL("insert into SoftWareupdate_Record (UniteName,UniteCode,ComputerName,ComputeCode,Ver,UpdateTime) VALUES ('" & localcompany.Replace("'", "''") & "','','" & CompterNameInfo.HostName.ToString().Replace("'", "''") & "','" & Marshal.PtrToStringAnsi(ReturnID()).ToUpper().Replace("'", "''") & "','" & dst_ver.ToString & "','" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "')", message, lastrowcount)    '插入记录
                             Else
-                                dbconnection.ExecuteSQL("insert into SoftWareupdate_Record_N (UniteName,UniteCode,ComputerName,ComputeCode,Ver,UpdateTime) VALUES ('" & localcompany.Replace("'", "''") & "','','" & CompterNameInfo.HostName.ToString().Replace("'", "''") & "','" & Marshal.PtrToStringAnsi(ReturnID()).ToUpper().Replace("'", "''") & "','" & dst_ver.ToString & "','" & Format(Now(), "yyyy-MM-dd hh:mm::ss") & "')", message, lastrowcount)    '插入记录
+                                dbconnection.ExecuteSQL("insert into SoftWareupdate_Record_N (UniteName,UniteCode,ComputerName,ComputeCode,Ver,UpdateTime) VALUES ('" & localcompany.Replace("'", "''") & "','','" & CompterNameInfo.HostName.ToString().Replace("'", "''") & "','" & Marshal.PtrToStringAnsi(ReturnID()).ToUpper().Replace("'", "''") & "','" & dst_ver.ToString & "','" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "')", message, lastrowcount)    '插入记录
                             End If
                             pp = 100
                             Dim objWriter As New System.IO.StreamWriter(AppDomain.CurrentDomain.BaseDirectory & "/ver.txt")
