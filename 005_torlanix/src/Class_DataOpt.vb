@@ -81,8 +81,8 @@ Public Class Class_DataOpt
                 daSet = New DataSet                             '新建一个数据集，用来存放返回的记录
                 msgString = "执行成功！"
                 da.Fill(daSet)                                  '将数据适配器所返回的记录填充到数据集中
-                ' Only rows of the first result table are counted.
-                ReturnRecords = daSet.Tables(0).Rows.Count      '返回所影响的记录数
+                ' Only rows of the first result table are counted; no result set counts zero.
+                ReturnRecords = If(daSet.Tables.Count > 0, daSet.Tables(0).Rows.Count, 0)      '返回所影响的记录数
                 Return daSet                                    '返回查询到的数据集
             End If
         Catch sqlExcept As SqlException
@@ -150,7 +150,7 @@ Public Class Class_DataOpt
                 daSet = New DataSet                             '新建一个数据集，用来存放返回的记录
                 msgString = "执行成功！"
                 da.Fill(daSet)                                  '将数据适配器所返回的记录填充到数据集中
-                ReturnRecords = daSet.Tables(0).Rows.Count      '返回所影响的记录数
+                ReturnRecords = If(daSet.Tables.Count > 0, daSet.Tables(0).Rows.Count, 0)      '返回所影响的记录数
                 Return daSet                                    '返回查询到的数据集
             End If
         Catch sqlExcept As SqlException
@@ -244,7 +244,7 @@ Public Class Class_DataOpt
                 daSet = New DataSet                             '新建一个数据集，用来存放返回的记录
                 msgString = "执行成功！"
                 da.Fill(daSet)                                  '将数据适配器所返回的记录填充到数据集中
-                ReturnRecords = CShort(Math.Min(daSet.Tables(0).Rows.Count, Int16.MaxValue))      '返回所影响的记录数
+                ReturnRecords = If(daSet.Tables.Count > 0, CShort(Math.Min(daSet.Tables(0).Rows.Count, Int16.MaxValue)), 0S)      '返回所影响的记录数
                 Return daSet                                    '返回查询到的数据集
             End If
         Catch sqlExcept As OleDbException
