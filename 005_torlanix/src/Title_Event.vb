@@ -597,7 +597,7 @@ Public Class Title_Event
                 Me.main_window.WindowState = WindowState.Normal
                 Me.main_window.MaxHeight = SystemParameters.WorkArea.Height
                 Me.main_window.WindowStartupLocation = WindowStartupLocation.CenterScreen
-                Me.main_window.BorderThickness = New Thickness(3)
+                Me.main_window.BorderThickness = New Thickness(2)
                 Me.main_window.Effect = New System.Windows.Media.Effects.DropShadowEffect() With {.BlurRadius = "6", .Color = Color.FromArgb(255, 255, 255, 255), .Direction = "270", .Opacity = "0.95", .ShadowDepth = "1"}
 
             Else
