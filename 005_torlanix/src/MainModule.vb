@@ -656,11 +656,9 @@ Module MainModule
             str = "<?xml version=""1.0"" encoding=""utf-8""?>"
             m.WriteLine(str)
             m.WriteLine("<maps_info>")
-            ' Values are concatenated without XML escaping, so they must not contain characters
-            ' such as <, > or &.
-            m.WriteLine("<gps_n>" + GPS_N + "</gps_n>")
-            m.WriteLine("<gps_e>" + GPS_E + "</gps_e>")
-            m.WriteLine("<gps_unitname>" + GPS_Unitname + "</gps_unitname>")
+            m.WriteLine("<gps_n>" + System.Security.SecurityElement.Escape(GPS_N) + "</gps_n>")
+            m.WriteLine("<gps_e>" + System.Security.SecurityElement.Escape(GPS_E) + "</gps_e>")
+            m.WriteLine("<gps_unitname>" + System.Security.SecurityElement.Escape(GPS_Unitname) + "</gps_unitname>")
             m.WriteLine("</maps_info>")
             m.Flush()
             m.Close()
