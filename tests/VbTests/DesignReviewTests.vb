@@ -13,6 +13,10 @@ Public Class DesignReviewTests
         ' Without ValidateCode the check sum is worked out but not appended.
         Assert.Equal(c.Encode39("*AB*", 0, 0), c.Encode39("AB", 1, 0))
         Assert.Equal(30, c.Encode39("*1*", 0, 0).Length)
+        ' Z=35, 4=4: 39 is the value of $; the stop symbol * is never a check character.
+        Assert.Equal(c.Encode39("*Z4$*", 0, 0), c.Encode39("Z4", 1, 1))
+        ' I is 001001100, with three wide elements like every other character.
+        Assert.Equal("0100101000" & "0010011000" & "0100101000", c.Encode39("I", 0, 0))
     End Sub
 
 End Class
