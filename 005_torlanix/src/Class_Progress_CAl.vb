@@ -42,14 +42,13 @@ Public Class Class_Progress_CAL
     Dim the_svc As New torlanix.SVC.Service1           '实例化查询统计web服务
     Dim sp As Boolean = True                                 '是否继续执行存储过程
     Private ReadOnly stopLock As New Object
-    Private stopRequested As Boolean = False
 
     '摧毁
     Public Sub Sstop()
         ' windowa is Nothing until DoSome has run on the new thread; in that case the request is
         ' recorded and DoSome does not create the window.
         SyncLock stopLock
-            stopRequested = True
+            stops = 1
             If windowa IsNot Nothing Then
                 windowa.Dispatcher.Invoke(New Action(Sub()
                                                          windowa.Close()
@@ -60,7 +59,7 @@ Public Class Class_Progress_CAL
 
     Public Sub DoSome()
         SyncLock stopLock
-            If stopRequested Then Return
+            If stops = 1 Then Return
             windowa = New Window_public_progresslist1  'New一个窗口
             AddHandler windowa.Closed, Sub(s, e) windowa.Dispatcher.BeginInvokeShutdown(Windows.Threading.DispatcherPriority.Background)
         End SyncLock

@@ -141,8 +141,8 @@ Partial Public Class Page_FLDQJC_ReportManage
 
             TextBox_HiddenDangerID_Last.Text = System.Guid.NewGuid.ToString
             TextBox_serialnumber_yh_Last.Text = Label_Serialnumber.Content
-            ' Shows the last-inspection grid's row count, not the sequence number given to the new
-            ' row.
+            ' Shows the last-inspection grid's row count, which after the add is the new row's
+            ' sequence number.
             TextBox_YHID_Last.Text = FLDQJC_TestHiddenDangerDataGrid_Last.Items.Count
             TextBox_YHSerialNumber_Last.Text = Label_Serialnumber.Content
             TextBox_greattime_Last.Text = Format(Now(), "yyyy-MM-dd HH:mm:ss")

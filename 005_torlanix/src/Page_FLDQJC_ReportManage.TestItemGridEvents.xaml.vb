@@ -2,8 +2,6 @@ Imports System.Data
 Imports System.Windows.Controls
 Imports System.Windows.Controls.Primitives
 Imports System.Windows.Input
-Imports System.Windows
-Imports System.Windows.Media
 Imports C1.WPF.Excel
 Imports C1.WPF
 Imports C1.C1Excel

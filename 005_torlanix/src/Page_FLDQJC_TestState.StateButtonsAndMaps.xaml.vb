@@ -203,7 +203,6 @@ Partial Public Class Page_FLDQJC_TestState
                 drv = FLDQJC_BasicInformationDataGrid.Items(iLoop)
                 '获得检测日期
                 str1 = drv("TestDate").ToString
-                System.Diagnostics.Debug.WriteLine(str1.ToString)
                 If Microsoft.VisualBasic.Len(drv("TestDate").ToString) <= 0 Then
                     ' An empty test date is replaced by one 1200 months (100 years) back, so the
                     ' row always falls past the -3000-day limit below and is coloured white.

@@ -156,9 +156,7 @@ Partial Public Class Page_FLSJSH_YSJC_ProjectArchives
             is_edit1(True)
             Button_IsEnable1(False)
             Me.Cursor = Cursors.Arrow
-            If ItemDataGrid.ItemsSource IsNot basic.Tables(0).DefaultView Then
-                ItemDataGrid.ItemsSource = basic.Tables(0).DefaultView
-            End If
+            ItemDataGrid.ItemsSource = basic.Tables(0).DefaultView
             ItemDataGrid.SelectedIndex = ItemDataGrid.Items.Count - 1
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow

@@ -373,9 +373,6 @@ Partial Public Class Page_Site_Type
             ' those copies and not from any grid row.
             Button_TestItem_dele_M_Click(Nothing, Nothing)
 
-            If the_select_row_index - 1 < FLDQJC_TestItemDataGrid.Items.Count Then
-                the_to_DATAROWVIEW = TryCast(FLDQJC_TestItemDataGrid.Items(the_select_row_index - 1), DataRowView)
-            End If
             the_datarow = daset_private.Tables("FLDQJC_TestItem").NewRow
 
             the_from_DATAROWVIEW = Nothing

@@ -80,7 +80,6 @@ Partial Public Class Window_CYVEVAN_Main
     ''' the map.
     ''' </summary>
     Private Sub timer_tick(ByVal sender As Object, ByVal e As EventArgs) Handles timer.Tick
-        Dim timerWasRunning As Boolean = timer.IsEnabled
         timer.Stop()
         Try
             '*************************************************************************************
@@ -122,7 +121,7 @@ Partial Public Class Window_CYVEVAN_Main
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         Finally
-            If timerWasRunning Then timer.Start()
+            timer.Start()
         End Try
     End Sub
     Private Sub WaitWithMessages(ByVal ms As Integer)

@@ -252,7 +252,6 @@ Partial Public Class Window_FLDQJC_ReportManage
 
             dada_item.Clear()
             adapter.Fill(dada_item)
-            the_conn.Close()
 
             FLDQJC_TestItemDataGrid_YH.ItemsSource = dada_item.Tables(0).DefaultView
 

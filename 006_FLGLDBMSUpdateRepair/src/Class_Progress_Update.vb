@@ -85,7 +85,6 @@ Public Class Class_Progress_Update
                         Else
                             update_file_number = FileList.GetLength(0) - 1
                             If (update_file_number <= 0) Then update_file_number = 1
-                            Dim ProgressValue As Integer = 100 / update_file_number
                             If (isnative = 0) Then
                                 newver_file = dbconnection.ExecuteSQL("SELECT DISTINCT filename,filepath,name FROM SoftWareupdate_Ver where ver >'" & src_ver.ToString & "'", message, lastrowcount)   '获取大于src_ver的版本涉及的相关文件
                                 For Index As Integer = 0 To lastrowcount - 1 Step 1

@@ -141,15 +141,6 @@ Public Class Class_Progress_Update
                         Exit Sub
                     End If
 
-                    '更新文件个数（不含文件路径）
-                    Dim updateFilesNumbers_L As Integer
-                    updateFilesNumbers_L = the_ftp_server_file_list.GetLength(0) - 1
-
-                    If updateFilesNumbers_L <= 0 Then
-                        updateFilesNumbers_L = 1
-                    End If
-
-                    Dim p As Integer = 100 / updateFilesNumbers_L '计算每个文件的进度增量
                     pp = 0
                     If isnative = 0 Then
 
