@@ -54,8 +54,6 @@ Public Partial Class Window_SYNC
 			xmlDoc.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BrasaLio.exe.config"))
 			Dim nodeList As XmlNodeList = xmlDoc.GetElementsByTagName("endpoint")
 			For Each node As XmlElement In nodeList
-				Dim strVal As String = node.GetAttribute("address")
-
 				node.SetAttribute("address", "http://127.0.0.1:9001/entry/Soap")
 			Next
 			xmlDoc.Save(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BrasaLio.exe.config"))
@@ -93,8 +91,6 @@ Public Partial Class Window_SYNC
 			xmlDoc.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BrasaLio.exe.config"))
 			Dim nodeList As XmlNodeList = xmlDoc.GetElementsByTagName("endpoint")
 			For Each node As XmlElement In nodeList
-				Dim strVal As String = node.GetAttribute("address")
-
 				node.SetAttribute("address", "http://" & TextBox_IP2.Text & ":9001/entry/Soap")
 			Next
 			xmlDoc.Save(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BrasaLio.exe.config"))
