@@ -83,7 +83,7 @@ Public Class Class_ToDo
                     op.ExecuteSQL("update Sever_State set Sync_state='0'", sqlMsg, sqlResult)
                 End If
                 faletimes += 1
-                GoTo Line
+                GoTo RemoteCheck
 
             End If
 
@@ -134,7 +134,7 @@ Public Class Class_ToDo
             End Try
 
             '状态2 
-Line:
+RemoteCheck:
             Dim db1 As New Class_DB_ISConnect(My.Settings.RemoteDB1)
             Dim db2 As New Class_DB_ISConnect(My.Settings.RemoteDB2)
             Dim db3 As New Class_DB_ISConnect(My.Settings.RemoteDB3)
