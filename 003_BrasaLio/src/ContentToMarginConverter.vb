@@ -13,8 +13,7 @@ Public Class ContentToMarginConverter
     ''' the element extends 20 units past its right edge.
     ''' </summary>
     Public Function Convert(ByVal value As Object, ByVal targetType As System.Type, ByVal parameter As Object, ByVal culture As System.Globalization.CultureInfo) As Object Implements System.Windows.Data.IValueConverter.Convert
-        Dim margin = New System.Windows.Thickness(0, 0, -(DirectCast(value, System.Windows.Controls.ContentPresenter)).ActualHeight, 0)
-        Return margin
+        Return New System.Windows.Thickness(0, 0, -(DirectCast(value, System.Windows.Controls.ContentPresenter)).ActualHeight, 0)
     End Function
 
     Public Function ConvertBack(ByVal value As Object, ByVal targetType As System.Type, ByVal parameter As Object, ByVal culture As System.Globalization.CultureInfo) As Object Implements System.Windows.Data.IValueConverter.ConvertBack
