@@ -13,10 +13,10 @@ Public Class ContentToPathConverter
     ''' height 20, width 40 gives beakHeight 28 and beakWidth 45.
     ''' </summary>
     Public Function Convert(ByVal value As Object, ByVal targetType As System.Type, ByVal parameter As Object, ByVal culture As System.Globalization.CultureInfo) As Object Implements System.Windows.Data.IValueConverter.Convert
-        Dim value1 = DirectCast(value, System.Windows.Controls.ContentPresenter)
+        Dim contentPresenter = DirectCast(value, System.Windows.Controls.ContentPresenter)
 
-        Dim beakHeight = If(value1.ActualHeight > 10.0, 1.4 * value1.ActualHeight, 10.0)
-        Dim beakWidth = If(value1.ActualWidth > 10.0, value1.ActualWidth + 5.0, 10.0)
+        Dim beakHeight = If(contentPresenter.ActualHeight > 10.0, 1.4 * contentPresenter.ActualHeight, 10.0)
+        Dim beakWidth = If(contentPresenter.ActualWidth > 10.0, contentPresenter.ActualWidth + 5.0, 10.0)
 
         Dim beakSegments = New System.Windows.Media.PathSegmentCollection(4)
         beakSegments.Add(New System.Windows.Media.LineSegment(New System.Windows.Point(1, 0.7 * beakHeight), True))
