@@ -6,7 +6,7 @@ Namespace My
     ''' <summary>
     ''' The monitor's settings (application scope, read from BrasaLio.exe.config): the database it
     ''' records the states in, and the three remote databases it checks. The defaults are the
-    ''' addresses the code named; the config file points them at this machine.
+    ''' servers' own addresses; the config file points them at this machine.
     ''' </summary>
     Partial Friend NotInheritable Class MySettings
         Inherits Global.System.Configuration.ApplicationSettingsBase
