@@ -125,7 +125,7 @@ Class MainWindow
                     timer.Stop()
             End Select
         Catch ex As Exception
-            MsgBox("更新时在timer_tick中出现错误！" & Chr(13) & "原因：" & ex.Message, MsgBoxStyle.Critical, "repair")
+            MsgBox("更新时在timer_tick中出现错误！" & vbCr & "原因：" & ex.Message, MsgBoxStyle.Critical, "repair")
             Me.Close()
             End
         End Try
