@@ -190,12 +190,10 @@ Class MainWindow
                 Case "无需更新"
                     TextBox_UpdateInfo.Text = "您的平台已经是最新版本，无需更新！"
                     Me.Visibility = Visibility.Hidden
-                    Dim arg As String = "UP"
-                    Process.Start(Directory.GetCurrentDirectory + "\FLGL_DBMS2014.EXE", arg)
+                    Process.Start(Directory.GetCurrentDirectory + "\FLGL_DBMS2014.EXE", "UP")
                     timer.Stop()
                     Hide()
-                    Dim vbCurrentProcess As Process = Process.GetCurrentProcess
-                    vbCurrentProcess.Kill()
+                    Process.GetCurrentProcess.Kill()
                 Case "下载完成"
                     TextBox_UpdateInfo.Text = TextBox_UpdateInfo.Text + vbCr + "更新文件下载完成，您的平台正在进行更新中..."
                     Dim cmd1 As New Class_DataOpt(SYS_DBConnection.ConntionString_CenterServer)
@@ -257,13 +255,11 @@ Class MainWindow
                     Dim sr As StreamWriter = New StreamWriter(System.AppDomain.CurrentDomain.BaseDirectory + "/ver.txt")
                     sr.Write(CType(Class_Progress_Update.dst_ver, String), False)
                     sr.Close()
-                    Dim arg As String = "UP"
-                    Process.Start(Directory.GetCurrentDirectory + "\FLGL_DBMS2014.EXE", arg)
+                    Process.Start(Directory.GetCurrentDirectory + "\FLGL_DBMS2014.EXE", "UP")
 
                     timer.Stop()
                     Hide()
-                    Dim vbCurrentProcess As Process = Process.GetCurrentProcess
-                    vbCurrentProcess.Kill()
+                    Process.GetCurrentProcess.Kill()
             End Select
 
         Catch ex As Exception
@@ -286,12 +282,10 @@ Class MainWindow
         Try
             Me.Hide()
             Me.Visibility = Visibility.Collapsed
-            Dim arg As String = "UP"
-            Process.Start(Directory.GetCurrentDirectory + "\FLGL_DBMS2014.EXE", arg)
+            Process.Start(Directory.GetCurrentDirectory + "\FLGL_DBMS2014.EXE", "UP")
             timer.Stop()
             Hide()
-            Dim vbCurrentProcess As Process = Process.GetCurrentProcess
-            vbCurrentProcess.Kill()
+            Process.GetCurrentProcess.Kill()
         Catch ex As Exception
             MsgBox("无法直接登录！" + vbCr + "错误原因：" + ex.Message, MsgBoxStyle.Critical, "提示")
             Me.Close()
