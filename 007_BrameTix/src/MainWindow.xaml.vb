@@ -327,7 +327,7 @@ Class MainWindow
         End If
         Dim path1 As String
         path1 = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
-        Dim link As FileInfo = New FileInfo(path1.ToString + "\\" & "防雷业务综合管理平台.lnk")
+        Dim link As FileInfo = New FileInfo(path1 + "\\" & "防雷业务综合管理平台.lnk")
         If Not link.Exists Then
             Dim shell As IWshRuntimeLibrary.WshShell = CType(System.Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("72C24DD5-D70A-438B-8A42-98424B88AFB8"))), IWshRuntimeLibrary.WshShell)
             Dim Shortcut As IWshRuntimeLibrary.IWshShortcut = CType(shell.CreateShortcut(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory) + "\\" + "防雷业务综合管理平台.lnk"), IWshRuntimeLibrary.IWshShortcut)
