@@ -211,11 +211,11 @@ Class MainWindow
                     End If
                     Dim flg_sql_updated As Boolean = True
                     Dim maxbarnumbers As Integer = rowscount
-                    Dim xi As Integer = Round(rowscount / 100)
+                    Dim bar_step As Integer = Round(rowscount / 100)
                     Dim presentb As Integer = Round((rowscount / 100) * 20)
                     For i As Integer = 0 To rowscount - 1
                         If dr.Tables(0).Rows(i)("name").ToString = "BrameTix.exe" Then
-                            presentb = presentb + xi
+                            presentb = presentb + bar_step
                         Else
                             If dr.Tables(0).Rows(i)("name").ToString.EndsWith(".sql", System.StringComparison.Ordinal) Then
                                 If SYS_IsRegister.AuthorizeMode = "A1" Then
@@ -239,7 +239,7 @@ Class MainWindow
                                         End Try
                                     End If
                                 End If
-                                presentb = presentb + xi
+                                presentb = presentb + bar_step
                             Else
                                 If dr.Tables(0).Rows(i)("filepath").ToString <> "" Then
                                     Directory.CreateDirectory(dr.Tables(0).Rows(i)("filepath").ToString)
@@ -247,7 +247,7 @@ Class MainWindow
                                 Else
                                     File.Copy("UpdateDownLoaded\" + dr.Tables(0).Rows(i)("name").ToString, dr.Tables(0).Rows(i)("name").ToString, True)
                                 End If
-                                presentb = presentb + xi
+                                presentb = presentb + bar_step
                                 Me.Setup_Bar.Value = (presentb / maxbarnumbers) * 100
                             End If
                         End If
