@@ -19,7 +19,7 @@ Public Class Class_Progress_Update
     Public Declare Function ReturnID Lib "ReadMachineCode.dll" _
      Alias "ReturnID" () As UInteger
     Public Shared isnative As Integer = 0
-    Dim x(10) As Integer
+    Dim steps(10) As Integer
     ''' <summary>
     ''' 初始化线程
     ''' </summary>
@@ -221,45 +221,45 @@ Public Class Class_Progress_Update
                                                           the_main_window.Visibility = Visibility.Visible
                                                       End Sub)
                     Randomize()
-                    x(1) = CInt(Int(Rnd() * 17))
-                    pp = x(1)
+                    steps(1) = CInt(Int(Rnd() * 17))
+                    pp = steps(1)
                     Thread.Sleep(1000)
                     Randomize()
-                    x(2) = CInt(Int(Rnd() * 17))
-                    pp = x(1) + x(2)
+                    steps(2) = CInt(Int(Rnd() * 17))
+                    pp = steps(1) + steps(2)
                     Thread.Sleep(1000)
                     Randomize()
-                    x(3) = CInt(Int(Rnd() * 17))
-                    pp = x(1) + x(2) + x(3)
+                    steps(3) = CInt(Int(Rnd() * 17))
+                    pp = steps(1) + steps(2) + steps(3)
                     Thread.Sleep(1000)
                     Randomize()
-                    x(4) = CInt(Int(Rnd() * 17))
-                    pp = x(1) + x(2) + x(3) + x(4)
+                    steps(4) = CInt(Int(Rnd() * 17))
+                    pp = steps(1) + steps(2) + steps(3) + steps(4)
                     Thread.Sleep(1000)
                     Randomize()
 
-                    x(5) = CInt(Int(Rnd() * 17))
-                    pp = x(1) + x(2) + x(3) + x(4) + x(5)
+                    steps(5) = CInt(Int(Rnd() * 17))
+                    pp = steps(1) + steps(2) + steps(3) + steps(4) + steps(5)
                     Thread.Sleep(1000)
                     Randomize()
-                    x(6) = CInt(Int(Rnd() * 17))
-                    pp = x(1) + x(2) + x(3) + x(4) + x(5) + x(6)
+                    steps(6) = CInt(Int(Rnd() * 17))
+                    pp = steps(1) + steps(2) + steps(3) + steps(4) + steps(5) + steps(6)
                     Thread.Sleep(1000)
                     Randomize()
-                    x(7) = CInt(Int(Rnd() * 17))
-                    pp = x(1) + x(2) + x(3) + x(4) + x(5) + x(6) + x(7)
+                    steps(7) = CInt(Int(Rnd() * 17))
+                    pp = steps(1) + steps(2) + steps(3) + steps(4) + steps(5) + steps(6) + steps(7)
                     Thread.Sleep(1000)
                     Randomize()
-                    x(8) = CInt(Int(Rnd() * 17))
-                    pp = x(1) + x(2) + x(3) + x(4) + x(5) + x(6) + x(7) + x(8)
+                    steps(8) = CInt(Int(Rnd() * 17))
+                    pp = steps(1) + steps(2) + steps(3) + steps(4) + steps(5) + steps(6) + steps(7) + steps(8)
                     Thread.Sleep(1000)
                     Randomize()
-                    x(9) = CInt(Int(Rnd() * 17))
-                    pp = x(1) + x(2) + x(3) + x(4) + x(5) + x(6) + x(7) + x(8) + x(9)
+                    steps(9) = CInt(Int(Rnd() * 17))
+                    pp = steps(1) + steps(2) + steps(3) + steps(4) + steps(5) + steps(6) + steps(7) + steps(8) + steps(9)
                     Thread.Sleep(1000)
                     Randomize()
-                    x(10) = x(1) + x(2) + x(3) + x(4) + x(5) + x(6) + x(7) + x(8) + x(9) + x(10) - x(1) - x(2) - x(3) - x(4) - x(5) - x(6) - x(7) - x(8) - x(9) - 1
-                    pp = x(10)
+                    steps(10) = steps(1) + steps(2) + steps(3) + steps(4) + steps(5) + steps(6) + steps(7) + steps(8) + steps(9) + steps(10) - steps(1) - steps(2) - steps(3) - steps(4) - steps(5) - steps(6) - steps(7) - steps(8) - steps(9) - 1
+                    pp = steps(10)
                     Thread.Sleep(1000)
                     MainWindow.state = "下载完成"
                 End If
