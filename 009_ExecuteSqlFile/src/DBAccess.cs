@@ -114,9 +114,9 @@ namespace ExecuteSqlFile
             command.Transaction = transaction;
             try
             {
-                foreach (string temp in varSqlList)
+                foreach (string sql in varSqlList)
                 {
-                    command.CommandText = temp;
+                    command.CommandText = sql;
                     command.ExecuteNonQuery();
                 }
                 // Commit happens only after every batch succeeds; one failing batch rolls back all
