@@ -158,7 +158,7 @@ Module MainModule
     Public ReportType As String = ""
     Public ReportType_Tag As String = ""
     Public TestPopedom As String = ""
-    Public ab1 As String = ""
+    Public LZDC_SelectedTab As String = ""
     Public strReportNumber As String = ""
     Public strReportType As String = ""
     Public strOperator As String = ""                             '上级审核信息审核人

@@ -73,10 +73,10 @@ Partial Public Class Page_LZDC_LZDC
             image27.Source = returnbitmap("Images/取消.dat")
             image28.Source = returnbitmap("Images/删除.dat")
 
-            ' ab1 picks which tab loads and takes focus. Any other value loads nothing and leaves
+            ' LZDC_SelectedTab picks which tab loads and takes focus. Any other value loads nothing and leaves
             ' LZDC_Basic as it was. The three selects run the same query and differ only in the
             ' panel and grid they bind.
-            Select Case ab1
+            Select Case LZDC_SelectedTab
                 Case "1"
                     Data_Information("FL_LZDC", "Select_kcjl")
                     kcjl.Focus()
@@ -300,7 +300,7 @@ Partial Public Class Page_LZDC_LZDC
         dcfx.IsEnabled = False
         lzls.IsEnabled = False
         ' A select must already have filled LZDC_Basic, because NewRow needs Tables(0).
-        ' Window_Loaded fills it only when ab1 is 1, 2 or 3.
+        ' Window_Loaded fills it only when LZDC_SelectedTab is 1, 2 or 3.
         Dim nr_AddNew As DataRow = LZDC_Basic.Tables(0).NewRow
         ' The serial number is set only on the client. The insert column lists leave SerialNumber
         ' out, so this value is never written. For example, with 4 loaded rows the new row shows

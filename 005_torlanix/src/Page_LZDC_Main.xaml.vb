@@ -11,7 +11,7 @@ Partial Public Class Page_LZDC_Main
         Try
             If e.ChangedButton = Input.MouseButton.Left And e.ClickCount = 1 Then
                 Dim myPage As New Page_LZDC_Main1
-                ab1 = "1"
+                LZDC_SelectedTab = "1"
                 myPage.Title = "雷电灾害调查管理"
                 Load_Type = "防雷装置定期检测单位基础档案信息管理"
                 is_me = True
@@ -28,7 +28,7 @@ Partial Public Class Page_LZDC_Main
         Try
             If e.ChangedButton = Input.MouseButton.Left And e.ClickCount = 1 Then
                 Dim myPage As New Page_LZDC_Main1
-                ab1 = "2"
+                LZDC_SelectedTab = "2"
                 myPage.Title = "雷电灾害调查管理"
                 Load_Type = "防雷装置定期检测单位基础档案信息管理"
                 is_me = True
@@ -46,7 +46,7 @@ Partial Public Class Page_LZDC_Main
         Try
             If e.ChangedButton = Input.MouseButton.Left And e.ClickCount = 1 Then
                 Dim myPage As New Page_LZDC_Main1
-                ab1 = "3"
+                LZDC_SelectedTab = "3"
                 myPage.Title = "雷电灾害调查管理"
                 Load_Type = "防雷装置定期检测单位基础档案信息管理"
                 is_me = True

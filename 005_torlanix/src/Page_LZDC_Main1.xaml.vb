@@ -12,7 +12,7 @@ Public Class Page_LZDC_Main1
         Try
             Me.Cursor = Input.Cursors.Wait
             If e.ChangedButton = Input.MouseButton.Left And e.ClickCount = 1 Then
-                ab1 = "1"
+                LZDC_SelectedTab = "1"
                 Frame1.NavigationUIVisibility = Navigation.NavigationUIVisibility.Hidden
                 Frame1.Source = New Uri("page_LZDC_LZDC.xaml", UriKind.Relative)
                 Set_Button_color("10000000000")
@@ -28,7 +28,7 @@ Public Class Page_LZDC_Main1
         Try
             Me.Cursor = Input.Cursors.Wait
             If e.ChangedButton = Input.MouseButton.Left And e.ClickCount = 1 Then
-                ab1 = "3"
+                LZDC_SelectedTab = "3"
                 Frame1.NavigationUIVisibility = Navigation.NavigationUIVisibility.Hidden
                 Frame1.Source = New Uri("page_LZDC_LZDC.xaml", UriKind.Relative)
                 Set_Button_color("00100000000")
@@ -44,7 +44,7 @@ Public Class Page_LZDC_Main1
         Try
             Me.Cursor = Input.Cursors.Wait
             If e.ChangedButton = Input.MouseButton.Left And e.ClickCount = 1 Then
-                ab1 = "2"
+                LZDC_SelectedTab = "2"
                 Frame1.NavigationUIVisibility = Navigation.NavigationUIVisibility.Hidden
                 Frame1.Source = New Uri("Page_LZDC_LZDC.xaml", UriKind.Relative)
                 Set_Button_color("01000000000")
@@ -85,7 +85,7 @@ Public Class Page_LZDC_Main1
         If loadpage <> "" Then
             Frame1.Source = New Uri(loadpage, UriKind.RelativeOrAbsolute)
             If Frame1.Source.ToString = "FLGL_DBMS2014;component/windows/page_LZDC_LZDC.xaml" Then
-                Select Case ab1
+                Select Case LZDC_SelectedTab
                     Case "1"
                         Set_Button_color("10000000000")
                     Case "2"
