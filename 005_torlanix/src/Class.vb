@@ -20,7 +20,7 @@ Public Class Msg_Send
 
     Public Sub Msg_IntoDB(ByVal partment As String, ByVal name As String, ByVal msg As String, ByVal msg_state As String)
         '首先查询SMS_BusinessType这个业务表，得到个人提醒的状态码，和系统提醒的状态码
-        Dim driving As Integer
+        Dim stateBit As Integer
         Dim cycle As String
         Dim da As System.Data.DataSet = Nothing
 
@@ -32,7 +32,7 @@ Public Class Msg_Send
 
         ' This throws if no SMS_BusinessType row matches msg_state. The first matching row
         ' supplies the digit position, cycle and time_to_time for every row written below.
-        driving = Integer.Parse(da.Tables(0).Rows(0).Item("state_bit").ToString)
+        stateBit = Integer.Parse(da.Tables(0).Rows(0).Item("state_bit").ToString)
         cycle = da.Tables(0).Rows(0).Item("Cycle").ToString
         timetotime = da.Tables(0).Rows(0).Item("time_to_time").ToString
         '                1 , 2     ,3    ,4,5,8,8,8.8
@@ -71,7 +71,7 @@ Public Class Msg_Send
             ' 1-based state_bit, so state_bit 3 reads the third character. A string shorter than
             ' state_bit, or a non-numeric character at that spot, throws and stops the remaining
             ' observer inserts.
-            If CDbl(da.Tables(0).Rows(i).Item("state").ToString.Substring(driving - 1, 1)) = 1 Then
+            If CDbl(da.Tables(0).Rows(i).Item("state").ToString.Substring(stateBit - 1, 1)) = 1 Then
                 Dim err As String = ""
                 '                1 , 2     ,3    ,4,5,8,8,8.8
                 '                无，日常，定期，统计，申领，下载，出库，入库
