@@ -182,7 +182,7 @@ Public Class Class_ToDo
                 Catch ex As Exception
                     ' Any failure in a pass shows this message once and ends the worker, and
                     ' polling does not resume by itself. Style 64 is the information icon.
-                    MsgBox("网络状态不稳定！" & vbCr & vbCr & "错误原因及代码：" & "Class_ToDo" & ex.Message, 64, SoftWare_Name)
+                    MsgBox("网络状态不稳定！" & vbCr & vbCr & "错误原因及代码：" & "Class_ToDo" & ex.Message, MsgBoxStyle.Information, SoftWare_Name)
                     Exit Sub
                 End Try
             End While
@@ -324,7 +324,7 @@ Public Class Class_ToDo
                     ' One pass roughly every 10 seconds plus query time.
                     System.Threading.Thread.Sleep(1000 * 10)
                 Catch ex As Exception
-                    MsgBox("网络状态不稳定！" & vbCr & vbCr & "错误原因及代码：" & "Class_ToDo" & ex.Message, 64, SoftWare_Name)
+                    MsgBox("网络状态不稳定！" & vbCr & vbCr & "错误原因及代码：" & "Class_ToDo" & ex.Message, MsgBoxStyle.Information, SoftWare_Name)
                     ' Leaving the loop also ends the worker thread, as in the C3 branch.
                     Exit While
                 End Try

@@ -229,7 +229,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                 ' A future date is refused before the text box is touched, so the box keeps its
                 ' old value.
                 If CDate(DatePicker_TestDate.Text) > Now Then
-                    MsgBox("所选日期大于当前日期，日期选择错误！", 0 + 16, "提示")
+                    MsgBox("所选日期大于当前日期，日期选择错误！", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "提示")
                     Exit Sub
                 End If
                 ' The date is written in the yyyy年MM月dd日 pattern with zero-padded month and day.
@@ -239,7 +239,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                 TextBox_TestDate.Focus()
             End If
         Catch ex As Exception
-            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", 0 + 16 + 0, "错误")
+            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical + MsgBoxStyle.DefaultButton1, "错误")
             TextBox_TestDate.Focus()
         End Try
     End Sub
@@ -248,14 +248,14 @@ Partial Public Class Window_FLDQJC_ReportManage
         Try
             If Len(Trim(DatePicker_LastRecheckDate.Text)) > 0 Then
                 If CDate(DatePicker_LastRecheckDate.Text) > Now Then
-                    MsgBox("所选日期大于当前日期，日期选择错误！", 0 + 16, "提示")
+                    MsgBox("所选日期大于当前日期，日期选择错误！", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "提示")
                     Exit Sub
                 End If
                 TextBox_LastRecheckDate.Text = Format(CDate(DatePicker_LastRecheckDate.Text), "yyyy年MM月dd日")
                 TextBox_LastRecheckDate.Focus()
             End If
         Catch ex As Exception
-            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", 0 + 16 + 0, "错误")
+            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical + MsgBoxStyle.DefaultButton1, "错误")
             TextBox_LastRecheckDate.Focus()
         End Try
     End Sub
@@ -267,7 +267,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                 TextBox_RegistryDate.Focus()
             End If
         Catch ex As Exception
-            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", 0 + 16 + 0, "错误")
+            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical + MsgBoxStyle.DefaultButton1, "错误")
             TextBox_RegistryDate.Focus()
         End Try
     End Sub
