@@ -619,10 +619,10 @@ Partial Public Class MainWindow
                                             posTextChar.Top - posParagraphStart.Top)
 
                 '-1 => whole document
-                _textControl.TextFrames.Add(textFrame, anchorTextPoint, -1, CType(8, TXTextControl.TextFrameInsertionMode))
+                _textControl.TextFrames.Add(textFrame, anchorTextPoint, -1, TXTextControl.TextFrameInsertionMode.DisplaceText)
             Else
                 _textControl.TextFrames.Add(textFrame, TXTextControl.HorizontalAlignment.Left, -1, _
-                                            CType(8, TXTextControl.TextFrameInsertionMode))
+                                            TXTextControl.TextFrameInsertionMode.DisplaceText)
             End If
 
         Catch ex As Exception
@@ -875,7 +875,7 @@ Partial Public Class MainWindow
         ' it was before the preview.
         BufferCurrentDoc()
         PreviewMergeResult()
-        _textControl.EditMode = CType(2, TXTextControl.EditMode)
+        _textControl.EditMode = TXTextControl.EditMode.ReadOnly
     End Sub
 
 #End Region
