@@ -66,13 +66,12 @@ Public Class msg_show
 
     Private Sub msg_show_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles MyBase.Unloaded
         ' Stops the timer while unloaded; Loaded starts it again.
-        Movetext_Timer.Change(-1, 0)
+        Movetext_Timer.Change(Timeout.Infinite, 0)
     End Sub
 
     Private Sub lbTest_MouseMove(sender As Object, e As System.Windows.Input.MouseEventArgs) Handles lbTest.MouseMove
-        ' A due time of -1 stops the timer, and the text keeps its position until the mouse
-        ' leaves.
-        Movetext_Timer.Change(-1, 0)
+        ' The timer stops, and the text keeps its position until the mouse leaves.
+        Movetext_Timer.Change(Timeout.Infinite, 0)
 
     End Sub
 
