@@ -100,10 +100,10 @@ Public Class Class_Progress_list
             all_msg = all_msgBK + msg
             ' Guards against dividing by a zero total. For example, 1 of 4 gives Round(0.25, 2) *
             ' 100 = 25, shown as "25% (已耗时n秒)", where n is the seconds counted since Start.
-            If CInt(Page_WholeProvinceStatistics.list_int2.ToString) = 0 Then
+            If Page_WholeProvinceStatistics.list_int2 = 0 Then
                 windowa.label_进度.Content = "0.0" + "% (已耗时" + alltime.ToString + "秒)"
             Else
-                windowa.label_进度.Content = (Math.Round(CInt(Page_WholeProvinceStatistics.list_int1.ToString) / CInt(Page_WholeProvinceStatistics.list_int2.ToString), 2) * 100).ToString + "% (已耗时" + alltime.ToString + "秒)"
+                windowa.label_进度.Content = (Math.Round(Page_WholeProvinceStatistics.list_int1 / Page_WholeProvinceStatistics.list_int2, 2) * 100).ToString + "% (已耗时" + alltime.ToString + "秒)"
             End If
 
 
