@@ -17,7 +17,7 @@ Public Class Class_Progress_list_CYVEVAN
     Dim all_msg As String = ""
     Dim all_msgBK As String = ""
     Dim BK_name As String = ""
-    Dim isis As Integer = 0
+    Dim lastItemNumber As Integer = 0
     Public nowtimes As String
     Public title_str As String = ""
     Public Shared per1 As Integer = 0
