@@ -118,8 +118,6 @@ Partial Public Class Page_FLYSJC_XJZH
     Private Sub Button_YHAddnew_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles Button_YHAddnew.Click
 
         Dim dr2_item_yh As DataRow
-        Dim tab As System.Windows.Controls.TabControl
-        Dim mar As System.Windows.Thickness
 
         Try
             ItemName = TextBox_UnitName.Text
@@ -128,10 +126,7 @@ Partial Public Class Page_FLYSJC_XJZH
             ' 22. Save hides the panel and sets the margin back to -5.
             If FLYSJC_TestHiddenDangerDataGrid.Items.Count = 0 Then
                 WrapPanel10.Visibility = Windows.Visibility.Visible
-                tab = New System.Windows.Controls.TabControl
-                mar = New Thickness(0, 22, 0, 2)
-                tab = TabControl2
-                tab.Margin = mar
+                TabControl2.Margin = New Thickness(0, 22, 0, 2)
                 '为隐患视图第一行加入检测对象ID
                 TextBox_yhitemid.Text = TextBox_ItemID.Text
                 '在DataSet新增加一行
@@ -267,12 +262,7 @@ Partial Public Class Page_FLYSJC_XJZH
                 ' Reverses the layout set when the first row was added: the panel is hidden and
                 ' the top margin goes back to -5.
                 WrapPanel10.Visibility = Windows.Visibility.Hidden
-                Dim tab As System.Windows.Controls.TabControl
-                Dim mar As System.Windows.Thickness
-                tab = New System.Windows.Controls.TabControl
-                mar = New Thickness(0, -5, 0, 2)
-                tab = TabControl2
-                tab.Margin = mar
+                TabControl2.Margin = New Thickness(0, -5, 0, 2)
 
 
             Catch ex As Exception

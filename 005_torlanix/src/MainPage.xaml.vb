@@ -263,13 +263,8 @@ Partial Public Class Page_FLDQJC_ReportManage
                 the_svc.EXESQL_insert_items(the_ds, "", "", txtMsg, txtAffectRows, fsuccess, 2, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                 MsgBox("隐患记录数据保存成功！", MsgBoxStyle.Information, "提示")
                 WrapPanel10.Visibility = Windows.Visibility.Collapsed
-                ' The new TabControl is dropped at once. the_tc becomes TabControl2, and the
-                ' margin shifts it 5 units up after WrapPanel10 collapses.
-                Dim the_tc = New TabControl()
-                Dim the_thi As System.Windows.Thickness
-                the_thi = New System.Windows.Thickness(0, -5, 0, 2)
-                the_tc = TabControl2
-                the_tc.Margin = the_thi
+                ' The margin shifts TabControl2 5 units up after WrapPanel10 collapses.
+                TabControl2.Margin = New System.Windows.Thickness(0, -5, 0, 2)
                 RadioButton1.Focus()
                 TabItem1.Focus()
 
