@@ -232,8 +232,7 @@ Partial Public Class MainWindow
         If _fileHandler.DocumentDirty And AC_SQL Then
             Select Case DOC_TYPE
                 Case "项目档案管理-验收检测-合同"
-                    Dim K As MsgBoxResult = MsgBox("您已经修改了内容，要保存吗？", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "提示")
-                    If K = MsgBoxResult.Yes Then
+                    If MsgBox("您已经修改了内容，要保存吗？", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "提示") = MsgBoxResult.Yes Then
                         ' VB array bounds are upper indexes, so a 10-character text gives an
                         ' 11-byte array. Save then writes the document into the_word in MS Word
                         ' binary format, and that array is what gets stored as @DOC.
