@@ -148,9 +148,9 @@ Partial Public Class Page_FLDQJC_ReportManage
         ' The dialog is modal, and its results are read from shared members of Find_Replace,
         ' not from this instance.
         Find_Replace1.ShowDialog()
-        ' have_number gates the replace. It is cleared at the end so the next dialog does not
+        ' confirmed gates the replace. It is cleared at the end so the next dialog does not
         ' reuse a stale request.
-        If Find_Replace.have_number Then
+        If Find_Replace.confirmed Then
             ' Maps the five column captions to field names. A caption outside this list leaves
             ' the name empty, and indexing a row by it below fails.
             If Find_Replace.the_value_type_s = "检测项目类别" Then
@@ -193,7 +193,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             Next
             MsgBox("已成功修改替换 " + the_changenumber.ToString + " 行！", MsgBoxStyle.Information, "提示")
             ' Cleared only after a run, so a closed dialog without a request leaves it false.
-            Find_Replace.have_number = False
+            Find_Replace.confirmed = False
         End If
     End Sub
 
