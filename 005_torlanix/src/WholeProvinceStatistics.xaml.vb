@@ -20,7 +20,7 @@ Partial Public Class Page_WholeProvinceStatistics
 
     '保存申请的信息
 
-    Public Function SJSH_getdata(ByVal strStartDate As String, ByVal strStopDate As String, ByVal Find_City As String, ByVal ss As String, ByVal unittype As String, ByVal Strsql As String, ByVal save As Boolean, nowtimes As String) As Boolean
+    Public Function SJSH_getdata(ByVal strStartDate As String, ByVal strStopDate As String, ByVal Find_City As String, ByVal unitFilter As String, ByVal unittype As String, ByVal Strsql As String, ByVal save As Boolean, nowtimes As String) As Boolean
         Try
             Dim strStartDate1 As String = strStartDate.Substring(0, 4) & "-" & strStartDate.Substring(4, 2) & "-" & strStartDate.Substring(6, 2)
             Dim strStopDate1 As String = strStopDate.Substring(0, 4) & "-" & strStopDate.Substring(4, 2) & "-" & strStopDate.Substring(6, 2)
@@ -30,14 +30,14 @@ Partial Public Class Page_WholeProvinceStatistics
                     DaSet = the_svc.EXE_SQL_CAL("", "select * from basicinfo_units where DetectionUnit_Code='" & SYS_DBConnection.DetectionUnit_Code & "' " & " order by detectionunit_code", txtMsg, txtAffectRows, sp, False, True, Nothing, MainModule.Province, SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, SP1, True)
                 Case "C3"
                     If Find_City = Nothing Then
-                        DaSet = the_svc.EXE_SQL_CAL("", "select * from basicinfo_units where Services_Tag='1' and DetectionUnit_Code<>'210100' " & " and SJ_Unit='" & MainModule.sj_unit & "' " & ss & " order by detectionunit_code", txtMsg, txtAffectRows, sp, False, True, Nothing, MainModule.Province, SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, SP1, True)
+                        DaSet = the_svc.EXE_SQL_CAL("", "select * from basicinfo_units where Services_Tag='1' and DetectionUnit_Code<>'210100' " & " and SJ_Unit='" & MainModule.sj_unit & "' " & unitFilter & " order by detectionunit_code", txtMsg, txtAffectRows, sp, False, True, Nothing, MainModule.Province, SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, SP1, True)
                     Else
-                        DaSet = the_svc.EXE_SQL_CAL("", "select * from basicinfo_units where Services_Tag='1' and DetectionUnit_Code<>'210100' " & " and SJ_Unit='" & MainModule.sj_unit & "' " & ss & " order by detectionunit_code", txtMsg, txtAffectRows, sp, False, True, Nothing, MainModule.Province, SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, SP1, True)
+                        DaSet = the_svc.EXE_SQL_CAL("", "select * from basicinfo_units where Services_Tag='1' and DetectionUnit_Code<>'210100' " & " and SJ_Unit='" & MainModule.sj_unit & "' " & unitFilter & " order by detectionunit_code", txtMsg, txtAffectRows, sp, False, True, Nothing, MainModule.Province, SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, SP1, True)
                     End If
 
                 Case "B2"
 
-                    DaSet = the_svc.EXE_SQL_CAL("", "select * from basicinfo_units where " & " Services_Tag='1' and DetectionUnit_Code<>'210100' " & ss & " order by detectionunit_code", txtMsg, txtAffectRows, sp, False, True, Nothing, MainModule.Province, SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, SP1, True)
+                    DaSet = the_svc.EXE_SQL_CAL("", "select * from basicinfo_units where " & " Services_Tag='1' and DetectionUnit_Code<>'210100' " & unitFilter & " order by detectionunit_code", txtMsg, txtAffectRows, sp, False, True, Nothing, MainModule.Province, SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, SP1, True)
             End Select
             '首先判断返回的结果是否为查询语句执行成功
 
