@@ -137,23 +137,23 @@ Partial Public Class PDFOptions
 
         ' Despite its name, this collects every permission flag, not just printing. Zero means no
         ' flag is set.
-        Dim nPrintingAllowed As Integer = 0
+        Dim nPermissions As Integer = 0
 
         ' These indexes follow the ComboBoxItem order in the XAML: 0 None, 1 high resolution, 2
         ' low resolution.
         If (Me.comboBoxPrintingAllowed.SelectedIndex = 2) Then
-            nPrintingAllowed = nPrintingAllowed Or DocumentAccessPermissions.AllowLowLevelPrinting
+            nPermissions = nPermissions Or DocumentAccessPermissions.AllowLowLevelPrinting
         ElseIf (Me.comboBoxPrintingAllowed.SelectedIndex = 1) Then
-            nPrintingAllowed = nPrintingAllowed Or DocumentAccessPermissions.AllowHighLevelPrinting
+            nPermissions = nPermissions Or DocumentAccessPermissions.AllowHighLevelPrinting
         End If
 
         ' Index 4 combines authoring, assembly and general editing, 3 is authoring, 2 is form
         ' fields, 1 is assembly, and 0 adds nothing. Reordering the combo items changes these
         ' meanings.
-        If (Me.comboBoxChangesAllowed.SelectedIndex = 4) Then nPrintingAllowed = nPrintingAllowed Or DocumentAccessPermissions.AllowAuthoring Or DocumentAccessPermissions.AllowDocumentAssembly Or DocumentAccessPermissions.AllowGeneralEditing Else If (Me.comboBoxChangesAllowed.SelectedIndex = 3) Then nPrintingAllowed = nPrintingAllowed Or DocumentAccessPermissions.AllowAuthoring Else If (Me.comboBoxChangesAllowed.SelectedIndex = 2) Then nPrintingAllowed = nPrintingAllowed Or DocumentAccessPermissions.AllowAuthoringFields Else If (Me.comboBoxChangesAllowed.SelectedIndex = 1) Then nPrintingAllowed = nPrintingAllowed Or DocumentAccessPermissions.AllowDocumentAssembly
-        If (Me.checkBoxAllowContentAccessibility.IsChecked = True) Then nPrintingAllowed = nPrintingAllowed Or DocumentAccessPermissions.AllowContentAccessibility
-        If (Me.checkBoxAllowExtractContents.IsChecked = True) Then nPrintingAllowed = nPrintingAllowed Or DocumentAccessPermissions.AllowExtractContents
-        FileHandler.PDFDocumentAccessPermissions = CType(nPrintingAllowed, DocumentAccessPermissions)
+        If (Me.comboBoxChangesAllowed.SelectedIndex = 4) Then nPermissions = nPermissions Or DocumentAccessPermissions.AllowAuthoring Or DocumentAccessPermissions.AllowDocumentAssembly Or DocumentAccessPermissions.AllowGeneralEditing Else If (Me.comboBoxChangesAllowed.SelectedIndex = 3) Then nPermissions = nPermissions Or DocumentAccessPermissions.AllowAuthoring Else If (Me.comboBoxChangesAllowed.SelectedIndex = 2) Then nPermissions = nPermissions Or DocumentAccessPermissions.AllowAuthoringFields Else If (Me.comboBoxChangesAllowed.SelectedIndex = 1) Then nPermissions = nPermissions Or DocumentAccessPermissions.AllowDocumentAssembly
+        If (Me.checkBoxAllowContentAccessibility.IsChecked = True) Then nPermissions = nPermissions Or DocumentAccessPermissions.AllowContentAccessibility
+        If (Me.checkBoxAllowExtractContents.IsChecked = True) Then nPermissions = nPermissions Or DocumentAccessPermissions.AllowExtractContents
+        FileHandler.PDFDocumentAccessPermissions = CType(nPermissions, DocumentAccessPermissions)
         ' There is no Case Else, so an index of -1 leaves PDFImportSettings as it was.
         Select Case (Me.comboBoxImportOptions.SelectedIndex)
             Case 0
