@@ -1,4 +1,4 @@
-' Colour conversions of the ColorPicker dialog, written from its callers.
+' Colour conversions of the ColorPicker dialog.
 Friend Module ColorUtils
 
     ''' <summary>

@@ -1,4 +1,4 @@
-' Data-source adapters of the text editor MainWindow (merge data): written from the editor's callers.
+' Data-source adapters of the text editor MainWindow (merge data).
 Imports System.Data
 Imports System.Data.SqlClient
 Imports System.IO

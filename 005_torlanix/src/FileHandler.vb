@@ -1,4 +1,4 @@
-' File handling of the text editor MainWindow (open, save, insert, recent files, drag and drop, save dialogs): written from the editor's callers.
+' File handling of the text editor MainWindow (open, save, insert, recent files, drag and drop, save dialogs).
 Imports System.IO
 Imports System.Windows.Controls.Ribbon
 Imports Microsoft.Win32

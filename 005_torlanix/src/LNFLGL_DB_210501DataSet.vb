@@ -1,4 +1,4 @@
-' The typed DataSet its table adapter (LNFLGL_DB_210501DataSetTableAdapters) fills, written from that adapter:
+' The typed DataSet its table adapter (LNFLGL_DB_210501DataSetTableAdapters) fills:
 ' only the View_SJSH_tblCommment table it names; the adapter's fill creates the columns.
 Partial Public Class LNFLGL_DB_210501DataSet
     Inherits Global.System.Data.DataSet

@@ -3,7 +3,7 @@ Imports System.Text.RegularExpressions
 Imports System.Windows.Controls.Ribbon
 Imports TXTextControl
 
-' The editor's state and its mail-merge members, written from their callers in the other pieces.
+' The editor's state and its mail-merge members, which the other pieces call.
 ' A merge field stands in the text as «name» and in ApplicationFields with the name as its text.
 Partial Public Class MainWindow
     Inherits System.Windows.Controls.Ribbon.RibbonWindow
@@ -147,8 +147,8 @@ Partial Public Class MainWindow
     End Function
 
     Private Sub SetDefaultFieldProperties()
-        ' The fields' shading follows _bHighlightFields; the stand-in editor shows a field only as its
-        ' «name» text and has no shading to set.
+        ' The fields' shading follows _bHighlightFields; a field shows only as its «name» text, so
+        ' there is no shading to set.
     End Sub
 
     Private Sub ListTablesAndViews()

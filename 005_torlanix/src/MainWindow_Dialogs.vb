@@ -1,4 +1,4 @@
-' Dialogs of the text editor MainWindow (data relations, merge field choice, paste special), built in code: written from the editor's callers.
+' Dialogs of the text editor MainWindow (data relations, merge field choice, paste special), built in code.
 Imports System.Data
 Imports System.Windows.Controls
 
