@@ -7,7 +7,7 @@ Partial Public Class Window_FLDQJC_UnitsFile_SiteSelected
 
     Private Sub Button_OK_Click(sender As Object, e As RoutedEventArgs) Handles Button_OK.Click
         Dim Init_Guid As New Guid()
-        Dim is_notice As Boolean
+        Dim specified As Boolean
         ' Every Exit Try below leaves the window open with DialogResult unset, so the user can
         ' pick another site or report type and press OK again.
         Try
@@ -16,11 +16,11 @@ Partial Public Class Window_FLDQJC_UnitsFile_SiteSelected
             '判断是否已添加基本信息及报告编号是否存在
             is_add = True '默认添加报告号
 
-            is_notice = True
+            specified = True
             ' Half-year check for the current year. The site ID and licence number go through
             ' QuoteSqlLiteral. Test_Year is concatenated as a quoted string. A missing selection
             ' throws here and is reported by the Catch.
-            DaSet = the_svc.EXE_SQL_CAL("", "Select * From FLDQJC_BasicInformation Where SiteID ='" + QuoteSqlLiteral(FLDQJC_UnitsFile_SiteDataGrid.SelectedItem("SiteID").ToString) + "' AND Test_Year = '" + Test_Year + "' AND TestMark='1' AND (TestNature like '%春季%' or TestNature like '%秋季%' or detectioncycle='半年') and LicenseNumber='" + QuoteSqlLiteral(LicenseNumber) + "' " + global_sql, txtMsg, txtAffectRows, is_notice, False, is_notice, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+            DaSet = the_svc.EXE_SQL_CAL("", "Select * From FLDQJC_BasicInformation Where SiteID ='" + QuoteSqlLiteral(FLDQJC_UnitsFile_SiteDataGrid.SelectedItem("SiteID").ToString) + "' AND Test_Year = '" + Test_Year + "' AND TestMark='1' AND (TestNature like '%春季%' or TestNature like '%秋季%' or detectioncycle='半年') and LicenseNumber='" + QuoteSqlLiteral(LicenseNumber) + "' " + global_sql, txtMsg, txtAffectRows, specified, False, specified, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
 
             ' A half-year site gets a spring and an autumn record each year. One existing record
             ' still allows the second, and two or more block the add.
@@ -36,7 +36,7 @@ Partial Public Class Window_FLDQJC_UnitsFile_SiteSelected
 
             ' Annual check. Unlike the half-year case, a single record for this year is enough to
             ' block a new one.
-            DaSet = the_svc.EXE_SQL_CAL("", "Select * From FLDQJC_BasicInformation Where SiteID ='" + QuoteSqlLiteral(FLDQJC_UnitsFile_SiteDataGrid.SelectedItem("SiteID").ToString) + "' AND Test_Year = '" + Test_Year + "' AND TestMark='1' AND (TestNature = '年度检测' or detectioncycle='一年') and LicenseNumber='" + QuoteSqlLiteral(LicenseNumber) + "'" + global_sql, txtMsg, txtAffectRows, is_notice, False, is_notice, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+            DaSet = the_svc.EXE_SQL_CAL("", "Select * From FLDQJC_BasicInformation Where SiteID ='" + QuoteSqlLiteral(FLDQJC_UnitsFile_SiteDataGrid.SelectedItem("SiteID").ToString) + "' AND Test_Year = '" + Test_Year + "' AND TestMark='1' AND (TestNature = '年度检测' or detectioncycle='一年') and LicenseNumber='" + QuoteSqlLiteral(LicenseNumber) + "'" + global_sql, txtMsg, txtAffectRows, specified, False, specified, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
             '有真实检测记录
 
             If DaSet.Tables(0).Rows.Count >= 1 Then
@@ -50,7 +50,7 @@ Partial Public Class Window_FLDQJC_UnitsFile_SiteSelected
 
             ' Fetches the site's latest record from any year (Top(1) by TestDate descending) to
             ' decide between a first inspection and a report-type consistency check.
-            DaSet = the_svc.EXE_SQL_CAL("", "Select Top(1)* From FLDQJC_BasicInformation Where SiteID = '" + QuoteSqlLiteral(FLDQJC_UnitsFile_SiteDataGrid.SelectedItem("SiteID").ToString) + "' AND TestMark='1' " + global_sql + " Order by TestDate Desc", txtMsg, txtAffectRows, is_notice, False, is_notice, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+            DaSet = the_svc.EXE_SQL_CAL("", "Select Top(1)* From FLDQJC_BasicInformation Where SiteID = '" + QuoteSqlLiteral(FLDQJC_UnitsFile_SiteDataGrid.SelectedItem("SiteID").ToString) + "' AND TestMark='1' " + global_sql + " Order by TestDate Desc", txtMsg, txtAffectRows, specified, False, specified, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
             ' Only a successful query with zero rows counts as a first inspection. Any other
             ' message with an empty table falls to the Else branch, where Rows(0) throws and the
             ' Catch shows the error.

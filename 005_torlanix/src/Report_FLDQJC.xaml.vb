@@ -128,14 +128,14 @@ Partial Public Class Window_FLDQJC_ReportManage
                 ' the previous record. dada_t must already hold a table here, or Tables(0) raises
                 ' and the outer catch reports it.
                 If dada_t.Tables(0).Rows.Count > 0 Then
-                    Dim condition_json As Boolean = True
+                    Dim specified As Boolean = True
                     dada_t1 = the_svc.EXE_SQL_CAL("", "SELECT   * " + _
                                              "FROM     view_FLDQJC_BasicInformation " + _
-                                             " WHERE   SerialNumber= '" + Replace(FLJC_BasicInformationDataGrid.SelectedItem("SerialNumber").ToString, "'", "''") + "' and LicenseNumber='" + Replace(LicenseNumber, "'", "''") + "'" + global_sql, txtMsg, txtAffectRows, condition_json, False, condition_json, Nothing, Province, IIf(Trim(Label_Unit.Content) = "", DetectionUnit, Trim(Label_Unit.Content)), LicenseNumber, sp1, True)
-                    dada_item = the_svc.EXE_SQL_CAL("", "SELECT   *  FROM      FLDQJC_TestItem WHERE   SerialNumber= '" + Replace(FLJC_BasicInformationDataGrid.SelectedItem("SerialNumber").ToString, "'", "''") + "' " + global_sql + " order by SequenceNumber", txtMsg, txtAffectRows, condition_json, False, condition_json, Nothing, Province, IIf(Trim(Label_Unit.Content) = "", DetectionUnit, Trim(Label_Unit.Content)), LicenseNumber, sp1, True)
+                                             " WHERE   SerialNumber= '" + Replace(FLJC_BasicInformationDataGrid.SelectedItem("SerialNumber").ToString, "'", "''") + "' and LicenseNumber='" + Replace(LicenseNumber, "'", "''") + "'" + global_sql, txtMsg, txtAffectRows, specified, False, specified, Nothing, Province, IIf(Trim(Label_Unit.Content) = "", DetectionUnit, Trim(Label_Unit.Content)), LicenseNumber, sp1, True)
+                    dada_item = the_svc.EXE_SQL_CAL("", "SELECT   *  FROM      FLDQJC_TestItem WHERE   SerialNumber= '" + Replace(FLJC_BasicInformationDataGrid.SelectedItem("SerialNumber").ToString, "'", "''") + "' " + global_sql + " order by SequenceNumber", txtMsg, txtAffectRows, specified, False, specified, Nothing, Province, IIf(Trim(Label_Unit.Content) = "", DetectionUnit, Trim(Label_Unit.Content)), LicenseNumber, sp1, True)
                     ' Hidden dangers are ordered by their own YHSequenceNumber, not by
                     ' SequenceNumber.
-                    dada_item_yh = the_svc.EXE_SQL_CAL("", "SELECT   *  FROM      FLDQJC_TestHiddenDanger WHERE   SerialNumber= '" + Replace(FLJC_BasicInformationDataGrid.SelectedItem("SerialNumber").ToString, "'", "''") + "' " + global_sql + " order by YHSequenceNumber", txtMsg, txtAffectRows, condition_json, False, condition_json, Nothing, Province, IIf(Trim(Label_Unit.Content) = "", DetectionUnit, Trim(Label_Unit.Content)), LicenseNumber, sp1, True)
+                    dada_item_yh = the_svc.EXE_SQL_CAL("", "SELECT   *  FROM      FLDQJC_TestHiddenDanger WHERE   SerialNumber= '" + Replace(FLJC_BasicInformationDataGrid.SelectedItem("SerialNumber").ToString, "'", "''") + "' " + global_sql + " order by YHSequenceNumber", txtMsg, txtAffectRows, specified, False, specified, Nothing, Province, IIf(Trim(Label_Unit.Content) = "", DetectionUnit, Trim(Label_Unit.Content)), LicenseNumber, sp1, True)
                     ''绑定 datapanel 数据上下文 
                     ''datapanel的选择datacontext
                     Dim t2 As New DataTable("t2")
