@@ -126,7 +126,7 @@ Public Class Class_Progress_Update
                             userUnitName = CStr(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\LPMS\Preferences\UserData", "UnitName", 0))
                         End If
 
-                        Dim hostInfo As New System.Net.IPHostEntry '获取计算机名
+                        Dim hostInfo As System.Net.IPHostEntry '获取计算机名
                         hostInfo = System.Net.Dns.GetHostByName(System.Net.Dns.GetHostName())
                         '记录到 远程服务器 中  SoftWareupdate_Record 表
                         dst_Class_DataOpt.ExecuteSQL("insert into SoftWareupdate_Record (UniteName,UniteCode,ComputerName,ComputeCode,Ver,UpdateTime) VALUES ('" & userUnitName.Replace("'", "''") & "','','" & hostInfo.HostName.ToString().Replace("'", "''") & "','" & Runtime.InteropServices.Marshal.PtrToStringAnsi(SYS_IsRegister.ReturnID).ToUpper & "','" & dst_ver.ToString & "','" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "')", ErrorMessage, numbers)

@@ -440,7 +440,7 @@ Module MainModule
             Dim Mlen As Integer = 0                                      'Access返回sql影响行数
             Dim StrErr As String = ""
             Dim DBConnection As New Class_DataOpt(SYS_DBConnection.ConntionString_SQL)
-            Dim DS As New DataSet
+            Dim DS As DataSet
             ' ChargeID must be numeric. CLng throws on anything else, and that lands in the catch
             ' below.
             DS = the_svc.EXE_SQL_CAL("", "select * from dd_chargestandard where id=" & CLng(ChargeID), StrErr, Mlen, sp, False, sp, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)

@@ -138,7 +138,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                     dada_item_yh = the_svc.EXE_SQL_CAL("", "SELECT   *  FROM      FLDQJC_TestHiddenDanger WHERE   SerialNumber= '" + Replace(FLJC_BasicInformationDataGrid.SelectedItem("SerialNumber").ToString, "'", "''") + "' " + global_sql + " order by YHSequenceNumber", txtMsg, txtAffectRows, specified, False, specified, Nothing, Province, IIf(Trim(Label_Unit.Content) = "", DetectionUnit, Trim(Label_Unit.Content)), LicenseNumber, sp1, True)
                     ''绑定 datapanel 数据上下文 
                     ''datapanel的选择datacontext
-                    Dim t2 As New DataTable("t2")
+                    Dim t2 As DataTable
                     t2 = dada_t.Tables(0).Clone
                     Dim rowArray As DataRow()
                     rowArray = dada_t.Tables(0).Select(sql)
