@@ -19,7 +19,7 @@ Public Class Class_Progress_CAL
         alltime = 0
     End Sub
 
-    Private WithEvents windowa As Window_public_progresslist1
+    Private WithEvents Window_Progress As Window_public_progresslist1
     Private WithEvents timer As Windows.Threading.DispatcherTimer
     Private time As Integer
     Private Messagesstr As String
@@ -45,13 +45,13 @@ Public Class Class_Progress_CAL
 
     '摧毁
     Public Sub Sstop()
-        ' windowa is Nothing until DoSome has run on the new thread; in that case the request is
+        ' Window_Progress is Nothing until DoSome has run on the new thread; in that case the request is
         ' recorded and DoSome does not create the window.
         SyncLock stopLock
             stops = 1
-            If windowa IsNot Nothing Then
-                windowa.Dispatcher.Invoke(New Action(Sub()
-                                                         windowa.Close()
+            If Window_Progress IsNot Nothing Then
+                Window_Progress.Dispatcher.Invoke(New Action(Sub()
+                                                         Window_Progress.Close()
                                                      End Sub))
             End If
         End SyncLock
@@ -60,14 +60,14 @@ Public Class Class_Progress_CAL
     Public Sub DoSome()
         SyncLock stopLock
             If stops = 1 Then Return
-            windowa = New Window_public_progresslist1  'New一个窗口
-            AddHandler windowa.Closed, Sub(s, e) windowa.Dispatcher.BeginInvokeShutdown(Windows.Threading.DispatcherPriority.Background)
+            Window_Progress = New Window_public_progresslist1  'New一个窗口
+            AddHandler Window_Progress.Closed, Sub(s, e) Window_Progress.Dispatcher.BeginInvokeShutdown(Windows.Threading.DispatcherPriority.Background)
         End SyncLock
-        windowa.Show()     '显示窗口
+        Window_Progress.Show()     '显示窗口
         ' Closing the window shuts the dispatcher down, so Dispatcher.Run returns and Thread1
         ' finishes.
         Do
             Windows.Threading.Dispatcher.Run()
-        Loop Until windowa.Dispatcher.HasShutdownStarted
+        Loop Until Window_Progress.Dispatcher.HasShutdownStarted
     End Sub
 End Class

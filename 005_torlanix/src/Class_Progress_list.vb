@@ -23,7 +23,7 @@ Public Class Class_Progress_list
         alltime = 0
     End Sub
 
-    Private WithEvents windowa As Window_public_progresslist
+    Private WithEvents Window_Progress As Window_public_progresslist
     Private WithEvents timer As Windows.Threading.DispatcherTimer
     Private time As Integer
     Private Messagesstr As String
@@ -38,36 +38,36 @@ Public Class Class_Progress_list
     '摧毁
     Public Sub Sstop()
         stops = 1
-        If windowa IsNot Nothing Then
-            windowa.Dispatcher.Invoke(New Action(Sub()
-                                                     windowa.Close()
+        If Window_Progress IsNot Nothing Then
+            Window_Progress.Dispatcher.Invoke(New Action(Sub()
+                                                     Window_Progress.Close()
                                                  End Sub))
-            windowa.Dispatcher.InvokeShutdown()
+            Window_Progress.Dispatcher.InvokeShutdown()
         End If
     End Sub
 
     Public Sub DoSome()
-        ' The timer is created on the window thread, so Tick runs there and can use windowa
+        ' The timer is created on the window thread, so Tick runs there and can use Window_Progress
         ' directly.
         timer = New Windows.Threading.DispatcherTimer()
         timer.Interval = TimeSpan.FromSeconds(1)
         timer.Start()
 
-        windowa = New Window_public_progresslist  'New一个窗口
+        Window_Progress = New Window_public_progresslist  'New一个窗口
         Dim color As New System.Windows.Media.Color
         color.R = 0
         color.G = 0
         color.B = 0
         color.A = 50
-        windowa.WindowStartupLocation = WindowStartupLocation.CenterScreen
-        windowa.Show()     '显示窗口
+        Window_Progress.WindowStartupLocation = WindowStartupLocation.CenterScreen
+        Window_Progress.Show()     '显示窗口
         If stops = 1 Then
-            windowa.Close()
-            windowa.Dispatcher.BeginInvokeShutdown(Windows.Threading.DispatcherPriority.Normal)
+            Window_Progress.Close()
+            Window_Progress.Dispatcher.BeginInvokeShutdown(Windows.Threading.DispatcherPriority.Normal)
         End If
         Do
             Windows.Threading.Dispatcher.Run()
-        Loop Until windowa.Dispatcher.HasShutdownStarted
+        Loop Until Window_Progress.Dispatcher.HasShutdownStarted
     End Sub
 
     Private Sub timer_tick(ByVal sender As Object, ByVal e As EventArgs) Handles timer.Tick
@@ -93,17 +93,17 @@ Public Class Class_Progress_list
 
             msg = "当前进度->" + Page_WholeProvinceStatistics.list_str1 + "(" + Page_WholeProvinceStatistics.list_int1.ToString + "/" + Page_WholeProvinceStatistics.list_int2.ToString + "):" + Page_WholeProvinceStatistics.list_str2 + " " + Math.Round(Page_WholeProvinceStatistics.list_int3 / Page_WholeProvinceStatistics.list_int4 * 100, 2).ToString + "%" + vbCr
 
-            windowa.ProgressBar1.Maximum = Page_WholeProvinceStatistics.list_int2
-            windowa.ProgressBar1.Value = Page_WholeProvinceStatistics.list_int1
-            windowa.Label1.Content = nowtimes
+            Window_Progress.ProgressBar1.Maximum = Page_WholeProvinceStatistics.list_int2
+            Window_Progress.ProgressBar1.Value = Page_WholeProvinceStatistics.list_int1
+            Window_Progress.Label1.Content = nowtimes
             BK_name = Page_WholeProvinceStatistics.list_str1
             all_msg = all_msgBK + msg
             ' Guards against dividing by a zero total. For example, 1 of 4 gives Round(0.25, 2) *
             ' 100 = 25, shown as "25% (已耗时n秒)", where n is the seconds counted since Start.
             If Page_WholeProvinceStatistics.list_int2 = 0 Then
-                windowa.label_进度.Content = "0.0" + "% (已耗时" + alltime.ToString + "秒)"
+                Window_Progress.label_进度.Content = "0.0" + "% (已耗时" + alltime.ToString + "秒)"
             Else
-                windowa.label_进度.Content = (Math.Round(Page_WholeProvinceStatistics.list_int1 / Page_WholeProvinceStatistics.list_int2, 2) * 100).ToString + "% (已耗时" + alltime.ToString + "秒)"
+                Window_Progress.label_进度.Content = (Math.Round(Page_WholeProvinceStatistics.list_int1 / Page_WholeProvinceStatistics.list_int2, 2) * 100).ToString + "% (已耗时" + alltime.ToString + "秒)"
             End If
 
 
@@ -111,17 +111,17 @@ Public Class Class_Progress_list
         ' The whole document is rebuilt from all_msg on every tick. The finished-items list is
         ' kept in all_msgBK, so the text only grows.
         richtext(all_msg)
-        windowa.RichTextBox1.ScrollToEnd()
+        Window_Progress.RichTextBox1.ScrollToEnd()
     End Sub
 
     Public Sub richtext(ByVal msg As String)
-        windowa.RichTextBox1.FontSize = 13
+        Window_Progress.RichTextBox1.FontSize = 13
         Dim doc As New System.Windows.Documents.FlowDocument()
         doc.Blocks.Add(New System.Windows.Documents.Paragraph(New System.Windows.Documents.Run(msg)))
-        windowa.RichTextBox1.Document = doc
+        Window_Progress.RichTextBox1.Document = doc
     End Sub
 
-    Private Sub Window_Loaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles windowa.Unloaded
+    Private Sub Window_Loaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Window_Progress.Unloaded
         GC.Collect()
     End Sub
 End Class

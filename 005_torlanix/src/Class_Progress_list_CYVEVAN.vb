@@ -7,7 +7,7 @@ Imports System.Windows.Media.Animation
 
 Public Class Class_Progress_list_CYVEVAN
     Dim Thread1 As Thread = Nothing
-    Dim WithEvents windowa As Window_public_progresslist_CYVEVAN
+    Dim WithEvents Window_Progress As Window_public_progresslist_CYVEVAN
     Dim WithEvents timer As Windows.Threading.DispatcherTimer
     Dim time As Integer
     Dim Messagesstr As String
@@ -42,11 +42,11 @@ Public Class Class_Progress_list_CYVEVAN
 
     Public Sub Sstop()
         stops = 1
-        If Not windowa Is Nothing Then
-            windowa.Dispatcher.Invoke(New Action(Sub()
+        If Not Window_Progress Is Nothing Then
+            Window_Progress.Dispatcher.Invoke(New Action(Sub()
                                                      timer.Stop()
-                                                     windowa.Close()
-                                                     windowa.Dispatcher.BeginInvokeShutdown(Windows.Threading.DispatcherPriority.Normal)
+                                                     Window_Progress.Close()
+                                                     Window_Progress.Dispatcher.BeginInvokeShutdown(Windows.Threading.DispatcherPriority.Normal)
                                                  End Sub))
         End If
 
@@ -58,18 +58,18 @@ Public Class Class_Progress_list_CYVEVAN
         timer = New Windows.Threading.DispatcherTimer
         timer.Interval = TimeSpan.FromSeconds(1)
         timer.Start()
-        windowa = New Window_public_progresslist_CYVEVAN(title_str)
+        Window_Progress = New Window_public_progresslist_CYVEVAN(title_str)
         Dim RGBColor As New Color()
         RGBColor.R = 0
         RGBColor.G = 0
         RGBColor.B = 0
         RGBColor.A = 50
-        windowa.WindowStartupLocation = WindowStartupLocation.CenterScreen
-        windowa.Show()
+        Window_Progress.WindowStartupLocation = WindowStartupLocation.CenterScreen
+        Window_Progress.Show()
         If stops = 1 Then
             timer.Stop()
-            windowa.Close()
-            windowa.Dispatcher.BeginInvokeShutdown(Windows.Threading.DispatcherPriority.Normal)
+            Window_Progress.Close()
+            Window_Progress.Dispatcher.BeginInvokeShutdown(Windows.Threading.DispatcherPriority.Normal)
         End If
         While Not Windows.Threading.Dispatcher.CurrentDispatcher.HasShutdownStarted
             Windows.Threading.Dispatcher.Run()
@@ -78,8 +78,8 @@ Public Class Class_Progress_list_CYVEVAN
     End Sub
 
     Private Sub timer_tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles timer.Tick
-        windowa.ProgressBar1.Maximum = per2
-        windowa.ProgressBar1.Value = per1
+        Window_Progress.ProgressBar1.Maximum = per2
+        Window_Progress.ProgressBar1.Value = per1
     End Sub
 
 
@@ -88,7 +88,7 @@ Public Class Class_Progress_list_CYVEVAN
     End Sub
 
 
-    Private Sub Window_Loaded(sender As Object, e As RoutedEventArgs) Handles windowa.Unloaded
+    Private Sub Window_Loaded(sender As Object, e As RoutedEventArgs) Handles Window_Progress.Unloaded
         GC.Collect()
     End Sub
 
