@@ -57,13 +57,13 @@ Public Class Local_Class_DataOpt
         mydt = New DataTable
         myds = New DataSet
         mycomd_ce = Nothing
-        Dim sp As System.Data.SqlServerCe.SqlCeDataAdapter = Nothing
+        Dim adapter As System.Data.SqlServerCe.SqlCeDataAdapter = Nothing
 
         Try
             cn = New System.Data.SqlServerCe.SqlCeConnection(SqlConnectionString)
             cn.Open()
             '实例化SQL语句
-            sp = New System.Data.SqlServerCe.SqlCeDataAdapter
+            adapter = New System.Data.SqlServerCe.SqlCeDataAdapter
 
             ' Only the first space-separated word picks the path, so a statement must begin with
             ' its keyword followed by a space.
@@ -78,8 +78,8 @@ Public Class Local_Class_DataOpt
             Else
                 mycomd_ce = cn.CreateCommand
                 mycomd_ce.CommandText = strSQL
-                sp.SelectCommand = mycomd_ce
-                sp.Fill(myds)
+                adapter.SelectCommand = mycomd_ce
+                adapter.Fill(myds)
                 ' Only the first result table is counted; the row count is never negative here.
                 ReturnRecords = myds.Tables(0).Rows.Count
 
@@ -96,8 +96,8 @@ Public Class Local_Class_DataOpt
             msgString = "执行失败！" & msgString
             Return Nothing
         Finally
-            If Not sp Is Nothing Then
-                sp.Dispose()
+            If Not adapter Is Nothing Then
+                adapter.Dispose()
             End If
             If Not mycomd_ce Is Nothing Then
                 mycomd_ce.Dispose()
