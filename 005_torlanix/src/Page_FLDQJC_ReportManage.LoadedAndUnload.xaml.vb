@@ -165,7 +165,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             If polling_pg1 IsNot Nothing Then polling_pg1.Sstop()
             polling_pg1 = Nothing
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
     ' The detail panels and the grid all follow dada_t's first table, after each of the load's queries.

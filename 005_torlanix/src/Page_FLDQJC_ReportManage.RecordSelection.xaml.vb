@@ -64,7 +64,7 @@ Partial Public Class Page_FLDQJC_ReportManage
                             adapter.Fill(dada_item)
                             FLDQJC_TestItemDataGrid.ItemsSource = dada_item.Tables(0).DefaultView
                         Catch ex As Exception
-                            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+                            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
                         Finally
                             If conn_dada IsNot Nothing Then conn_dada.Close()
                         End Try
@@ -197,7 +197,7 @@ Partial Public Class Page_FLDQJC_ReportManage
 
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
 
 
@@ -210,7 +210,7 @@ Partial Public Class Page_FLDQJC_ReportManage
                 ' which asks for manual entry. A future date is refused, and the text box is left
                 ' unchanged.
                 If CDate(Me.DatePicker_TestDate.Text) > Now() Then
-                    MsgBox("所选日期大于当前日期，日期选择错误！", 16, "提示")
+                    MsgBox("所选日期大于当前日期，日期选择错误！", MsgBoxStyle.Critical, "提示")
                     Exit Sub
                 End If
                 ' The year is written with four digits and the month and day padded to two, so
@@ -219,7 +219,7 @@ Partial Public Class Page_FLDQJC_ReportManage
                 Me.TextBox_TestDate.Focus()
             End If
         Catch ex As Exception
-            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", 16, "错误")
+            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", MsgBoxStyle.Critical, "错误")
             Me.TextBox_TestDate.Focus()
         End Try
     End Sub
@@ -228,14 +228,14 @@ Partial Public Class Page_FLDQJC_ReportManage
         Try
             If Len(Trim(Me.DatePicker_LastRecheckDate.Text)) > 0 Then
                 If CDate(Me.DatePicker_LastRecheckDate.Text) > Now() Then
-                    MsgBox("所选日期大于当前日期，日期选择错误！", 16, "提示")
+                    MsgBox("所选日期大于当前日期，日期选择错误！", MsgBoxStyle.Critical, "提示")
                     Exit Sub
                 End If
                 Me.TextBox_LastRecheckDate.Text = Format(CDate(Me.DatePicker_LastRecheckDate.Text), "yyyy年MM月dd日")
                 Me.TextBox_LastRecheckDate.Focus()
             End If
         Catch ex As Exception
-            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", 16, "错误")
+            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", MsgBoxStyle.Critical, "错误")
             Me.TextBox_LastRecheckDate.Focus()
         End Try
     End Sub
@@ -250,7 +250,7 @@ Partial Public Class Page_FLDQJC_ReportManage
                 Me.TextBox_RegistryDate.Focus()
             End If
         Catch ex As Exception
-            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", 16, "错误")
+            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", MsgBoxStyle.Critical, "错误")
             Me.TextBox_RegistryDate.Focus()
         End Try
     End Sub
@@ -310,7 +310,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
     Private Sub ComboBox_ProtectionGrade_DropDownClosed(sender As Object, e As EventArgs) Handles ComboBox_ProtectionGrade.DropDownClosed
@@ -321,7 +321,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
     Private Sub ComboBox_DangerNotice_DropDownClosed(sender As Object, e As EventArgs) Handles ComboBox_DangerNotice.DropDownClosed
@@ -332,7 +332,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
     Private Sub ComboBox_FJ_number_DropDownClosed(sender As Object, e As EventArgs) Handles ComboBox_FJ_number.DropDownClosed
@@ -343,7 +343,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 
@@ -358,7 +358,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
     Private Sub ComboBox_TestNature_DropDownClosed(sender As Object, e As EventArgs) Handles ComboBox_TestNature.DropDownClosed
@@ -369,7 +369,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 
