@@ -78,7 +78,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             End If
         Catch ex As Exception
             Cursor = Cursors.Arrow
-            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
             Exit Sub
         End Try
     End Sub
@@ -129,7 +129,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             End If
         Catch ex As Exception
             Cursor = Cursors.Arrow
-            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
             Exit Sub
         End Try
     End Sub
@@ -180,7 +180,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             End If
         Catch ex As Exception
             Cursor = Cursors.Arrow
-            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
             Exit Sub
         End Try
     End Sub
@@ -227,7 +227,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             ProgressBar()
         Catch ex As Exception
             Cursor = Cursors.Arrow
-            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
             Exit Sub
         End Try
     End Sub
@@ -318,7 +318,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             GC.Collect()
         Catch ex As Exception
             Cursor = Cursors.Arrow
-            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
             Exit Sub
         End Try
     End Sub
@@ -331,7 +331,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             TabControl_UnitName.Margin = New Thickness(2, WrapPanel_Main.ActualHeight - 1, 2, 0)
         Catch ex As Exception
             Cursor = Cursors.Arrow
-            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
             Exit Sub
         End Try
     End Sub
@@ -345,7 +345,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             End If
         Catch ex As Exception
             Cursor = Cursors.Arrow
-            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
             Exit Sub
         End Try
     End Sub
@@ -374,7 +374,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             End If
         Catch ex As Exception
             Cursor = Cursors.Arrow
-            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
             Exit Sub
         End Try
     End Sub
@@ -393,7 +393,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             End If
         Catch ex As Exception
             Cursor = Cursors.Arrow
-            MsgBox("错误:FLDQJC_BasicInformationDataGrid_SelectionChanged " + ex.Message, 16, SoftWare_Name)
+            MsgBox("错误:FLDQJC_BasicInformationDataGrid_SelectionChanged " + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
             Exit Sub
         End Try
     End Sub
@@ -413,7 +413,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             add_win.ShowDialog()
         Catch ex As Exception
             Cursor = Cursors.Arrow
-            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
             Exit Sub
         End Try
     End Sub
@@ -431,7 +431,7 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             Return i
         Catch ex As Exception
             Cursor = Cursors.Arrow
-            MsgBox("错误：" + ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
             ' The string is converted to the Integer 0 on return.
             Get_Requred_Number = "0"
             Exit Function
