@@ -431,9 +431,9 @@ Partial Public Class Page_FLDQJC_UnitsFile
                     ' duplicates are already stored, so the message also asks for the extra
                     ' records to be deleted.
                     If IS_Exist_count = 1 Then
-                        MsgBox("机构<" & TextBox_BRName.Text & ">已经存在，数量为:" & IS_Exist_count.ToString & "个，不能重复添加！", 64, "提示")
+                        MsgBox("机构<" & TextBox_BRName.Text & ">已经存在，数量为:" & IS_Exist_count.ToString & "个，不能重复添加！", MsgBoxStyle.Information, "提示")
                     Else
-                        MsgBox("机构<" & TextBox_BRName.Text & ">已经存在，数量为:" & IS_Exist_count.ToString & "个，不能重复添加，原来已经有重复的记录，请删除不需要的记录！", 64, "提示")
+                        MsgBox("机构<" & TextBox_BRName.Text & ">已经存在，数量为:" & IS_Exist_count.ToString & "个，不能重复添加，原来已经有重复的记录，请删除不需要的记录！", MsgBoxStyle.Information, "提示")
                     End If
                     ' The rejected name is cleared and focus returned, so the user cannot leave
                     ' the field with a duplicate.
