@@ -30,7 +30,7 @@ Public Class Page_FLSJSH_Main_sub1
             Me.Cursor = Input.Cursors.Arrow
         Catch ex As Exception
             Me.Cursor = Input.Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 
@@ -53,7 +53,7 @@ Public Class Page_FLSJSH_Main_sub1
             Me.Cursor = Input.Cursors.Arrow
         Catch ex As Exception
             Me.Cursor = Input.Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 
@@ -105,7 +105,7 @@ Public Class Page_FLSJSH_Main_sub1
 
             Exit Sub
         Catch ex As Exception
-            MsgBox("错误：" & ex.Message, 16, "错误")
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, "错误")
         End Try
     End Sub
 
@@ -140,7 +140,7 @@ Public Class Page_FLSJSH_Main_sub1
             End Select
         Catch ex As Exception
             Me.Cursor = Input.Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 
@@ -160,7 +160,7 @@ Public Class Page_FLSJSH_Main_sub1
                 End If
             End If
         Catch ex As Exception
-            MsgBox("错误：" & ex.Message, 16, "提示")
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, "提示")
         End Try
     End Sub
 
@@ -176,7 +176,7 @@ Public Class Page_FLSJSH_Main_sub1
             End If
             Me.Cursor = Input.Cursors.Arrow
         Catch ex As Exception
-            MsgBox("出现错误！", 16, "错误")
+            MsgBox("出现错误！", MsgBoxStyle.Critical, "错误")
             Me.Cursor = Input.Cursors.Arrow
         End Try
     End Sub
@@ -208,7 +208,7 @@ Public Class Page_FLSJSH_Main_sub1
             End If
 
         Catch ex As Exception
-            MsgBox("错误：" & ex.Message, 16, "错误")
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, "错误")
         End Try
     End Sub
 
