@@ -114,8 +114,8 @@ Partial Public Class Page_FLSJSH_XJ
 
             If TextBox_AllBuiltArea.Text = "" Then
                 Dim msgResult As String
-                msgResult = MsgBox("确定要不填写建筑面积吗？如果不填写建筑面积,会直接影响您的费的核算！", 36, "提示")
-                If msgResult = 6 Then
+                msgResult = MsgBox("确定要不填写建筑面积吗？如果不填写建筑面积,会直接影响您的费的核算！", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "提示")
+                If msgResult = MsgBoxResult.Yes Then
                     TextBox_AllBuiltArea.Text = "0"
                 Else
                     TextBox_AllBuiltArea.Focus()
@@ -381,9 +381,9 @@ Partial Public Class Page_FLSJSH_XJ
                 TabItem_tblItem.Focus()
                 Dim msgResult As String
 
-                msgResult = MsgBox("是否添加子项目信息！", 36, "提示")
+                msgResult = MsgBox("是否添加子项目信息！", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "提示")
                 '判断是否要填写子项目的信息
-                If msgResult = 6 Then
+                If msgResult = MsgBoxResult.Yes Then
                     TabItem_tblSubItem.IsEnabled = True
 
                     TabItem_tblItem.IsEnabled = False
@@ -392,7 +392,7 @@ Partial Public Class Page_FLSJSH_XJ
                         Button_SubAddNew_Click(sender, e)
                     Catch ex As Exception
                         Me.Cursor = Cursors.Arrow
-                        MsgBox("错误：" + ex.Message, 16, "辽宁省防雷业务综合管理平台")
+                        MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, "辽宁省防雷业务综合管理平台")
                         Exit Sub
                     End Try
                 Else
@@ -411,7 +411,7 @@ Partial Public Class Page_FLSJSH_XJ
             Me.Cursor = Cursors.Arrow
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" + ex.Message, 16, "辽宁省防雷业务综合管理平台")
+            MsgBox("错误：" + ex.Message, MsgBoxStyle.Critical, "辽宁省防雷业务综合管理平台")
             Exit Sub
         End Try
 
