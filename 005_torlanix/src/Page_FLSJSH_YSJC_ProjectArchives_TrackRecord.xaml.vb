@@ -66,7 +66,7 @@ Public Class Page_FLSJSH_YSJC_ProjectArchives_TrackRecord
 
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 16 + 0, SYS_IsRegister.SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, SYS_IsRegister.SoftWare_Name)
             Exit Sub
         End Try
     End Sub
@@ -82,68 +82,68 @@ Public Class Page_FLSJSH_YSJC_ProjectArchives_TrackRecord
 
             '检测是否输入信息不完整
             If TextBox_ItemName.Text = "" Then
-                MsgBox("项目名称不能为空！", 64, "提示")
+                MsgBox("项目名称不能为空！", MsgBoxStyle.Information, "提示")
                 TextBox_ItemName.Focus()
                 Exit Sub
                 
             ElseIf TextBox_ItemDescribe.Text = "" Then
-                MsgBox("项目内容不能为空！", 64, "提示")
+                MsgBox("项目内容不能为空！", MsgBoxStyle.Information, "提示")
                 TextBox_ItemDescribe.Focus()
                 Exit Sub
 
             ElseIf TextBox_TrackTime.Text = "" Then
-                MsgBox("跟踪时间不能为空！", 64, "提示")
+                MsgBox("跟踪时间不能为空！", MsgBoxStyle.Information, "提示")
                 TextBox_TrackTime.Focus()
                 Exit Sub
 
             ElseIf TextBox_TrackPeople.Text = "" Then
-                MsgBox("跟踪人不能为空！", 64, "提示")
+                MsgBox("跟踪人不能为空！", MsgBoxStyle.Information, "提示")
                 TextBox_TrackPeople.Focus()
                 Exit Sub
 
             ElseIf TextBox_TrackCategory.Text = "" Then
-                MsgBox("跟踪类别不能为空！", 64, "提示")
+                MsgBox("跟踪类别不能为空！", MsgBoxStyle.Information, "提示")
                 TextBox_TrackCategory.Focus()
                 Exit Sub
 
             ElseIf TextBox_TrackDescribe.Text = "" Then
-                MsgBox("情况描述不能为空！", 64, "提示")
+                MsgBox("情况描述不能为空！", MsgBoxStyle.Information, "提示")
                 TextBox_TrackDescribe.Focus()
                 Exit Sub
 
             ElseIf TextBox_TrackObject.Text = "" Then
-                MsgBox("跟踪对象不能为空！", 64, "提示")
+                MsgBox("跟踪对象不能为空！", MsgBoxStyle.Information, "提示")
                 TextBox_TrackObject.Focus()
                 Exit Sub
 
             ElseIf TextBox_TrackObject_Name.Text = "" Then
-                MsgBox("对方负责人不能为空！", 64, "提示")
+                MsgBox("对方负责人不能为空！", MsgBoxStyle.Information, "提示")
                 TextBox_TrackObject_Name.Focus()
                 Exit Sub
 
             ElseIf TextBox_TrackObject_Post.Text = "" Then
-                MsgBox("对方负责人职务不能为空！", 64, "提示")
+                MsgBox("对方负责人职务不能为空！", MsgBoxStyle.Information, "提示")
                 TextBox_TrackObject_Post.Focus()
                 Exit Sub
 
             ElseIf TextBox_phone.Text = "" Then
-                MsgBox("对方负责人电话不能为空！", 64, "提示")
+                MsgBox("对方负责人电话不能为空！", MsgBoxStyle.Information, "提示")
                 TextBox_phone.Focus()
                 Exit Sub
 
 
             ElseIf TextBox_tel.Text = "" Then
-                MsgBox("对方负责人电话不能为空！", 64, "提示")
+                MsgBox("对方负责人电话不能为空！", MsgBoxStyle.Information, "提示")
                 TextBox_tel.Focus()
                 Exit Sub
 
             ElseIf TextBox_way.Text = "" Then
-                MsgBox("洽谈方式不能为空！", 64, "提示")
+                MsgBox("洽谈方式不能为空！", MsgBoxStyle.Information, "提示")
                 TextBox_way.Focus()
                 Exit Sub
 
             ElseIf TextBox_TrackObject_Reply.Text = "" Then
-                MsgBox("对方答复不能为空！", 64, "提示")
+                MsgBox("对方答复不能为空！", MsgBoxStyle.Information, "提示")
                 TextBox_TrackObject_Reply.Focus()
                 Exit Sub
 
@@ -171,9 +171,9 @@ Public Class Page_FLSJSH_YSJC_ProjectArchives_TrackRecord
             the_svc.EXE_SQL_CAL("", sql, returnValue, returnInt, IsTrue, False, IsTrue, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
 
             If returnValue = "执行成功！" Then
-                MsgBox("保存成功！", 64, "提示")
+                MsgBox("保存成功！", MsgBoxStyle.Information, "提示")
             Else
-                MsgBox("错误：" & returnValue, 16 + 0, "提示")
+                MsgBox("错误：" & returnValue, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "提示")
                 Exit Sub
                 
             End If
@@ -181,7 +181,7 @@ Public Class Page_FLSJSH_YSJC_ProjectArchives_TrackRecord
             Me.Close()
 
         Catch ex As Exception
-            MsgBox("错误：" & ex.Message, 16 + 0, "提示")
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "提示")
             Exit Sub
         End Try
 
@@ -219,7 +219,7 @@ Public Class Page_FLSJSH_YSJC_ProjectArchives_TrackRecord
         Try
             If Len(Trim(DatePicker_TrackTime.Text)) > 0 Then
                 If CDate(DatePicker_TrackTime.Text) > Now Then
-                    MsgBox("所选日期大于当前日期，日期选择错误！", 16 + 0, "提示")
+                    MsgBox("所选日期大于当前日期，日期选择错误！", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "提示")
                     Exit Sub
                 End If
 
@@ -227,7 +227,7 @@ Public Class Page_FLSJSH_YSJC_ProjectArchives_TrackRecord
                 TextBox_TrackTime.Focus()
             End If
         Catch ex As Exception
-            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", 16 + 0, "错误")
+            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "错误")
             TextBox_TrackTime.Focus()
             Exit Sub
         End Try
