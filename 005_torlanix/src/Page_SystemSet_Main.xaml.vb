@@ -163,7 +163,7 @@ Partial Public Class Page_SystemSet_Main
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
     End Sub
@@ -195,7 +195,7 @@ Partial Public Class Page_SystemSet_Main
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
 
@@ -219,7 +219,7 @@ Partial Public Class Page_SystemSet_Main
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
     End Sub
@@ -243,7 +243,7 @@ Partial Public Class Page_SystemSet_Main
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
     End Sub
@@ -267,7 +267,7 @@ Partial Public Class Page_SystemSet_Main
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
     End Sub
@@ -289,7 +289,7 @@ Partial Public Class Page_SystemSet_Main
             End If
             Me.Cursor = Cursors.Arrow
         Catch ex As Exception
-            MsgBox("出现错误！", 0 + 16, "错误")
+            MsgBox("出现错误！", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "错误")
             Me.Cursor = Cursors.Arrow
         End Try
     End Sub
@@ -297,7 +297,7 @@ Partial Public Class Page_SystemSet_Main
     Private Sub Border_BGMB_MouseDown(sender As System.Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Border_BGMB.MouseDown
         Try
         Catch ex As Exception
-            MsgBox("错误：" & ex.Message, 0 + 16, "错误")
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "错误")
         End Try
     End Sub
 
@@ -319,7 +319,7 @@ Partial Public Class Page_SystemSet_Main
             End If
             Me.Cursor = Cursors.Arrow
         Catch ex As Exception
-            MsgBox("出现错误！", 0 + 16, "错误")
+            MsgBox("出现错误！", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "错误")
             Me.Cursor = Cursors.Arrow
         End Try
     End Sub
@@ -359,7 +359,7 @@ Partial Public Class Page_SystemSet_Main
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
     End Sub
@@ -384,7 +384,7 @@ Partial Public Class Page_SystemSet_Main
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
     End Sub
@@ -409,7 +409,7 @@ Partial Public Class Page_SystemSet_Main
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
     End Sub
@@ -429,7 +429,7 @@ Partial Public Class Page_SystemSet_Main
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
     End Sub
@@ -655,7 +655,7 @@ Partial Public Class Page_SystemSet_Main
             End Select
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("权限加载时出现错误！" & vbCr & "错误原因：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("权限加载时出现错误！" & vbCr & "错误原因：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
             Border_unitset.IsEnabled = False
             Me.Menu_Button1.IsEnabled = False
             Me.Menu_Button2.IsEnabled = False
@@ -692,7 +692,7 @@ Partial Public Class Page_SystemSet_Main
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
     End Sub
@@ -725,7 +725,7 @@ Partial Public Class Page_SystemSet_Main
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 
@@ -746,7 +746,7 @@ Partial Public Class Page_SystemSet_Main
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 End Class
