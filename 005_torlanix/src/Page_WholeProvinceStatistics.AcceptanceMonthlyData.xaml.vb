@@ -44,11 +44,11 @@ Partial Public Class Page_WholeProvinceStatistics
             End Select
             If (txtMsg <> "执行成功！") Then
                 Me.Cursor = Cursors.Arrow
-                MsgBox("对basicinfo_units操作时出现错误，错误原因：" & txtMsg, 48, "提示")
+                MsgBox("对basicinfo_units操作时出现错误，错误原因：" & txtMsg, MsgBoxStyle.Exclamation, "提示")
                 Return False
             End If
             If txtAffectRows = 0 Then
-                MsgBox("没有要查询的数据！" & txtMsg, 48, "提示")
+                MsgBox("没有要查询的数据！" & txtMsg, MsgBoxStyle.Exclamation, "提示")
                 Return False
             End If
 

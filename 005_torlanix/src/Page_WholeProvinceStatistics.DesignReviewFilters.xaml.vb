@@ -81,7 +81,7 @@ Partial Public Class Page_WholeProvinceStatistics
                 ' start year is an empty string, so any end date is rejected until a start date is
                 ' picked.
                 If str_jsrq1 > str_ksrq1 Or str_jsrq1 < str_ksrq1 Then
-                    MsgBox("只能查询相同年度的数据，不能跨年度查询！", 64, SoftWare_Name)
+                    MsgBox("只能查询相同年度的数据，不能跨年度查询！", MsgBoxStyle.Information, SoftWare_Name)
                     Exit Sub
                 End If
 
