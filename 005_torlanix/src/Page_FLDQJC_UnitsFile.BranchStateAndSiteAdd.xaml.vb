@@ -198,7 +198,7 @@ Partial Public Class Page_FLDQJC_UnitsFile
 
             is_edit3(True)
             Label_UnitsFileSite.Content = "正在添加检测场所信息..."
-            Label_UnitsFileSite.Visibility = 0
+            Label_UnitsFileSite.Visibility = Windows.Visibility.Visible
 
             Dim newRow As DataRow
             newRow = dada_Site.Tables(0).NewRow()

@@ -180,8 +180,7 @@ Class Page_FLSJSH_Main_sub
             ' can open while a task is running.
             If e.ChangedButton = MouseButton.Left And e.ClickCount = 1 Then
                 Dim win As NavigationWindow = New NavigationWindow()
-                ' 0 is WindowStyle.None.
-                win.WindowStyle = 0
+                win.WindowStyle = WindowStyle.None
                 win.Background = Brushes.Transparent
                 win.BorderThickness = New Thickness(2)
                 win.BorderBrush = New SolidColorBrush(Color.FromArgb(80, 97, 121, 150))
