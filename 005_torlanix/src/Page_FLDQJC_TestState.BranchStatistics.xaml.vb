@@ -293,7 +293,7 @@ Partial Public Class Page_FLDQJC_TestState
 
 
                                             Trace.Write("第" & i.ToString & "次循环（共" & i.ToString + "次循环）：" + i4.ToString + vbCr)
-                                            If CDate(DateAdd(DateInterval.Day, 10, CDate(d7))) > CDate(myds.Tables(0).Rows(0).Item("ValidDate").ToString) Then
+                                            If DateAdd(DateInterval.Day, 10, CDate(d7)) > CDate(myds.Tables(0).Rows(0).Item("ValidDate").ToString) Then
                                                 i3 += 1
                                                 If nextrisk = 0 Then
                                                     nextrisk = 1
