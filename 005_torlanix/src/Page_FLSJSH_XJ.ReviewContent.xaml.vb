@@ -244,9 +244,9 @@ Partial Public Class Page_FLSJSH_XJ
         Try
             ' Only tab index 2 builds the report; index 0 does nothing.
             Select Case TabControl1.SelectedIndex
-                Case CInt("2")
+                Case 2
                     Load_Report3()
-                Case CInt("0")
+                Case 0
             End Select
         Catch ex As System.Exception
             Me.Cursor = Cursors.Arrow

@@ -99,7 +99,7 @@ Partial Public Class Page_FLYSJC_XJZH
                     txtAffectRows = 0
                     ' Success is recognised only by the exact message text below. Any other text,
                     ' including an empty one, is treated as a failure.
-                    Call the_svc.EXESQL_insert_items(dataset_item, "", "", txtMsg, txtAffectRows, e2, CType(3, String), Province, DetectionUnit, LicenseNumber, sp1, True)
+                    Call the_svc.EXESQL_insert_items(dataset_item, "", "", txtMsg, txtAffectRows, e2, "3", Province, DetectionUnit, LicenseNumber, sp1, True)
                     If txtMsg = "执行成功！" Then
                         If ReportType = "建筑塔吊" Then
                             MsgBox("检测项目数据保存成功！", vbInformation + vbOKOnly, "提示")

@@ -451,7 +451,7 @@ Partial Public Class Page_WholeProvinceStatistics
             Select Case SYS_IsRegister.AuthorizeMode
                 Case "C3", "A1", "B2"
                     '调整为正常的单机版模式，更好做
-                    Dim My_Progress As New Class_Progress("进度", "正在加载统计报表...", CInt("20"))
+                    Dim My_Progress As New Class_Progress("进度", "正在加载统计报表...", 20)
                     Try
                         Me.Cursor = Cursors.Wait
                         My_Progress.Start()

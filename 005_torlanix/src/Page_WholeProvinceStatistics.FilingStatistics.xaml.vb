@@ -20,7 +20,7 @@ Partial Public Class Page_WholeProvinceStatistics
         ' FLDQJC_Province_site table from every serviced agency's database. The progress window is
         ' created before the Try so the Catch can stop it. It is only started once the input
         ' checks pass, so those early exits leave nothing to close.
-        Dim Pb As New Class_Progress("进度", "正在统计分析数据...", CInt("60"))
+        Dim Pb As New Class_Progress("进度", "正在统计分析数据...", 60)
         Try
             '++++++++++++
             Dim ii, ij, ik, il As Integer  '循环
