@@ -85,7 +85,6 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                 ' Tables(0) throws rather than returning Nothing when the set holds no table, and
                 ' dada_t itself must not be Nothing. Either case is reported by the Catch.
                 If dada_t.Tables(0) IsNot Nothing Then
-                    Dim Ma3 As New DataSet
                     Dim tab3 As New DataTable("t2")
                     ' Clone copies the columns without the rows and replaces the empty "t2" table
                     ' made above, so the copy has the source's schema.
@@ -123,7 +122,6 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     MsgBox("无相关数据可供显示", MsgBoxStyle.Information, SoftWare_Name)
                 Else
                     If dada_t.Tables(0) IsNot Nothing Then
-                        Dim Ma3 As New DataSet
                         Dim tab3 As New DataTable("t2")
                         tab3 = dada_t.Tables(0).Clone
                         ' DetectionCycle is not tested here, so rows of every cycle with this tag
@@ -152,7 +150,6 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             button_is_selected(2)
             If secondfindclick = True Then
                 If dada_t.Tables(0) IsNot Nothing Then
-                    Dim Ma3 As New DataSet
                     Dim tab3 As New DataTable("t2")
                     tab3 = dada_t.Tables(0).Clone
                     Dim a3 = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'1' and CurrentStatusTag <'3'")
@@ -172,7 +169,6 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     MsgBox("无相关数据可供显示", MsgBoxStyle.Information, SoftWare_Name)
                 Else
                     If dada_t.Tables(0) IsNot Nothing Then
-                        Dim Ma3 As New DataSet
                         Dim tab3 As New DataTable("t2")
                         tab3 = dada_t.Tables(0).Clone
                         Dim a3 = dada_t.Tables(0).Select("CurrentStatusTag >'1'  and CurrentStatusTag <'3'")
@@ -198,7 +194,6 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             button_is_selected(3)
             If secondfindclick = True Then
                 If dada_t.Tables(0) IsNot Nothing Then
-                    Dim Ma3 As New DataSet
                     Dim tab3 As New DataTable("t2")
                     tab3 = dada_t.Tables(0).Clone
                     Dim a3 = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'2' and CurrentStatusTag <'4'")
@@ -218,7 +213,6 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     MsgBox("无相关数据可供显示", MsgBoxStyle.Information, SoftWare_Name)
                 Else
                     If dada_t.Tables(0) IsNot Nothing Then
-                        Dim Ma3 As New DataSet
                         Dim tab3 As New DataTable("t2")
                         tab3 = dada_t.Tables(0).Clone
                         Dim a3 = dada_t.Tables(0).Select("CurrentStatusTag >'2' and CurrentStatusTag <'4'")
@@ -244,7 +238,6 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             button_is_selected(4)
             If secondfindclick = True Then
                 If dada_t.Tables(0) IsNot Nothing Then
-                    Dim Ma3 As New DataSet
                     Dim tab3 As New DataTable("t2")
                     tab3 = dada_t.Tables(0).Clone
                     Dim a3 = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'3' and CurrentStatusTag <'5'")
@@ -264,7 +257,6 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     MsgBox("无相关数据可供显示", MsgBoxStyle.Information, SoftWare_Name)
                 Else
                     If dada_t.Tables(0) IsNot Nothing Then
-                        Dim Ma3 As New DataSet
                         Dim tab3 As New DataTable("t2")
                         tab3 = dada_t.Tables(0).Clone
                         Dim a3 = dada_t.Tables(0).Select("CurrentStatusTag >'3' and CurrentStatusTag <'5'")
@@ -290,7 +282,6 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             button_is_selected(5)
             If secondfindclick = True Then
                 If dada_t.Tables(0) IsNot Nothing Then
-                    Dim Ma3 As New DataSet
                     Dim tab3 As New DataTable("t2")
                     tab3 = dada_t.Tables(0).Clone
                     Dim a3 = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'4' and CurrentStatusTag <'6'")
@@ -310,7 +301,6 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     MsgBox("无相关数据可供显示", MsgBoxStyle.Information, SoftWare_Name)
                 Else
                     If dada_t.Tables(0) IsNot Nothing Then
-                        Dim Ma3 As New DataSet
                         Dim tab3 As New DataTable("t2")
                         tab3 = dada_t.Tables(0).Clone
                         Dim a3 = dada_t.Tables(0).Select("CurrentStatusTag >'4' and CurrentStatusTag <'6'")
@@ -335,7 +325,6 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             button_is_selected(6)
             If secondfindclick = True Then
                 If dada_t.Tables(0) IsNot Nothing Then
-                    Dim Ma3 As New DataSet
                     Dim tab3 As New DataTable("t2")
                     tab3 = dada_t.Tables(0).Clone
                     Dim a3 = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'5' and CurrentStatusTag <'7'")
@@ -355,7 +344,6 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     MsgBox("无相关数据可供显示", MsgBoxStyle.Information, SoftWare_Name)
                 Else
                     If dada_t.Tables(0) IsNot Nothing Then
-                        Dim Ma3 As New DataSet
                         Dim tab3 As New DataTable("t2")
                         tab3 = dada_t.Tables(0).Clone
                         Dim a3 = dada_t.Tables(0).Select("CurrentStatusTag >'5' and CurrentStatusTag <'7'")
@@ -381,7 +369,6 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             button_is_selected(7)
             If secondfindclick = True Then
                 If dada_t.Tables(0) IsNot Nothing Then
-                    Dim Ma3 As New DataSet
                     Dim tab3 As New DataTable("t2")
                     tab3 = dada_t.Tables(0).Clone
                     Dim a3 = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'6' and CurrentStatusTag <'8'")
@@ -401,7 +388,6 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     MsgBox("无相关数据可供显示", MsgBoxStyle.Information, SoftWare_Name)
                 Else
                     If dada_t.Tables(0) IsNot Nothing Then
-                        Dim Ma3 As New DataSet
                         Dim tab3 As New DataTable("t2")
                         tab3 = dada_t.Tables(0).Clone
                         Dim a3 = dada_t.Tables(0).Select("CurrentStatusTag >'6' and CurrentStatusTag <'8'")
@@ -427,7 +413,6 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             button_is_selected(8)
             If secondfindclick = True Then
                 If dada_t.Tables(0) IsNot Nothing Then
-                    Dim Ma3 As New DataSet
                     Dim tab3 As New DataTable("t2")
                     tab3 = dada_t.Tables(0).Clone
                     Dim a3 = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'7' and CurrentStatusTag <'9'")
@@ -447,7 +432,6 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     MsgBox("无相关数据可供显示", MsgBoxStyle.Information, SoftWare_Name)
                 Else
                     If dada_t.Tables(0) IsNot Nothing Then
-                        Dim Ma3 As New DataSet
                         Dim tab3 As New DataTable("t2")
                         tab3 = dada_t.Tables(0).Clone
                         Dim a3 = dada_t.Tables(0).Select("CurrentStatusTag >'7' and CurrentStatusTag <'9'")
