@@ -266,8 +266,8 @@ Public Class Page_FLDQJC_ParameterSet
 
     Private Sub DD_ReportTypeDataGrid_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles DD_ReportTypeDataGrid.MouseDoubleClick
         Try
-            Dim a As Window_Sitetype_View = New Window_Sitetype_View
-            a.ShowDialog()
+            Dim siteTypeWindow As Window_Sitetype_View = New Window_Sitetype_View
+            siteTypeWindow.ShowDialog()
             the_reporttype_id = Me.DD_ReportTypeDataGrid.SelectedItem("ReportTypeID").ToString
         Catch ex As Exception
             Me.Cursor = Input.Cursors.Arrow
@@ -289,12 +289,12 @@ Public Class Page_FLDQJC_ParameterSet
     End Sub
 
     Private Sub Button14_Click_1(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles Button14.Click
-        Dim a As Window_System_Uploadhead
+        Dim uploadWindow As Window_System_Uploadhead
         Try
             If DD_ReportTypeDataGrid.SelectedIndex >= 0 Then
-                a = New Window_System_Uploadhead(2)
-                a.the_update_name = DD_ReportTypeDataGrid.SelectedItem("ReportTypeID").ToString
-                a.ShowDialog()
+                uploadWindow = New Window_System_Uploadhead(2)
+                uploadWindow.the_update_name = DD_ReportTypeDataGrid.SelectedItem("ReportTypeID").ToString
+                uploadWindow.ShowDialog()
             Else
                 MsgBox("先选择要修改的记录", vbCritical + vbOKOnly, SoftWare_Name)
             End If
