@@ -276,7 +276,7 @@ Public Class Page_FLDQJC_ParameterSet
         End Try
     End Sub
 
-    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button55.Click
+    Private Sub Button55_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button55.Click
         Me.Close()
     End Sub
 

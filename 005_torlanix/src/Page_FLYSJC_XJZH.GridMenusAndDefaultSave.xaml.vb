@@ -328,7 +328,7 @@ Partial Public Class Page_FLYSJC_XJZH
         End Try
     End Sub
 
-    Private Sub TextBlock2_MouseEnter(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseEventArgs) Handles TextBlock22.MouseEnter
+    Private Sub TextBlock22_MouseEnter(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseEventArgs) Handles TextBlock22.MouseEnter
         Try
 
             Me.Cursor = Cursors.Hand
@@ -343,7 +343,7 @@ Partial Public Class Page_FLYSJC_XJZH
         End Try
     End Sub
 
-    Private Sub TextBlock2_MouseLeave(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseEventArgs) Handles TextBlock22.MouseLeave
+    Private Sub TextBlock22_MouseLeave(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseEventArgs) Handles TextBlock22.MouseLeave
         Try
             Me.Cursor = Cursors.Arrow
             ' Hide rather than Close: a closed WPF window can't be shown again on the next
@@ -355,11 +355,11 @@ Partial Public Class Page_FLYSJC_XJZH
         End Try
     End Sub
 
-    Private Sub TextBlock2_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseEventArgs) Handles TextBlock22.MouseMove
+    Private Sub TextBlock22_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseEventArgs) Handles TextBlock22.MouseMove
 
     End Sub
 
-    Private Sub TextBlock2_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles TextBlock22.MouseDown
+    Private Sub TextBlock22_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles TextBlock22.MouseDown
         Try
             ' The reference PDF is expected under app_path, in file/FLYS_TEMPLATE.
             Dim pdfWindow As New Window_PDF_Show(app_path + "file/FLYS_TEMPLATE/接地电阻.pdf")

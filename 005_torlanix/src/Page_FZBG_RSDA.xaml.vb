@@ -483,7 +483,7 @@ Partial Public Class Page_FZBG_RSDA
         End Try
     End Sub
 
-    Private Sub TextBox5_LostFocus(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles TextBox_Name.LostFocus
+    Private Sub TextBox_Name_LostFocus(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles TextBox_Name.LostFocus
         Try
             Dim DataOpt As Class_DataOpt
             DataOpt = New Class_DataOpt(ConntionString_SQL)

@@ -172,7 +172,7 @@ Partial Public Class Page_TypeSet
     ''' <summary>
     ''' Closes the window without saving anything still pending in the grids.
     ''' </summary>
-    Private Sub Button5_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button55.Click
+    Private Sub Button55_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button55.Click
         Me.Close()
     End Sub
 
