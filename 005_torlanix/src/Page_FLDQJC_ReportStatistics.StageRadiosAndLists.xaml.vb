@@ -85,24 +85,24 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                 ' Tables(0) throws rather than returning Nothing when the set holds no table, and
                 ' dada_t itself must not be Nothing. Either case is reported by the Catch.
                 If dada_t.Tables(0) IsNot Nothing Then
-                    Dim tab3 As New DataTable("t2")
+                    Dim stageTable As New DataTable("t2")
                     ' Clone copies the columns without the rows and replaces the empty "t2" table
                     ' made above, so the copy has the source's schema.
-                    tab3 = dada_t.Tables(0).Clone
+                    stageTable = dada_t.Tables(0).Clone
                     ' Both ends of the tag range are excluded: for whole-number tags, '0' to '2'
                     ' leaves only tag 1. This branch has no zero-count check, so an empty match
                     ' just clears the grid without a message.
-                    Dim a3 = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'0' and CurrentStatusTag <'2'")
+                    Dim stageRows = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'0' and CurrentStatusTag <'2'")
                     ' Select returns an empty array when nothing matches. GetUpperBound(0) is then
                     ' -1, the loop does not run, and the grid shows an empty table.
-                    For i = 0 To a3.GetUpperBound(0)
+                    For i = 0 To stageRows.GetUpperBound(0)
                         ' A DataRow belongs to a single table, so rows from dada_t are copied with
-                        ' ImportRow. Adding them to tab3 directly would throw.
-                        tab3.ImportRow(a3(i))
+                        ' ImportRow. Adding them to stageTable directly would throw.
+                        stageTable.ImportRow(stageRows(i))
                     Next
                     ' Each click binds a new view over a fresh copy, replacing what the grid
-                    ' showed before. Edits made in the grid change tab3, not dada_t.
-                    FLDQJC_BasicInformationDataGrid.ItemsSource = tab3.DefaultView
+                    ' showed before. Edits made in the grid change stageTable, not dada_t.
+                    FLDQJC_BasicInformationDataGrid.ItemsSource = stageTable.DefaultView
                 End If
                 Call Report_Button_QB()
             Else
@@ -122,15 +122,15 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     MsgBox("无相关数据可供显示", MsgBoxStyle.Information, SoftWare_Name)
                 Else
                     If dada_t.Tables(0) IsNot Nothing Then
-                        Dim tab3 As New DataTable("t2")
-                        tab3 = dada_t.Tables(0).Clone
+                        Dim stageTable As New DataTable("t2")
+                        stageTable = dada_t.Tables(0).Clone
                         ' DetectionCycle is not tested here, so rows of every cycle with this tag
                         ' are listed.
-                        Dim a3 = dada_t.Tables(0).Select("CurrentStatusTag >'0' and CurrentStatusTag <'2'")
-                        For i = 0 To a3.GetUpperBound(0)
-                            tab3.ImportRow(a3(i))
+                        Dim stageRows = dada_t.Tables(0).Select("CurrentStatusTag >'0' and CurrentStatusTag <'2'")
+                        For i = 0 To stageRows.GetUpperBound(0)
+                            stageTable.ImportRow(stageRows(i))
                         Next
-                        FLDQJC_BasicInformationDataGrid.ItemsSource = tab3.DefaultView
+                        FLDQJC_BasicInformationDataGrid.ItemsSource = stageTable.DefaultView
                     End If
                     ' Runs only when the count is non-zero. The half-yearly branch never calls it.
                     Call ProgressBar()
@@ -150,13 +150,13 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             button_is_selected(2)
             If secondfindclick = True Then
                 If dada_t.Tables(0) IsNot Nothing Then
-                    Dim tab3 As New DataTable("t2")
-                    tab3 = dada_t.Tables(0).Clone
-                    Dim a3 = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'1' and CurrentStatusTag <'3'")
-                    For i = 0 To a3.GetUpperBound(0)
-                        tab3.ImportRow(a3(i))
+                    Dim stageTable As New DataTable("t2")
+                    stageTable = dada_t.Tables(0).Clone
+                    Dim stageRows = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'1' and CurrentStatusTag <'3'")
+                    For i = 0 To stageRows.GetUpperBound(0)
+                        stageTable.ImportRow(stageRows(i))
                     Next
-                    FLDQJC_BasicInformationDataGrid.ItemsSource = tab3.DefaultView
+                    FLDQJC_BasicInformationDataGrid.ItemsSource = stageTable.DefaultView
                 End If
                 Call Report_Button_QB()
             Else
@@ -169,13 +169,13 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     MsgBox("无相关数据可供显示", MsgBoxStyle.Information, SoftWare_Name)
                 Else
                     If dada_t.Tables(0) IsNot Nothing Then
-                        Dim tab3 As New DataTable("t2")
-                        tab3 = dada_t.Tables(0).Clone
-                        Dim a3 = dada_t.Tables(0).Select("CurrentStatusTag >'1'  and CurrentStatusTag <'3'")
-                        For i = 0 To a3.GetUpperBound(0)
-                            tab3.ImportRow(a3(i))
+                        Dim stageTable As New DataTable("t2")
+                        stageTable = dada_t.Tables(0).Clone
+                        Dim stageRows = dada_t.Tables(0).Select("CurrentStatusTag >'1'  and CurrentStatusTag <'3'")
+                        For i = 0 To stageRows.GetUpperBound(0)
+                            stageTable.ImportRow(stageRows(i))
                         Next
-                        FLDQJC_BasicInformationDataGrid.ItemsSource = tab3.DefaultView
+                        FLDQJC_BasicInformationDataGrid.ItemsSource = stageTable.DefaultView
                     End If
                     Call ProgressBar()
                 End If
@@ -194,13 +194,13 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             button_is_selected(3)
             If secondfindclick = True Then
                 If dada_t.Tables(0) IsNot Nothing Then
-                    Dim tab3 As New DataTable("t2")
-                    tab3 = dada_t.Tables(0).Clone
-                    Dim a3 = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'2' and CurrentStatusTag <'4'")
-                    For i = 0 To a3.GetUpperBound(0)
-                        tab3.ImportRow(a3(i))
+                    Dim stageTable As New DataTable("t2")
+                    stageTable = dada_t.Tables(0).Clone
+                    Dim stageRows = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'2' and CurrentStatusTag <'4'")
+                    For i = 0 To stageRows.GetUpperBound(0)
+                        stageTable.ImportRow(stageRows(i))
                     Next
-                    FLDQJC_BasicInformationDataGrid.ItemsSource = tab3.DefaultView
+                    FLDQJC_BasicInformationDataGrid.ItemsSource = stageTable.DefaultView
                 End If
                 Call Report_Button_QB()
             Else
@@ -213,13 +213,13 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     MsgBox("无相关数据可供显示", MsgBoxStyle.Information, SoftWare_Name)
                 Else
                     If dada_t.Tables(0) IsNot Nothing Then
-                        Dim tab3 As New DataTable("t2")
-                        tab3 = dada_t.Tables(0).Clone
-                        Dim a3 = dada_t.Tables(0).Select("CurrentStatusTag >'2' and CurrentStatusTag <'4'")
-                        For i = 0 To a3.GetUpperBound(0)
-                            tab3.ImportRow(a3(i))
+                        Dim stageTable As New DataTable("t2")
+                        stageTable = dada_t.Tables(0).Clone
+                        Dim stageRows = dada_t.Tables(0).Select("CurrentStatusTag >'2' and CurrentStatusTag <'4'")
+                        For i = 0 To stageRows.GetUpperBound(0)
+                            stageTable.ImportRow(stageRows(i))
                         Next
-                        FLDQJC_BasicInformationDataGrid.ItemsSource = tab3.DefaultView
+                        FLDQJC_BasicInformationDataGrid.ItemsSource = stageTable.DefaultView
                     End If
                     Call ProgressBar()
                 End If
@@ -238,13 +238,13 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             button_is_selected(4)
             If secondfindclick = True Then
                 If dada_t.Tables(0) IsNot Nothing Then
-                    Dim tab3 As New DataTable("t2")
-                    tab3 = dada_t.Tables(0).Clone
-                    Dim a3 = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'3' and CurrentStatusTag <'5'")
-                    For i = 0 To a3.GetUpperBound(0)
-                        tab3.ImportRow(a3(i))
+                    Dim stageTable As New DataTable("t2")
+                    stageTable = dada_t.Tables(0).Clone
+                    Dim stageRows = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'3' and CurrentStatusTag <'5'")
+                    For i = 0 To stageRows.GetUpperBound(0)
+                        stageTable.ImportRow(stageRows(i))
                     Next
-                    FLDQJC_BasicInformationDataGrid.ItemsSource = tab3.DefaultView
+                    FLDQJC_BasicInformationDataGrid.ItemsSource = stageTable.DefaultView
                 End If
                 Call Report_Button_QB()
             Else
@@ -257,13 +257,13 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     MsgBox("无相关数据可供显示", MsgBoxStyle.Information, SoftWare_Name)
                 Else
                     If dada_t.Tables(0) IsNot Nothing Then
-                        Dim tab3 As New DataTable("t2")
-                        tab3 = dada_t.Tables(0).Clone
-                        Dim a3 = dada_t.Tables(0).Select("CurrentStatusTag >'3' and CurrentStatusTag <'5'")
-                        For i = 0 To a3.GetUpperBound(0)
-                            tab3.ImportRow(a3(i))
+                        Dim stageTable As New DataTable("t2")
+                        stageTable = dada_t.Tables(0).Clone
+                        Dim stageRows = dada_t.Tables(0).Select("CurrentStatusTag >'3' and CurrentStatusTag <'5'")
+                        For i = 0 To stageRows.GetUpperBound(0)
+                            stageTable.ImportRow(stageRows(i))
                         Next
-                        FLDQJC_BasicInformationDataGrid.ItemsSource = tab3.DefaultView
+                        FLDQJC_BasicInformationDataGrid.ItemsSource = stageTable.DefaultView
                     End If
                     Call ProgressBar()
                 End If
@@ -282,13 +282,13 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             button_is_selected(5)
             If secondfindclick = True Then
                 If dada_t.Tables(0) IsNot Nothing Then
-                    Dim tab3 As New DataTable("t2")
-                    tab3 = dada_t.Tables(0).Clone
-                    Dim a3 = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'4' and CurrentStatusTag <'6'")
-                    For i = 0 To a3.GetUpperBound(0)
-                        tab3.ImportRow(a3(i))
+                    Dim stageTable As New DataTable("t2")
+                    stageTable = dada_t.Tables(0).Clone
+                    Dim stageRows = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'4' and CurrentStatusTag <'6'")
+                    For i = 0 To stageRows.GetUpperBound(0)
+                        stageTable.ImportRow(stageRows(i))
                     Next
-                    FLDQJC_BasicInformationDataGrid.ItemsSource = tab3.DefaultView
+                    FLDQJC_BasicInformationDataGrid.ItemsSource = stageTable.DefaultView
                 End If
                 Call Report_Button_QB()
             Else
@@ -301,13 +301,13 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     MsgBox("无相关数据可供显示", MsgBoxStyle.Information, SoftWare_Name)
                 Else
                     If dada_t.Tables(0) IsNot Nothing Then
-                        Dim tab3 As New DataTable("t2")
-                        tab3 = dada_t.Tables(0).Clone
-                        Dim a3 = dada_t.Tables(0).Select("CurrentStatusTag >'4' and CurrentStatusTag <'6'")
-                        For i = 0 To a3.GetUpperBound(0)
-                            tab3.ImportRow(a3(i))
+                        Dim stageTable As New DataTable("t2")
+                        stageTable = dada_t.Tables(0).Clone
+                        Dim stageRows = dada_t.Tables(0).Select("CurrentStatusTag >'4' and CurrentStatusTag <'6'")
+                        For i = 0 To stageRows.GetUpperBound(0)
+                            stageTable.ImportRow(stageRows(i))
                         Next
-                        FLDQJC_BasicInformationDataGrid.ItemsSource = tab3.DefaultView
+                        FLDQJC_BasicInformationDataGrid.ItemsSource = stageTable.DefaultView
                     End If
                     Call ProgressBar()
                 End If
@@ -325,13 +325,13 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             button_is_selected(6)
             If secondfindclick = True Then
                 If dada_t.Tables(0) IsNot Nothing Then
-                    Dim tab3 As New DataTable("t2")
-                    tab3 = dada_t.Tables(0).Clone
-                    Dim a3 = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'5' and CurrentStatusTag <'7'")
-                    For i = 0 To a3.GetUpperBound(0)
-                        tab3.ImportRow(a3(i))
+                    Dim stageTable As New DataTable("t2")
+                    stageTable = dada_t.Tables(0).Clone
+                    Dim stageRows = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'5' and CurrentStatusTag <'7'")
+                    For i = 0 To stageRows.GetUpperBound(0)
+                        stageTable.ImportRow(stageRows(i))
                     Next
-                    FLDQJC_BasicInformationDataGrid.ItemsSource = tab3.DefaultView
+                    FLDQJC_BasicInformationDataGrid.ItemsSource = stageTable.DefaultView
                 End If
                 Call Report_Button_QB()
             Else
@@ -344,13 +344,13 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     MsgBox("无相关数据可供显示", MsgBoxStyle.Information, SoftWare_Name)
                 Else
                     If dada_t.Tables(0) IsNot Nothing Then
-                        Dim tab3 As New DataTable("t2")
-                        tab3 = dada_t.Tables(0).Clone
-                        Dim a3 = dada_t.Tables(0).Select("CurrentStatusTag >'5' and CurrentStatusTag <'7'")
-                        For i = 0 To a3.GetUpperBound(0)
-                            tab3.ImportRow(a3(i))
+                        Dim stageTable As New DataTable("t2")
+                        stageTable = dada_t.Tables(0).Clone
+                        Dim stageRows = dada_t.Tables(0).Select("CurrentStatusTag >'5' and CurrentStatusTag <'7'")
+                        For i = 0 To stageRows.GetUpperBound(0)
+                            stageTable.ImportRow(stageRows(i))
                         Next
-                        FLDQJC_BasicInformationDataGrid.ItemsSource = tab3.DefaultView
+                        FLDQJC_BasicInformationDataGrid.ItemsSource = stageTable.DefaultView
                     End If
                     Call ProgressBar()
                 End If
@@ -369,13 +369,13 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             button_is_selected(7)
             If secondfindclick = True Then
                 If dada_t.Tables(0) IsNot Nothing Then
-                    Dim tab3 As New DataTable("t2")
-                    tab3 = dada_t.Tables(0).Clone
-                    Dim a3 = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'6' and CurrentStatusTag <'8'")
-                    For i = 0 To a3.GetUpperBound(0)
-                        tab3.ImportRow(a3(i))
+                    Dim stageTable As New DataTable("t2")
+                    stageTable = dada_t.Tables(0).Clone
+                    Dim stageRows = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'6' and CurrentStatusTag <'8'")
+                    For i = 0 To stageRows.GetUpperBound(0)
+                        stageTable.ImportRow(stageRows(i))
                     Next
-                    FLDQJC_BasicInformationDataGrid.ItemsSource = tab3.DefaultView
+                    FLDQJC_BasicInformationDataGrid.ItemsSource = stageTable.DefaultView
                 End If
                 Call Report_Button_QB()
             Else
@@ -388,13 +388,13 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     MsgBox("无相关数据可供显示", MsgBoxStyle.Information, SoftWare_Name)
                 Else
                     If dada_t.Tables(0) IsNot Nothing Then
-                        Dim tab3 As New DataTable("t2")
-                        tab3 = dada_t.Tables(0).Clone
-                        Dim a3 = dada_t.Tables(0).Select("CurrentStatusTag >'6' and CurrentStatusTag <'8'")
-                        For i = 0 To a3.GetUpperBound(0)
-                            tab3.ImportRow(a3(i))
+                        Dim stageTable As New DataTable("t2")
+                        stageTable = dada_t.Tables(0).Clone
+                        Dim stageRows = dada_t.Tables(0).Select("CurrentStatusTag >'6' and CurrentStatusTag <'8'")
+                        For i = 0 To stageRows.GetUpperBound(0)
+                            stageTable.ImportRow(stageRows(i))
                         Next
-                        FLDQJC_BasicInformationDataGrid.ItemsSource = tab3.DefaultView
+                        FLDQJC_BasicInformationDataGrid.ItemsSource = stageTable.DefaultView
                     End If
                     Call ProgressBar()
                 End If
@@ -413,13 +413,13 @@ Partial Public Class Page_FLDQJC_ReportStatistics
             button_is_selected(8)
             If secondfindclick = True Then
                 If dada_t.Tables(0) IsNot Nothing Then
-                    Dim tab3 As New DataTable("t2")
-                    tab3 = dada_t.Tables(0).Clone
-                    Dim a3 = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'7' and CurrentStatusTag <'9'")
-                    For i = 0 To a3.GetUpperBound(0)
-                        tab3.ImportRow(a3(i))
+                    Dim stageTable As New DataTable("t2")
+                    stageTable = dada_t.Tables(0).Clone
+                    Dim stageRows = dada_t.Tables(0).Select("DetectionCycle = '半年' and CurrentStatusTag >'7' and CurrentStatusTag <'9'")
+                    For i = 0 To stageRows.GetUpperBound(0)
+                        stageTable.ImportRow(stageRows(i))
                     Next
-                    FLDQJC_BasicInformationDataGrid.ItemsSource = tab3.DefaultView
+                    FLDQJC_BasicInformationDataGrid.ItemsSource = stageTable.DefaultView
                 End If
                 Call Report_Button_QB()
             Else
@@ -432,13 +432,13 @@ Partial Public Class Page_FLDQJC_ReportStatistics
                     MsgBox("无相关数据可供显示", MsgBoxStyle.Information, SoftWare_Name)
                 Else
                     If dada_t.Tables(0) IsNot Nothing Then
-                        Dim tab3 As New DataTable("t2")
-                        tab3 = dada_t.Tables(0).Clone
-                        Dim a3 = dada_t.Tables(0).Select("CurrentStatusTag >'7' and CurrentStatusTag <'9'")
-                        For i = 0 To a3.GetUpperBound(0)
-                            tab3.ImportRow(a3(i))
+                        Dim stageTable As New DataTable("t2")
+                        stageTable = dada_t.Tables(0).Clone
+                        Dim stageRows = dada_t.Tables(0).Select("CurrentStatusTag >'7' and CurrentStatusTag <'9'")
+                        For i = 0 To stageRows.GetUpperBound(0)
+                            stageTable.ImportRow(stageRows(i))
                         Next
-                        FLDQJC_BasicInformationDataGrid.ItemsSource = tab3.DefaultView
+                        FLDQJC_BasicInformationDataGrid.ItemsSource = stageTable.DefaultView
                     End If
                     Call ProgressBar()
                 End If
