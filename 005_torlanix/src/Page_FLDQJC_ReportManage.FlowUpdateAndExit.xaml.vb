@@ -318,8 +318,8 @@ Partial Public Class Page_FLDQJC_ReportManage
     '项目数用
     Public Function TestItemNumber(ByVal MeasureValue As String, ByVal TestItemUnit As String) As Int16      '检测项目个数（确定整改要求符号）
         Try
-            Dim ABC As String
-            ABC = ""
+            Dim measureText As String
+            measureText = ""
             Dim i As Integer
             i = 0
             Dim j As Integer
@@ -328,25 +328,25 @@ Partial Public Class Page_FLDQJC_ReportManage
             NumberJ = 0
             Dim NumberN As Int16      '检测项目数
 
-            Dim A, B
+            Dim groups, readings
 
-            ABC = Trim(MeasureValue)
+            measureText = Trim(MeasureValue)
 
             ' These placeholder marks mean nothing was measured, so the count is 0.
-            If ABC = "--" Or ABC = "-" Or ABC = "——" Or ABC = "/" Then
+            If measureText = "--" Or measureText = "-" Or measureText = "——" Or measureText = "/" Then
                 NumberN = 0
-            ElseIf IsNumeric(ABC) Or ABC = "∞" Then
+            ElseIf IsNumeric(measureText) Or measureText = "∞" Then
                 NumberN = 1
             Else
-                A = Split(ABC, "/")
+                groups = Split(measureText, "/")
                 ' "/" separates groups; empty groups are skipped and only numeric pieces or "∞"
                 ' are counted.
-                If UBound(A) > 0 Then
-                    For i = LBound(A) To UBound(A)
-                        If Len(Trim(A(i))) > 0 Then
-                            B = Split(Trim(A(i)), "、")   '完成拆
-                            For j = LBound(B) To UBound(B)
-                                If IsNumeric(B(j)) Or B(j) = "∞" Then
+                If UBound(groups) > 0 Then
+                    For i = LBound(groups) To UBound(groups)
+                        If Len(Trim(groups(i))) > 0 Then
+                            readings = Split(Trim(groups(i)), "、")   '完成拆
+                            For j = LBound(readings) To UBound(readings)
+                                If IsNumeric(readings(j)) Or readings(j) = "∞" Then
                                     NumberJ = NumberJ + 1
                                     NumberN = NumberJ
                                 End If
@@ -354,11 +354,11 @@ Partial Public Class Page_FLDQJC_ReportManage
                         End If
                     Next
                 Else
-                    ' With no "/" the array has one element and i is still 0, so A(i) is the whole
+                    ' With no "/" the array has one element and i is still 0, so groups(i) is the whole
                     ' trimmed value.
-                    B = Split(Trim(A(i)), "、")   '完成拆
-                    For j = LBound(B) To UBound(B)
-                        If IsNumeric(B(j)) Or B(j) = "∞" Then
+                    readings = Split(Trim(groups(i)), "、")   '完成拆
+                    For j = LBound(readings) To UBound(readings)
+                        If IsNumeric(readings(j)) Or readings(j) = "∞" Then
                             NumberJ = NumberJ + 1
                             NumberN = NumberJ
                         End If
