@@ -567,8 +567,8 @@ Partial Public Class Page_FLDQJC_ReportManage
             dataedit = 1
             ' The "good" resource must exist and be a Button. Otherwise the next line throws, and
             ' the catch below shows the error.
-            Dim fsdfe As Button = Me.Resources("good")
-            fsdfe.IsEnabled = True
+            Dim goodButton As Button = Me.Resources("good")
+            goodButton.IsEnabled = True
             ' Edit is disabled and add, cancel and save are enabled, so edit mode cannot be
             ' entered twice.
             Me.Button_TestItemEdit_M.IsEnabled = False

@@ -43,10 +43,10 @@ Partial Public Class Page_FLDQJC_ReportManage
                 dada_item_yh.Tables(0).Rows.Add(dr)
                 WrapPanel10.Visibility = Windows.Visibility.Visible
                 
-                Dim t1 As TabControl = New TabControl
-                Dim thicknes As New Thickness(0, 22, 0, 2)
-                t1 = Me.TabControl2
-                t1.Margin = thicknes
+                Dim tabs As TabControl = New TabControl
+                Dim margin As New Thickness(0, 22, 0, 2)
+                tabs = Me.TabControl2
+                tabs.Margin = margin
             Else
                 Dim dr1 As DataRow
                 dr1 = dada_item_yh.Tables(0).NewRow
@@ -163,10 +163,10 @@ Partial Public Class Page_FLDQJC_ReportManage
             TabItem_Report.IsEnabled = True
             TabItem_Report.IsHitTestVisible = True
             WrapPanel10.Visibility = Windows.Visibility.Collapsed
-            Dim t1 As TabControl = New TabControl
-            Dim thicknes As New Thickness(0, -5, 0, 2)
-            t1 = Me.TabControl2
-            t1.Margin = thicknes
+            Dim tabs As TabControl = New TabControl
+            Dim margin As New Thickness(0, -5, 0, 2)
+            tabs = Me.TabControl2
+            tabs.Margin = margin
             ' The operation is logged only after a successful update; any exception before this
             ' skips the log.
             FUN_OperationLog.OperationLog(TextBox_SiteYearID.Text.ToString, TextBox_UnitName.Text, TextBox_UnitID.Text.ToString, "FLDQJC_BasicInformation", "FLDQJC_BasicInformation", "定期检测", "报告管理", ReportType, "修改保存隐患", "修改保存隐患", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)
