@@ -453,8 +453,8 @@ Public Class Page_FLDQJC_Main1
     '设置Button背景色
     Private Sub Set_Button_color(ByVal mark As String)
         Try
-            Dim brush211 As New SolidColorBrush(Color.FromRgb(12, 41, 142))
-            brush211.Opacity = 0.7
+            Dim buttonBrush As New SolidColorBrush(Color.FromRgb(12, 41, 142))
+            buttonBrush.Opacity = 0.7
             ' mark holds one character per shortcut in the panel's order, from Border_DAJL to
             ' Border_TJHZ, with Border_Exit left out. For example, "000100000" highlights only
             ' Border_JCBG. The comparison with the number 1 converts the character to a number, so
