@@ -64,11 +64,11 @@ hWndNewParent As Integer) As Long
     ''' shows until every site is plotted, and Me.Show at the end is what makes the window appear.
     ''' </summary>
     Private Sub Load_Maps(ByVal strMap As String)
-        Dim P As New Class_Progress("加载进度", "正在加载地图，请稍后...", 40)
+        Dim mapProgress As New Class_Progress("加载进度", "正在加载地图，请稍后...", 40)
         Dim R As DataRowView = Nothing
         Try
             Me.Hide()
-            P.Start()
+            mapProgress.Start()
             ' On a reload, the previous map control, the memory table and every open catalog table
             ' are released first, so the "ani" table can be created again under the same name.
             If UserControl_ShowMaps Is Nothing Then
@@ -252,8 +252,8 @@ hWndNewParent As Integer) As Long
                 R.EndEdit()
             Next
             Me.Show()
-            P.Sstop()
-            P = Nothing
+            mapProgress.Sstop()
+            mapProgress = Nothing
 
             Me.Cursor = Cursors.Arrow
             Call_Window.Cursor = Cursors.Arrow
@@ -261,8 +261,8 @@ hWndNewParent As Integer) As Long
             ' The window was hidden at the start and is shown again on this path. The progress
             ' box and the cursors are restored here as well.
             Me.Show()
-            P.Sstop()
-            P = Nothing
+            mapProgress.Sstop()
+            mapProgress = Nothing
             Me.Cursor = Cursors.Arrow
             Call_Window.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
