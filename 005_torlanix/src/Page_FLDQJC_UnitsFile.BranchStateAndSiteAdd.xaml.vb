@@ -87,12 +87,12 @@ Partial Public Class Page_FLDQJC_UnitsFile
     ''' </summary>
     Private Sub View_PP1(sender As Object, e As RoutedEventArgs)
         Try
-            Dim B As String
+            Dim branchId As String
 
-            B = FLJC_UnitsFile_BranchDataGrid.SelectedItem("BranchID").ToString
+            branchId = FLJC_UnitsFile_BranchDataGrid.SelectedItem("BranchID").ToString
             ' Single quotes in the BranchID are doubled because the value is put straight into the
             ' SQL text.
-            daSet = the_svc.EXE_SQL_CAL("", "Select * From FLDQJC_BasicInformation Where TestMark>=1 and BranchID= '" & B.Replace("'", "''") & "'", txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+            daSet = the_svc.EXE_SQL_CAL("", "Select * From FLDQJC_BasicInformation Where TestMark>=1 and BranchID= '" & branchId.Replace("'", "''") & "'", txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
             ' Zero affected rows means no reports, and no report window is opened.
             If txtAffectRows = 0 Then
                 MsgBox("该机构没有检测报告！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
