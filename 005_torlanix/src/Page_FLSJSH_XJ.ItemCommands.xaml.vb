@@ -15,36 +15,36 @@ Partial Public Class Page_FLSJSH_XJ
     ''' </summary>
     Private Sub Item_Judge()
         Try
-            Dim a As Integer
+            Dim parsedInteger As Integer
             ' This check sets Msg but does not focus the box or stop, so the checks below still
             ' run. A later failure can show a second message and move the focus.
-            If Integer.TryParse(TextBox_ItemNameReportStatus.Text, a) Then
+            If Integer.TryParse(TextBox_ItemNameReportStatus.Text, parsedInteger) Then
             Else
                 MsgBox("请检查报告状态", MsgBoxStyle.Information, "提示")
                 Msg = "2"
             End If
-            If Integer.TryParse(TextBox_TimeLimit.Text, a) Then
+            If Integer.TryParse(TextBox_TimeLimit.Text, parsedInteger) Then
             Else
                 MsgBox("请重新输入时限", MsgBoxStyle.Information, "提示")
                 TextBox_TimeLimit.Focus()
                 Msg = "2"
                 Exit Sub
             End If
-            If Integer.TryParse(TextBox_CurrentStatusTag.Text, a) Then
+            If Integer.TryParse(TextBox_CurrentStatusTag.Text, parsedInteger) Then
             Else
                 MsgBox("请重新输入状态标识", MsgBoxStyle.Information, "提示")
                 TextBox_CurrentStatusTag.Focus()
                 Msg = "2"
                 Exit Sub
             End If
-            If Integer.TryParse(TextBox_BuildNum.Text, a) Then
+            If Integer.TryParse(TextBox_BuildNum.Text, parsedInteger) Then
             Else
                 MsgBox("请重新输入单体栋数", MsgBoxStyle.Information, "提示")
                 TextBox_BuildNum.Focus()
                 Msg = "2"
                 Exit Sub
             End If
-            If Integer.TryParse(TextBox_BlueprintNum.Text, a) Then
+            If Integer.TryParse(TextBox_BlueprintNum.Text, parsedInteger) Then
             Else
                 MsgBox("请重新输入图纸张数", MsgBoxStyle.Information, "提示")
                 TextBox_BlueprintNum.Focus()
@@ -167,8 +167,8 @@ Partial Public Class Page_FLSJSH_XJ
             ' that, and the window is not opened.
             SJSH_ItemID = TypeDescriptor.GetConverter(ConvertGuid).ConvertFrom(TextBox_ItemID.Text)
             SJSH_ItemNO = Me.TextBox_ItemNO.Text
-            Dim a As New Window_FLSJSH_FGGF()
-            a.ShowDialog()
+            Dim fggfWindow As New Window_FLSJSH_FGGF()
+            fggfWindow.ShowDialog()
         Catch ex As Exception
             Me.Cursor = System.Windows.Input.Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -183,10 +183,10 @@ Partial Public Class Page_FLSJSH_XJ
             SJSH_ItemName = Me.TextBox_ItemName.Text
             SJSH_ItemDescribe = Me.TextBox_ItemDescribe.Text
             SJSH_ItemNO = Me.TextBox_ItemNO.Text
-            Dim a As New Window_FLSJSH_ItemComments()
+            Dim commentsWindow As New Window_FLSJSH_ItemComments()
             ' The window is modeless and keeps a reference to this page.
-            a.abc = Me
-            a.Show()
+            commentsWindow.abc = Me
+            commentsWindow.Show()
         Catch ex As Exception
             Me.Cursor = System.Windows.Input.Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -197,9 +197,9 @@ Partial Public Class Page_FLSJSH_XJ
             CommentsType = "Comments_View"
             ' This uses the selected sub-item ID, not the project ID.
             SJSH_SubItemID = TypeDescriptor.GetConverter(ConvertGuid).ConvertFrom(TextBox_SubItemID.Text)
-            Dim a As New Window_FLSJSH_ItemComments()
-            a.abc = Me
-            a.Show()
+            Dim commentsWindow As New Window_FLSJSH_ItemComments()
+            commentsWindow.abc = Me
+            commentsWindow.Show()
 
         Catch ex As System.Exception
             Me.Cursor = System.Windows.Input.Cursors.Arrow
@@ -213,9 +213,9 @@ Partial Public Class Page_FLSJSH_XJ
             SJSH_ItemName = Me.TextBox_ItemName.Text
             SJSH_ItemDescribe = Me.TextBox_ItemDescribe.Text
             SJSH_ItemNO = Me.TextBox_ItemNO.Text
-            Dim a As New Window_FLSJSH_ItemComments()
-            a.abc = Me
-            a.Show()
+            Dim commentsWindow As New Window_FLSJSH_ItemComments()
+            commentsWindow.abc = Me
+            commentsWindow.Show()
         Catch ex As Exception
             Me.Cursor = System.Windows.Input.Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -224,9 +224,9 @@ Partial Public Class Page_FLSJSH_XJ
     Private Sub Button_UpData_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_UpData.Click
         Try
             FileType = "设计评价"
-            Dim a As New Window_Public_FileStore()
-            a.FLSJPJ_Page = Me
-            a.ShowDialog()
+            Dim fileStoreWindow As New Window_Public_FileStore()
+            fileStoreWindow.FLSJPJ_Page = Me
+            fileStoreWindow.ShowDialog()
         Catch ex As Exception
             Me.Cursor = System.Windows.Input.Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -235,8 +235,8 @@ Partial Public Class Page_FLSJSH_XJ
     Private Sub Button_PrintHZ_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_PrintHZ.Click
         Try
             ItemID_HZ = TypeDescriptor.GetConverter(ConvertGuid).ConvertFrom(TextBox_ItemID.Text)
-            Dim a As New Window_FLSJSH_PrintHZ()
-            a.Show()
+            Dim printWindow As New Window_FLSJSH_PrintHZ()
+            printWindow.Show()
 
         Catch ex As Exception
             Me.Cursor = System.Windows.Input.Cursors.Arrow
@@ -246,8 +246,8 @@ Partial Public Class Page_FLSJSH_XJ
     Private Sub Button_GeneralComments_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles Button_GeneralComments.Click
         Try
             ItemID_HZ = TypeDescriptor.GetConverter(ConvertGuid).ConvertFrom(TextBox_ItemID.Text)
-            Dim a As New Window_FLSJSH_PrintYJ()
-            a.ShowDialog()
+            Dim printWindow As New Window_FLSJSH_PrintYJ()
+            printWindow.ShowDialog()
         Catch ex As Exception
             Me.Cursor = System.Windows.Input.Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
@@ -256,8 +256,8 @@ Partial Public Class Page_FLSJSH_XJ
     Private Sub Button5_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button5.Click
         Try
             ItemID_HZ = TypeDescriptor.GetConverter(ConvertGuid).ConvertFrom(TextBox_ItemID.Text)
-            Dim a As New Window_FLSJSH_SFTZ()
-            a.ShowDialog()
+            Dim sftzWindow As New Window_FLSJSH_SFTZ()
+            sftzWindow.ShowDialog()
         Catch ex As Exception
             Me.Cursor = System.Windows.Input.Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
