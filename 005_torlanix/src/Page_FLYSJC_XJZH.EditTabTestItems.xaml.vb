@@ -104,11 +104,11 @@ Partial Public Class Page_FLYSJC_XJZH
             Dim da As SqlDataReader = Nothing
             If MsgBox("请确定检测项目、数据输入完整，确认吗？", MsgBoxStyle.YesNo + MsgBoxStyle.Question, SoftWare_Name) = MsgBoxResult.Yes Then
                 Dim i As Integer = 0
-                Dim iii As Integer = FLYSJC_TestItemDataGrid.Items.Count - 1
+                Dim lastIndex As Integer = FLYSJC_TestItemDataGrid.Items.Count - 1
                 Dim dv As DataRowView
                 ' Checking stops at the first incomplete row, and nothing is written in that case.
                 ' ToString turns DBNull into "", so null fields also count as empty.
-                For i = 0 To iii
+                For i = 0 To lastIndex
                     dv = CType(FLYSJC_TestItemDataGrid.Items(i), DataRowView)
                     If dv("ItemCategory2").ToString = "" Then
                         MsgBox("序号为： <" & dv("SequenceNumber").ToString & "> 的检测项目类别为空，请检查完整性！", vbInformation, "提示")
@@ -153,9 +153,9 @@ Partial Public Class Page_FLYSJC_XJZH
         Try
             If MsgBox("数据完整性检查是针对检测实测值、单位、标准等不完整的项目用: - -补全，请确定没有输入的项目是否需要补全？", MsgBoxStyle.YesNo + MsgBoxStyle.Question, SoftWare_Name) = MsgBoxResult.Yes Then
                 Dim i As Integer = 0
-                Dim iii As Integer = FLYSJC_TestItemDataGrid.Items.Count - 1
+                Dim lastIndex As Integer = FLYSJC_TestItemDataGrid.Items.Count - 1
                 Dim dv As DataRowView = Nothing
-                For i = 0 To iii
+                For i = 0 To lastIndex
                     dv = Nothing
                     dv = CType(FLYSJC_TestItemDataGrid.Items(i), DataRowView)
                     ' Only measured value, unit and standard get the "--" filler. Category and

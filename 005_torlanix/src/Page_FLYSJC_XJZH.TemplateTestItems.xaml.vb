@@ -121,18 +121,18 @@ Partial Public Class Page_FLYSJC_XJZH
                         '加载隐患验收信息表格------------------------------------------------
                         dada_item_yh = New DataSet
 
-                        Dim sqlconnetion_yh As New System.Data.OleDb.OleDbConnection(Me.the_svc.GetConnectionStrings(1, True, Read_The_Net_Type, Province, DetectionUnit, LicenseNumber, sp1, True))
-                        sqlconnetion_yh.Open()
+                        Dim connection_yh As New System.Data.OleDb.OleDbConnection(Me.the_svc.GetConnectionStrings(1, True, Read_The_Net_Type, Province, DetectionUnit, LicenseNumber, sp1, True))
+                        connection_yh.Open()
                         ' OLE DB binds "?" by position, so only the order of the added parameters
                         ' matters, not the name "@SerialNumber". global_sql is appended to the
                         ' query as it is.
-                        adapter_yh.SelectCommand = New System.Data.OleDb.OleDbCommand("SELECT   *  FROM      FLYSJC_TestHiddenDanger WHERE   SerialNumber= ? " & global_sql & " order by YHSequenceNumber", sqlconnetion_yh)
+                        adapter_yh.SelectCommand = New System.Data.OleDb.OleDbCommand("SELECT   *  FROM      FLYSJC_TestHiddenDanger WHERE   SerialNumber= ? " & global_sql & " order by YHSequenceNumber", connection_yh)
                         adapter_yh.SelectCommand.Parameters.AddWithValue("@SerialNumber", TextBox_serinumber.Text)
                         ' The command builder lets later updates of adapter_yh generate their own
                         ' insert, update and delete commands from this select.
                         builder_yh = New System.Data.OleDb.OleDbCommandBuilder(adapter_yh)
                         adapter_yh.Fill(dada_item_yh)
-                        sqlconnetion_yh.Close()
+                        connection_yh.Close()
                         FLYSJC_TestHiddenDangerDataGrid.ItemsSource = dada_item_yh.Tables(0).DefaultView
                         the_times_hiden = 1
                         TabItem_TestItemInput.Visibility = Windows.Visibility.Hidden
@@ -184,16 +184,16 @@ Partial Public Class Page_FLYSJC_XJZH
                         Select Case isaddoredit
                             Case 1
                                 WrapPanel10.Visibility = Windows.Visibility.Visible
-                                Dim aa As New TabControl
-                                Dim aam As New Thickness(0, 22, 0, 2)
-                                aa = TabControl2
-                                aa.Margin = aam
+                                Dim tabs As New TabControl
+                                Dim margin As New Thickness(0, 22, 0, 2)
+                                tabs = TabControl2
+                                tabs.Margin = margin
                             Case 2
                                 WrapPanel10.Visibility = Windows.Visibility.Hidden
-                                Dim aa As New TabControl
-                                Dim aam As New Thickness(0, -5, 0, 2)
-                                aa = TabControl2
-                                aa.Margin = aam
+                                Dim tabs As New TabControl
+                                Dim margin As New Thickness(0, -5, 0, 2)
+                                tabs = TabControl2
+                                tabs.Margin = margin
 
                         End Select
 
