@@ -563,8 +563,8 @@ Class Page_FZBG_Main
                 Exit Sub
             End If
 
-            Dim abc As New Window_FZBG_WorkPlan
-            abc.ShowDialog()
+            Dim workPlanWindow As New Window_FZBG_WorkPlan
+            workPlanWindow.ShowDialog()
         Catch ex As Exception
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, "错误")
         End Try
