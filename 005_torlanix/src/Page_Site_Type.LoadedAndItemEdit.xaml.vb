@@ -136,10 +136,10 @@ Partial Public Class Page_Site_Type
 
     Private Sub CommunicationLine()
 
-        Dim XX As New System.Xml.XmlDocument
-        XX.Load(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
+        Dim configDoc As New System.Xml.XmlDocument
+        configDoc.Load(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FLGL_DBMS2014.exe.config"))
         Dim the_value As String = ""
-        Dim list1 = XX.SelectSingleNode("configuration").SelectSingleNode("applicationSettings").SelectSingleNode("torlanix.MySettings").SelectSingleNode("setting").ChildNodes
+        Dim list1 = configDoc.SelectSingleNode("configuration").SelectSingleNode("applicationSettings").SelectSingleNode("torlanix.MySettings").SelectSingleNode("setting").ChildNodes
         For Each SN1 As System.Xml.XmlElement In list1
             If SN1.Name = "value" Then
                 If SN1.InnerText.Substring(7, 3) = "www" Then

@@ -406,7 +406,7 @@ Partial Public Class Page_Site_Type
 
     Private Sub Button_TestItemSave_M2_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles Button_TestItemSave_M2.Click
         Try
-            Dim meg_text As String = ""
+            Dim missingItems As String = ""
             ' The buttons are switched back to view mode before validation starts. If an Exit Sub
             ' below stops the save, they stay this way, and Edit must be pressed again.
             Button_TestItemEdit_M2.IsEnabled = True
@@ -493,16 +493,16 @@ Partial Public Class Page_Site_Type
                         ' joined with "、". The warning only informs the user and does not stop the
                         ' save.
                         If DataRow_x("MeasureValue").ToString = "" Or DataRow_x("MeasureValue").ToString = "--" Then
-                            If meg_text.Length > 0 Then
-                                meg_text = meg_text & "、" & DataRow_x("TestItem").ToString
+                            If missingItems.Length > 0 Then
+                                missingItems = missingItems & "、" & DataRow_x("TestItem").ToString
                             Else
-                                meg_text = DataRow_x("TestItem").ToString
+                                missingItems = DataRow_x("TestItem").ToString
                             End If
                         End If
                     End If
                 Next
-                If meg_text.Length > 0 Then
-                    MsgBox("检测项目 " & meg_text & " 有要求，但未录入，可能存在风险！", vbInformation, "提示")
+                If missingItems.Length > 0 Then
+                    MsgBox("检测项目 " & missingItems & " 有要求，但未录入，可能存在风险！", vbInformation, "提示")
                 End If
                 ' The CommandBuilder generates the UPDATE statement from the adapter's SELECT.
                 ' Update then writes every added, changed and deleted row of daset_private.
