@@ -156,9 +156,9 @@ Partial Public Class Page_SystemSet_Main
         Try
             If e.ChangedButton = Windows.Input.MouseButton.Left And e.ClickCount = 1 Then
                 Me.Cursor = Cursors.Wait
-                Dim a As New Window_System_BasicInfoSet
-                a.Style = FindResource("NoResize_Window")
-                a.ShowDialog()
+                Dim basicInfoWindow As New Window_System_BasicInfoSet
+                basicInfoWindow.Style = FindResource("NoResize_Window")
+                basicInfoWindow.ShowDialog()
                 Me.Cursor = Cursors.Arrow
             End If
         Catch ex As Exception
@@ -211,9 +211,9 @@ Partial Public Class Page_SystemSet_Main
                 End If
 
                 Me.Cursor = Cursors.Wait
-                Dim a As New Window_System_DBSet
-                a.Style = FindResource("NoResize_Window")
-                a.ShowDialog()
+                Dim dbSetWindow As New Window_System_DBSet
+                dbSetWindow.Style = FindResource("NoResize_Window")
+                dbSetWindow.ShowDialog()
 
                 Me.Cursor = Cursors.Arrow
             End If
@@ -235,9 +235,9 @@ Partial Public Class Page_SystemSet_Main
                 End If
 
                 Me.Cursor = Cursors.Wait
-                Dim a As New Window_System_Limits
-                a.Style = FindResource("NoResize_Window")
-                a.ShowDialog()
+                Dim limitsWindow As New Window_System_Limits
+                limitsWindow.Style = FindResource("NoResize_Window")
+                limitsWindow.ShowDialog()
 
                 Me.Cursor = Cursors.Arrow
             End If
@@ -283,9 +283,9 @@ Partial Public Class Page_SystemSet_Main
                     Me.Cursor = Cursors.Arrow
                     Exit Sub
                 End If
-                Dim a As New Page_FLDQJC_ParameterSet
-                a.Style = FindResource("NoResize_Window")
-                a.ShowDialog()
+                Dim parameterSetWindow As New Page_FLDQJC_ParameterSet
+                parameterSetWindow.Style = FindResource("NoResize_Window")
+                parameterSetWindow.ShowDialog()
             End If
             Me.Cursor = Cursors.Arrow
         Catch ex As Exception
@@ -376,9 +376,9 @@ Partial Public Class Page_SystemSet_Main
                     Me.Cursor = Cursors.Arrow
                     Exit Sub
                 End If
-                Dim a As New Window_System_PasswordSet
-                a.Style = FindResource("NoResize_Window")
-                a.ShowDialog()
+                Dim passwordWindow As New Window_System_PasswordSet
+                passwordWindow.Style = FindResource("NoResize_Window")
+                passwordWindow.ShowDialog()
 
                 Me.Cursor = Cursors.Arrow
             End If
@@ -401,9 +401,9 @@ Partial Public Class Page_SystemSet_Main
                 End If
 
                 Me.Cursor = Cursors.Wait
-                Dim a As New Window_System_LoginRecord
-                a.Style = FindResource("NoResize_Window")
-                a.ShowDialog()
+                Dim loginRecordWindow As New Window_System_LoginRecord
+                loginRecordWindow.Style = FindResource("NoResize_Window")
+                loginRecordWindow.ShowDialog()
 
                 Me.Cursor = Cursors.Arrow
             End If
@@ -684,9 +684,9 @@ Partial Public Class Page_SystemSet_Main
                 End If
 
                 Me.Cursor = Cursors.Wait
-                Dim a As New Window_System_DBBackup
-                a.Style = FindResource("NoResize_Window")
-                a.ShowDialog()
+                Dim backupWindow As New Window_System_DBBackup
+                backupWindow.Style = FindResource("NoResize_Window")
+                backupWindow.ShowDialog()
 
                 Me.Cursor = Cursors.Arrow
             End If
