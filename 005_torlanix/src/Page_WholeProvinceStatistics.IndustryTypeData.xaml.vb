@@ -175,62 +175,62 @@ Partial Public Class Page_WholeProvinceStatistics
             list_int3 = list_int3 + 1
 
 
-            Dim C9 As DataSet = Nothing
-            C9 = the_svc.EXE_SQL_CAL("", "select * from View_FLDQJC_IndustryGroup where  detectionunit_code = '" & unit_code & "' and testmark = 1 and siteisclosing <> 'true' and testdate >= '" & d1 & "' and testdate <= '" & d2 & "' and DetectionCycle = '半年'  " & Strsql & "order by siteid ,testdate", txtMsg, txtAffectRows, sp, False, True, Nothing, province, list_str1, LicenseNumber, False, True)
+            Dim halfYearSet As DataSet = Nothing
+            halfYearSet = the_svc.EXE_SQL_CAL("", "select * from View_FLDQJC_IndustryGroup where  detectionunit_code = '" & unit_code & "' and testmark = 1 and siteisclosing <> 'true' and testdate >= '" & d1 & "' and testdate <= '" & d2 & "' and DetectionCycle = '半年'  " & Strsql & "order by siteid ,testdate", txtMsg, txtAffectRows, sp, False, True, Nothing, province, list_str1, LicenseNumber, False, True)
             For i = 0 To txtAffectRows - 1
                 a3 = i + 1
                 a2 = 0
                 If a3 <= txtAffectRows - 1 Then
-                    If C9.Tables(0).Rows(i)("siteid").ToString = C9.Tables(0).Rows(a3)("siteid").ToString Then
+                    If halfYearSet.Tables(0).Rows(i)("siteid").ToString = halfYearSet.Tables(0).Rows(a3)("siteid").ToString Then
 
-                        If IsDBNull(C9.Tables(0).Rows(a3)("dangernotice").ToString) = False Then
-                            Dim abc As String = C9.Tables(0).Rows(a3)("dangernotice").ToString
-                            If abc = "" Then abc = "0"
-                            Dim b As Integer = Integer.Parse(abc)
+                        If IsDBNull(halfYearSet.Tables(0).Rows(a3)("dangernotice").ToString) = False Then
+                            Dim dangerNoticeText As String = halfYearSet.Tables(0).Rows(a3)("dangernotice").ToString
+                            If dangerNoticeText = "" Then dangerNoticeText = "0"
+                            Dim b As Integer = Integer.Parse(dangerNoticeText)
                             c3 += b
                         End If
-                        If IsDBNull(C9.Tables(0).Rows(a3)("FJ_number")) = False Then
-                            c4 += Integer.Parse(C9.Tables(0).Rows(a3)("FJ_number").ToString)
+                        If IsDBNull(halfYearSet.Tables(0).Rows(a3)("FJ_number")) = False Then
+                            c4 += Integer.Parse(halfYearSet.Tables(0).Rows(a3)("FJ_number").ToString)
                         End If
 
-                        If C9.Tables(0).Rows(a3)("testresult").ToString = "合格" Then
+                        If halfYearSet.Tables(0).Rows(a3)("testresult").ToString = "合格" Then
                             wudian += 1
                         End If
                         i = i + 1
-                        If IsDBNull(C9.Tables(0).Rows(i)("dangernotice")) = False Then
-                            c1 += Integer.Parse(C9.Tables(0).Rows(i)("dangernotice").ToString)
+                        If IsDBNull(halfYearSet.Tables(0).Rows(i)("dangernotice")) = False Then
+                            c1 += Integer.Parse(halfYearSet.Tables(0).Rows(i)("dangernotice").ToString)
                         End If
-                        If IsDBNull(C9.Tables(0).Rows(i)("FJ_number")) = False Then
-                            c2 += Integer.Parse(C9.Tables(0).Rows(i)("FJ_number").ToString)
+                        If IsDBNull(halfYearSet.Tables(0).Rows(i)("FJ_number")) = False Then
+                            c2 += Integer.Parse(halfYearSet.Tables(0).Rows(i)("FJ_number").ToString)
                         End If
 
-                        If C9.Tables(0).Rows(i)("testresult").ToString = "合格" Then
+                        If halfYearSet.Tables(0).Rows(i)("testresult").ToString = "合格" Then
                             haodian += 1
                         End If
 
                     Else
 
-                        If IsDBNull(C9.Tables(0).Rows(i)("dangernotice")) = False Then
-                            c1 += Integer.Parse(C9.Tables(0).Rows(i)("dangernotice").ToString)
+                        If IsDBNull(halfYearSet.Tables(0).Rows(i)("dangernotice")) = False Then
+                            c1 += Integer.Parse(halfYearSet.Tables(0).Rows(i)("dangernotice").ToString)
                         End If
-                        If IsDBNull(C9.Tables(0).Rows(i)("FJ_number")) = False Then
-                            c2 += Integer.Parse(C9.Tables(0).Rows(i)("FJ_number").ToString)
+                        If IsDBNull(halfYearSet.Tables(0).Rows(i)("FJ_number")) = False Then
+                            c2 += Integer.Parse(halfYearSet.Tables(0).Rows(i)("FJ_number").ToString)
                         End If
 
-                        If C9.Tables(0).Rows(i)("testresult").ToString = "合格" Then
+                        If halfYearSet.Tables(0).Rows(i)("testresult").ToString = "合格" Then
                             haodian += 1
                         End If
                     End If
 
                 Else
-                    If IsDBNull(C9.Tables(0).Rows(i)("dangernotice")) = False Then
-                        c1 += Integer.Parse(C9.Tables(0).Rows(i)("dangernotice").ToString)
+                    If IsDBNull(halfYearSet.Tables(0).Rows(i)("dangernotice")) = False Then
+                        c1 += Integer.Parse(halfYearSet.Tables(0).Rows(i)("dangernotice").ToString)
                     End If
-                    If IsDBNull(C9.Tables(0).Rows(i)("FJ_number")) = False Then
-                        c2 += Integer.Parse(C9.Tables(0).Rows(i)("FJ_number").ToString)
+                    If IsDBNull(halfYearSet.Tables(0).Rows(i)("FJ_number")) = False Then
+                        c2 += Integer.Parse(halfYearSet.Tables(0).Rows(i)("FJ_number").ToString)
                     End If
 
-                    If C9.Tables(0).Rows(i)("testresult").ToString = "合格" Then
+                    If halfYearSet.Tables(0).Rows(i)("testresult").ToString = "合格" Then
                         haodian += 1
                     End If
                 End If

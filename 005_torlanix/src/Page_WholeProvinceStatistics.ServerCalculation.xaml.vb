@@ -95,8 +95,8 @@ Partial Public Class Page_WholeProvinceStatistics
 
             ' Rows(0) assumes the state table holds at least one row. Call_Time is read by fixed
             ' positions as "yyyy-MM-dd HH:mm", and its seconds are dropped.
-            Dim ssa As String = DaSet.Tables(0).Rows(0).Item("Call_Time").ToString
-            Dim Set_DateTime As New DateTime(ssa.Substring(0, 4), ssa.Substring(5, 2), ssa.Substring(8, 2), ssa.Substring(11, 2), ssa.Substring(14, 2), 0)
+            Dim callTimeText As String = DaSet.Tables(0).Rows(0).Item("Call_Time").ToString
+            Dim Set_DateTime As New DateTime(callTimeText.Substring(0, 4), callTimeText.Substring(5, 2), callTimeText.Substring(8, 2), callTimeText.Substring(11, 2), callTimeText.Substring(14, 2), 0)
             Dim tss As TimeSpan = Now.Subtract(Set_DateTime)
 
             ' A request older than two hours is treated as abandoned, so this client takes it over
@@ -126,8 +126,8 @@ Partial Public Class Page_WholeProvinceStatistics
             Dim flag_not_donot_excute_sql As Boolean = False
 
             DaSet = cdo.ExecuteSQL("select *  from FLDQJC_Statistics_CityDetailed_State  ", txtMsg, txtAffectRows)
-            Dim ssa As String = DaSet.Tables(0).Rows(0).Item("Call_Time").ToString
-            Dim Set_DateTime As New DateTime(ssa.Substring(0, 4), ssa.Substring(5, 2), ssa.Substring(8, 2), ssa.Substring(11, 2), ssa.Substring(14, 2), 0)
+            Dim callTimeText As String = DaSet.Tables(0).Rows(0).Item("Call_Time").ToString
+            Dim Set_DateTime As New DateTime(callTimeText.Substring(0, 4), callTimeText.Substring(5, 2), callTimeText.Substring(8, 2), callTimeText.Substring(11, 2), callTimeText.Substring(14, 2), 0)
             Dim tss As TimeSpan = Now.Subtract(Set_DateTime)
             ' This restarts only when the request is stale and its result has not been fetched. A
             ' fetched result is handled by the next check, and both updates can run in one click.
