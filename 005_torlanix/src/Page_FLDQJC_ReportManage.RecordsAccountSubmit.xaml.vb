@@ -151,7 +151,7 @@ Partial Public Class Page_FLDQJC_ReportManage
 #Region "提交流程状态"
     Private Sub Button_Submit_Click(sender As Object, e As RoutedEventArgs) Handles Button_Submit.Click
         Try
-            Dim myprogress As New Class_Progress("请稍后", "正在提交业务流程...", "15")
+            Dim myprogress As New Class_Progress("请稍后", "正在提交业务流程...", 15)
             Me.Cursor = Cursors.Wait
 
             StartTime = Format(Now, "yyyy-MM-dd HH:mm:ss")

@@ -10,7 +10,7 @@ Partial Public Class Page_FLSJSH_XJ
     Private Sub Button_Sub_Submit_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles Button_Sub_Submit.Click
 
         Try
-            Dim p As New Class_Progress("请稍后", "正在提交业务流程...", "15")
+            Dim p As New Class_Progress("请稍后", "正在提交业务流程...", 15)
             Me.Cursor = Cursors.Wait
             StartTime = Format(Now(), "yyyy-MM-dd HH:mm:ss")
 

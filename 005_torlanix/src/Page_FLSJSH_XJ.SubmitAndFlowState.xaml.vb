@@ -8,7 +8,7 @@ Partial Public Class Page_FLSJSH_XJ
 
     Private Sub Button_Submit_Click(sender As Object, e As RoutedEventArgs) Handles Button_Submit.Click
         Try
-            Dim prgDlg As New Class_Progress("请稍后", "正在提交业务流程...", "15")
+            Dim prgDlg As New Class_Progress("请稍后", "正在提交业务流程...", 15)
             Dim NumberofAffectSubRows As String
             NumberofAffectSubRows = Nothing
             Dim DaSet As DataSet

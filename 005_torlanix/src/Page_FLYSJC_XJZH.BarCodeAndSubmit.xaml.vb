@@ -131,7 +131,7 @@ Partial Public Class Page_FLYSJC_XJZH
             Return
         End If
         Try
-            Dim bar As Class_Progress = New Class_Progress("请稍后", "正在提交业务流程...", "15")
+            Dim bar As Class_Progress = New Class_Progress("请稍后", "正在提交业务流程...", 15)
             Me.Cursor = Input.Cursors.Wait
             ' StartTime is taken before any confirmation or approval dialog, so every OperationLog
             ' interval below includes the time the user spends in those dialogs.

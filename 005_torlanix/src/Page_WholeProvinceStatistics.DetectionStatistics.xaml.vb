@@ -445,7 +445,7 @@ Partial Public Class Page_WholeProvinceStatistics
 
             Select Case SYS_IsRegister.AuthorizeMode
                 Case "C3", "A1", "B2"
-                    Dim pp As New Class_Progress("进度", "正在加载统计报表...", "20")
+                    Dim pp As New Class_Progress("进度", "正在加载统计报表...", 20)
                     Try
                         Me.Cursor = Cursors.Wait
                         pp.Start()

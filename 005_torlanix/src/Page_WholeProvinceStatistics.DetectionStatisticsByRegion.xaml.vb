@@ -462,7 +462,7 @@ Partial Public Class Page_WholeProvinceStatistics
             ' Only C3, A1 and B2 render a report here; D4 and any other mode leave without one.
             Select Case SYS_IsRegister.AuthorizeMode
                 Case "C3", "A1", "B2"
-                    Dim Progress_test As Class_Progress = New Class_Progress("进度", "正在加载统计报表...", "20")
+                    Dim Progress_test As Class_Progress = New Class_Progress("进度", "正在加载统计报表...", 20)
 
                     Try
                         Me.Cursor = Cursors.Wait

@@ -76,7 +76,7 @@ Partial Public Class Page_WholeProvinceStatistics
 
 
         Dim sWaiting As Class_Progress
-        sWaiting = New Class_Progress("进度", "正在初始化页面，请稍后...", "15")
+        sWaiting = New Class_Progress("进度", "正在初始化页面，请稍后...", 15)
         Try
             ' StyleValue must be set before ZT_Style is called with it.
             StyleValue = Me
