@@ -95,9 +95,9 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
             ' Equipment(7) picks the dialog's mode and must be set before the window is created.
             ' Mode 1 returns a person in Equipment(8).
             Equipment(7) = 1
-            Window = New torlanix.Window_Charge_Personnel
-            Window.ShowDialog()
-            If Window.DialogResult = True Then
+            personnelWindow = New torlanix.Window_Charge_Personnel
+            personnelWindow.ShowDialog()
+            If personnelWindow.DialogResult = True Then
                 ' The person is taken only when the dialog closes with OK. A cancel leaves the
                 ' field unchanged.
                 Me.TextBox_AdjustPerson.Text = Equipment(8)
@@ -111,9 +111,9 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
     Private Sub Button2_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles Button2.Click
         Try
             Equipment(7) = 1
-            Window = New torlanix.Window_Charge_Personnel
-            Window.ShowDialog()
-            If Window.DialogResult = True Then
+            personnelWindow = New torlanix.Window_Charge_Personnel
+            personnelWindow.ShowDialog()
+            If personnelWindow.DialogResult = True Then
                 Me.TextBox_InvoicePerson.Text = Equipment(8)
             End If
         Catch ex As Exception
@@ -127,9 +127,9 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
         Try
             ' Mode 2 returns a test scope in Equipment(9) instead of a person.
             Equipment(7) = 2
-            Window = New torlanix.Window_Charge_Personnel
-            Window.ShowDialog()
-            If Window.DialogResult = True Then
+            personnelWindow = New torlanix.Window_Charge_Personnel
+            personnelWindow.ShowDialog()
+            If personnelWindow.DialogResult = True Then
                 Me.TextBox_TestPopedom.Text = Equipment(9)
             End If
         Catch ex As Exception

@@ -26,10 +26,9 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
     Implements System.Windows.Markup.IComponentConnector
 
     ''' <summary>
-    ''' This field is named Window, so inside the class the bare word Window means the field, not
-    ''' the type. The type must be written out as System.Windows.Window.
+    ''' The personnel picker that the charge inputs open.
     ''' </summary>
-    Dim Window As System.Windows.Window
+    Dim personnelWindow As System.Windows.Window
     ''' <summary>
     ''' Fully qualified because System.Windows.Forms is also imported and defines its own TextBox,
     ''' so the short name would be ambiguous. The same clash is why every control type below is
