@@ -16,14 +16,14 @@ Public Class Page_FLDQJC_UnitsFile_Report
 
     Private Sub Button1_Click(sender As Object, e As RoutedEventArgs) Handles Button1.Click
         Try
-            Dim Window As Window_FLDQJC_ReportManage
+            Dim reportWindow As Window_FLDQJC_ReportManage
             Dim reporttypename, serialnumber As String
             ' With no selection, SelectedItem is Nothing and the indexer throws. Any error here
             ' shows the no-report message and leaves this window open.
-            Window = New Window_FLDQJC_ReportManage(Me.FLJC_UnitsFile_BranchDataGrid.SelectedItem("ReportTypeName").ToString, Me.FLJC_UnitsFile_BranchDataGrid.SelectedItem("SerialNumber").ToString)
+            reportWindow = New Window_FLDQJC_ReportManage(Me.FLJC_UnitsFile_BranchDataGrid.SelectedItem("ReportTypeName").ToString, Me.FLJC_UnitsFile_BranchDataGrid.SelectedItem("SerialNumber").ToString)
             reporttypename = Me.FLJC_UnitsFile_BranchDataGrid.SelectedItem("ReportTypeName").ToString
             serialnumber = Me.FLJC_UnitsFile_BranchDataGrid.SelectedItem("SerialNumber").ToString
-            Window.Show()
+            reportWindow.Show()
             Me.Close()
         Catch ex As Exception
             MsgBox("没有选择报告！", MsgBoxStyle.Information, "提示")
@@ -141,12 +141,12 @@ Public Class Page_FLDQJC_UnitsFile_Report
 
     Private Sub FLJC_UnitsFile_BranchDataGrid_MouseDoubleClick(sender As Object, e As MouseButtonEventArgs) Handles FLJC_UnitsFile_BranchDataGrid.MouseDoubleClick
         Try
-            Dim Window As Window_FLDQJC_ReportManage
+            Dim reportWindow As Window_FLDQJC_ReportManage
             Dim reporttypename, serialnumber As String
-            Window = New Window_FLDQJC_ReportManage(Me.FLJC_UnitsFile_BranchDataGrid.SelectedItem("ReportTypeName").ToString, Me.FLJC_UnitsFile_BranchDataGrid.SelectedItem("SerialNumber").ToString)
+            reportWindow = New Window_FLDQJC_ReportManage(Me.FLJC_UnitsFile_BranchDataGrid.SelectedItem("ReportTypeName").ToString, Me.FLJC_UnitsFile_BranchDataGrid.SelectedItem("SerialNumber").ToString)
             reporttypename = Me.FLJC_UnitsFile_BranchDataGrid.SelectedItem("ReportTypeName").ToString
             serialnumber = Me.FLJC_UnitsFile_BranchDataGrid.SelectedItem("SerialNumber").ToString
-            Window.Show()
+            reportWindow.Show()
             Me.Close()
         Catch ex As Exception
             MsgBox("没有选择报告！", MsgBoxStyle.Information, "提示")
