@@ -37,10 +37,10 @@ Partial Public Class Page_FLDQJC_ReportManage
             ' leaves the_DetectionCycle in a shared field, which is read further down.
             Window_FLDQJC_UnitsFile_SiteSelected.trans_basic = Me
             LoadWindow.WindowStyle = Windows.WindowStyle.None
-            Dim ss As Nullable(Of Boolean) = LoadWindow.ShowDialog
+            Dim dialogResult As Nullable(Of Boolean) = LoadWindow.ShowDialog
             ' ShowDialog returns Nullable(Of Boolean). Only an explicit False takes this branch,
             ' because comparing Nothing to False does not count as true in an If.
-            If ss = False Then
+            If dialogResult = False Then
                 button_cancel_Click(Nothing, Nothing)
                 ' Drops the placeholder row so a cancelled add leaves the grid as it was.
                 Me.dada_t.Tables(0).Rows.Remove(oRowDet)

@@ -135,13 +135,13 @@ Partial Public Class Page_FLDQJC_ReportManage
                 MainModule.TestItem_ChargeUnitPrice = 0
             End If
 
-            Dim pp As New Window_FLDQJC_TestItemDetail
-            pp.ShowDialog()
+            Dim detailWindow As New Window_FLDQJC_TestItemDetail
+            detailWindow.ShowDialog()
 
             ' DialogResult is a nullable Boolean. If the window closes without setting it, the
             ' comparison yields Nothing, which If treats as False, so that case takes the Cancel
             ' path.
-            If pp.DialogResult = True Then
+            If detailWindow.DialogResult = True Then
 
                 ' TemplateTag and ProtectionGrade are passed to the dialog but are not copied back
                 ' into any box.
@@ -474,10 +474,10 @@ Partial Public Class Page_FLDQJC_ReportManage
             ' keeps this value after the add ends.
             MainModule.TestItem_AddorEdit = "添加"
 
-            Dim pp As New Window_FLDQJC_TestItemDetail
-            pp.ShowDialog()
+            Dim detailWindow As New Window_FLDQJC_TestItemDetail
+            detailWindow.ShowDialog()
 
-            If pp.DialogResult = True Then
+            If detailWindow.DialogResult = True Then
 
                 TextBox_ItemId_T.Text = MainModule.TestItem_SequenceNumber
                 TextBox_ItemCategory2_T.Text = MainModule.TestItem_ItemCategory2
