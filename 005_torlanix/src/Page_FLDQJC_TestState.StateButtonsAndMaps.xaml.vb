@@ -310,9 +310,9 @@ Partial Public Class Page_FLDQJC_TestState
                         Exit Sub
                     End If
 
-                    Dim ss As New Window_FLDQJC_TestState_BaiDuMaps
-                    ss.Call_Window = Me
-                    ss.Show()
+                    Dim mapsWindow As New Window_FLDQJC_TestState_BaiDuMaps
+                    mapsWindow.Call_Window = Me
+                    mapsWindow.Show()
 
             End Select
 
