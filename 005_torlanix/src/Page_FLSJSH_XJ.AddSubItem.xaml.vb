@@ -43,11 +43,11 @@ Partial Public Class Page_FLSJSH_XJ : Inherits Page
             LoadWindow = New Window_FLSJSH_AddNew
             Window_FLSJSH_AddNew.FLSJSH_basic = Me
             LoadWindow.WindowStyle = System.Windows.WindowStyle.None
-            Dim colsed = LoadWindow.ShowDialog
+            Dim dialogResult = LoadWindow.ShowDialog
             ' ShowDialog returns a nullable Boolean, so only an explicit False enters this branch.
             ' A result of Nothing compares to Nothing, which If treats as False, and the code
             ' carries on to the Select.
-            If colsed = False Then
+            If dialogResult = False Then
                 Button_SubCancel_Click(Nothing, Nothing)
                 TabItem_tblItem.IsEnabled = True
                 TabItem_tblSubItem.IsEnabled = False
