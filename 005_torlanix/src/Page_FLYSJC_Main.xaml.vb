@@ -338,8 +338,8 @@ Partial Public Class Page_FLYSJC_Main
             Me.Cursor = Cursors.Wait
             If (e.ChangedButton = MouseButton.Left And e.ClickCount = 1) Then
                 Flow_BusinessType = "验收检测"
-                Dim th_work As New Window_FlowTimeLimit
-                th_work.ShowDialog()
+                Dim timeLimitWindow As New Window_FlowTimeLimit
+                timeLimitWindow.ShowDialog()
             End If
             Me.Cursor = Cursors.Arrow
         Catch ex As Exception
