@@ -179,17 +179,17 @@ Partial Public Class Page_SystemSet_Main
                 End If
 
                 Me.Cursor = Cursors.Wait
-                Dim name_ As New Navigation.NavigationWindow
-                name_.Style = FindResource("NoResize_Window")
-                name_.Name = "abc"
-                name_.Source = New Uri("windows\Page_fzbg_JGBM.xaml", UriKind.Relative)
-                name_.Title = "机构、部门管理"
-                name_.ShowsNavigationUI = False
-                name_.Width = 1030
-                name_.Height = 700
-                Page_Close = name_
-                name_.WindowStartupLocation = WindowStartupLocation.CenterScreen
-                name_.ShowDialog()
+                Dim organisationWindow As New Navigation.NavigationWindow
+                organisationWindow.Style = FindResource("NoResize_Window")
+                organisationWindow.Name = "abc"
+                organisationWindow.Source = New Uri("windows\Page_fzbg_JGBM.xaml", UriKind.Relative)
+                organisationWindow.Title = "机构、部门管理"
+                organisationWindow.ShowsNavigationUI = False
+                organisationWindow.Width = 1030
+                organisationWindow.Height = 700
+                Page_Close = organisationWindow
+                organisationWindow.WindowStartupLocation = WindowStartupLocation.CenterScreen
+                organisationWindow.ShowDialog()
                 is_me = True
                 Me.Cursor = Cursors.Arrow
             End If
@@ -259,9 +259,9 @@ Partial Public Class Page_SystemSet_Main
                 End If
 
                 Me.Cursor = Cursors.Wait
-                Dim name_ As New Window_System_ReportCounter
-                name_.Style = FindResource("NoResize_Window")
-                name_.ShowDialog()
+                Dim reportCounterWindow As New Window_System_ReportCounter
+                reportCounterWindow.Style = FindResource("NoResize_Window")
+                reportCounterWindow.ShowDialog()
 
                 Me.Cursor = Cursors.Arrow
             End If
@@ -313,9 +313,9 @@ Partial Public Class Page_SystemSet_Main
                     Exit Sub
                 End If
                 Flow_BusinessType = "定期检测"
-                Dim name_ As New Window_FlowTimeLimit
-                name_.Style = FindResource("NoResize_Window")
-                name_.ShowDialog()
+                Dim timeLimitWindow As New Window_FlowTimeLimit
+                timeLimitWindow.Style = FindResource("NoResize_Window")
+                timeLimitWindow.ShowDialog()
             End If
             Me.Cursor = Cursors.Arrow
         Catch ex As Exception
@@ -331,15 +331,15 @@ Partial Public Class Page_SystemSet_Main
             MsgBox(the_pass, MsgBoxStyle.Information, "提示")
             Exit Sub
         End If
-        Dim name_ As New Navigation.NavigationWindow
-        name_.Style = FindResource("NoResize_Window")
-        name_.Source = New Uri("windows\Page_FZBG_SFBZ.xaml", UriKind.Relative)
-        name_.Title = "收费标准管理"
-        name_.ShowsNavigationUI = False
-        name_.Width = 1030
-        name_.Height = 700
-        name_.WindowStartupLocation = WindowStartupLocation.CenterScreen
-        name_.ShowDialog()
+        Dim chargeStandardWindow As New Navigation.NavigationWindow
+        chargeStandardWindow.Style = FindResource("NoResize_Window")
+        chargeStandardWindow.Source = New Uri("windows\Page_FZBG_SFBZ.xaml", UriKind.Relative)
+        chargeStandardWindow.Title = "收费标准管理"
+        chargeStandardWindow.ShowsNavigationUI = False
+        chargeStandardWindow.Width = 1030
+        chargeStandardWindow.Height = 700
+        chargeStandardWindow.WindowStartupLocation = WindowStartupLocation.CenterScreen
+        chargeStandardWindow.ShowDialog()
     End Sub
 
     Private Sub Border_电子签名_MouseDown(sender As System.Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Menu_Button9.MouseDown
@@ -353,8 +353,8 @@ Partial Public Class Page_SystemSet_Main
                 End If
 
                 Me.Cursor = Cursors.Wait
-                Dim name_ As New Window_System_ElectronicSignature
-                name_.ShowDialog()
+                Dim signatureWindow As New Window_System_ElectronicSignature
+                signatureWindow.ShowDialog()
                 Me.Cursor = Cursors.Arrow
             End If
         Catch ex As Exception
@@ -718,9 +718,9 @@ Partial Public Class Page_SystemSet_Main
                     Exit Sub
                 End If
                 Me.Cursor = Cursors.Wait
-                Dim name_ As New Page_TypeSet
-                name_.Style = FindResource("NoResize_Window")
-                name_.ShowDialog()
+                Dim typeSetWindow As New Page_TypeSet
+                typeSetWindow.Style = FindResource("NoResize_Window")
+                typeSetWindow.ShowDialog()
                 Me.Cursor = Cursors.Arrow
             End If
         Catch ex As Exception
@@ -740,8 +740,8 @@ Partial Public Class Page_SystemSet_Main
                 End If
 
                 Me.Cursor = Cursors.Wait
-                Dim name_ As New Window_System_Electronicofficial_seal
-                name_.ShowDialog()
+                Dim sealWindow As New Window_System_Electronicofficial_seal
+                sealWindow.ShowDialog()
                 Me.Cursor = Cursors.Arrow
             End If
         Catch ex As Exception
