@@ -380,19 +380,19 @@ Partial Public Class Page_FLDQJC_ReportManage
     Private Sub yow_GotFocus(sender As Object, e As RoutedEventArgs)
 
     End Sub
-    Private Sub yoww2_GotFocus(sender As Object, e As RoutedEventArgs)
-        Dim t As ComboBox
+    Private Sub TemplateItemCombo_GotFocus(sender As Object, e As RoutedEventArgs)
+        Dim combo As ComboBox
         Try
             ' The sender must be a ComboBox. Anything else throws and is reported by the catch.
-            t = sender
+            combo = sender
             If TempLate_FLDQJC_DataGrid.SelectedIndex <> -1 Then
 
                 ' Reads the template grid's selection, not the test-item grid. Template rows lock
                 ' the combo box.
                 If (TempLate_FLDQJC_DataGrid.SelectedItem)("TemplateTag").ToString() = "1" Then
-                    t.IsEnabled = False
+                    combo.IsEnabled = False
                 Else
-                    t.IsEnabled = True
+                    combo.IsEnabled = True
                 End If
             End If
         Catch ex As Exception
