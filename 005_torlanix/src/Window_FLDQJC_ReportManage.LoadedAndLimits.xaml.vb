@@ -242,7 +242,7 @@ Partial Public Class Window_FLDQJC_ReportManage
             If polling_pg1 IsNot Nothing Then polling_pg1.Sstop()
             polling_pg1 = Nothing
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 #Region "确定通信线路"
@@ -419,7 +419,7 @@ Partial Public Class Window_FLDQJC_ReportManage
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("权限加载时出现错误！" & Chr(13) & "错误原因：" & ex.Message, 16, SoftWare_Name)
+            MsgBox("权限加载时出现错误！" & Chr(13) & "错误原因：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
 
     End Sub
