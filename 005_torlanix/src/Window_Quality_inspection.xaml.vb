@@ -58,7 +58,7 @@ Public Class Window_Quality_inspection
             DD_FlowStatusDataGrid.IsEnabled = True
             DD_FlowStatusDataGrid.IsReadOnly = False
         Catch ex As Exception
-            MsgBox("错误：" & ex.Message, 0 + 16, "提示")
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "提示")
 
         End Try
     End Sub
@@ -78,10 +78,10 @@ Public Class Window_Quality_inspection
 
             builder_FlowStatus_Basic.GetUpdateCommand()
             adapter_FlowStatus_Basic.Update(FlowStatus_Basic)
-            MsgBox("数据保存成功！", 0 + 64, "提示")
+            MsgBox("数据保存成功！", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "提示")
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 
@@ -104,7 +104,7 @@ Public Class Window_Quality_inspection
             FlowStatus_Basic.Tables(0).Rows.Add(dr)
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
         End Try
 
     End Sub
@@ -112,8 +112,7 @@ Public Class Window_Quality_inspection
     Private Sub del_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles del.Click
         Dim drv As System.Data.DataRowView = Nothing
 
-        ' 36 is Question plus YesNo, and 6 is the Yes result.
-        If MsgBox("真的要删除当前隐患项目吗？", 36, SoftWare_Name) = 6 Then
+        If MsgBox("真的要删除当前隐患项目吗？", MsgBoxStyle.YesNo + MsgBoxStyle.Question, SoftWare_Name) = MsgBoxResult.Yes Then
 
 
             drv = TryCast(DD_FlowStatusDataGrid.SelectedItem, System.Data.DataRowView)
@@ -121,7 +120,7 @@ Public Class Window_Quality_inspection
                 ' This only marks the row; the database row is removed when Save runs Update.
                 drv.Delete()
 
-                MsgBox("当前项目删除成功！", 0 + 64, "提示")
+                MsgBox("当前项目删除成功！", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "提示")
             End If
         End If
     End Sub
@@ -151,7 +150,7 @@ Public Class Window_Quality_inspection
 
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 
