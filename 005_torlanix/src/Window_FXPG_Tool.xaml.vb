@@ -52,7 +52,7 @@ Public Class Window_FXPG_Tool
         ww = W.Text ' 建筑物宽度
         If H.Text = "" Then MsgBox("建筑物高度不能为空!", MsgBoxStyle.Information, "提示") : Exit Sub
         hh = H.Text '建筑物高度
-        If Td.Text = "" Then MsgBox("输入雷暴日天数", 16, "错误") : Td.Focus() : Exit Sub
+        If Td.Text = "" Then MsgBox("输入雷暴日天数", MsgBoxStyle.Critical, "错误") : Td.Focus() : Exit Sub
         tt = Td.Text '雷暴日天数
         ' K1 is 0 if no case matched the combo text, which would make n1 0.
         K = K1
@@ -116,7 +116,7 @@ Public Class Window_FXPG_Tool
     ''' </summary>
     Private Sub Td_LostFocus(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles Td.LostFocus
         If Td.Text = "" Then
-            MsgBox("输入雷暴日天数", 16, "错误")
+            MsgBox("输入雷暴日天数", MsgBoxStyle.Critical, "错误")
             Exit Sub
         Else
             tt = Td.Text
@@ -315,7 +315,7 @@ Public Class Window_FXPG_Tool
             ' Text compares as a number here. Setting 500 re-raises this handler, which then
             ' stores 500 in ds33.
             If ds3.Text > 500 Then
-                MsgBox("ds埋地引入线缆截收面积宽度，单位m，其数值等于土壤电阻率，最大值取500", 16, "错误")
+                MsgBox("ds埋地引入线缆截收面积宽度，单位m，其数值等于土壤电阻率，最大值取500", MsgBoxStyle.Critical, "错误")
                 ds3.Text = 500
             Else
                 ds33 = ds3.Text
@@ -330,7 +330,7 @@ Public Class Window_FXPG_Tool
         Else
             ds44 = ds4.Text
             If ds4.Text > 500 Then
-                MsgBox("ds埋地引入线缆截收面积宽度，单位m，其数值等于土壤电阻率，最大值取500", 16, "错误")
+                MsgBox("ds埋地引入线缆截收面积宽度，单位m，其数值等于土壤电阻率，最大值取500", MsgBoxStyle.Critical, "错误")
                 ds4.Text = 500
             Else
                 ds44 = ds4.Text
@@ -345,7 +345,7 @@ Public Class Window_FXPG_Tool
         Else
             ds66 = ds6.Text
             If ds6.Text > 500 Then
-                MsgBox("ds埋地引入线缆截收面积宽度，单位m，其数值等于土壤电阻率，最大值取500", 16, "错误")
+                MsgBox("ds埋地引入线缆截收面积宽度，单位m，其数值等于土壤电阻率，最大值取500", MsgBoxStyle.Critical, "错误")
                 ds6.Text = 500
             Else
                 ds66 = ds6.Text
