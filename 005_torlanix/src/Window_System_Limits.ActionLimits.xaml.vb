@@ -61,17 +61,17 @@ Partial Public Class Window_System_Limits
             Dim str_sql2 As String
 
             If TextBox_Limits_Name.Text = Nothing Then
-                MsgBox("权限名称不能为空！", 0 + 64, "提示")
+                MsgBox("权限名称不能为空！", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "提示")
                 TextBox_Limits_Name.Focus()
                 Exit Sub
             End If
             If TextBox_Limits_Description.Text = Nothing Then
-                MsgBox("权限描述不能为空！", 0 + 64, "提示")
+                MsgBox("权限描述不能为空！", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "提示")
                 TextBox_Limits_Description.Focus()
                 Exit Sub
             End If
             If TextBox_Limits_Action.Text = Nothing Then
-                MsgBox("权限符号不能为空！", 0 + 64, "提示")
+                MsgBox("权限符号不能为空！", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "提示")
                 TextBox_Limits_Action.Focus()
                 Exit Sub
             End If
@@ -92,13 +92,13 @@ Partial Public Class Window_System_Limits
                 Button_IsEnable_Action(True)
                 str_ErrMsg = ""
                 IsAddorEdit = ""
-                MsgBox("保存成功！", 0 + 64, "提示")
+                MsgBox("保存成功！", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "提示")
                 Limits_Action_Data = the_svc.EXE_SQL_CAL("", "SELECT * FROM Limits_Action where 1=1" + global_sql + " ORDER BY SingleOrder", txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                 Limits_ActionDataGrid.ItemsSource = Limits_Action_Data.Tables(0).DefaultView
                 Grid2.DataContext = Limits_Action_Data.Tables(0).DefaultView
                 Limits_ActionDataGrid1.ItemsSource = Limits_Action_Data.Tables(0).DefaultView
             Else
-                MsgBox("保存失败！", 0 + 64, "提示")
+                MsgBox("保存失败！", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "提示")
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
@@ -139,13 +139,13 @@ Partial Public Class Window_System_Limits
                 Dim str_ErrMsg As String = txtMsg
                 If str_ErrMsg = "执行成功！" Then
                     str_ErrMsg = ""
-                    MsgBox("删除成功！", 0 + 64, "提示")
+                    MsgBox("删除成功！", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "提示")
                     Limits_Action_Data = the_svc.EXE_SQL_CAL("", "SELECT * FROM Limits_Action where 1=1" + global_sql + " ORDER BY SingleOrder", txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     Limits_ActionDataGrid.ItemsSource = Limits_Action_Data.Tables(0).DefaultView
                     Grid2.DataContext = Limits_Action_Data.Tables(0).DefaultView
                     Limits_ActionDataGrid1.ItemsSource = Limits_Action_Data.Tables(0).DefaultView
                 Else
-                    MsgBox("删除失败！", 0 + 64, "提示")
+                    MsgBox("删除失败！", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "提示")
                 End If
             End If
         Catch ex As Exception
