@@ -65,7 +65,7 @@ Public Class Window_System_Uploadhead
                     If Not IsDBNull(ds.Tables(0).Rows(0).Item("Logo_back")) Then
                         Dim byteArray As Byte() = ds.Tables(0).Rows(0).Item("Logo_back")
                         If byteArray Is Nothing Then
-                            MsgBox("无自定义图片，清添加！", 48, "提示")
+                            MsgBox("无自定义图片，清添加！", MsgBoxStyle.Exclamation, "提示")
                         Else
                             Dim stream As New MemoryStream
                             stream.Write(byteArray, 0, Convert.ToInt32(byteArray.Length))
@@ -87,7 +87,7 @@ Public Class Window_System_Uploadhead
                     If Not IsDBNull(ds.Tables(0).Rows(0).Item("Site_Logo")) Then
                         Dim byteArray As Byte() = ds.Tables(0).Rows(0).Item("Site_Logo")
                         If byteArray Is Nothing Then
-                            MsgBox("无自定义图片，清添加！", 48, "提示")
+                            MsgBox("无自定义图片，清添加！", MsgBoxStyle.Exclamation, "提示")
                         Else
                             Dim stream As New MemoryStream
                             stream.Write(byteArray, 0, Convert.ToInt32(byteArray.Length))
@@ -120,15 +120,15 @@ Public Class Window_System_Uploadhead
                         ' Success is judged only by the returned message matching this exact text.
                         ' txtAffectRows is not checked.
                         If txtMsg = "执行成功！" Then
-                            MsgBox("上传成功！", 64, "提示")
+                            MsgBox("上传成功！", MsgBoxStyle.Information, "提示")
                         Else
-                            MsgBox("上传失败！", 64, "提示")
+                            MsgBox("上传失败！", MsgBoxStyle.Information, "提示")
                         End If
                     Else
-                        MsgBox("人员姓名有误，无法保存！", 64, "提示")
+                        MsgBox("人员姓名有误，无法保存！", MsgBoxStyle.Information, "提示")
                     End If
                 Else
-                    MsgBox("请先打开图片！", 64, "提示")
+                    MsgBox("请先打开图片！", MsgBoxStyle.Information, "提示")
                 End If
             End If
 
@@ -144,15 +144,15 @@ Public Class Window_System_Uploadhead
                         Dim sql As String = "UPDATE DD_ReportType SET Site_Logo = @imgDataT where ReportTypeID='" & Replace(the_update_name, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql
                         Dim ds = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, True, True, byteS, Province, DetectionUnit, LicenseNumber, sp1, True)
                         If txtMsg = "执行成功！" Then
-                            MsgBox("上传成功！", 64, "提示")
+                            MsgBox("上传成功！", MsgBoxStyle.Information, "提示")
                         Else
-                            MsgBox("上传失败！", 64, "提示")
+                            MsgBox("上传失败！", MsgBoxStyle.Information, "提示")
                         End If
                     Else
-                        MsgBox("人员姓名有误，无法保存！", 64, "提示")
+                        MsgBox("人员姓名有误，无法保存！", MsgBoxStyle.Information, "提示")
                     End If
                 Else
-                    MsgBox("请先打开图片！", 64, "提示")
+                    MsgBox("请先打开图片！", MsgBoxStyle.Information, "提示")
                 End If
 
             End If
