@@ -146,7 +146,7 @@ Partial Public Class Window_Feedback
         Me.Button_modify.IsEnabled = True
         Me.Button_Save.IsEnabled = False
         Me.Button_Cancel.IsEnabled = False
-        MsgBox("保存成功！", 0 + 64, "提示！")
+        MsgBox("保存成功！", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "提示！")
     End Sub
 
     Private Sub Button_Add_Click(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles Button_Add.Click
