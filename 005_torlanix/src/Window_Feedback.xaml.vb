@@ -28,7 +28,7 @@ Partial Public Class Window_Feedback
 
     Private Sub Window_Loaded(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles Me.Loaded
         sp1 = False
-        StyleValue = CType(Me, Window)
+        StyleValue = Me
         ZT_Style(StyleValue)
         Me.Style = Me.FindResource("NoResize_Window")
 
