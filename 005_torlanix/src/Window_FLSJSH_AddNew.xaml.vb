@@ -86,15 +86,15 @@ Public Class Window_FLSJSH_AddNew
         SJSH_tblSubItemDataGrid.ItemsSource = ds.Tables(0).DefaultView
 
         ' With no sub-projects there is nothing to import, so the grid and import option collapse
-        ' (2) and the 70-pixel height leaves only the title bar and mode row.
+        ' and the 70-pixel height leaves only the title bar and mode row.
         If SJSH_tblSubItemDataGrid.Items.Count = 0 Then
-            WrapPanel_DataGridSubItem.Visibility = 2
-            RadioButton_Import.Visibility = 2
+            WrapPanel_DataGridSubItem.Visibility = Visibility.Collapsed
+            RadioButton_Import.Visibility = Visibility.Collapsed
             Me.Height = 70
         Else
-            ' 0 makes both visible again, and 300 matches the height set in the XAML.
-            RadioButton_Import.Visibility = 0
-            WrapPanel_DataGridSubItem.Visibility = 0
+            ' Both show again, and 300 matches the height set in the XAML.
+            RadioButton_Import.Visibility = Visibility.Visible
+            WrapPanel_DataGridSubItem.Visibility = Visibility.Visible
             Me.Height = 300
         End If
 
