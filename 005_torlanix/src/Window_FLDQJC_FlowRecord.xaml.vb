@@ -20,7 +20,7 @@ Public Class Window_FLDQJC_FlowRecord
             myDropShadowEffect.Direction = "0"
             myDropShadowEffect.ShadowDepth = "0"
             Border_Main.Effect = myDropShadowEffect
-            Call CreateWindowTitleBar1(Me, Grid_main, Nothing, Nothing, "防雷装置定期检测报告流程查看", 0, 2, Nothing, Nothing, CStr(0), 35, "防雷装置定期检测报告流程查看", Nothing, "0")
+            Call CreateWindowTitleBar1(Me, Grid_main, Nothing, Nothing, "防雷装置定期检测报告流程查看", 0, 2, Nothing, Nothing, 0, 35, "防雷装置定期检测报告流程查看", Nothing, "0")
             If AuthorizeMode_Save = "A1" Then
                 ConntionString_SQL = SYS_DBConnection.ConntionString_SQL
             Else

@@ -42,7 +42,7 @@ Public Class Window_Safety_Set
 
             CommunicationLine()
 
-            CreateWindowTitleBar1(Me, grid_main, CType(Nothing, Grid), Nothing, "", CShort(0), 2, CType(Nothing, System.Windows.Shapes.Rectangle), Nothing, 0, 35, "原始记录当前持有人", Nothing, "0")
+            CreateWindowTitleBar1(Me, grid_main, Nothing, Nothing, "", 0, 2, Nothing, Nothing, 0, 35, "原始记录当前持有人", Nothing, "0")
 
 
             '初始化数据结构

@@ -35,7 +35,7 @@ Partial Public Class Window_System_DetectionSelect
             Me.Style = Me.FindResource("NoResize_Window")
 
             '-----------创建窗口标题栏-----------
-            CreateWindowTitleBar1(Me, grid_main, Nothing, Nothing, "", 0, CShort(2), Nothing, Nothing, 0, 35, "请选择防雷技术服务机构", Nothing, "0")
+            CreateWindowTitleBar1(Me, grid_main, Nothing, Nothing, "", 0, 2, Nothing, Nothing, 0, 35, "请选择防雷技术服务机构", Nothing, "0")
             Me.Cursor = Cursors.Wait
             TextBox_DetectionUnit.Visibility = Windows.Visibility.Collapsed
             TextBox_DetectionUnitCode.Visibility = Windows.Visibility.Collapsed
