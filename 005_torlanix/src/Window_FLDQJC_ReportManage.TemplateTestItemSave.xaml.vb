@@ -421,9 +421,9 @@ Partial Public Class Window_FLDQJC_ReportManage
                 ' text. With no selected site row, SelectedItem is Nothing and the error is
                 ' reported below.
                 If FLJC_BasicInformationDataGrid.SelectedItem("SiteID").ToString.Length > 0 Then
-                    Dim iiii As Boolean
-                    iiii = True
-                    Dim sqlyear As System.Data.DataSet = the_svc.EXE_SQL_CAL("", "SELECT   * FROM       FLDQJC_BasicInformation WHERE   SiteID='" & Replace(FLJC_BasicInformationDataGrid.SelectedItem("SiteID").ToString(), "'", "''") & "' and TestMark='1' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, iiii, False, iiii, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    Dim specified As Boolean
+                    specified = True
+                    Dim sqlyear As System.Data.DataSet = the_svc.EXE_SQL_CAL("", "SELECT   * FROM       FLDQJC_BasicInformation WHERE   SiteID='" & Replace(FLJC_BasicInformationDataGrid.SelectedItem("SiteID").ToString(), "'", "''") & "' and TestMark='1' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, specified, False, specified, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     ComboBox_TestDate.ItemsSource = sqlyear.Tables(0).DefaultView
                 End If
             End If
@@ -435,14 +435,14 @@ Partial Public Class Window_FLDQJC_ReportManage
     Private Sub ComboBox_TestDate_DropDownClosed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox_TestDate.DropDownClosed
         Try
             Me.Cursor = System.Windows.Input.Cursors.Wait
-            Dim iiii As Boolean
-            iiii = True
+            Dim specified As Boolean
+            specified = True
             ' With nothing chosen, no query runs, and the cursor is still reset below.
             If ComboBox_TestDate.SelectedIndex = -1 Or ComboBox_TestDate Is Nothing Then
             Else
                 ' Loads the chosen test's items by its SerialNumber, the key the save handler
                 ' writes to every row.
-                Dim FLJC_TestItemLastYearData As System.Data.DataSet = the_svc.EXE_SQL_CAL("", "SELECT * FROM FLDQJC_TestItem WHERE   SerialNumber='" & Replace(ComboBox_TestDate.SelectedItem("SerialNumber").ToString(), "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, iiii, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                Dim FLJC_TestItemLastYearData As System.Data.DataSet = the_svc.EXE_SQL_CAL("", "SELECT * FROM FLDQJC_TestItem WHERE   SerialNumber='" & Replace(ComboBox_TestDate.SelectedItem("SerialNumber").ToString(), "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql, txtMsg, txtAffectRows, specified, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                 '读取核心数据库将试验检测参数表中所有数据全部读出，一般会读出几十项。
                 FLDQJC_TestItemLastYearDataGrid.ItemsSource = FLJC_TestItemLastYearData.Tables(0).DefaultView
             End If
