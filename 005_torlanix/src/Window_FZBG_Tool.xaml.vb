@@ -257,16 +257,16 @@ Public Class Window_FZBG_Tool
     Private Sub L_TextChanged(ByVal sender As System.Object, ByVal e As System.Windows.Controls.TextChangedEventArgs) Handles L.TextChanged
         Isnumber(L)
     End Sub
-    Private Sub Isnumber(ByVal abc As TextBox)
+    Private Sub Isnumber(ByVal box As TextBox)
         ' The last character typed and the whole text are checked. A trailing "." that still forms
         ' a number and empty text are let through, so partial input like "12." and a cleared box
         ' pass. Clearing the box raises TextChanged again, and that call passes on the empty case.
-        If Char.IsNumber(Microsoft.VisualBasic.Right(abc.Text, 1)) = False Or (abc.Text <> "" And Not IsNumeric(abc.Text)) Then
-            If (Microsoft.VisualBasic.Right(abc.Text, 1) = "." And IsNumeric(abc.Text)) Or abc.Text = "" Then
+        If Char.IsNumber(Microsoft.VisualBasic.Right(box.Text, 1)) = False Or (box.Text <> "" And Not IsNumeric(box.Text)) Then
+            If (Microsoft.VisualBasic.Right(box.Text, 1) = "." And IsNumeric(box.Text)) Or box.Text = "" Then
             Else
                 MsgBox("您输入了非数字的字符，请重新输入！", MsgBoxStyle.Critical, "提示")
-                abc.Text = ""
-                abc.Focus()
+                box.Text = ""
+                box.Focus()
             End If
         End If
     End Sub
