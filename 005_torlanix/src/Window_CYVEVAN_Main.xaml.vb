@@ -169,12 +169,12 @@ Partial Public Class Window_CYVEVAN_Main
     End Sub
     ''' <summary>
     ''' This fills only the even indexes, so the odd slots keep whatever they held, and data needs
-    ''' at least truelength elements. With w 1 and truelength 5, indexes 0, 2 and 4 become "0", "1"
+    ''' at least truelength elements. With mode 1 and truelength 5, indexes 0, 2 and 4 become "0", "1"
     ''' and "2". Modes 2 and 3 start counting at 1, and mode 4 counts up from startyear, which must
     ''' parse as an integer.
     ''' </summary>
-    Public Sub IniXdata(ByRef data As String(), ByVal w As Integer, ByVal truelength As Integer, ByVal startyear As String)
-        If w = 1 Then
+    Public Sub IniXdata(ByRef data As String(), ByVal mode As Integer, ByVal truelength As Integer, ByVal startyear As String)
+        If mode = 1 Then
             Dim startnumber As Integer = 0
             '数据没有丢包的统计
             For x As Integer = 0 To truelength - 1 Step 2
@@ -183,7 +183,7 @@ Partial Public Class Window_CYVEVAN_Main
             Next
         End If
 
-        If w = 2 Then
+        If mode = 2 Then
             Dim startnumber As Integer = 1
             '数据没有丢包的统计
             For x As Integer = 0 To truelength - 1 Step 2
@@ -191,7 +191,7 @@ Partial Public Class Window_CYVEVAN_Main
                 startnumber = startnumber + 1
             Next
         End If
-        If w = 3 Then
+        If mode = 3 Then
             Dim startnumber As Integer = 1
             '数据没有丢包的统计
             For x As Integer = 0 To truelength - 1 Step 2
@@ -199,7 +199,7 @@ Partial Public Class Window_CYVEVAN_Main
                 startnumber = startnumber + 1
             Next
         End If
-        If w = 4 Then
+        If mode = 4 Then
 
 
             '数据没有丢包的统计
