@@ -237,7 +237,7 @@ Partial Public Class Window_CYVEVAN_Main
             ' Gives the map control and Window_CYVEVAN_Send a reference to this window through their
             ' fields.
             UserControl_ShowMaps.DisplayWindow_CYVEVAN_Main = Me
-            Window_CYVEVAN_Send.l = Me
+            Window_CYVEVAN_Send.lightningWindow = Me
 
             receiving_area.Content = "辽宁省"
             Receiving_interface.Content = "SQL数据库"

@@ -19,7 +19,7 @@ Public Class Window_CYVEVAN_Send
     ''' Must be assigned before Send is clicked, because Button3 calls Search_area_prepare_send on
     ''' it.
     ''' </summary>
-    Public Shared l As Window_CYVEVAN_Main
+    Public Shared lightningWindow As Window_CYVEVAN_Main
 
     Private Sub Window_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
         StyleValue = Me
@@ -134,7 +134,7 @@ Public Class Window_CYVEVAN_Send
         daSet = the_svc.EXE_SQL_CAL("", sql, ErrM, mt, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
         For i = 0 To mt - 1
             If daSet.Tables(0).Rows(i).Item("IsChecked") = "True" Then
-                l.Search_area_prepare_send( _
+                lightningWindow.Search_area_prepare_send( _
                                            CDbl(daSet.Tables(0).Rows(i)("GPS_E").ToString()), CDbl(daSet.Tables(0).Rows(i)("GPS_N").ToString()), daSet.Tables(0).Rows(i)("UnitName").ToString(), daSet.Tables(0).Rows(i)("TEL").ToString())
             End If
         Next
