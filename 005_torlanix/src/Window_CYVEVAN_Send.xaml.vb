@@ -65,7 +65,7 @@ Public Class Window_CYVEVAN_Send
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As RoutedEventArgs) Handles Button1.Click
-        Dim mt As Integer = 0
+        Dim recordCount As Integer = 0
         Dim ErrM As String = ""
         Dim insertWindow As New Window_CYVEVAN_Units()
         insertWindow.ShowDialog()
@@ -78,7 +78,7 @@ Public Class Window_CYVEVAN_Send
             Replace(Window_CYVEVAN_Units.UnitName, "'", "''") + "','" + Replace(Window_CYVEVAN_Units.UnitID, "'", "''") + "','" + _
              Replace(Window_CYVEVAN_Units.ContactPerson_TEL, "'", "''") + "','" + Replace(Window_CYVEVAN_Units.GPS_E, "'", "''") + "','" + Replace(Window_CYVEVAN_Units.GPS_N, "'", "''") + "','False','" + _
              Replace(Window_CYVEVAN_Units.ContactPerson, "'", "''") + "')"
-            the_svc.EXE_SQL_CAL("", sql, ErrM, mt, sp1, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
+            the_svc.EXE_SQL_CAL("", sql, ErrM, recordCount, sp1, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
 
             ' The grid row is built from the dialog values instead of reloading the table.
             Dim NewRow As DataRow
@@ -96,18 +96,18 @@ Public Class Window_CYVEVAN_Send
         End If
     End Sub
     Private Sub Button2_Click(sender As Object, e As RoutedEventArgs) Handles Button2.Click
-        Dim mt As Integer = 0
+        Dim recordCount As Integer = 0
         Dim ErrM As String = ""
         If Datagrid_Prepare_Send.SelectedIndex <> -1 Then
             ' Deletes by UnitID, so every stored row sharing that ID goes at once.
             sql = "DELETE FROM Pre_send_People_about_flash WHERE UnitID ='" + Replace(Datagrid_Prepare_Send.SelectedItem("UnitID").ToString(), "'", "''") + "'"
-            the_svc.EXE_SQL_CAL("", sql, ErrM, mt, sp1, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
+            the_svc.EXE_SQL_CAL("", sql, ErrM, recordCount, sp1, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
             ' Clearing and refilling the same table keeps the grid bound to its DefaultView.
             Search_send.Clear()
             sql = "select * from Pre_send_People_about_flash"
-            daSet = the_svc.EXE_SQL_CAL("", sql, ErrM, mt, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
+            daSet = the_svc.EXE_SQL_CAL("", sql, ErrM, recordCount, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
             Dim NewRow As DataRow
-            For i1 As Integer = 0 To mt - 1
+            For i1 As Integer = 0 To recordCount - 1
                 NewRow = Search_send.NewRow()
 
                 NewRow("UnitName") = daSet.Tables(0).Rows(i1)("UnitName").ToString()
@@ -126,13 +126,13 @@ Public Class Window_CYVEVAN_Send
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As RoutedEventArgs) Handles Button3.Click
-        Dim mt As Integer = 0
+        Dim recordCount As Integer = 0
         Dim ErrM As String = ""
         ' CDbl throws on GPS text that is not numeric under the current culture, and rows after
         ' that one are not sent.
         sql = "select * from Pre_send_People_about_flash"
-        daSet = the_svc.EXE_SQL_CAL("", sql, ErrM, mt, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
-        For i = 0 To mt - 1
+        daSet = the_svc.EXE_SQL_CAL("", sql, ErrM, recordCount, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
+        For i = 0 To recordCount - 1
             If daSet.Tables(0).Rows(i).Item("IsChecked") = "True" Then
                 lightningWindow.Search_area_prepare_send( _
                                            CDbl(daSet.Tables(0).Rows(i)("GPS_E").ToString()), CDbl(daSet.Tables(0).Rows(i)("GPS_N").ToString()), daSet.Tables(0).Rows(i)("UnitName").ToString(), daSet.Tables(0).Rows(i)("TEL").ToString())
@@ -143,11 +143,11 @@ Public Class Window_CYVEVAN_Send
     ''' Saves the tick as soon as it is clicked, so Send sees it without any separate save step.
     ''' </summary>
     Private Sub VPP(ByVal sender As Object, ByVal e As RoutedEventArgs)
-        Dim mt As Integer = 0
+        Dim recordCount As Integer = 0
         Dim ErrM As String = ""
         Dim c As CheckBox = e.Source
         sql = "UPDATE   Pre_send_People_about_flash set IsChecked='" + c.IsChecked.ToString() + "' where UnitID ='" + Replace(c.DataContext("UnitID").ToString(), "'", "''") + "'"
 
-        the_svc.EXE_SQL_CAL("", sql, ErrM, mt, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
+        the_svc.EXE_SQL_CAL("", sql, ErrM, recordCount, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
     End Sub
 End Class
