@@ -287,11 +287,11 @@ Partial Public Class Window_CYVEVAN_Main
         End If
     End Sub
 
-    Sub RenderVisaulToBitmap(ByVal vsual As Visual, ByVal width As Integer, ByVal height As Integer)
+    Sub RenderVisaulToBitmap(ByVal visual As Visual, ByVal width As Integer, ByVal height As Integer)
         Try
             Dim rtb As RenderTargetBitmap = New RenderTargetBitmap(width, height, (Border3.Margin.Left - Border3.Margin.Right), (Border3.Margin.Top - Border3.Margin.Bottom), PixelFormats.Default)
 
-            rtb.Render(vsual)
+            rtb.Render(visual)
 
             Dim save As PngBitmapEncoder = New PngBitmapEncoder()
             save.Frames.Add(BitmapFrame.Create(rtb))
