@@ -111,7 +111,7 @@ Partial Public Class Window_FZBG_WorkPlan
     End Sub
     Private Sub Button_Find_Click(sender As Object, e As System.Windows.RoutedEventArgs)
         Dim i As Integer
-        Dim altb As String
+        Dim cellText As String
         Dim st As String
         Select Case TextBox_WortkType.Text
             Case "全  部"
@@ -185,10 +185,10 @@ Partial Public Class Window_FZBG_WorkPlan
                     dr = dt.NewRow
                     dr("DW_ID") = DaSet.Tables(0).Rows(i).Item("DW_ID").ToString
                     dr("CreateTime") = DaSet.Tables(0).Rows(i).Item("CreateTime")
-                    altb = DaSet.Tables(0).Rows(i).Item("Plan_Type").ToString   '工作任务
-                    If altb = "1" Then
+                    cellText = DaSet.Tables(0).Rows(i).Item("Plan_Type").ToString   '工作任务
+                    If cellText = "1" Then
                         dr("Plan_Type") = "工作任务"
-                    ElseIf altb = "2" Then
+                    ElseIf cellText = "2" Then
                         dr("Plan_Type") = "工作计划"
                     Else
                         dr("Plan_Type") = ""
@@ -203,10 +203,10 @@ Partial Public Class Window_FZBG_WorkPlan
                     dr("DepartmentName") = DaSet.Tables(0).Rows(i).Item("DepartmentName").ToString  '责任单位名称
                     dr("UserID") = DaSet.Tables(0).Rows(i).Item("UserID").ToString    '责任部门编号
                     dr("UserName") = DaSet.Tables(0).Rows(i).Item("UserName").ToString   '责任部门名称
-                    altb = DaSet.Tables(0).Rows(i).Item("Plan_Progress").ToString
-                    If altb = "100" Then
+                    cellText = DaSet.Tables(0).Rows(i).Item("Plan_Progress").ToString
+                    If cellText = "100" Then
                         dr("Plan_Progress") = "已完成"
-                    ElseIf altb = "0" Then
+                    ElseIf cellText = "0" Then
                         dr("Plan_Progress") = "未开始"
                     Else
                         dr("Plan_Progress") = "未完成"

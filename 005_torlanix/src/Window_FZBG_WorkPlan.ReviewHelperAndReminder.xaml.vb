@@ -208,7 +208,7 @@ NoHelperChosen:
     '任务提醒时间设置
     Private Sub Button_Time_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button_Time.Click
         Dim num As Integer
-        Dim mum As Xml.XmlDocument
+        Dim memoryRecordDoc As Xml.XmlDocument
         ' TryParse also accepts zero, negative numbers and surrounding whitespace, and the raw box
         ' text, not num, is what gets saved.
         If Integer.TryParse(TextBox_Time.Text, num) Then
@@ -218,16 +218,16 @@ NoHelperChosen:
             TextBox_Time.Focus()
             Exit Sub
         End If
-            mum = New Xml.XmlDocument()
-            mum.XmlResolver = Nothing
-            mum.Load("set.xml")
-            Dim xnl As Xml.XmlNodeList = mum.SelectSingleNode("MemoryRecord").ChildNodes
+            memoryRecordDoc = New Xml.XmlDocument()
+            memoryRecordDoc.XmlResolver = Nothing
+            memoryRecordDoc.Load("set.xml")
+            Dim xnl As Xml.XmlNodeList = memoryRecordDoc.SelectSingleNode("MemoryRecord").ChildNodes
             For Each xn As Xml.XmlNode In xnl
                 If xn.Name = "ReminderTime" Then
                     xn.InnerText = TextBox_Time.Text
                     ' The file is saved once per matching node; with no ReminderTime node nothing
                     ' is written, yet the success message still appears.
-                    mum.Save("set.xml")
+                    memoryRecordDoc.Save("set.xml")
                 End If
             Next
         MsgBox("设置成功，请退出平台重新登陆后生效！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示！")
