@@ -347,16 +347,16 @@ Public Class Window_Public_CAD
         If type = 0 Then fieldname = "cadimage"
         If type = 1 Then fieldname = "jpgimage"
         Try
-            Dim stream As FileInfo = New FileInfo(pathName)                     '' 建立文件流
-            If stream.Length > 3550000 And type = 0 Then                      ''判断CAD文件大小是否超过上限
-                MsgBox("经过该编辑器保存的CAD文件大小为：" & Math.Round(stream.Length / 1024 / 1024, 2) & "M，超过3.0M，不能上传，请清理CAD中不使用的图层或元素！", MsgBoxStyle.Information, "提示")
+            Dim info As FileInfo = New FileInfo(pathName)                     '' 建立文件流
+            If info.Length > 3550000 And type = 0 Then                      ''判断CAD文件大小是否超过上限
+                MsgBox("经过该编辑器保存的CAD文件大小为：" & Math.Round(info.Length / 1024 / 1024, 2) & "M，超过3.0M，不能上传，请清理CAD中不使用的图层或元素！", MsgBoxStyle.Information, "提示")
                 PassLength = 1
                 Return rts
-            ElseIf stream.Length > 3550000 And type = 1 Then                  ''判断图片大小是否超过上限
-                MsgBox("将CAD文件导出到图片文件的大小为：" & Math.Round(stream.Length / 1024 / 1024, 2) & "M，超过3.0M，不能直接上传，系统将自动压缩后上传！", MsgBoxStyle.Information, "提示")
+            ElseIf info.Length > 3550000 And type = 1 Then                  ''判断图片大小是否超过上限
+                MsgBox("将CAD文件导出到图片文件的大小为：" & Math.Round(info.Length / 1024 / 1024, 2) & "M，超过3.0M，不能直接上传，系统将自动压缩后上传！", MsgBoxStyle.Information, "提示")
                 Dim fs As New BinaryReader(File.Open(pathName, FileMode.Open))
                 Dim byImageBuffer() As Byte
-                byImageBuffer = fs.ReadBytes(stream.Length)
+                byImageBuffer = fs.ReadBytes(info.Length)
                 fs.Close()
                 Dim s2 As MemoryStream = New MemoryStream(byImageBuffer)
                 Dim bi1 As Bitmap = New Bitmap(s2)
