@@ -327,7 +327,7 @@ Public Class Window_Public_CAD
                     .ShowDialog()
                 End With
                 If window.DialogResult = True Then
-                    Read_AndSaveToFile(System.AppDomain.CurrentDomain.BaseDirectory + "temp\", Window_Public_CAD_Import.s, 0)
+                    Read_AndSaveToFile(System.AppDomain.CurrentDomain.BaseDirectory + "temp\", Window_Public_CAD_Import.selectedSerialNumber, 0)
                     CAD_AxMxDrawX.OpenDwgFile(System.AppDomain.CurrentDomain.BaseDirectory + "temp\CAD_Temp_Rollback.dwg")
                 End If
             End If

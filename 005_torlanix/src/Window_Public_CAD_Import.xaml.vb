@@ -6,7 +6,7 @@ Public Class Window_Public_CAD_Import
     ''' Shared so the caller can read the chosen serial number after ShowDialog returns. It starts
     ''' at "0" and keeps its last value across instances.
     ''' </summary>
-    Public Shared s As String = "0"
+    Public Shared selectedSerialNumber As String = "0"
 
     Private Sub Window1_Loaded(ByVal sender As Object, ByVal e As RoutedEventArgs) Handles Me.Loaded
         StyleValue = Me
@@ -27,7 +27,7 @@ Public Class Window_Public_CAD_Import
     End Sub
 
     Private Sub View_PP(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs)
-        s = FLJC_UnitsFile_BranchDataGrid.SelectedItem("SerialNumber").ToString()
+        selectedSerialNumber = FLJC_UnitsFile_BranchDataGrid.SelectedItem("SerialNumber").ToString()
         ' WPF only accepts DialogResult when the window was opened with ShowDialog; otherwise it
         ' throws.
         Me.DialogResult = True '这样会隐藏Window
@@ -42,7 +42,7 @@ Public Class Window_Public_CAD_Import
     ''' Same steps as View_PP, the context-menu handler; keep the two matching.
     ''' </summary>
     Private Sub Button1_Click(sender As Object, e As RoutedEventArgs) Handles Button1.Click
-        s = FLJC_UnitsFile_BranchDataGrid.SelectedItem("SerialNumber").ToString()
+        selectedSerialNumber = FLJC_UnitsFile_BranchDataGrid.SelectedItem("SerialNumber").ToString()
         Me.DialogResult = True '这样会隐藏Window
         Me.Close()
     End Sub
