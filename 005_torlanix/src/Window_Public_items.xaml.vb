@@ -1,14 +1,14 @@
 Imports System.Windows
 Imports torlanix.SVC
 Public Class Window_Public_items
-    Dim s As String = "0"
+    Dim itemGroupID As String = "0"
     Private the_svc As New Service1
     Private txtMsg As String = ""
     Private txtAffectRows As Integer = 0
     Dim sp As Boolean = True
     Sub New(ByVal groupid As String)
         InitializeComponent()
-        s = groupid
+        itemGroupID = groupid
 
         ' 在 InitializeComponent() 调用之后添加任何初始化。
 
@@ -34,7 +34,7 @@ Public Class Window_Public_items
         myDropShadowEffect.ShadowDepth = CDbl("1")
         Border_Main.Effect = myDropShadowEffect
         Dim ds As DataSet
-        ds = the_svc.EXE_SQL_CAL("", "Select * From DD_ReportType_TestItem_public where groupid='" & Replace(s, "'", "''") & "' " & global_sql & "   order by SequenceNumber", txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+        ds = the_svc.EXE_SQL_CAL("", "Select * From DD_ReportType_TestItem_public where groupid='" & Replace(itemGroupID, "'", "''") & "' " & global_sql & "   order by SequenceNumber", txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
         If txtAffectRows > 0 Then
             FLJC_UnitsFile_BranchDataGrid.ItemsSource = ds.Tables(0).DefaultView
         End If
