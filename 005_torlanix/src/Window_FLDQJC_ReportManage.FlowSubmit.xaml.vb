@@ -165,7 +165,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                 If txtMsg = "执行成功！" Then
 
                 Else
-                    MsgBox("在提交业务流程过程中提交新状态出现错误！" & Chr(13) & "错误原因：" & txtMsg)
+                    MsgBox("在提交业务流程过程中提交新状态出现错误！" & vbCr & "错误原因：" & txtMsg)
                     Exit Sub
                 End If
 
@@ -305,7 +305,7 @@ Partial Public Class Window_FLDQJC_ReportManage
             If txtMsg = "执行成功！" Then
 
             Else
-                MsgBox("在业务流程返回重办过程中出现错误！" & Chr(13) & "错误原因：" & txtMsg)
+                MsgBox("在业务流程返回重办过程中出现错误！" & vbCr & "错误原因：" & txtMsg)
                 Exit Sub
             End If
 

@@ -419,7 +419,7 @@ Partial Public Class Window_FLDQJC_ReportManage
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("权限加载时出现错误！" & Chr(13) & "错误原因：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
+            MsgBox("权限加载时出现错误！" & vbCr & "错误原因：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
 
     End Sub
