@@ -85,7 +85,7 @@ Public Class Window_Login_select
                 System.IO.File.Move(AppDomain.CurrentDomain.BaseDirectory + "\UpdateDownLoaded\BrameTix.exe", AppDomain.CurrentDomain.BaseDirectory + "\BrameTix.exe")
             Catch ex1 As Exception
                 ' If the upgrader cannot be replaced, the application ends.
-                MsgBox("Window_Loaded中在更新BrameTix时出现错误！" & Chr(13) & "原因：" & ex1.Message, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "提示")
+                MsgBox("Window_Loaded中在更新BrameTix时出现错误！" & vbCr & "原因：" & ex1.Message, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "提示")
                 End
             End Try
         End Try
@@ -161,7 +161,7 @@ Public Class Window_Login_select
             Me.Icon = New BitmapImage(New Uri(AppDomain.CurrentDomain.BaseDirectory + "/Ico/rsd.ico", UriKind.Absolute))
 
         Catch ex As Exception
-            MsgBox("加载系统资源时出现错误！" & Chr(13) & "原因：" & ex.Message, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "提示")
+            MsgBox("加载系统资源时出现错误！" & vbCr & "原因：" & ex.Message, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "提示")
         End Try
 
         Dim reg_eistMsg As String = Nothing
@@ -344,7 +344,7 @@ Public Class Window_Login_select
                 End If
 
             Catch ex As Exception
-                MsgBox("在提取单位信息时出现错误，登录后请重新设置或修改单位信息！" & Chr(13) & "错误原因及代码：" + ex.Message, MsgBoxStyle.Information, "提示")
+                MsgBox("在提取单位信息时出现错误，登录后请重新设置或修改单位信息！" & vbCr & "错误原因及代码：" + ex.Message, MsgBoxStyle.Information, "提示")
             End Try
 
             Me.Cursor = Cursors.Arrow
@@ -377,7 +377,7 @@ Public Class Window_Login_select
             Me.Cursor = Cursors.Arrow
             ' Any unexpected error during database startup opens the setup window and ends the
             ' process.
-            MsgBox("无法连接SQL数据库，请检查服务器是否运行正常并正确设置SQL数据库名称、用户名及密码！" & Chr(13) & Chr(13) & "错误原因及代码：" + ee.Message, MsgBoxStyle.Information, SoftWare_Name)
+            MsgBox("无法连接SQL数据库，请检查服务器是否运行正常并正确设置SQL数据库名称、用户名及密码！" & vbCr & vbCr & "错误原因及代码：" + ee.Message, MsgBoxStyle.Information, SoftWare_Name)
             Dim win_Window_System_DBSet As New Window_System_DBSet
             win_Window_System_DBSet.Show()
             Me.Close()

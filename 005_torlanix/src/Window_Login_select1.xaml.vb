@@ -72,7 +72,7 @@ Public Class Window_Login_select1
                 File.Delete(AppDomain.CurrentDomain.BaseDirectory & "\" & "BrameTix.exe")
                 File.Move(AppDomain.CurrentDomain.BaseDirectory & "\" & "UpdateDownLoaded\BrameTix.exe", AppDomain.CurrentDomain.BaseDirectory & "\" & "BrameTix.exe")
             Catch exx As Exception
-                MsgBox("Window_Loaded中在更新BrameTix时出现错误！" + Chr(13) + "原因：" + exx.Message, MsgBoxStyle.Exclamation, "提示")
+                MsgBox("Window_Loaded中在更新BrameTix时出现错误！" + vbCr + "原因：" + exx.Message, MsgBoxStyle.Exclamation, "提示")
                 End
             End Try
         End Try
@@ -130,7 +130,7 @@ Public Class Window_Login_select1
             Me.Icon = New BitmapImage(New Uri(AppDomain.CurrentDomain.BaseDirectory & "/" & "Ico/rsd.ico", UriKind.Absolute))
 
         Catch ex As Exception
-            MsgBox("加载系统资源时出现错误！" + Chr(13) + "原因：" + ex.Message, MsgBoxStyle.Exclamation, "提示")
+            MsgBox("加载系统资源时出现错误！" + vbCr + "原因：" + ex.Message, MsgBoxStyle.Exclamation, "提示")
         End Try
 
         Dim regMsg As String = Nothing
@@ -269,7 +269,7 @@ Public Class Window_Login_select1
                 End If
 
             Catch ex As Exception
-                MsgBox("在提取单位信息时出现错误，登录后请重新设置或修改单位信息！" + Chr(13) + "错误原因及代码：" + ex.Message, MsgBoxStyle.Information, "提示")
+                MsgBox("在提取单位信息时出现错误，登录后请重新设置或修改单位信息！" + vbCr + "错误原因及代码：" + ex.Message, MsgBoxStyle.Information, "提示")
             End Try
 
 
@@ -298,7 +298,7 @@ Public Class Window_Login_select1
             Progress1 = Nothing
             Me.Cursor = Cursors.Arrow
 
-            MsgBox("无法连接SQL数据库，请检查服务器是否运行正常并正确设置SQL数据库名称、用户名及密码！" + Chr(13) + Chr(13) + "错误原因及代码：" + ex.Message, MsgBoxStyle.Information, SoftWare_Name)
+            MsgBox("无法连接SQL数据库，请检查服务器是否运行正常并正确设置SQL数据库名称、用户名及密码！" + vbCr + vbCr + "错误原因及代码：" + ex.Message, MsgBoxStyle.Information, SoftWare_Name)
             Dim dbset As New Window_System_DBSet
             dbset.Show()
             Me.Close()
