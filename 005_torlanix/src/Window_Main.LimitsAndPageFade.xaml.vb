@@ -154,7 +154,7 @@ Partial Public Class Window_Main
 
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("权限加载时出现错误！" + Chr(13) + "错误原因：" + ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, SYS_IsRegister.SoftWare_Name)
+            MsgBox("权限加载时出现错误！" + vbCr + "错误原因：" + ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, SYS_IsRegister.SoftWare_Name)
             ' On any failure every tile is disabled, so a partial load cannot leave modules open
             ' that the user's rights were never confirmed for.
             Menu_Button_SJSH.IsEnabled = False
@@ -245,7 +245,7 @@ Partial Public Class Window_Main
 
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：在刷新待办任务时与服务器连接出现超时或中断，您的网络环境可能不太稳定，请及时查找原因，为了保证数据安全请及时保存修改后的数据！" + Chr(13) + "错误原因或代码：" + ex.Message, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, SYS_IsRegister.SoftWare_Name)
+            MsgBox("错误：在刷新待办任务时与服务器连接出现超时或中断，您的网络环境可能不太稳定，请及时查找原因，为了保证数据安全请及时保存修改后的数据！" + vbCr + "错误原因或代码：" + ex.Message, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, SYS_IsRegister.SoftWare_Name)
         End Try
     End Sub
 

@@ -122,7 +122,7 @@ Public Class Window_Main_Select
             End
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow '设置鼠标状态为默认
-            MsgBox("向系统写入退出状态时出现错误！" & Chr(13) & "错误原因：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
+            MsgBox("向系统写入退出状态时出现错误！" & vbCr & "错误原因：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
 
     End Sub

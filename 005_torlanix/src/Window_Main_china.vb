@@ -182,7 +182,7 @@ Partial Public Class Window_Main_china
             Me.Cursor = Cursors.Arrow
             ' Me.Close() runs the Closing handler, so the user is still asked to confirm the exit
             ' or operator switch.
-            MsgBox("加载系统功能模块时出现错误！" & Chr(13) & "错误原因：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
+            MsgBox("加载系统功能模块时出现错误！" & vbCr & "错误原因：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
             Me.Close()
         End Try
 
@@ -304,7 +304,7 @@ Partial Public Class Window_Main_china
 
                         Catch ex As Exception
                             Me.Cursor = Cursors.Arrow
-                            MsgBox("向系统写入退出状态时出现错误！" & Chr(13) & "错误原因：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
+                            MsgBox("向系统写入退出状态时出现错误！" & vbCr & "错误原因：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
                         End Try
 
                         ' End terminates the process immediately, so nothing after this handler
@@ -335,7 +335,7 @@ Partial Public Class Window_Main_china
                             the_svc.EXE_SQL_CAL("", strSQL, Strout, txtAffectRows, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                         Catch ex As Exception
                             Me.Cursor = Cursors.Arrow
-                            MsgBox("向系统写入退出状态时出现错误！" & Chr(13) & "错误原因：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
+                            MsgBox("向系统写入退出状态时出现错误！" & vbCr & "错误原因：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
                         End Try
                         ' The new process is started from the current working directory, not the
                         ' application base directory. "UP" is passed as its argument.
