@@ -207,7 +207,7 @@ Public Class Window_Public_CAD
                 CAD_AxMxDrawX.ShowMenuBar = True
             End If
         Catch ex As Exception
-            MsgBox("CAD控件没有注册，点击<确定>后再点击<注册MxDrawXocx>按钮自动注册！" & Chr(13) & "原因：" + ex.Message, vbCritical + vbOKOnly, "提示")
+            MsgBox("CAD控件没有注册，点击<确定>后再点击<注册MxDrawXocx>按钮自动注册！" & vbCr & "原因：" + ex.Message, vbCritical + vbOKOnly, "提示")
             Process.Start(System.AppDomain.CurrentDomain.BaseDirectory & "\cad\RegistMxDrawX.exe")
             Me.Close()
         End Try
@@ -247,7 +247,7 @@ Public Class Window_Public_CAD
                 onetime = 1
             End If
         Catch ex As Exception
-            MsgBox("错误！" & Chr(13) + "原因：" & ex.Message, vbCritical + vbOKOnly, SoftWare_Name)
+            MsgBox("错误！" & vbCr + "原因：" & ex.Message, vbCritical + vbOKOnly, SoftWare_Name)
         End Try
     End Sub
 #End Region
