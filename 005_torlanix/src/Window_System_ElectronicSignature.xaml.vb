@@ -88,7 +88,7 @@ Public Class Window_System_ElectronicSignature
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("窗体加载时错误！" & Chr(13) & "错误原因：" + ex.Message, MsgBoxStyle.Critical, "提示")
+            MsgBox("窗体加载时错误！" & vbCr & "错误原因：" + ex.Message, MsgBoxStyle.Critical, "提示")
         End Try
     End Sub
 

@@ -136,7 +136,7 @@ Partial Public Class Window_System_Limits
             Me.Cursor = Cursors.Arrow
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("用户帐户及权限加载时出现错误！" + Chr(13) + "错误原因及代码：" + ex.Message, MsgBoxStyle.Information, SoftWare_Name)
+            MsgBox("用户帐户及权限加载时出现错误！" + vbCr + "错误原因及代码：" + ex.Message, MsgBoxStyle.Information, SoftWare_Name)
         End Try
     End Sub
 
