@@ -1,7 +1,7 @@
 Imports System.Globalization
 Imports System.Windows.Data
 
-' The converters Window_System_Limits.3.xaml declares under xmlns:this="clr-namespace:" (the global
+' The converters Window_System_Limits.UsersGroupsAndLimits.xaml declares under xmlns:this="clr-namespace:" (the global
 ' namespace, outside the project's root namespace).
 Namespace Global
 

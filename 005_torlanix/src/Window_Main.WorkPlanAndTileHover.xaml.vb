@@ -10,7 +10,7 @@ Imports System.Windows.Media
 Partial Public Class Window_Main
     Inherits System.Windows.Window
 
-    ' Limits_Load (Window_Main_china.3.xaml.vb) fills these fields; they were declared in the piece
+    ' Limits_Load (Window_Main.LimitsAndPageFade.xaml.vb) fills these fields; they were declared in the piece
     ' Window_Main_china.xaml.vb, which stays out of the build.
     Dim sp As Boolean = True
     Dim Sql As String = ""
