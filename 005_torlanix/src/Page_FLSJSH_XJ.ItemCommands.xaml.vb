@@ -185,7 +185,7 @@ Partial Public Class Page_FLSJSH_XJ
             SJSH_ItemNO = Me.TextBox_ItemNO.Text
             Dim commentsWindow As New Window_FLSJSH_ItemComments()
             ' The window is modeless and keeps a reference to this page.
-            commentsWindow.abc = Me
+            commentsWindow.ownerPage = Me
             commentsWindow.Show()
         Catch ex As Exception
             Me.Cursor = System.Windows.Input.Cursors.Arrow
@@ -198,7 +198,7 @@ Partial Public Class Page_FLSJSH_XJ
             ' This uses the selected sub-item ID, not the project ID.
             SJSH_SubItemID = TypeDescriptor.GetConverter(ConvertGuid).ConvertFrom(TextBox_SubItemID.Text)
             Dim commentsWindow As New Window_FLSJSH_ItemComments()
-            commentsWindow.abc = Me
+            commentsWindow.ownerPage = Me
             commentsWindow.Show()
 
         Catch ex As System.Exception
@@ -214,7 +214,7 @@ Partial Public Class Page_FLSJSH_XJ
             SJSH_ItemDescribe = Me.TextBox_ItemDescribe.Text
             SJSH_ItemNO = Me.TextBox_ItemNO.Text
             Dim commentsWindow As New Window_FLSJSH_ItemComments()
-            commentsWindow.abc = Me
+            commentsWindow.ownerPage = Me
             commentsWindow.Show()
         Catch ex As Exception
             Me.Cursor = System.Windows.Input.Cursors.Arrow

@@ -47,7 +47,7 @@ Partial Public Class Window_FLSJSH_ItemComments
             Me.Border_Main.Effect = New System.Windows.Media.Effects.DropShadowEffect() With {.BlurRadius = "5", .Color = Color.FromArgb(255, 255, 255, 255), .Direction = "0", .ShadowDepth = "0"}
             CreateWindowTitleBar1(Me, Me.grid_main, Nothing, Nothing, "", Nothing, 2, Nothing, Nothing, 0, 35, "评价意见记录", Nothing, "0")
             Me.Cursor = Cursors.Wait
-            Select Case abc.CommentsType
+            Select Case ownerPage.CommentsType
                 Case "ItemComments"
                     Title = "评价意见记录"
                     Dim sql_GridName As String = "SELECT  *  FROM SJSH_tblComments WHERE   ItemID = '" + SJSH_ItemID.ToString + "' " + global_sql + " ORDER BY SequenceNumber"

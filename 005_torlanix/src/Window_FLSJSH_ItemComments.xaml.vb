@@ -13,7 +13,7 @@ Partial Public Class Window_FLSJSH_ItemComments
     ''' This field is Public, unlike the others, so code outside this class can read or assign it.
     ''' It stays Nothing until something does, so any use of it has to allow for that.
     ''' </summary>
-    Public abc As Page_FLSJSH_XJ
+    Public ownerPage As Page_FLSJSH_XJ
     Dim abcd As String
     ''' <summary>
     ''' Guid is a structure, so this field is never Nothing. A null check cannot tell whether it has
