@@ -135,7 +135,7 @@ Partial Public Class PDFOptions
         FileHandler.PDFUserPassword = Me.passwordBoxUserPassword.Password
         FileHandler.PDFMasterPassword = Me.passwordBoxMasterPassword.Password
 
-        ' Despite its name, this collects every permission flag, not just printing. Zero means no
+        ' This collects every permission flag, not just printing. Zero means no
         ' flag is set.
         Dim nPermissions As Integer = 0
 
