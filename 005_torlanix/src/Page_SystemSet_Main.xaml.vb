@@ -156,14 +156,14 @@ Partial Public Class Page_SystemSet_Main
         Try
             If e.ChangedButton = Windows.Input.MouseButton.Left And e.ClickCount = 1 Then
                 Me.Cursor = Cursors.Wait
-                Dim a As New Window_System_BasicInfoSet
-                a.Style = FindResource("NoResize_Window")
-                a.ShowDialog()
+                Dim basicInfoWindow As New Window_System_BasicInfoSet
+                basicInfoWindow.Style = FindResource("NoResize_Window")
+                basicInfoWindow.ShowDialog()
                 Me.Cursor = Cursors.Arrow
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
     End Sub
@@ -179,23 +179,23 @@ Partial Public Class Page_SystemSet_Main
                 End If
 
                 Me.Cursor = Cursors.Wait
-                Dim name_ As New Navigation.NavigationWindow
-                name_.Style = FindResource("NoResize_Window")
-                name_.Name = "abc"
-                name_.Source = New Uri("windows\Page_fzbg_JGBM.xaml", UriKind.Relative)
-                name_.Title = "机构、部门管理"
-                name_.ShowsNavigationUI = False
-                name_.Width = 1030
-                name_.Height = 700
-                Page_Close = name_
-                name_.WindowStartupLocation = WindowStartupLocation.CenterScreen
-                name_.ShowDialog()
+                Dim organisationWindow As New Navigation.NavigationWindow
+                organisationWindow.Style = FindResource("NoResize_Window")
+                organisationWindow.Name = "abc"
+                organisationWindow.Source = New Uri("windows\Page_fzbg_JGBM.xaml", UriKind.Relative)
+                organisationWindow.Title = "机构、部门管理"
+                organisationWindow.ShowsNavigationUI = False
+                organisationWindow.Width = 1030
+                organisationWindow.Height = 700
+                Page_Close = organisationWindow
+                organisationWindow.WindowStartupLocation = WindowStartupLocation.CenterScreen
+                organisationWindow.ShowDialog()
                 is_me = True
                 Me.Cursor = Cursors.Arrow
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
 
@@ -211,15 +211,15 @@ Partial Public Class Page_SystemSet_Main
                 End If
 
                 Me.Cursor = Cursors.Wait
-                Dim a As New Window_System_DBSet
-                a.Style = FindResource("NoResize_Window")
-                a.ShowDialog()
+                Dim dbSetWindow As New Window_System_DBSet
+                dbSetWindow.Style = FindResource("NoResize_Window")
+                dbSetWindow.ShowDialog()
 
                 Me.Cursor = Cursors.Arrow
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
     End Sub
@@ -235,15 +235,15 @@ Partial Public Class Page_SystemSet_Main
                 End If
 
                 Me.Cursor = Cursors.Wait
-                Dim a As New Window_System_Limits
-                a.Style = FindResource("NoResize_Window")
-                a.ShowDialog()
+                Dim limitsWindow As New Window_System_Limits
+                limitsWindow.Style = FindResource("NoResize_Window")
+                limitsWindow.ShowDialog()
 
                 Me.Cursor = Cursors.Arrow
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
     End Sub
@@ -259,15 +259,15 @@ Partial Public Class Page_SystemSet_Main
                 End If
 
                 Me.Cursor = Cursors.Wait
-                Dim name_ As New Window_System_ReportCounter
-                name_.Style = FindResource("NoResize_Window")
-                name_.ShowDialog()
+                Dim reportCounterWindow As New Window_System_ReportCounter
+                reportCounterWindow.Style = FindResource("NoResize_Window")
+                reportCounterWindow.ShowDialog()
 
                 Me.Cursor = Cursors.Arrow
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
     End Sub
@@ -283,13 +283,13 @@ Partial Public Class Page_SystemSet_Main
                     Me.Cursor = Cursors.Arrow
                     Exit Sub
                 End If
-                Dim a As New Page_FLDQJC_ParameterSet
-                a.Style = FindResource("NoResize_Window")
-                a.ShowDialog()
+                Dim parameterSetWindow As New Page_FLDQJC_ParameterSet
+                parameterSetWindow.Style = FindResource("NoResize_Window")
+                parameterSetWindow.ShowDialog()
             End If
             Me.Cursor = Cursors.Arrow
         Catch ex As Exception
-            MsgBox("出现错误！", 0 + 16, "错误")
+            MsgBox("出现错误！", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "错误")
             Me.Cursor = Cursors.Arrow
         End Try
     End Sub
@@ -297,7 +297,7 @@ Partial Public Class Page_SystemSet_Main
     Private Sub Border_BGMB_MouseDown(sender As System.Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Border_BGMB.MouseDown
         Try
         Catch ex As Exception
-            MsgBox("错误：" & ex.Message, 0 + 16, "错误")
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "错误")
         End Try
     End Sub
 
@@ -313,13 +313,13 @@ Partial Public Class Page_SystemSet_Main
                     Exit Sub
                 End If
                 Flow_BusinessType = "定期检测"
-                Dim name_ As New Window_FlowTimeLimit
-                name_.Style = FindResource("NoResize_Window")
-                name_.ShowDialog()
+                Dim timeLimitWindow As New Window_FlowTimeLimit
+                timeLimitWindow.Style = FindResource("NoResize_Window")
+                timeLimitWindow.ShowDialog()
             End If
             Me.Cursor = Cursors.Arrow
         Catch ex As Exception
-            MsgBox("出现错误！", 0 + 16, "错误")
+            MsgBox("出现错误！", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "错误")
             Me.Cursor = Cursors.Arrow
         End Try
     End Sub
@@ -331,15 +331,15 @@ Partial Public Class Page_SystemSet_Main
             MsgBox(the_pass, MsgBoxStyle.Information, "提示")
             Exit Sub
         End If
-        Dim name_ As New Navigation.NavigationWindow
-        name_.Style = FindResource("NoResize_Window")
-        name_.Source = New Uri("windows\Page_FZBG_SFBZ.xaml", UriKind.Relative)
-        name_.Title = "收费标准管理"
-        name_.ShowsNavigationUI = False
-        name_.Width = 1030
-        name_.Height = 700
-        name_.WindowStartupLocation = WindowStartupLocation.CenterScreen
-        name_.ShowDialog()
+        Dim chargeStandardWindow As New Navigation.NavigationWindow
+        chargeStandardWindow.Style = FindResource("NoResize_Window")
+        chargeStandardWindow.Source = New Uri("windows\Page_FZBG_SFBZ.xaml", UriKind.Relative)
+        chargeStandardWindow.Title = "收费标准管理"
+        chargeStandardWindow.ShowsNavigationUI = False
+        chargeStandardWindow.Width = 1030
+        chargeStandardWindow.Height = 700
+        chargeStandardWindow.WindowStartupLocation = WindowStartupLocation.CenterScreen
+        chargeStandardWindow.ShowDialog()
     End Sub
 
     Private Sub Border_电子签名_MouseDown(sender As System.Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Menu_Button9.MouseDown
@@ -353,13 +353,13 @@ Partial Public Class Page_SystemSet_Main
                 End If
 
                 Me.Cursor = Cursors.Wait
-                Dim name_ As New Window_System_ElectronicSignature
-                name_.ShowDialog()
+                Dim signatureWindow As New Window_System_ElectronicSignature
+                signatureWindow.ShowDialog()
                 Me.Cursor = Cursors.Arrow
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
     End Sub
@@ -376,15 +376,15 @@ Partial Public Class Page_SystemSet_Main
                     Me.Cursor = Cursors.Arrow
                     Exit Sub
                 End If
-                Dim a As New Window_System_PasswordSet
-                a.Style = FindResource("NoResize_Window")
-                a.ShowDialog()
+                Dim passwordWindow As New Window_System_PasswordSet
+                passwordWindow.Style = FindResource("NoResize_Window")
+                passwordWindow.ShowDialog()
 
                 Me.Cursor = Cursors.Arrow
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
     End Sub
@@ -401,15 +401,15 @@ Partial Public Class Page_SystemSet_Main
                 End If
 
                 Me.Cursor = Cursors.Wait
-                Dim a As New Window_System_LoginRecord
-                a.Style = FindResource("NoResize_Window")
-                a.ShowDialog()
+                Dim loginRecordWindow As New Window_System_LoginRecord
+                loginRecordWindow.Style = FindResource("NoResize_Window")
+                loginRecordWindow.ShowDialog()
 
                 Me.Cursor = Cursors.Arrow
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
     End Sub
@@ -429,7 +429,7 @@ Partial Public Class Page_SystemSet_Main
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
     End Sub
@@ -655,7 +655,7 @@ Partial Public Class Page_SystemSet_Main
             End Select
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("权限加载时出现错误！" & vbCr & "错误原因：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("权限加载时出现错误！" & vbCr & "错误原因：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
             Border_unitset.IsEnabled = False
             Me.Menu_Button1.IsEnabled = False
             Me.Menu_Button2.IsEnabled = False
@@ -684,15 +684,15 @@ Partial Public Class Page_SystemSet_Main
                 End If
 
                 Me.Cursor = Cursors.Wait
-                Dim a As New Window_System_DBBackup
-                a.Style = FindResource("NoResize_Window")
-                a.ShowDialog()
+                Dim backupWindow As New Window_System_DBBackup
+                backupWindow.Style = FindResource("NoResize_Window")
+                backupWindow.ShowDialog()
 
                 Me.Cursor = Cursors.Arrow
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
 
         End Try
     End Sub
@@ -718,14 +718,14 @@ Partial Public Class Page_SystemSet_Main
                     Exit Sub
                 End If
                 Me.Cursor = Cursors.Wait
-                Dim name_ As New Page_TypeSet
-                name_.Style = FindResource("NoResize_Window")
-                name_.ShowDialog()
+                Dim typeSetWindow As New Page_TypeSet
+                typeSetWindow.Style = FindResource("NoResize_Window")
+                typeSetWindow.ShowDialog()
                 Me.Cursor = Cursors.Arrow
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 
@@ -740,13 +740,13 @@ Partial Public Class Page_SystemSet_Main
                 End If
 
                 Me.Cursor = Cursors.Wait
-                Dim name_ As New Window_System_Electronicofficial_seal
-                name_.ShowDialog()
+                Dim sealWindow As New Window_System_Electronicofficial_seal
+                sealWindow.ShowDialog()
                 Me.Cursor = Cursors.Arrow
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("错误：" & ex.Message, 0 + 16, SoftWare_Name)
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 End Class

@@ -128,17 +128,17 @@ Partial Public Class Window_FLDQJC_ReportManage
                 ' the previous record. dada_t must already hold a table here, or Tables(0) raises
                 ' and the outer catch reports it.
                 If dada_t.Tables(0).Rows.Count > 0 Then
-                    Dim condition_json As Boolean = True
+                    Dim specified As Boolean = True
                     dada_t1 = the_svc.EXE_SQL_CAL("", "SELECT   * " + _
                                              "FROM     view_FLDQJC_BasicInformation " + _
-                                             " WHERE   SerialNumber= '" + Replace(FLJC_BasicInformationDataGrid.SelectedItem("SerialNumber").ToString, "'", "''") + "' and LicenseNumber='" + Replace(LicenseNumber, "'", "''") + "'" + global_sql, txtMsg, txtAffectRows, condition_json, False, condition_json, Nothing, Province, IIf(Trim(Label_Unit.Content) = "", DetectionUnit, Trim(Label_Unit.Content)), LicenseNumber, sp1, True)
-                    dada_item = the_svc.EXE_SQL_CAL("", "SELECT   *  FROM      FLDQJC_TestItem WHERE   SerialNumber= '" + Replace(FLJC_BasicInformationDataGrid.SelectedItem("SerialNumber").ToString, "'", "''") + "' " + global_sql + " order by SequenceNumber", txtMsg, txtAffectRows, condition_json, False, condition_json, Nothing, Province, IIf(Trim(Label_Unit.Content) = "", DetectionUnit, Trim(Label_Unit.Content)), LicenseNumber, sp1, True)
+                                             " WHERE   SerialNumber= '" + Replace(FLJC_BasicInformationDataGrid.SelectedItem("SerialNumber").ToString, "'", "''") + "' and LicenseNumber='" + Replace(LicenseNumber, "'", "''") + "'" + global_sql, txtMsg, txtAffectRows, specified, False, specified, Nothing, Province, IIf(Trim(Label_Unit.Content) = "", DetectionUnit, Trim(Label_Unit.Content)), LicenseNumber, sp1, True)
+                    dada_item = the_svc.EXE_SQL_CAL("", "SELECT   *  FROM      FLDQJC_TestItem WHERE   SerialNumber= '" + Replace(FLJC_BasicInformationDataGrid.SelectedItem("SerialNumber").ToString, "'", "''") + "' " + global_sql + " order by SequenceNumber", txtMsg, txtAffectRows, specified, False, specified, Nothing, Province, IIf(Trim(Label_Unit.Content) = "", DetectionUnit, Trim(Label_Unit.Content)), LicenseNumber, sp1, True)
                     ' Hidden dangers are ordered by their own YHSequenceNumber, not by
                     ' SequenceNumber.
-                    dada_item_yh = the_svc.EXE_SQL_CAL("", "SELECT   *  FROM      FLDQJC_TestHiddenDanger WHERE   SerialNumber= '" + Replace(FLJC_BasicInformationDataGrid.SelectedItem("SerialNumber").ToString, "'", "''") + "' " + global_sql + " order by YHSequenceNumber", txtMsg, txtAffectRows, condition_json, False, condition_json, Nothing, Province, IIf(Trim(Label_Unit.Content) = "", DetectionUnit, Trim(Label_Unit.Content)), LicenseNumber, sp1, True)
+                    dada_item_yh = the_svc.EXE_SQL_CAL("", "SELECT   *  FROM      FLDQJC_TestHiddenDanger WHERE   SerialNumber= '" + Replace(FLJC_BasicInformationDataGrid.SelectedItem("SerialNumber").ToString, "'", "''") + "' " + global_sql + " order by YHSequenceNumber", txtMsg, txtAffectRows, specified, False, specified, Nothing, Province, IIf(Trim(Label_Unit.Content) = "", DetectionUnit, Trim(Label_Unit.Content)), LicenseNumber, sp1, True)
                     ''绑定 datapanel 数据上下文 
                     ''datapanel的选择datacontext
-                    Dim t2 As New DataTable("t2")
+                    Dim t2 As DataTable
                     t2 = dada_t.Tables(0).Clone
                     Dim rowArray As DataRow()
                     rowArray = dada_t.Tables(0).Select(sql)
@@ -229,7 +229,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                 ' A future date is refused before the text box is touched, so the box keeps its
                 ' old value.
                 If CDate(DatePicker_TestDate.Text) > Now Then
-                    MsgBox("所选日期大于当前日期，日期选择错误！", 0 + 16, "提示")
+                    MsgBox("所选日期大于当前日期，日期选择错误！", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "提示")
                     Exit Sub
                 End If
                 ' The date is written in the yyyy年MM月dd日 pattern with zero-padded month and day.
@@ -239,7 +239,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                 TextBox_TestDate.Focus()
             End If
         Catch ex As Exception
-            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", 0 + 16 + 0, "错误")
+            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical + MsgBoxStyle.DefaultButton1, "错误")
             TextBox_TestDate.Focus()
         End Try
     End Sub
@@ -248,14 +248,14 @@ Partial Public Class Window_FLDQJC_ReportManage
         Try
             If Len(Trim(DatePicker_LastRecheckDate.Text)) > 0 Then
                 If CDate(DatePicker_LastRecheckDate.Text) > Now Then
-                    MsgBox("所选日期大于当前日期，日期选择错误！", 0 + 16, "提示")
+                    MsgBox("所选日期大于当前日期，日期选择错误！", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "提示")
                     Exit Sub
                 End If
                 TextBox_LastRecheckDate.Text = Format(CDate(DatePicker_LastRecheckDate.Text), "yyyy年MM月dd日")
                 TextBox_LastRecheckDate.Focus()
             End If
         Catch ex As Exception
-            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", 0 + 16 + 0, "错误")
+            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical + MsgBoxStyle.DefaultButton1, "错误")
             TextBox_LastRecheckDate.Focus()
         End Try
     End Sub
@@ -267,7 +267,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                 TextBox_RegistryDate.Focus()
             End If
         Catch ex As Exception
-            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", 0 + 16 + 0, "错误")
+            MsgBox("系统时间格式不正确，无法自动选取，请手动填写日期，日期格式为：yyyy-MM-dd", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical + MsgBoxStyle.DefaultButton1, "错误")
             TextBox_RegistryDate.Focus()
         End Try
     End Sub

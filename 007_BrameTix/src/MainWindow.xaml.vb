@@ -190,12 +190,10 @@ Class MainWindow
                 Case "无需更新"
                     TextBox_UpdateInfo.Text = "您的平台已经是最新版本，无需更新！"
                     Me.Visibility = Visibility.Hidden
-                    Dim arg As String = "UP"
-                    Process.Start(Directory.GetCurrentDirectory + "\FLGL_DBMS2014.EXE", arg)
+                    Process.Start(Directory.GetCurrentDirectory + "\FLGL_DBMS2014.EXE", "UP")
                     timer.Stop()
                     Hide()
-                    Dim vbCurrentProcess As Process = Process.GetCurrentProcess
-                    vbCurrentProcess.Kill()
+                    Process.GetCurrentProcess.Kill()
                 Case "下载完成"
                     TextBox_UpdateInfo.Text = TextBox_UpdateInfo.Text + vbCr + "更新文件下载完成，您的平台正在进行更新中..."
                     Dim cmd1 As New Class_DataOpt(SYS_DBConnection.ConntionString_CenterServer)
@@ -213,11 +211,11 @@ Class MainWindow
                     End If
                     Dim flg_sql_updated As Boolean = True
                     Dim maxbarnumbers As Integer = rowscount
-                    Dim xi As Integer = Round(rowscount / 100)
+                    Dim bar_step As Integer = Round(rowscount / 100)
                     Dim presentb As Integer = Round((rowscount / 100) * 20)
                     For i As Integer = 0 To rowscount - 1
                         If dr.Tables(0).Rows(i)("name").ToString = "BrameTix.exe" Then
-                            presentb = presentb + xi
+                            presentb = presentb + bar_step
                         Else
                             If dr.Tables(0).Rows(i)("name").ToString.EndsWith(".sql", System.StringComparison.Ordinal) Then
                                 If SYS_IsRegister.AuthorizeMode = "A1" Then
@@ -241,7 +239,7 @@ Class MainWindow
                                         End Try
                                     End If
                                 End If
-                                presentb = presentb + xi
+                                presentb = presentb + bar_step
                             Else
                                 If dr.Tables(0).Rows(i)("filepath").ToString <> "" Then
                                     Directory.CreateDirectory(dr.Tables(0).Rows(i)("filepath").ToString)
@@ -249,7 +247,7 @@ Class MainWindow
                                 Else
                                     File.Copy("UpdateDownLoaded\" + dr.Tables(0).Rows(i)("name").ToString, dr.Tables(0).Rows(i)("name").ToString, True)
                                 End If
-                                presentb = presentb + xi
+                                presentb = presentb + bar_step
                                 Me.Setup_Bar.Value = (presentb / maxbarnumbers) * 100
                             End If
                         End If
@@ -257,13 +255,11 @@ Class MainWindow
                     Dim sr As StreamWriter = New StreamWriter(System.AppDomain.CurrentDomain.BaseDirectory + "/ver.txt")
                     sr.Write(CType(Class_Progress_Update.dst_ver, String), False)
                     sr.Close()
-                    Dim arg As String = "UP"
-                    Process.Start(Directory.GetCurrentDirectory + "\FLGL_DBMS2014.EXE", arg)
+                    Process.Start(Directory.GetCurrentDirectory + "\FLGL_DBMS2014.EXE", "UP")
 
                     timer.Stop()
                     Hide()
-                    Dim vbCurrentProcess As Process = Process.GetCurrentProcess
-                    vbCurrentProcess.Kill()
+                    Process.GetCurrentProcess.Kill()
             End Select
 
         Catch ex As Exception
@@ -286,12 +282,10 @@ Class MainWindow
         Try
             Me.Hide()
             Me.Visibility = Visibility.Collapsed
-            Dim arg As String = "UP"
-            Process.Start(Directory.GetCurrentDirectory + "\FLGL_DBMS2014.EXE", arg)
+            Process.Start(Directory.GetCurrentDirectory + "\FLGL_DBMS2014.EXE", "UP")
             timer.Stop()
             Hide()
-            Dim vbCurrentProcess As Process = Process.GetCurrentProcess
-            vbCurrentProcess.Kill()
+            Process.GetCurrentProcess.Kill()
         Catch ex As Exception
             MsgBox("无法直接登录！" + vbCr + "错误原因：" + ex.Message, MsgBoxStyle.Critical, "提示")
             Me.Close()
@@ -333,10 +327,10 @@ Class MainWindow
         End If
         Dim path1 As String
         path1 = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
-        Dim link As FileInfo = New FileInfo(path1.ToString + "\\" & "防雷业务综合管理平台.lnk")
+        Dim link As FileInfo = New FileInfo(path1 + "\\" & "防雷业务综合管理平台.lnk")
         If Not link.Exists Then
-            Dim shortcutTaget As IWshRuntimeLibrary.WshShell = CType(System.Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("72C24DD5-D70A-438B-8A42-98424B88AFB8"))), IWshRuntimeLibrary.WshShell)
-            Dim Shortcut As IWshRuntimeLibrary.IWshShortcut = CType(shortcutTaget.CreateShortcut(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory) + "\\" + "防雷业务综合管理平台.lnk"), IWshRuntimeLibrary.IWshShortcut)
+            Dim shell As IWshRuntimeLibrary.WshShell = CType(System.Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("72C24DD5-D70A-438B-8A42-98424B88AFB8"))), IWshRuntimeLibrary.WshShell)
+            Dim Shortcut As IWshRuntimeLibrary.IWshShortcut = CType(shell.CreateShortcut(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory) + "\\" + "防雷业务综合管理平台.lnk"), IWshRuntimeLibrary.IWshShortcut)
 
             Shortcut.WorkingDirectory = Environment.CurrentDirectory '快捷的属性起始位置
             Shortcut.WindowStyle = 1  '打开窗口类型
