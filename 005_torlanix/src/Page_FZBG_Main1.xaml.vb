@@ -304,7 +304,7 @@ Public Class Page_FZBG_Main1
             End If
 
             Try
-                Dim ds As New DataSet
+                Dim ds As DataSet
                 ' If this call fails, the error is shown and tb is left empty, so the check below
                 ' disables every permission-controlled tile.
                 ds = the_svc.EXE_SQL_CAL("", cur_sql, msg, err_num, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)

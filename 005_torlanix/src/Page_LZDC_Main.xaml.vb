@@ -87,7 +87,7 @@ Partial Public Class Page_LZDC_Main
                 Exit Sub
             End If
             Try
-                Dim ds As New DataSet
+                Dim ds As DataSet
                 ds = the_svc.EXE_SQL_CAL("", sql, Rec_Str, Rec_TotalCount, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                 mydatatable = ds.Tables(0)
             Catch ex As Exception

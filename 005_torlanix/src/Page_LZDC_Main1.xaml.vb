@@ -119,7 +119,7 @@ Public Class Page_LZDC_Main1
                 Exit Sub
             Else
                 Try
-                    Dim ds As New DataSet
+                    Dim ds As DataSet
                     ds = the_svc.EXE_SQL_CAL("", sql_menu, error1, matchedRecord, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     rs1 = ds.Tables(0)
                 Catch ex As Exception

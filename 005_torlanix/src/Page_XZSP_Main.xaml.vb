@@ -60,7 +60,7 @@ Public Class Page_XZSP_Main
                 Border_SJSC.IsEnabled = True
             Else
                 Try
-                    Dim mySet As New DataSet
+                    Dim mySet As DataSet
 
                     mySet = the_svc.EXE_SQL_CAL("", sql, err_message, rec_Count, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     myTable = mySet.Tables(0)

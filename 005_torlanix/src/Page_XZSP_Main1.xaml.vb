@@ -73,7 +73,7 @@ Class Page_XZSP_Main1
             End If
             Try
 
-                Dim ds As New DataSet
+                Dim ds As DataSet
                 ds = the_svc.EXE_SQL_CAL("", sql, err_message, number, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
 
                 dts = ds.Tables(0)

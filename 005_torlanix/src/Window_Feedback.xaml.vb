@@ -56,7 +56,7 @@ Partial Public Class Window_Feedback
         Me.DataGrid_FB.ItemsSource = DaSet_FB.Tables(0).DefaultView
         Dim DTcx As DataTable = Nothing
         Dim DTcx_Col As DataTable = Nothing
-        Dim DScx As New DataSet
+        Dim DScx As DataSet
         DScx = Nothing
         DTcx = Nothing
 
