@@ -31,7 +31,7 @@ Public Class bitmap_test
             bi.EndInit()
             Return bi
         Catch ex As Exception
-            MsgBox("资源文件丢失，窗口初始化时出现错误！" & Chr(13) & "错误原因及代码：" & ex.Message, MsgBoxStyle.Critical, "提 示")
+            MsgBox("资源文件丢失，窗口初始化时出现错误！" & vbCr & "错误原因及代码：" & ex.Message, MsgBoxStyle.Critical, "提 示")
             Return Nothing
         End Try
     End Function

@@ -178,7 +178,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             ' Restores the arrow cursor before the error box is shown, whatever cursor was set
             ' before.
             Me.Cursor = Cursors.Arrow
-            MsgBox("出现错误！" & Chr(13) & "错误代码：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
+            MsgBox("出现错误！" & vbCr & "错误代码：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
     ''' <summary>
@@ -331,7 +331,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             row1.EndEdit()
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("出现错误！" & Chr(13) & "错误代码：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
+            MsgBox("出现错误！" & vbCr & "错误代码：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 End Class

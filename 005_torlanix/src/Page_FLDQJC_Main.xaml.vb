@@ -413,7 +413,7 @@ Partial Public Class Page_FLDQJC_Main
         Catch ex As Exception
             ' Puts the cursor back in case a caller set a wait cursor before the rights queries.
             Me.Cursor = System.Windows.Input.Cursors.Arrow
-            MsgBox("权限加载时出现错误！" + Chr(13) + "错误原因：" + ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
+            MsgBox("权限加载时出现错误！" + vbCr + "错误原因：" + ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
             Me.Menu_Button1.IsEnabled = False
             Me.Menu_Button2.IsEnabled = False
             Me.Menu_Button3.IsEnabled = False

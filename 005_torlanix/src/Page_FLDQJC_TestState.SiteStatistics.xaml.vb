@@ -301,7 +301,7 @@ Partial Public Class Page_FLDQJC_TestState
 
                     ds2 = the_svc.EXE_SQL_CAL("", "select * from FLDQJC_BasicInformation where DetectionUnit_Code='" & DetectionUnit_Code & "' and siteid='" & ds1.Tables(0).Rows(time2)("siteID").ToString() & "'and testmark>0 and year(testdate)='" & Year(Now) & "' " & global_sql & " order by testdate desc", msg_site, result_site, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     If msg_site <> "执行成功！" Then
-                        MsgBox("在组合查询中出现错误，错误原因：" & Chr(13) & msg_site.ToString, MsgBoxStyle.Exclamation, SoftWare_Name)
+                        MsgBox("在组合查询中出现错误，错误原因：" & vbCr & msg_site.ToString, MsgBoxStyle.Exclamation, SoftWare_Name)
                         Exit Sub
                     End If
                     If result_site = 0 Then
@@ -374,7 +374,7 @@ Partial Public Class Page_FLDQJC_TestState
                                         If CA = 0 Then
                                             CA = 1
                                         End If
-                                        Trace.Write("第" & time2.ToString & "次循环（共" & time2.ToString & "次循环）：" & time6.ToString & Chr(13))
+                                        Trace.Write("第" & time2.ToString & "次循环（共" & time2.ToString & "次循环）：" & time6.ToString & vbCr)
                                         If DateAdd(DateInterval.Day, CDbl(TextBox_TimeLimits.Text), CDate(StrEndDate)) > ds2.Tables(0).Rows(0)("ValidDate").ToString Then
 
                                             time7 = time7 + 1

@@ -463,9 +463,9 @@ Partial Public Class Page_FLDQJC_UnitsFile
             Me.Cursor = Cursors.Wait
             ' Yes syncs only the current branch, No syncs every branch, and Cancel leaves without
             ' changes.
-            Select Case MsgBox("点击<是>：对当前下属机构或部门进行行业类别信息的同步！" & Chr(13) & _
-                                "点击<否>：对所有下属机构或部门进行行业类别信息的同步（请慎重使用）！" & Chr(13) & _
-                              "点击<取消>：退出当前操作！" & Chr(13) & _
+            Select Case MsgBox("点击<是>：对当前下属机构或部门进行行业类别信息的同步！" & vbCr & _
+                                "点击<否>：对所有下属机构或部门进行行业类别信息的同步（请慎重使用）！" & vbCr & _
+                              "点击<取消>：退出当前操作！" & vbCr & _
                               "请选择！", MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, "提示")
                 Case MsgBoxResult.Yes
 

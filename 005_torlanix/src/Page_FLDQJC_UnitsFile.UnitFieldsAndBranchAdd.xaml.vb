@@ -218,7 +218,7 @@ Partial Public Class Page_FLDQJC_UnitsFile
 
         Try
             Me.Cursor = Cursors.Wait
-            Select Case MsgBox("点击<是>：对当前的独立法人单位进行行业类别信息的同步！" & Chr(13) & "点击<否>：对所有独立法人单位进行行业类别信息的同步（请慎重使用）！" & Chr(13) & "点击<取消>：退出当前操作！" & Chr(13) & "请选择！", vbOKCancel Or vbQuestion Or vbAbortRetryIgnore, "提示")
+            Select Case MsgBox("点击<是>：对当前的独立法人单位进行行业类别信息的同步！" & vbCr & "点击<否>：对所有独立法人单位进行行业类别信息的同步（请慎重使用）！" & vbCr & "点击<取消>：退出当前操作！" & vbCr & "请选择！", vbOKCancel Or vbQuestion Or vbAbortRetryIgnore, "提示")
                 Case MsgBoxResult.Yes '【查询】
                     Dim txt_result As String
 

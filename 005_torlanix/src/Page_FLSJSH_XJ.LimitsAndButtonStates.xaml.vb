@@ -272,7 +272,7 @@ Partial Public Class Page_FLSJSH_XJ
             ' Puts the pointer back to the arrow before the message box, in case a busy cursor was
             ' set before loading.
             Me.Cursor = System.Windows.Input.Cursors.Arrow
-            MsgBox("权限加载时出现错误！" & Chr(13) & "错误原因：" & ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, SoftWare_Name)
+            MsgBox("权限加载时出现错误！" & vbCr & "错误原因：" & ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, SoftWare_Name)
         End Try
 
     End Sub

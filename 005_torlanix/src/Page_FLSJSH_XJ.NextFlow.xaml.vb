@@ -76,7 +76,7 @@ Partial Public Class Page_FLSJSH_XJ
                     '更新项目概要信息
                     UpdateBasicInfo_Flow()
                 Else
-                    MsgBox("在提交业务流程过程中提交新状态出现错误！" & Chr(13) & "错误原因：" & txtMsg)
+                    MsgBox("在提交业务流程过程中提交新状态出现错误！" & vbCr & "错误原因：" & txtMsg)
                 End If
             End If
         Catch ex As Exception

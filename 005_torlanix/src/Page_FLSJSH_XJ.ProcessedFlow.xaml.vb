@@ -71,7 +71,7 @@ Partial Public Class Page_FLSJSH_XJ
             ' step was submitted.
             the_svc.EXE_SQL_CAL("", strSQL_Update, txtMsg, txtAffectRows, sp, False, False, Nothing, Province, DetectionUnit, LicenseNumber, sp1,True)
             If txtMsg <> "执行成功！" Then
-                MsgBox("在提交业务流程过程中更新流程状态出现错误！" & Chr(13) & "错误原因：" & txtMsg)
+                MsgBox("在提交业务流程过程中更新流程状态出现错误！" & vbCr & "错误原因：" & txtMsg)
             End If
         Catch ex As Exception
             ' The cursor is reset here because a failure may leave a busy cursor from the caller.

@@ -36,7 +36,7 @@ Partial Public Class Page_FZBG_CLGL
 
             WebBrowser1.Navigate("http://gps.vehicle-platform.example:8080/")
         Catch ex As Exception
-            MsgBox("数据库连接失败" & Chr(13) & "错误原因：" & ex.Message, MsgBoxStyle.Critical, "提示")
+            MsgBox("数据库连接失败" & vbCr & "错误原因：" & ex.Message, MsgBoxStyle.Critical, "提示")
         End Try
 
     End Sub
@@ -434,7 +434,7 @@ Partial Public Class Page_FZBG_CLGL
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("网页加载时出现异常错误！" & Chr(13) & "错误原因：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
+            MsgBox("网页加载时出现异常错误！" & vbCr & "错误原因：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
         End Try
 
 
@@ -462,7 +462,7 @@ Partial Public Class Page_FZBG_CLGL
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("文件不存在，该文件可能被删除！" & Chr(13) & "错误原因：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
+            MsgBox("文件不存在，该文件可能被删除！" & vbCr & "错误原因：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
         End Try
     End Sub
 

@@ -451,7 +451,7 @@ Partial Public Class Page_Site_Type
         Catch ex As Exception
             ' Restores the normal cursor before the message, since an error can leave it changed.
             Cursor = Cursors.Arrow
-            MsgBox("出现错误！" & Chr(13) & "错误代码：" & ex.Message, vbCritical, SYS_IsRegister.SoftWare_Name)
+            MsgBox("出现错误！" & vbCr & "错误代码：" & ex.Message, vbCritical, SYS_IsRegister.SoftWare_Name)
         End Try
     End Sub
     ''' <summary>
@@ -739,7 +739,7 @@ Partial Public Class Page_Site_Type
         Catch ex As Exception
             ' Restores the normal cursor before the message, since an error can leave it changed.
             Cursor = Cursors.Arrow
-            MsgBox("出现错误！" & Chr(13) & "错误代码：" & ex.Message, vbCritical, SYS_IsRegister.SoftWare_Name)
+            MsgBox("出现错误！" & vbCr & "错误代码：" & ex.Message, vbCritical, SYS_IsRegister.SoftWare_Name)
         End Try
 
     End Sub

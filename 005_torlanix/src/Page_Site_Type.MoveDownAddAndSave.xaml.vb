@@ -236,7 +236,7 @@ Partial Public Class Page_Site_Type
 
         Catch ex As Exception
             Me.Cursor = System.Windows.Input.Cursors.Arrow
-            MsgBox("出现错误！" & Chr(13) & "错误代码：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
+            MsgBox("出现错误！" & vbCr & "错误代码：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
         End Try
     End Sub
 

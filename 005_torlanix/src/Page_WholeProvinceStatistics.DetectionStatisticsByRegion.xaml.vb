@@ -615,8 +615,8 @@ Partial Public Class Page_WholeProvinceStatistics
                         Progress_test.Sstop()
                         Progress_test = Nothing
                         Me.Cursor = Cursors.Arrow
-                        ' Chr(13) puts the error code on its own line.
-                        MsgBox("由于网络速度较慢或不稳定，导致查询失败，请再次点击查询！" & Chr(13) & "错误代码：" & ex.Message, vbCritical, SYS_IsRegister.SoftWare_Name)
+                        ' vbCr puts the error code on its own line.
+                        MsgBox("由于网络速度较慢或不稳定，导致查询失败，请再次点击查询！" & vbCr & "错误代码：" & ex.Message, vbCritical, SYS_IsRegister.SoftWare_Name)
                         Exit Sub
                     End Try
 
@@ -628,7 +628,7 @@ Partial Public Class Page_WholeProvinceStatistics
             Me.Cursor = Cursors.Arrow
             ' Any failure above, including local cache errors and malformed dates, is reported
             ' with this network wording.
-            MsgBox("由于网络速度较慢或不稳定，导致查询失败，请再次点击查询！" & Chr(13) & "错误代码：" & ex.Message, vbCritical, SYS_IsRegister.SoftWare_Name)
+            MsgBox("由于网络速度较慢或不稳定，导致查询失败，请再次点击查询！" & vbCr & "错误代码：" & ex.Message, vbCritical, SYS_IsRegister.SoftWare_Name)
             Exit Sub
         End Try
     End Sub

@@ -574,7 +574,7 @@ Partial Public Class Page_WholeProvinceStatistics
                         My_Progress.Sstop()
                         My_Progress = Nothing '完全释放资源
                         Me.Cursor = Cursors.Arrow
-                        MsgBox("由于网络速度较慢或不稳定，导致查询失败，请再次点击查询！" & Chr(13) & "错误代码：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
+                        MsgBox("由于网络速度较慢或不稳定，导致查询失败，请再次点击查询！" & vbCr & "错误代码：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
                     End Try
 
                 Case "B2"
@@ -582,7 +582,7 @@ Partial Public Class Page_WholeProvinceStatistics
             End Select
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
-            MsgBox("由于网络速度较慢或不稳定，导致查询失败，请再次点击查询！" & Chr(13) & "错误代码：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
+            MsgBox("由于网络速度较慢或不稳定，导致查询失败，请再次点击查询！" & vbCr & "错误代码：" & ex.Message, MsgBoxStyle.Critical, SYS_IsRegister.SoftWare_Name)
         End Try
 
     End Sub
