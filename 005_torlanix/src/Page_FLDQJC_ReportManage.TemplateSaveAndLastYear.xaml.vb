@@ -256,17 +256,11 @@ Partial Public Class Page_FLDQJC_ReportManage
                     If isaddoredit = 1 Then
                         WrapPanel10.Visibility = Visibility.Visible
 
-                        Dim tabs As New TabControl
-                        Dim margin As Thickness = New Thickness(0, 22, 0, 2)
-                        tabs = Me.TabControl2
-                        tabs.Margin = margin
+                        Me.TabControl2.Margin = New Thickness(0, 22, 0, 2)
                     End If
                     If isaddoredit = 2 Then
                         WrapPanel10.Visibility = Visibility.Hidden
-                        Dim tabs As New TabControl
-                        Dim margin As Thickness = New Thickness(0, -5, 0, 2)
-                        tabs = Me.TabControl2
-                        tabs.Margin = margin
+                        Me.TabControl2.Margin = New Thickness(0, -5, 0, 2)
                     End If
                     Dim connYH As New OleDbConnection(the_svc.GetConnectionStrings(1, True, Read_The_Net_Type, Province, DetectionUnit, LicenseNumber, sp1, True))
                     connYH.Open()
@@ -455,19 +449,19 @@ Partial Public Class Page_FLDQJC_ReportManage
                 TabItem_TempItemLastData.Focus()
 
                 ComboBox_TestDate.Visibility = Visibility.Visible
-                Dim returnRecordsSpecified As Boolean
+                Dim specified As Boolean
                 ' With no site row selected, SelectedItem is Nothing, so this lookup throws and
                 ' the error box is shown.
                 If FLJC_BasicInformationDataGrid.SelectedItem("SiteID").ToString.Length > 0 Then
 
-                    returnRecordsSpecified = True
+                    specified = True
 
                     Dim ds1 As DataSet
                     ' Only earlier inspections of the same site with TestMark '1' are listed in
                     ' the date box.
                     ds1 = the_svc.EXE_SQL_CAL("", "SELECT   * " & _
                                               "FROM       FLDQJC_BasicInformation " & _
-                                              "WHERE   SiteID='" & Replace(FLJC_BasicInformationDataGrid.SelectedItem("SiteID").ToString, "'", "''") & "' and TestMark='1'" & global_sql, txtMsg, txtAffectRows, returnRecordsSpecified, False, returnRecordsSpecified, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                                              "WHERE   SiteID='" & Replace(FLJC_BasicInformationDataGrid.SelectedItem("SiteID").ToString, "'", "''") & "' and TestMark='1'" & global_sql, txtMsg, txtAffectRows, specified, False, specified, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
 
 
                     ComboBox_TestDate.ItemsSource = ds1.Tables(0).DefaultView
@@ -486,9 +480,9 @@ Partial Public Class Page_FLDQJC_ReportManage
         Try
             Me.Cursor = Cursors.Wait
 
-            Dim returnRecordsSpecified As Boolean
+            Dim specified As Boolean
 
-            returnRecordsSpecified = True
+            specified = True
 
             Dim ds1 As DataSet
             ' With no date chosen, the history grid keeps whatever it showed before.
@@ -498,7 +492,7 @@ Partial Public Class Page_FLDQJC_ReportManage
                 ' entry grid.
                 ds1 = the_svc.EXE_SQL_CAL("", "SELECT * " & _
                                               "FROM FLDQJC_TestItem " & _
-                                              "WHERE   SerialNumber='" & Replace(ComboBox_TestDate.SelectedItem("SerialNumber").ToString, "'", "''") & "' " & global_sql & " order by SequenceNumber", txtMsg, txtAffectRows, returnRecordsSpecified, False, returnRecordsSpecified, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                                              "WHERE   SerialNumber='" & Replace(ComboBox_TestDate.SelectedItem("SerialNumber").ToString, "'", "''") & "' " & global_sql & " order by SequenceNumber", txtMsg, txtAffectRows, specified, False, specified, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
 
                 FLDQJC_TestItemLastYearDataGrid.ItemsSource = ds1.Tables(0).DefaultView
             End If

@@ -11,14 +11,14 @@ Partial Public Class Page_FLDQJC_ReportManage
     Inherits System.Windows.Controls.Page
 
     Private Sub refresh_todo()
-        Dim returnRecordsSpecified As Boolean
+        Dim specified As Boolean
         Try
-            returnRecordsSpecified = True
+            specified = True
             ' Only records with a test date in the current calendar year, testmark 1 and the
             ' signed-in operator are loaded, newest first. Single quotes in LoginName are doubled
             ' so the name stays one SQL string literal. global_sql goes in unchanged between these
             ' conditions and ORDER BY, so it must be empty or start with a connective such as AND.
-            dada_t = the_svc.EXE_SQL_CAL("", "SELECT * FROM  FLDQJC_BasicInformation WHERE   (year(TestDate)= '" + Year(Now).ToString + "') and testmark='1' and Operator='" + Replace(LoginName, "'", "''") + "' " & global_sql & " order by createtime desc", txtMsg, txtAffectRows, returnRecordsSpecified, False, returnRecordsSpecified, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+            dada_t = the_svc.EXE_SQL_CAL("", "SELECT * FROM  FLDQJC_BasicInformation WHERE   (year(TestDate)= '" + Year(Now).ToString + "') and testmark='1' and Operator='" + Replace(LoginName, "'", "''") + "' " & global_sql & " order by createtime desc", txtMsg, txtAffectRows, specified, False, specified, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
             If Not dada_t.Tables(0).Rows.Count = 0 And Not FLJC_BasicInformationDataGrid.Items.Count = 0 Then
             Else
                 WrapPanel_State.DataContext = Nothing

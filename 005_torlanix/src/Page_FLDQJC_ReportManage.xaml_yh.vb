@@ -43,10 +43,7 @@ Partial Public Class Page_FLDQJC_ReportManage
                 dada_item_yh.Tables(0).Rows.Add(dr)
                 WrapPanel10.Visibility = Windows.Visibility.Visible
                 
-                Dim tabs As TabControl = New TabControl
-                Dim margin As New Thickness(0, 22, 0, 2)
-                tabs = Me.TabControl2
-                tabs.Margin = margin
+                Me.TabControl2.Margin = New Thickness(0, 22, 0, 2)
             Else
                 Dim dr1 As DataRow
                 dr1 = dada_item_yh.Tables(0).NewRow
@@ -163,10 +160,7 @@ Partial Public Class Page_FLDQJC_ReportManage
             TabItem_Report.IsEnabled = True
             TabItem_Report.IsHitTestVisible = True
             WrapPanel10.Visibility = Windows.Visibility.Collapsed
-            Dim tabs As TabControl = New TabControl
-            Dim margin As New Thickness(0, -5, 0, 2)
-            tabs = Me.TabControl2
-            tabs.Margin = margin
+            Me.TabControl2.Margin = New Thickness(0, -5, 0, 2)
             ' The operation is logged only after a successful update; any exception before this
             ' skips the log.
             FUN_OperationLog.OperationLog(TextBox_SiteYearID.Text.ToString, TextBox_UnitName.Text, TextBox_UnitID.Text.ToString, "FLDQJC_BasicInformation", "FLDQJC_BasicInformation", "定期检测", "报告管理", ReportType, "修改保存隐患", "修改保存隐患", LoginName, StartTime, Format(Now, "yyyy-MM-dd HH:mm:ss"), Department)

@@ -145,13 +145,13 @@ Partial Public Class Page_FLYSJC_XJZH
                         newTable.Rows.Add(drowTemp)
                     Next
 
-                    Dim returnRecordsSpecified As Boolean = True
+                    Dim specified As Boolean = True
                     Dim ds_syn As New DataSet
                     ds_syn.Tables.Add(newTable)
 
                     ' The whole table goes to the service in one call, and only after every row
                     ' has passed the checks.
-                    the_svc.EXESQL_insert_items(ds_syn, "", "", txtMsg, txtAffectRows, returnRecordsSpecified, 3, Province, DetectionUnit, LicenseNumber, sp1, True)
+                    the_svc.EXESQL_insert_items(ds_syn, "", "", txtMsg, txtAffectRows, specified, 3, Province, DetectionUnit, LicenseNumber, sp1, True)
                     '-----'保存成功--------------------------------------------------------
                     If ReportType = "建筑塔吊" Then
                         MsgBox("检测项目数据保存成功！", MsgBoxStyle.Information, "提示")
@@ -208,13 +208,13 @@ Partial Public Class Page_FLYSJC_XJZH
                         ' The saved rows are read back from the database, so the hazard grid shows
                         ' what was stored, ordered by sequence number. Doubling single quotes
                         ' keeps the serial number inside the SQL string literal.
-                        test_item = the_svc.EXE_SQL_CAL("", "Select * from FLYSJC_TestItem Where SerialNumber = '" + Replace(TextBox_serinumber.Text, "'", "''") + "' " + global_sql + " Order BY SequenceNumber", txtMsg, txtAffectRows, returnRecordsSpecified, False, returnRecordsSpecified, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                        test_item = the_svc.EXE_SQL_CAL("", "Select * from FLYSJC_TestItem Where SerialNumber = '" + Replace(TextBox_serinumber.Text, "'", "''") + "' " + global_sql + " Order BY SequenceNumber", txtMsg, txtAffectRows, specified, False, specified, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                         FLYSJC_TestItemDataGrid_YH.ItemsSource = test_item.Tables(0).DefaultView
                         FLYSJC_TestItemDataGrid_YH.Focus()
                         ' The first item is preselected so hazard entry has a row to attach to.
                         FLYSJC_TestItemDataGrid_YH.SelectedIndex = 0
                         ''隐患数据
-                        dada_item_yh = the_svc.EXE_SQL_CAL("", "select * from FLYSJC_TestHiddenDanger  WHERE   SerialNumber= '" + Replace(TextBox_serinumber.Text, "'", "''") + "' " + global_sql + " order by YHSequenceNumber", txtMsg, txtAffectRows, returnRecordsSpecified, False, returnRecordsSpecified, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                        dada_item_yh = the_svc.EXE_SQL_CAL("", "select * from FLYSJC_TestHiddenDanger  WHERE   SerialNumber= '" + Replace(TextBox_serinumber.Text, "'", "''") + "' " + global_sql + " order by YHSequenceNumber", txtMsg, txtAffectRows, specified, False, specified, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                     End If
 
                     '-----'保存成功--------------------------------------------------------

@@ -184,16 +184,10 @@ Partial Public Class Page_FLYSJC_XJZH
                         Select Case isaddoredit
                             Case 1
                                 WrapPanel10.Visibility = Windows.Visibility.Visible
-                                Dim tabs As New TabControl
-                                Dim margin As New Thickness(0, 22, 0, 2)
-                                tabs = TabControl2
-                                tabs.Margin = margin
+                                Me.TabControl2.Margin = New Thickness(0, 22, 0, 2)
                             Case 2
                                 WrapPanel10.Visibility = Windows.Visibility.Hidden
-                                Dim tabs As New TabControl
-                                Dim margin As New Thickness(0, -5, 0, 2)
-                                tabs = TabControl2
-                                tabs.Margin = margin
+                                Me.TabControl2.Margin = New Thickness(0, -5, 0, 2)
 
                         End Select
 
