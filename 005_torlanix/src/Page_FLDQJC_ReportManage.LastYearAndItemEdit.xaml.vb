@@ -273,21 +273,12 @@ Partial Public Class Page_FLDQJC_ReportManage
                         ' unchanged.
                         If isaddoredit = 1 Then
                             Me.WrapPanel10.Visibility = Windows.Visibility.Visible
-                            Dim tabcon As New TabControl
-                            Dim mar As New Thickness(0, 22, 0, 2)
-                            tabcon = Me.TabControl2
-                            tabcon.Margin = mar
+                            Me.TabControl2.Margin = New Thickness(0, 22, 0, 2)
                         End If
                         If isaddoredit = 2 Then
                             Me.WrapPanel10.Visibility = Windows.Visibility.Collapsed
 
-                            Dim tabcon As New TabControl
-
-                            Dim mar As New Thickness(0, -5, 0, 2)
-
-                            tabcon = Me.TabControl2
-
-                            tabcon.Margin = mar
+                            Me.TabControl2.Margin = New Thickness(0, -5, 0, 2)
                         End If
 
 

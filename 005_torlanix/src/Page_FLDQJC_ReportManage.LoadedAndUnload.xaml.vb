@@ -131,11 +131,8 @@ Partial Public Class Page_FLDQJC_ReportManage
             Me.button_cancel.IsEnabled = False
             Me.DatePicker_Validdate.Visibility = Windows.Visibility.Collapsed
             Me.WrapPanel10.Visibility = Windows.Visibility.Collapsed
-            Dim tc As New TabControl
             ' The negative top margin pulls TabControl2 up by 5 units.
-            Dim thk As New Thickness(0, -5, 0, 2)
-            tc = TabControl2
-            tc.Margin = thk
+            TabControl2.Margin = New Thickness(0, -5, 0, 2)
             Call ButtonEdit_Limits()
 
             ClearVariable()

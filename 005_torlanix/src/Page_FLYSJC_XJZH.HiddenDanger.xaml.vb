@@ -366,11 +366,7 @@ Partial Public Class Page_FLYSJC_XJZH
                 the_svc.EXESQL_insert_items(dbdataset, "", "", txtMsg, txtAffectRows, returnRecordsSpecified, 4, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                 MsgBox("隐患记录数据保存成功！", vbInformation, "提示")
                 WrapPanel10.Visibility = Windows.Visibility.Hidden
-                Dim tab_control As TabControl = New TabControl
-                Dim tab_margin As Thickness
-                tab_margin = New Thickness(0, -5, 0, 2)
-                tab_control = TabControl2
-                tab_control.Margin = tab_margin
+                TabControl2.Margin = New Thickness(0, -5, 0, 2)
 
                 RadioButton_TestHiddenDanger_Date.Focus()
                 TabItem1.Focus()

@@ -225,18 +225,12 @@ Partial Public Class Page_FLYSJC_XJZH
                     If isaddoredit = 1 Then ''增加
                         ' Adding shows WrapPanel10 and moves TabControl2 down by 22.
                         WrapPanel10.Visibility = Windows.Visibility.Visible
-                        Dim tab_temp As New TabControl
-                        Dim ts = New Thickness(0, 22, 0, 2)
-                        tab_temp = TabControl2
-                        tab_temp.Margin = ts
+                        TabControl2.Margin = New Thickness(0, 22, 0, 2)
                     End If
                     ' Editing hides WrapPanel10 and moves TabControl2 up by 5 to take its place.
                     If isaddoredit = 2 Then ''修改
                         WrapPanel10.Visibility = Windows.Visibility.Collapsed
-                        Dim tab_temp As New TabControl
-                        Dim ts = New Thickness(0, -5, 0, 2)
-                        tab_temp = TabControl2
-                        tab_temp.Margin = ts
+                        TabControl2.Margin = New Thickness(0, -5, 0, 2)
                     End If
                 Catch ex As Exception
                     MsgBox("Commit Exception Type: {0}" + ex.GetType().ToString())

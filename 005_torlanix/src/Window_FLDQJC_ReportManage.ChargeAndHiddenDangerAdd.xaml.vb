@@ -397,11 +397,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                 NewHiddenRow.Item("RecheckValue") = "--"
                 dada_item_yh.Tables(0).Rows.Add(NewHiddenRow)
                 WrapPanel10.Visibility = Windows.Visibility.Visible
-                Dim myTabControl_number As New TabControl
-                Dim JT_TabControl_Margin As New Thickness
-                JT_TabControl_Margin = New Thickness(0, 22, 0, 2)
-                myTabControl_number = TabControl2
-                myTabControl_number.Margin = JT_TabControl_Margin
+                TabControl2.Margin = New Thickness(0, 22, 0, 2)
                 Exit Sub
             End If
 

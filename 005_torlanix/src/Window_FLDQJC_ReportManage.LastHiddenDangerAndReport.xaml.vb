@@ -131,10 +131,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                 MsgBox("隐患记录数据保存成功！", MsgBoxStyle.Information, "提示")
                 WrapPanel10.Visibility = Visibility.Collapsed
 
-                Dim tabcontr As TabControl = New TabControl()
-                Dim tabstyle As Thickness = New Thickness(0, -5, 0, 2)
-                tabcontr = TabControl2
-                tabcontr.Margin = tabstyle
+                TabControl2.Margin = New Thickness(0, -5, 0, 2)
                 RadioButton1.Focus()
                 TabItem1.Focus()
 
