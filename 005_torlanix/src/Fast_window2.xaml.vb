@@ -24,10 +24,9 @@ Public Class Fast_Window2
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button1.Click
+        ' Empty, non-numeric or out-of-range text leaves have_number False and the window open.
+        If Not Int32.TryParse(TextBox1.Text, the_number) Then Return
         have_number = True
-        ' Parse throws on empty, non-numeric or out-of-range text. have_number is already True by
-        ' then, the_number keeps its old value, and the window stays open.
-        the_number = Int32.Parse(TextBox1.Text)
 
         Me.Close()
     End Sub
