@@ -83,7 +83,7 @@ Partial Public Class PDFOptions
         Me.comboBoxChangesAllowed.IsEnabled = True
         Me.checkBoxAllowContentAccessibility.IsEnabled = True
         Me.checkBoxAllowExtractContents.IsEnabled = True
-        Me.checkBoxEnablePDFA.IsEnabled = True
+        Me.checkBoxEnablePDFA.IsEnabled = False
     End Sub
 
     Private Sub checkBoxMasterPassword_Unchecked(sender As Object, e As RoutedEventArgs)
@@ -95,17 +95,17 @@ Partial Public Class PDFOptions
         Me.comboBoxChangesAllowed.IsEnabled = False
         Me.checkBoxAllowContentAccessibility.IsEnabled = False
         Me.checkBoxAllowExtractContents.IsEnabled = False
-        Me.checkBoxEnablePDFA.IsEnabled = False
+        Me.checkBoxEnablePDFA.IsEnabled = True
     End Sub
 
     Private Sub checkBoxEnablePDFA_Checked(sender As Object, e As RoutedEventArgs)
-        Me.groupBoxUserPassword.IsEnabled = True
-        Me.groupBoxPDFSecurity.IsEnabled = True
+        Me.groupBoxUserPassword.IsEnabled = False
+        Me.groupBoxPDFSecurity.IsEnabled = False
     End Sub
 
     Private Sub checkBoxEnablePDFA_Unchecked(sender As Object, e As RoutedEventArgs)
-        Me.groupBoxUserPassword.IsEnabled = False
-        Me.groupBoxPDFSecurity.IsEnabled = False
+        Me.groupBoxUserPassword.IsEnabled = True
+        Me.groupBoxPDFSecurity.IsEnabled = True
     End Sub
 
     Private Sub buttonOK_Click(sender As Object, e As RoutedEventArgs)
