@@ -104,6 +104,9 @@ Public Class Class_Progress_Update
                             If fn = "" Then
                                 Continue For
                             End If
+                            If fn <> System.IO.Path.GetFileName(fn) Then ' a name with a folder part is not a file of this folder
+                                Continue For
+                            End If
                             ftp.Download(System.AppDomain.CurrentDomain.BaseDirectory & "/UpdateDownLoaded", fn)
 
 
