@@ -91,6 +91,10 @@ Public Class Class_Progress_Update
                                     ftp1.GotoDirectory("/UpdateFiles", True)
                                     ftp1.GotoDirectory("/" & newver_file.Tables(0).Rows(Index)("filepath").ToString, False)   '切换目录
 
+                                    If Not IsInsideFolder(AppDomain.CurrentDomain.BaseDirectory & "/UpdateDownLoaded", newver_file.Tables(0).Rows(Index)("name").ToString) Then
+                                        MainWindow.state = "异常"
+                                        Exit Sub
+                                    End If
                                     ftp1.Download(AppDomain.CurrentDomain.BaseDirectory & "/UpdateDownLoaded", newver_file.Tables(0).Rows(Index)("name").ToString)
                                     pp = CInt(100 * (Index + 1) / lastrowcount)
                                 Next
@@ -102,6 +106,10 @@ Public Class Class_Progress_Update
                                     ftp1.GotoDirectory("/UpdateFiles_bxfl", True)
                                     ftp1.GotoDirectory("/" & newver_file.Tables(0).Rows(Index)("filepath").ToString, False)   '切换目录
 
+                                    If Not IsInsideFolder(AppDomain.CurrentDomain.BaseDirectory & "/UpdateDownLoaded", newver_file.Tables(0).Rows(Index)("name").ToString) Then
+                                        MainWindow.state = "异常"
+                                        Exit Sub
+                                    End If
                                     ftp1.Download(AppDomain.CurrentDomain.BaseDirectory & "/UpdateDownLoaded", newver_file.Tables(0).Rows(Index)("name").ToString)
                                     pp = CInt(100 * (Index + 1) / lastrowcount)
                                 Next
@@ -147,4 +155,16 @@ Public Class Class_Progress_Update
 
 
     End Sub
+    ''' <summary>
+    ''' True when the name, joined to the folder, stays inside that folder.
+    ''' </summary>
+    Private Shared Function IsInsideFolder(ByVal folder As String, ByVal name As String) As Boolean
+        Try
+            Dim root As String = Path.GetFullPath(folder).TrimEnd(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar) & Path.DirectorySeparatorChar
+            Dim target As String = Path.GetFullPath(Path.Combine(folder, name))
+            Return target.StartsWith(root, StringComparison.OrdinalIgnoreCase)
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
 End Class
