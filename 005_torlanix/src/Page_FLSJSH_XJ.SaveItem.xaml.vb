@@ -268,82 +268,82 @@ Partial Public Class Page_FLSJSH_XJ
                 sql2 = "insert into sjsh_tblitem" +
                 " (ItemID,BarCode,BarCodeImage,CreatTime,ItemNo,ItemStages,DesingTime,ItemName,ItemDescribe,ItemAddress,UseFunction,ProjctNature,Structure,BuildNum,GroundFloors,UnderGroundFloors,Rooms,BuildHight,AllArea,AllBuildArea,ItemStartDate,ItemEndDate,UnitApplication,FillInDate,UnitAPName,UnitAPPhone,UnitAPMPhone,UnitConstruction,UnitCAddress,UnitCPName,UnitCPPhone,UnitCPMPhone,UnitCEngineer,UnitCEPhone,UnitPerson,UnitPPhone,UnitDesign,UnitDAddress,UnitDLevel,UnitDLevelNo,UnitDPName,UnitDPPhone,UnitDPMPhone,UnitDDName,UnitDDNo,UnitDDPhone,ProjectProfile,LowPower,LightCurrent,PipeLine,EvaluationData,WeatherConditions,LightningConditions,LightningRisk,Environment,Means,Explain,GeneralComments,SupplementaryMaterial,BlueprintNum,Remarks,AuditFee,UseType,Approvalstatus,ReportStatus,TheLastTime,Detection_unit,DetectionUnit_Code,SubmitTime,CurrentStatusTag,CurrentStatus,Operator,FlowName,TimeLimit,RemainingProgress,EvaluationResult,UseCategory,DataAddnew_Operator,DataAddnew_StartTime,DataAddnew_StopTime,DataAddnew_Computer,TestPopedom,UseCategoryID,ApprovalStateName,LicenseNumber)" +
                 " values " +
-                "('" + TextBox_ItemID.Text + "','" + StrBarCode + "',@imgDataT" +
-                ",'" + Format(Now, "yyyy-MM-dd HH:mm:ss") + "','" + TextBox_ItemNO.Text + "','" + TextBox_ItemStages.Text + "'," + ItemDesignTime +
-                ",'" + TextBox_ItemName.Text + "','" + TextBox_ItemDescribe.Text + "','" + TextBox_ItemAddress.Text +
-                "','" + TextBox_UseFunction.Text + "','" + ReportTypeName + "','" + TextBox_Structure.Text +
-                "'," + TextBox_BuildNum.Text + ",'" + TextBox_GroundFloors.Text + "','" + TextBox_UndergroundFloors.Text +
-                "','" + TextBox_Rooms.Text + "','" + TextBox_BuildHight.Text + "'," + TextBox_AllArea.Text +
+                "('" + SqlText(TextBox_ItemID.Text) + "','" + SqlText(StrBarCode) + "',@imgDataT" +
+                ",'" + Format(Now, "yyyy-MM-dd HH:mm:ss") + "','" + SqlText(TextBox_ItemNO.Text) + "','" + SqlText(TextBox_ItemStages.Text) + "'," + ItemDesignTime +
+                ",'" + SqlText(TextBox_ItemName.Text) + "','" + SqlText(TextBox_ItemDescribe.Text) + "','" + SqlText(TextBox_ItemAddress.Text) +
+                "','" + SqlText(TextBox_UseFunction.Text) + "','" + SqlText(ReportTypeName) + "','" + SqlText(TextBox_Structure.Text) +
+                "'," + TextBox_BuildNum.Text + ",'" + SqlText(TextBox_GroundFloors.Text) + "','" + SqlText(TextBox_UndergroundFloors.Text) +
+                "','" + SqlText(TextBox_Rooms.Text) + "','" + SqlText(TextBox_BuildHight.Text) + "'," + TextBox_AllArea.Text +
                    "," + TextBox_AllBuiltArea.Text + "," + ItemStartTime + "," + ItemEndTime +
-                   ",'" + TextBox_UnitApplication.Text + "','" + TextBox_FillInDate.Text + "','" + TextBox_UnitAPName.Text +
-                   "','" + TextBox_UnitAPPhone.Text + "','" + TextBox_UnitAPMPhone.Text + "','" + TextBox_UnitConstruction.Text +
-                   "','" + TextBox_UnitCAddress.Text +
-                   "','" + TextBox_UnitCPName.Text + "','" + TextBox_UnitCPPhone.Text + "','" + TextBox_UnitCPMPhone.Text +
-                   "','" + TextBox_UnitCEngineer.Text + "','" + TextBox_UnitCEPhone.Text + "','" + TextBox_UnitPerson.Text +
-                   "','" + TextBox_UnitPPhone.Text + "','" + TextBox_UnitDesgin.Text + "','" + TextBox_UnitDAddress.Text +
-                   "','" + TextBox_UnitDLevel.Text + "','" + TextBox_UnitDLevelNo.Text + "','" + TextBox_UnitDPName.Text +
-                   "','" + TextBox_UnitDPPhone.Text + "','" + TextBox_DPMPhone.Text + "','" + TextBox_UnitDDName.Text +
-                   "','" + TextBox_UnitDDNo.Text + "','" + TextBox_DDPhone.Text + "','" + TextBox_ProjectProfile.Text +
-                   "','" + TextBox_LowPower.Text + "','" + TextBox_LightCurrent.Text +
-                   "','" + TextBox_PipeLine.Text + "','" + TextBox_EvaluationData.Text + "','" + TextBox_WeatherConditions.Text +
-                   "','" + TextBox_LightningConditions.Text + "','" + TextBox_LightningRisk.Text +
-                   "','" + TextBox_Environment.Text + "','" + TextBox_Means.Text + "','" + TextBox_Explain.Text +
-                   "','" + TextBox_GeneralComments.Text + "','" + TextBox1.Text + "'," + TextBox_BlueprintNum.Text +
-                   ",'" + TextBox_Remarks.Text + "'," + TextBox_AuditFee.Text + ",'" + TextBox_UseType.Text +
-                   "','" + TextBox_ItemApprovalstatus.Text + "','" + TextBox_ItemNameReportStatus.Text + "','" + TextBox_TheLastTime.Text +
-                   "','" + SYS_DBConnection.DetectionUnit + "','" + SYS_DBConnection.DetectionUnit_Code + "','" + TextBox_SubmitTime.Text +
-                   "'," + TextBox_CurrentStatusTag.Text + ",'" + TextBox_CurrentStatus.Text + "','" + TextBox_Operator.Text + "','" + TextBox_FlowName.Text +
+                   ",'" + SqlText(TextBox_UnitApplication.Text) + "','" + SqlText(TextBox_FillInDate.Text) + "','" + SqlText(TextBox_UnitAPName.Text) +
+                   "','" + SqlText(TextBox_UnitAPPhone.Text) + "','" + SqlText(TextBox_UnitAPMPhone.Text) + "','" + SqlText(TextBox_UnitConstruction.Text) +
+                   "','" + SqlText(TextBox_UnitCAddress.Text) +
+                   "','" + SqlText(TextBox_UnitCPName.Text) + "','" + SqlText(TextBox_UnitCPPhone.Text) + "','" + SqlText(TextBox_UnitCPMPhone.Text) +
+                   "','" + SqlText(TextBox_UnitCEngineer.Text) + "','" + SqlText(TextBox_UnitCEPhone.Text) + "','" + SqlText(TextBox_UnitPerson.Text) +
+                   "','" + SqlText(TextBox_UnitPPhone.Text) + "','" + SqlText(TextBox_UnitDesgin.Text) + "','" + SqlText(TextBox_UnitDAddress.Text) +
+                   "','" + SqlText(TextBox_UnitDLevel.Text) + "','" + SqlText(TextBox_UnitDLevelNo.Text) + "','" + SqlText(TextBox_UnitDPName.Text) +
+                   "','" + SqlText(TextBox_UnitDPPhone.Text) + "','" + SqlText(TextBox_DPMPhone.Text) + "','" + SqlText(TextBox_UnitDDName.Text) +
+                   "','" + SqlText(TextBox_UnitDDNo.Text) + "','" + SqlText(TextBox_DDPhone.Text) + "','" + SqlText(TextBox_ProjectProfile.Text) +
+                   "','" + SqlText(TextBox_LowPower.Text) + "','" + SqlText(TextBox_LightCurrent.Text) +
+                   "','" + SqlText(TextBox_PipeLine.Text) + "','" + SqlText(TextBox_EvaluationData.Text) + "','" + SqlText(TextBox_WeatherConditions.Text) +
+                   "','" + SqlText(TextBox_LightningConditions.Text) + "','" + SqlText(TextBox_LightningRisk.Text) +
+                   "','" + SqlText(TextBox_Environment.Text) + "','" + SqlText(TextBox_Means.Text) + "','" + SqlText(TextBox_Explain.Text) +
+                   "','" + SqlText(TextBox_GeneralComments.Text) + "','" + SqlText(TextBox1.Text) + "'," + TextBox_BlueprintNum.Text +
+                   ",'" + SqlText(TextBox_Remarks.Text) + "'," + TextBox_AuditFee.Text + ",'" + SqlText(TextBox_UseType.Text) +
+                   "','" + SqlText(TextBox_ItemApprovalstatus.Text) + "','" + SqlText(TextBox_ItemNameReportStatus.Text) + "','" + SqlText(TextBox_TheLastTime.Text) +
+                   "','" + SqlText(SYS_DBConnection.DetectionUnit) + "','" + SqlText(SYS_DBConnection.DetectionUnit_Code) + "','" + SqlText(TextBox_SubmitTime.Text) +
+                   "'," + TextBox_CurrentStatusTag.Text + ",'" + SqlText(TextBox_CurrentStatus.Text) + "','" + SqlText(TextBox_Operator.Text) + "','" + SqlText(TextBox_FlowName.Text) +
                    "'," + TextBox_TimeLimit.Text + "," + TextBox_RemainingProgress.Text +
-                   ",'" + TextBox_EvaluationResult.Text + "','" + TextBox_UseCategory.Text +
-                   "','" + TextBox_DataAddnew_Operator.Text + "','" + TextBox_DataAddnew_StartTime.Text + "','" + TextBox_DataAddnew_StopTime.Text + "','" + TextBox_DataAddnew_Computer.Text + "','" & Label109.Content &
-                   "','" & TextBox_UseCategoryID.Text &
-                   "','" & TextBox_ApprovalStateName.Text &
-                   "','" & MainModule.LicenseNumber & "')"
+                   ",'" + SqlText(TextBox_EvaluationResult.Text) + "','" + SqlText(TextBox_UseCategory.Text) +
+                   "','" + SqlText(TextBox_DataAddnew_Operator.Text) + "','" + SqlText(TextBox_DataAddnew_StartTime.Text) + "','" + SqlText(TextBox_DataAddnew_StopTime.Text) + "','" + SqlText(TextBox_DataAddnew_Computer.Text) + "','" & SqlText(Label109.Content) &
+                   "','" & SqlText(TextBox_UseCategoryID.Text) &
+                   "','" & SqlText(TextBox_ApprovalStateName.Text) &
+                   "','" & SqlText(MainModule.LicenseNumber) & "')"
                 the_svc.EXE_SQL_CAL("", sql2, txtMsg, txtAffectRows, sp, True, True, imgData, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
 
                 txttempMsg = txtMsg
             End If
             If (isaddoredit_1) = 2 Then
 
-                Dim StrUp_itemTable As String = "update SJSH_tblItem  set ItemStages = '" + TextBox_ItemStages.Text +
-                        "',DesingTime = " + ItemDesignTime + ",ItemName = '" + TextBox_ItemName.Text +
-                        "',ItemDescribe = '" + TextBox_ItemDescribe.Text + "',ItemAddress = '" + TextBox_ItemAddress.Text + "',UseFunction = '" + TextBox_UseFunction.Text +
-                        "',ProjctNature = '" + ReportTypeName + "',Structure = '" + TextBox_Structure.Text +
-                        "',BuildNum = '" + TextBox_BuildNum.Text + "',GroundFloors = '" + TextBox_GroundFloors.Text +
-                        "',UnderGroundFloors = '" + TextBox_UndergroundFloors.Text + "',Rooms = '" + TextBox_Rooms.Text +
-                        "',BuildHight = '" + TextBox_BuildHight.Text + "',AllArea = '" + TextBox_AllArea.Text +
-                        "',AllBuildArea = '" + TextBox_AllBuiltArea.Text + "',ItemStartDate = " + ItemStartTime + ",ItemEndDate = " + ItemEndTime +
-                        ",UnitApplication = '" + TextBox_UnitApplication.Text + "',FillInDate = '" + Format(CType(TextBox_FillInDate.Text, DateTime), "yyyy-MM-dd HH:mm:ss") +
-                        "',UnitAPName = '" + TextBox_UnitAPName.Text + "',UnitAPPhone = '" + TextBox_UnitAPPhone.Text +
-                        "',UnitAPMPhone = '" + TextBox_UnitAPMPhone.Text + "',UnitConstruction = '" + TextBox_UnitConstruction.Text +
-                        "',UnitCAddress = '" + TextBox_UnitCAddress.Text +
-                        "',UnitCPName = '" + TextBox_UnitCPName.Text + "',UnitCPPhone = '" + TextBox_UnitCPPhone.Text +
-                        "',UnitCPMPhone = '" + TextBox_UnitCPMPhone.Text + "',UnitCEngineer = '" + TextBox_UnitCEngineer.Text + "',UnitCEPhone = '" + TextBox_UnitCEPhone.Text +
-                        "',UnitPerson = '" + TextBox_UnitPerson.Text + "',UnitPPhone = '" + TextBox_UnitPPhone.Text +
-                        "',UnitDesign = '" + TextBox_UnitDesgin.Text + "',UnitDAddress = '" + TextBox_UnitDAddress.Text + "',UnitDLevel = '" + TextBox_UnitDLevel.Text + "',UnitDLevelNo = '" + TextBox_UnitDLevelNo.Text +
-                        "',UnitDPName = '" + TextBox_UnitDPName.Text + "',UnitDPPhone = '" + TextBox_UnitDPPhone.Text +
-                        "',UnitDPMPhone = '" + TextBox_DPMPhone.Text + "',UnitDDName = '" + TextBox_UnitDDName.Text +
-                        "',UnitDDNo = '" + TextBox_UnitDDNo.Text + "',UnitDDPhone = '" + TextBox_DDPhone.Text +
-                        "',ProjectProfile = '" + TextBox_ProjectProfile.Text + "',LowPower = '" + TextBox_LowPower.Text +
-                        "',LightCurrent = '" + TextBox_LightCurrent.Text + "',PipeLine = '" + TextBox_PipeLine.Text +
-                        "',EvaluationData = '" + TextBox_EvaluationData.Text + "',WeatherConditions = '" + TextBox_WeatherConditions.Text +
-                        "',LightningConditions = '" + TextBox_LightningConditions.Text + "',LightningRisk = '" + TextBox_LightningRisk.Text +
-                        "',Environment = '" + TextBox_Environment.Text + "',Means = '" + TextBox_Means.Text +
-                        "',Explain = '" + TextBox_Explain.Text + "',GeneralComments = '" + TextBox_GeneralComments.Text +
-                        "',SupplementaryMaterial = '" + TextBox1.Text + "',BlueprintNum = '" + TextBox_BlueprintNum.Text +
-                        "',Remarks = '" + TextBox_Remarks.Text + "',AuditFee = '" + TextBox_AuditFee.Text + "',UseType = '" + TextBox_UseType.Text + "',Approvalstatus = '" + TextBox_ItemApprovalstatus.Text +
-                        "',ReportStatus = '" + TextBox_ItemNameReportStatus.Text + "',TheLastTime = '" + Format(Now, "yyyy-MM-dd HH:mm:ss") +
-                        "',Detection_unit = '" + SYS_DBConnection.DetectionUnit + "',DetectionUnit_Code = '" + SYS_DBConnection.DetectionUnit_Code +
-                        "',SubmitTime = '" + TextBox_SubmitTime.Text + "',CurrentStatusTag = '" + TextBox_CurrentStatusTag.Text +
-                        "',CurrentStatus = '" + TextBox_CurrentStatus.Text +
-                        "',Operator = '" + TextBox_Operator.Text +
-                        "',FlowName = '" + TextBox_FlowName.Text + "',TimeLimit = '" + TextBox_TimeLimit.Text +
-                        "',RemainingProgress = '" + TextBox_RemainingProgress.Text + "',EvaluationResult = '" + TextBox_EvaluationResult.Text +
-                        "',UseCategory = '" + TextBox_UseCategory.Text + "',DataAddnew_Operator = '" + TextBox_DataAddnew_Operator.Text + "',DataAddnew_StartTime = '" + TextBox_DataAddnew_StartTime.Text +
-                        "',DataAddnew_StopTime = '" + TextBox_DataAddnew_StopTime.Text + "',DataAddnew_Computer = '" + TextBox_DataAddnew_Computer.Text +
-                        "',UseCategoryID = '" + TextBox_UseCategoryID.Text +
-                        "',ApprovalStateName = '" + TextBox_ApprovalStateName.Text +
-                        "' where  ItemID='" + TextBox_ItemID.Text + "' and LicenseNumber='" & MainModule.LicenseNumber & "'" & MainModule.global_sql
+                Dim StrUp_itemTable As String = "update SJSH_tblItem  set ItemStages = '" + SqlText(TextBox_ItemStages.Text) +
+                        "',DesingTime = " + ItemDesignTime + ",ItemName = '" + SqlText(TextBox_ItemName.Text) +
+                        "',ItemDescribe = '" + SqlText(TextBox_ItemDescribe.Text) + "',ItemAddress = '" + SqlText(TextBox_ItemAddress.Text) + "',UseFunction = '" + SqlText(TextBox_UseFunction.Text) +
+                        "',ProjctNature = '" + SqlText(ReportTypeName) + "',Structure = '" + SqlText(TextBox_Structure.Text) +
+                        "',BuildNum = '" + SqlText(TextBox_BuildNum.Text) + "',GroundFloors = '" + SqlText(TextBox_GroundFloors.Text) +
+                        "',UnderGroundFloors = '" + SqlText(TextBox_UndergroundFloors.Text) + "',Rooms = '" + SqlText(TextBox_Rooms.Text) +
+                        "',BuildHight = '" + SqlText(TextBox_BuildHight.Text) + "',AllArea = '" + SqlText(TextBox_AllArea.Text) +
+                        "',AllBuildArea = '" + SqlText(TextBox_AllBuiltArea.Text) + "',ItemStartDate = " + ItemStartTime + ",ItemEndDate = " + ItemEndTime +
+                        ",UnitApplication = '" + SqlText(TextBox_UnitApplication.Text) + "',FillInDate = '" + Format(CType(TextBox_FillInDate.Text, DateTime), "yyyy-MM-dd HH:mm:ss") +
+                        "',UnitAPName = '" + SqlText(TextBox_UnitAPName.Text) + "',UnitAPPhone = '" + SqlText(TextBox_UnitAPPhone.Text) +
+                        "',UnitAPMPhone = '" + SqlText(TextBox_UnitAPMPhone.Text) + "',UnitConstruction = '" + SqlText(TextBox_UnitConstruction.Text) +
+                        "',UnitCAddress = '" + SqlText(TextBox_UnitCAddress.Text) +
+                        "',UnitCPName = '" + SqlText(TextBox_UnitCPName.Text) + "',UnitCPPhone = '" + SqlText(TextBox_UnitCPPhone.Text) +
+                        "',UnitCPMPhone = '" + SqlText(TextBox_UnitCPMPhone.Text) + "',UnitCEngineer = '" + SqlText(TextBox_UnitCEngineer.Text) + "',UnitCEPhone = '" + SqlText(TextBox_UnitCEPhone.Text) +
+                        "',UnitPerson = '" + SqlText(TextBox_UnitPerson.Text) + "',UnitPPhone = '" + SqlText(TextBox_UnitPPhone.Text) +
+                        "',UnitDesign = '" + SqlText(TextBox_UnitDesgin.Text) + "',UnitDAddress = '" + SqlText(TextBox_UnitDAddress.Text) + "',UnitDLevel = '" + SqlText(TextBox_UnitDLevel.Text) + "',UnitDLevelNo = '" + SqlText(TextBox_UnitDLevelNo.Text) +
+                        "',UnitDPName = '" + SqlText(TextBox_UnitDPName.Text) + "',UnitDPPhone = '" + SqlText(TextBox_UnitDPPhone.Text) +
+                        "',UnitDPMPhone = '" + SqlText(TextBox_DPMPhone.Text) + "',UnitDDName = '" + SqlText(TextBox_UnitDDName.Text) +
+                        "',UnitDDNo = '" + SqlText(TextBox_UnitDDNo.Text) + "',UnitDDPhone = '" + SqlText(TextBox_DDPhone.Text) +
+                        "',ProjectProfile = '" + SqlText(TextBox_ProjectProfile.Text) + "',LowPower = '" + SqlText(TextBox_LowPower.Text) +
+                        "',LightCurrent = '" + SqlText(TextBox_LightCurrent.Text) + "',PipeLine = '" + SqlText(TextBox_PipeLine.Text) +
+                        "',EvaluationData = '" + SqlText(TextBox_EvaluationData.Text) + "',WeatherConditions = '" + SqlText(TextBox_WeatherConditions.Text) +
+                        "',LightningConditions = '" + SqlText(TextBox_LightningConditions.Text) + "',LightningRisk = '" + SqlText(TextBox_LightningRisk.Text) +
+                        "',Environment = '" + SqlText(TextBox_Environment.Text) + "',Means = '" + SqlText(TextBox_Means.Text) +
+                        "',Explain = '" + SqlText(TextBox_Explain.Text) + "',GeneralComments = '" + SqlText(TextBox_GeneralComments.Text) +
+                        "',SupplementaryMaterial = '" + SqlText(TextBox1.Text) + "',BlueprintNum = '" + SqlText(TextBox_BlueprintNum.Text) +
+                        "',Remarks = '" + SqlText(TextBox_Remarks.Text) + "',AuditFee = '" + SqlText(TextBox_AuditFee.Text) + "',UseType = '" + SqlText(TextBox_UseType.Text) + "',Approvalstatus = '" + SqlText(TextBox_ItemApprovalstatus.Text) +
+                        "',ReportStatus = '" + SqlText(TextBox_ItemNameReportStatus.Text) + "',TheLastTime = '" + Format(Now, "yyyy-MM-dd HH:mm:ss") +
+                        "',Detection_unit = '" + SqlText(SYS_DBConnection.DetectionUnit) + "',DetectionUnit_Code = '" + SqlText(SYS_DBConnection.DetectionUnit_Code) +
+                        "',SubmitTime = '" + SqlText(TextBox_SubmitTime.Text) + "',CurrentStatusTag = '" + SqlText(TextBox_CurrentStatusTag.Text) +
+                        "',CurrentStatus = '" + SqlText(TextBox_CurrentStatus.Text) +
+                        "',Operator = '" + SqlText(TextBox_Operator.Text) +
+                        "',FlowName = '" + SqlText(TextBox_FlowName.Text) + "',TimeLimit = '" + SqlText(TextBox_TimeLimit.Text) +
+                        "',RemainingProgress = '" + SqlText(TextBox_RemainingProgress.Text) + "',EvaluationResult = '" + SqlText(TextBox_EvaluationResult.Text) +
+                        "',UseCategory = '" + SqlText(TextBox_UseCategory.Text) + "',DataAddnew_Operator = '" + SqlText(TextBox_DataAddnew_Operator.Text) + "',DataAddnew_StartTime = '" + SqlText(TextBox_DataAddnew_StartTime.Text) +
+                        "',DataAddnew_StopTime = '" + SqlText(TextBox_DataAddnew_StopTime.Text) + "',DataAddnew_Computer = '" + SqlText(TextBox_DataAddnew_Computer.Text) +
+                        "',UseCategoryID = '" + SqlText(TextBox_UseCategoryID.Text) +
+                        "',ApprovalStateName = '" + SqlText(TextBox_ApprovalStateName.Text) +
+                        "' where  ItemID='" + SqlText(TextBox_ItemID.Text) + "' and LicenseNumber='" & SqlText(MainModule.LicenseNumber) & "'" & MainModule.global_sql
                 the_svc.EXE_SQL_CAL("", StrUp_itemTable, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                 txttempMsg = txtMsg
             End If
