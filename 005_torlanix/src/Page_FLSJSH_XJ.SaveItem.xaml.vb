@@ -36,6 +36,7 @@ Partial Public Class Page_FLSJSH_XJ
             Dim imgData As Byte()
             Me.Cursor = Cursors.Wait
             txttempMsg = ""
+            Msg = ""
 
             If TextBox_ItemName.Text = "" Then
                 MsgBox("项目名称不能为空！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
@@ -232,6 +233,9 @@ Partial Public Class Page_FLSJSH_XJ
             TextBox_CurrentStatus.Text = "数据整理中"
 
             Item_Judge()
+            If Msg = "2" Then
+                Exit Sub
+            End If
             If (isaddoredit_1) = 1 Then
 
                 '项目编号自动生成
