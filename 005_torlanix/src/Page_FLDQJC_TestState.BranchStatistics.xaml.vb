@@ -252,6 +252,10 @@ Partial Public Class Page_FLDQJC_TestState
 
                     Dim nextrisk As Integer = 0
 
+                    ' The branch's most recent report, as unit_tj loads it for a unit.
+                    myds = the_svc.EXE_SQL_CAL("", "select * from FLDQJC_BasicInformation where DetectionUnit_Code='" + SYS_DBConnection.DetectionUnit_Code + "'" + " and branchid='" + ds1.Tables(0).Rows(i).Item("branchid").ToString + "'" + _
+                                    "and testmark>0  " + global_sql + " order by testdate desc", BrSerialNumber, rows1, sp, False, sp,
+                                    Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, sp1, True)
                     If rows1 > 0 Then
 
                         If myds.Tables(0).Rows(0).Item("SerialNumber").ToString.Length < 7 Then
