@@ -183,7 +183,7 @@ Partial Public Class Page_FLDQJC_UnitsFile
                             End If
 
                         Case "Select_Search"
-                            strSQL = "select * from ( select * from FLDQJC_UnitsFile where unitname like '%" + TextBox_UnitsFile_Filter.Text + "%') as a   where ((len('" + TextBox_UnitsFile_Filter.Text + "')*0.1)/(len(a.unitname)*0.1))>0.00 "
+                            strSQL = "select * from ( select * from FLDQJC_UnitsFile where unitname like '%" + SqlText(TextBox_UnitsFile_Filter.Text) + "%') as a   where ((len('" + SqlText(TextBox_UnitsFile_Filter.Text) + "')*0.1)/(len(a.unitname)*0.1))>0.00 "
                             dada_Unit = the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, sp, Nothing, province_name, city_name, district_name, sp1, True)
                             FLJC_UnitsFileDataGrid.ItemsSource = dada_Unit.Tables(0).DefaultView
 
@@ -233,7 +233,7 @@ Partial Public Class Page_FLDQJC_UnitsFile
                             End If
 
                         Case "Select_Search"
-                            strSQL = "select * from ( select * from FLDQJC_UnitsFile_Branch where BrName like '%" + TextBox_UnitsFile_Filter.Text + "%') as a   where ((len('" + TextBox_UnitsFile_Filter.Text + "')*0.1)/(len(a.BrName)*0.1))>0.00"
+                            strSQL = "select * from ( select * from FLDQJC_UnitsFile_Branch where BrName like '%" + SqlText(TextBox_UnitsFile_Filter.Text) + "%') as a   where ((len('" + SqlText(TextBox_UnitsFile_Filter.Text) + "')*0.1)/(len(a.BrName)*0.1))>0.00"
                             dada_Branch = the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, sp, Nothing, province_name, city_name, district_name, sp1, True)
                             FLJC_UnitsFile_BranchDataGrid.ItemsSource = dada_Branch.Tables(0).DefaultView
                             If FLJC_UnitsFile_BranchDataGrid.Items.Count > 0 Then
@@ -275,7 +275,7 @@ Partial Public Class Page_FLDQJC_UnitsFile
                             FLJC_UnitsFile_SiteDataGrid.ItemsSource = dada_Site.Tables(0).DefaultView
 
                         Case "Select_Search"
-                            strSQL = "select * from ( select * from FLDQJC_UnitsFile_Site where SiteName like '%" + TextBox_UnitsFile_Filter.Text + "%') as a   where ((len('" + TextBox_UnitsFile_Filter.Text + "')*0.1)/(len(a.SiteName)*0.1))>0.00"
+                            strSQL = "select * from ( select * from FLDQJC_UnitsFile_Site where SiteName like '%" + SqlText(TextBox_UnitsFile_Filter.Text) + "%') as a   where ((len('" + SqlText(TextBox_UnitsFile_Filter.Text) + "')*0.1)/(len(a.SiteName)*0.1))>0.00"
                             dada_Site = the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, sp, Nothing, province_name, city_name, district_name, sp1, True)
                             FLJC_UnitsFile_SiteDataGrid.ItemsSource = dada_Site.Tables(0).DefaultView
                             If FLJC_UnitsFile_SiteDataGrid.Items.Count > 0 Then
@@ -345,5 +345,12 @@ Partial Public Class Page_FLDQJC_UnitsFile
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' Doubles single quotes so the value can sit inside a '...' SQL literal.
+    ''' </summary>
+    Private Shared Function SqlText(ByVal value As Object) As String
+        Return Replace(Convert.ToString(value), "'", "''")
+    End Function
 
 End Class
