@@ -171,7 +171,7 @@ Partial Public Class Page_FLDQJC_UnitsFile
                         Case "Select"
 
 
-                            strSQL = "SELECT * FROM FLDQJC_UnitsFile WHERE DetectionUnit_Code='" & DetectionUnit_Code & "' And TestMark='1' Or TestMark is NULL   ORDER BY SortID DESC"
+                            strSQL = "SELECT * FROM FLDQJC_UnitsFile WHERE DetectionUnit_Code='" & SqlText(DetectionUnit_Code) & "' And (TestMark='1' Or TestMark is NULL)   ORDER BY SortID DESC"
                             dada_Unit = the_svc.EXE_SQL_UnitsFile("", strSQL, txtMsg, txtAffectRows, sp, False, True, Nothing, province_name, city_name, district_name, sp1, True)
 
                             Grid5.DataContext = dada_Unit.Tables(0).DefaultView
