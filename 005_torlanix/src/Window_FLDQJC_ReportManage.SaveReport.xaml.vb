@@ -281,88 +281,88 @@ Partial Public Class Window_FLDQJC_ReportManage
                 & "(SiteID,UnitID,UnitName,BranchID,BranchName,SiteName,SiteNature,SiteTypeID,SiteType,DetectionCycle,AdministrativeArea,City,District,SiteAddress,SiteGPS_E,SiteGPS_N,SiteGPS_H,Environment,Scale,SiteOverview,SiteNotes,SiteBuildDate,SiteIsClosing,SiteClosingTime,SiteProduct,SiteDangerousSource, LightningFrequency,ProtectionGrade,TotalFloor,TheFloor,DetectionUnit,DetectionUnit_Code,TestMark,Test_Year,SerialNumber,ReportTypeName,IndustryID,Industry_Type,BranchTypeID,Branch_Type,BarCode,BarCodeImage,CreateTime, " _
                 & "DataAddnew_Operator,DataAddnew_StartTime,Province,BrSafetyOfficer,BrSafetyOfficer_TEL,BrSafetyOfficer_TEL1,BrContactPerson,BrContactPerson_TEL,BrContactPerson_TEL1,TestDate,TestNature,ValidDate,TestResult,TestCost_Account,DangerNotice,FJ_number,LastRecheckDate,WeatherState,SoilState,SoilResistivity,TestCondition,TestBasis,TestEquipment,TestPeroration,Jianyi,Notes,TestPopedom,TestHead,TestPerson,Operator,CurrentStatusTag,CurrentStatus,FlowName,submittime," _
                 & "BrandType,ProductName,CarType,RegistryDate,VehicleCode,FullyMass,GeneralMass,LPZ,JF_MJ,LockTag,LicenseNumber)" _
-                & "Select '" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteID & "','" & Window_FLDQJC_UnitsFile_SiteSelected.the_unitid & "'," _
-                 & "'" & TextBox_UnitName.Text & "'," _
-                 & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_BranchID & "'," _
-                 & "'" & TextBox_BranchName.Text & "'," _
-                 & "'" & TextBox_SiteName.Text & "'," _
-                 & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteNature & "'," _
-                 & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteTypeID & "'," _
-                 & "'" & TextBox_SiteType.Text & "'," _
-                 & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_DetectionCycle & "'," _
-                 & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_AdministrativeArea & "' ," _
-                 & "'" & TextBox_City.Text & "'," _
-                 & "'" & TextBox_District.Text & "'," _
-                 & "'" & TextBox_SiteAddress.Text & "'," _
-                 & "'" & TextBox_SiteGPS_E.Text & "'," _
-                 & "'" & TextBox_SiteGPS_N.Text & "'," _
-                 & "'" & TextBox_SiteGPS_H.Text & "'," _
-                 & "'" & TextBox_Environment.Text & "'," _
-                 & "'" & TextBox_Scale.Text & "'," _
-                 & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteOverview & "'," _
-                 & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteNotes & "'," _
-                 & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteBuildDate & "'," _
-                 & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteIsClosing & "'," _
-                 & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteClosingTime & "'," _
-                 & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteProduct & "'," _
-                 & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteDangerousSource & "', " _
-                & "'" & TextBox_LightningFrequency.Text & "'," _
-                & "'" & TextBox_ProtectionGrade.Text & "'," _
-                & "'" & TextBox_TotalFloor.Text & "','" & TextBox_TheFloor.Text & "','" & DetectionUnit & "','" & DetectionUnit_Code & "',1,year(getdate())," _
-                & "'" & Label_Serialnumber.Content & "'," _
-                & "'" & ReportType & "'," & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_IndustryID & "'," _
-                & "'" & TextBox_Industry_Type.Text & "'," _
-                & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_BranchtypeID & "'," _
-                & "'" & TextBox_branch_Type.Text & "'," _
+                & "Select '" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteID) & "','" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_unitid) & "'," _
+                 & "'" & SqlText(TextBox_UnitName.Text) & "'," _
+                 & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_BranchID) & "'," _
+                 & "'" & SqlText(TextBox_BranchName.Text) & "'," _
+                 & "'" & SqlText(TextBox_SiteName.Text) & "'," _
+                 & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteNature) & "'," _
+                 & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteTypeID) & "'," _
+                 & "'" & SqlText(TextBox_SiteType.Text) & "'," _
+                 & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_DetectionCycle) & "'," _
+                 & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_AdministrativeArea) & "' ," _
+                 & "'" & SqlText(TextBox_City.Text) & "'," _
+                 & "'" & SqlText(TextBox_District.Text) & "'," _
+                 & "'" & SqlText(TextBox_SiteAddress.Text) & "'," _
+                 & "'" & SqlText(TextBox_SiteGPS_E.Text) & "'," _
+                 & "'" & SqlText(TextBox_SiteGPS_N.Text) & "'," _
+                 & "'" & SqlText(TextBox_SiteGPS_H.Text) & "'," _
+                 & "'" & SqlText(TextBox_Environment.Text) & "'," _
+                 & "'" & SqlText(TextBox_Scale.Text) & "'," _
+                 & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteOverview) & "'," _
+                 & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteNotes) & "'," _
+                 & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteBuildDate) & "'," _
+                 & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteIsClosing) & "'," _
+                 & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteClosingTime) & "'," _
+                 & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteProduct) & "'," _
+                 & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteDangerousSource) & "', " _
+                & "'" & SqlText(TextBox_LightningFrequency.Text) & "'," _
+                & "'" & SqlText(TextBox_ProtectionGrade.Text) & "'," _
+                & "'" & SqlText(TextBox_TotalFloor.Text) & "','" & SqlText(TextBox_TheFloor.Text) & "','" & DetectionUnit & "','" & DetectionUnit_Code & "',1,year(getdate())," _
+                & "'" & SqlText(Label_Serialnumber.Content) & "'," _
+                & "'" & ReportType & "'," & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_IndustryID) & "'," _
+                & "'" & SqlText(TextBox_Industry_Type.Text) & "'," _
+                & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_BranchtypeID) & "'," _
+                & "'" & SqlText(TextBox_branch_Type.Text) & "'," _
                 & "'" & strBarCode & "',@imgDataT,'" _
                & Format(Now, "yyyy-MM-dd HH:mm:ss") & "'," _
                & "'" & LoginName & "','" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "'," _
-               & "'" & TextBox_Province.Text & "', " _
-               & "'" & TextBox_BrSafetyOfficer.Text & "'," _
-               & "'" & TextBox_BrSafetyOfficer_TEL.Text & "'," _
-               & "'" & TextBox_BrSafetyOfficer_TEL1.Text & "'," _
-               & "'" & TextBox_BrContactPerson.Text & "'," _
-               & "'" & TextBox_BrContactPerson_TEL.Text & "'," _
-               & "'" & TextBox_BrContactPerson_TEL1.Text & "','" & Format(CDate(TextBox_TestDate.Text), "") & "'," _
-               & "'" & TextBox_TestNature.Text & "'," _
-               & "'" & TextBox_Validdate.Text & "'," _
-               & "'" & TextBox_TestResult.Text & "'," _
-               & "'" & TextBox_Account.Text & "'," _
-               & "'" & TextBox_DangerNotice.Text & "'," _
-               & "'" & TextBox_FJ_number.Text & "'," _
-               & "'" & TextBox_LastRecheckDate.Text & "'," _
-               & "'" & TextBox_WeatherState.Text & "'," _
-               & "'" & TextBox_SoilState.Text & "'," _
-               & "'" & TextBox34.Text & "'," _
-               & "'" & TextBox_TestCondition.Text & "'," _
-               & "'" & TextBox_TestBasis.Text & "'," _
-               & "'" & TextBox_TestEquipment.Text & "'," _
-               & "'" & TextBox_TestPeroration.Text & "'," _
-               & "'" & TextBox_Jianyi.Text & "'," _
-               & "'" & TextBox_Notes.Text & "'," _
-               & "'" & TextBox_TestPopedom.Text & "'," _
-               & "'" & TextBox_TestHead.Text & "'," _
-               & "'" & TextBox_TestPerson.Text & "'," _
+               & "'" & SqlText(TextBox_Province.Text) & "', " _
+               & "'" & SqlText(TextBox_BrSafetyOfficer.Text) & "'," _
+               & "'" & SqlText(TextBox_BrSafetyOfficer_TEL.Text) & "'," _
+               & "'" & SqlText(TextBox_BrSafetyOfficer_TEL1.Text) & "'," _
+               & "'" & SqlText(TextBox_BrContactPerson.Text) & "'," _
+               & "'" & SqlText(TextBox_BrContactPerson_TEL.Text) & "'," _
+               & "'" & SqlText(TextBox_BrContactPerson_TEL1.Text) & "','" & Format(CDate(TextBox_TestDate.Text), "") & "'," _
+               & "'" & SqlText(TextBox_TestNature.Text) & "'," _
+               & "'" & SqlText(TextBox_Validdate.Text) & "'," _
+               & "'" & SqlText(TextBox_TestResult.Text) & "'," _
+               & "'" & SqlText(TextBox_Account.Text) & "'," _
+               & "'" & SqlText(TextBox_DangerNotice.Text) & "'," _
+               & "'" & SqlText(TextBox_FJ_number.Text) & "'," _
+               & "'" & SqlText(TextBox_LastRecheckDate.Text) & "'," _
+               & "'" & SqlText(TextBox_WeatherState.Text) & "'," _
+               & "'" & SqlText(TextBox_SoilState.Text) & "'," _
+               & "'" & SqlText(TextBox34.Text) & "'," _
+               & "'" & SqlText(TextBox_TestCondition.Text) & "'," _
+               & "'" & SqlText(TextBox_TestBasis.Text) & "'," _
+               & "'" & SqlText(TextBox_TestEquipment.Text) & "'," _
+               & "'" & SqlText(TextBox_TestPeroration.Text) & "'," _
+               & "'" & SqlText(TextBox_Jianyi.Text) & "'," _
+               & "'" & SqlText(TextBox_Notes.Text) & "'," _
+               & "'" & SqlText(TextBox_TestPopedom.Text) & "'," _
+               & "'" & SqlText(TextBox_TestHead.Text) & "'," _
+               & "'" & SqlText(TextBox_TestPerson.Text) & "'," _
                   & "'" & LoginName & "'," _
                 & "'" & "1" & "'," _
                 & "'" & "数据整理" & "'," _
                 & "'" & "等待审核" & "'," _
                 & "'" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "'," _
-                & "'" & TextBox_BrandType.Text & "'," _
-                & "'" & TextBox_ProductName.Text & "'," _
-                & "'" & TextBox_CarType.Text & "'," _
+                & "'" & SqlText(TextBox_BrandType.Text) & "'," _
+                & "'" & SqlText(TextBox_ProductName.Text) & "'," _
+                & "'" & SqlText(TextBox_CarType.Text) & "'," _
                 & "" & strRegistryDate & " ," _
-                & "'" & TextBox_VehicleCode.Text & "'," _
-                & "'" & TextBox_FullyMass.Text & "'," _
-                & "'" & TextBox_GeneralMass.Text & "', " _
-                & "'" & TextBox1.Text & "', " _
-                & "'" & TextBox_JF_Scale.Text & "','00100001000010000100001000010000100001000010000100001000010000100','" & LicenseNumber & "'  " _
-               & "  From FLDQJC_UnitsFile_Site  Where SiteID='" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteID & "'" & global_sql, ErrMsg, Rows, True, True, True, Window_FLDQJC_UnitsFile_SiteSelected.imgDataT, Province, DetectionUnit, LicenseNumber, sp1, True)
+                & "'" & SqlText(TextBox_VehicleCode.Text) & "'," _
+                & "'" & SqlText(TextBox_FullyMass.Text) & "'," _
+                & "'" & SqlText(TextBox_GeneralMass.Text) & "', " _
+                & "'" & SqlText(TextBox1.Text) & "', " _
+                & "'" & SqlText(TextBox_JF_Scale.Text) & "','00100001000010000100001000010000100001000010000100001000010000100','" & LicenseNumber & "'  " _
+               & "  From FLDQJC_UnitsFile_Site  Where SiteID='" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteID) & "'" & global_sql, ErrMsg, Rows, True, True, True, Window_FLDQJC_UnitsFile_SiteSelected.imgDataT, Province, DetectionUnit, LicenseNumber, sp1, True)
 
                 Window_FLDQJC_UnitsFile_SiteSelected.is_add = False
 
             Else
-                dada_t = the_svc.EXE_SQL_CAL("", "update FLDQJC_BasicInformation set Province='" & TextBox_Province.Text & "',City='" & TextBox_City.Text & "',District='" & TextBox_District.Text & "',SiteAddress='" & TextBox_SiteAddress.Text & "',CarType='" & TextBox_CarType.Text & "',BrandType='" & TextBox_BrandType.Text & "',ProductName='" & TextBox_ProductName.Text & "',RegistryDate=" & strRegistryDate & ",VehicleCode='" & TextBox_VehicleCode.Text & "',FullyMass='" & TextBox_FullyMass.Text & "',GeneralMass='" & TextBox_GeneralMass.Text & "',Environment='" & TextBox_Environment.Text & "',LightningFrequency='" & TextBox_LightningFrequency.Text & "',ProtectionGrade='" & TextBox_ProtectionGrade.Text & "',DetectionCycle='" & TextBox_DetectionCycle.Text & "',Scale='" & TextBox_Scale.Text & "',LPZ='" & TextBox1.Text & "',SiteProduct='" & TextBox_TestNature1.Text & "',TotalFloor='" & TextBox_TotalFloor.Text & "',TheFloor='" & TextBox_TheFloor.Text & "',JF_MJ='" & TextBox_JF_Scale.Text & "',SiteClass='" & TextBox_SiteClass.Text & "',SiteGPS_N='" & TextBox_SiteGPS_N.Text & "',SiteGPS_E='" & TextBox_SiteGPS_E.Text & "',SiteGPS_H='" & TextBox_SiteGPS_H.Text & "',BrContactPerson='" & TextBox_BrContactPerson.Text & "',BrContactPerson_TEL='" & TextBox_BrContactPerson_TEL.Text & "',BrContactPerson_TEL1='" & TextBox_BrContactPerson_TEL1.Text & "',BrSafetyOfficer='" & TextBox_BrSafetyOfficer.Text & "',BrSafetyOfficer_TEL='" & TextBox_BrSafetyOfficer_TEL.Text & "',BrSafetyOfficer_TEL1='" & TextBox_BrSafetyOfficer_TEL1.Text & "',TestDate='" & Format(CDate(TextBox_TestDate.Text), "yyyy-MM-dd HH:mm:ss") & "',ValidDate='" & Format(CDate(TextBox_Validdate.Text), "yyyy-MM-dd") & "',TestNature='" & TextBox_TestNature.Text & "',TestResult='" & TextBox_TestResult.Text & "',TestCost_Account='" & TextBox_Account.Text & "',DangerNotice='" & TextBox_DangerNotice.Text & "',FJ_number='" & TextBox_FJ_number.Text & "',LastRecheckDate='" & TextBox_LastRecheckDate.Text & "',WeatherState='" & TextBox_WeatherState.Text & "',SoilState='" & TextBox_SoilState.Text & "',SoilResistivity='" & TextBox34.Text & "',TestCondition='" & TextBox_TestCondition.Text & "',TestBasis='" & TextBox_TestBasis.Text & "',TestEquipment='" & TextBox_TestEquipment.Text & "',TestPeroration='" & TextBox_TestPeroration.Text & "',Jianyi='" & TextBox_Jianyi.Text & "',Notes='" & TextBox_Notes.Text & "',TestPopedom='" & TextBox_TestPopedom.Text & "',TestHead='" & TextBox_TestHead.Text & "',TestPerson='" & TextBox_TestPerson.Text & "'" & "  where SerialNumber='" & Label_Serialnumber.Content & "'" & global_sql, txtMsg, txtAffectRows, True, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
+                dada_t = the_svc.EXE_SQL_CAL("", "update FLDQJC_BasicInformation set Province='" & SqlText(TextBox_Province.Text) & "',City='" & SqlText(TextBox_City.Text) & "',District='" & SqlText(TextBox_District.Text) & "',SiteAddress='" & SqlText(TextBox_SiteAddress.Text) & "',CarType='" & SqlText(TextBox_CarType.Text) & "',BrandType='" & SqlText(TextBox_BrandType.Text) & "',ProductName='" & SqlText(TextBox_ProductName.Text) & "',RegistryDate=" & strRegistryDate & ",VehicleCode='" & SqlText(TextBox_VehicleCode.Text) & "',FullyMass='" & SqlText(TextBox_FullyMass.Text) & "',GeneralMass='" & SqlText(TextBox_GeneralMass.Text) & "',Environment='" & SqlText(TextBox_Environment.Text) & "',LightningFrequency='" & SqlText(TextBox_LightningFrequency.Text) & "',ProtectionGrade='" & SqlText(TextBox_ProtectionGrade.Text) & "',DetectionCycle='" & SqlText(TextBox_DetectionCycle.Text) & "',Scale='" & SqlText(TextBox_Scale.Text) & "',LPZ='" & SqlText(TextBox1.Text) & "',SiteProduct='" & SqlText(TextBox_TestNature1.Text) & "',TotalFloor='" & SqlText(TextBox_TotalFloor.Text) & "',TheFloor='" & SqlText(TextBox_TheFloor.Text) & "',JF_MJ='" & SqlText(TextBox_JF_Scale.Text) & "',SiteClass='" & SqlText(TextBox_SiteClass.Text) & "',SiteGPS_N='" & SqlText(TextBox_SiteGPS_N.Text) & "',SiteGPS_E='" & SqlText(TextBox_SiteGPS_E.Text) & "',SiteGPS_H='" & SqlText(TextBox_SiteGPS_H.Text) & "',BrContactPerson='" & SqlText(TextBox_BrContactPerson.Text) & "',BrContactPerson_TEL='" & SqlText(TextBox_BrContactPerson_TEL.Text) & "',BrContactPerson_TEL1='" & SqlText(TextBox_BrContactPerson_TEL1.Text) & "',BrSafetyOfficer='" & SqlText(TextBox_BrSafetyOfficer.Text) & "',BrSafetyOfficer_TEL='" & SqlText(TextBox_BrSafetyOfficer_TEL.Text) & "',BrSafetyOfficer_TEL1='" & SqlText(TextBox_BrSafetyOfficer_TEL1.Text) & "',TestDate='" & Format(CDate(TextBox_TestDate.Text), "yyyy-MM-dd HH:mm:ss") & "',ValidDate='" & Format(CDate(TextBox_Validdate.Text), "yyyy-MM-dd") & "',TestNature='" & SqlText(TextBox_TestNature.Text) & "',TestResult='" & SqlText(TextBox_TestResult.Text) & "',TestCost_Account='" & SqlText(TextBox_Account.Text) & "',DangerNotice='" & SqlText(TextBox_DangerNotice.Text) & "',FJ_number='" & SqlText(TextBox_FJ_number.Text) & "',LastRecheckDate='" & SqlText(TextBox_LastRecheckDate.Text) & "',WeatherState='" & SqlText(TextBox_WeatherState.Text) & "',SoilState='" & SqlText(TextBox_SoilState.Text) & "',SoilResistivity='" & SqlText(TextBox34.Text) & "',TestCondition='" & SqlText(TextBox_TestCondition.Text) & "',TestBasis='" & SqlText(TextBox_TestBasis.Text) & "',TestEquipment='" & SqlText(TextBox_TestEquipment.Text) & "',TestPeroration='" & SqlText(TextBox_TestPeroration.Text) & "',Jianyi='" & SqlText(TextBox_Jianyi.Text) & "',Notes='" & SqlText(TextBox_Notes.Text) & "',TestPopedom='" & SqlText(TextBox_TestPopedom.Text) & "',TestHead='" & SqlText(TextBox_TestHead.Text) & "',TestPerson='" & SqlText(TextBox_TestPerson.Text) & "'" & "  where SerialNumber='" & SqlText(Label_Serialnumber.Content) & "'" & global_sql, txtMsg, txtAffectRows, True, False, True, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
             End If
 
             If txtMsg = "执行成功！" Then
