@@ -357,7 +357,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                 & "'" & SqlText(TextBox_GeneralMass.Text) & "', " _
                 & "'" & SqlText(TextBox1.Text) & "', " _
                 & "'" & SqlText(TextBox_JF_Scale.Text) & "','00100001000010000100001000010000100001000010000100001000010000100','" & LicenseNumber & "'  " _
-               & "  From FLDQJC_UnitsFile_Site  Where SiteID='" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteID) & "'" & global_sql, ErrMsg, Rows, True, True, True, Window_FLDQJC_UnitsFile_SiteSelected.imgDataT, Province, DetectionUnit, LicenseNumber, sp1, True)
+               & "  From FLDQJC_UnitsFile_Site  Where SiteID='" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteID) & "'" & global_sql, txtMsg, txtAffectRows, True, True, True, Window_FLDQJC_UnitsFile_SiteSelected.imgDataT, Province, DetectionUnit, LicenseNumber, sp1, True)
 
                 Window_FLDQJC_UnitsFile_SiteSelected.is_add = False
 
