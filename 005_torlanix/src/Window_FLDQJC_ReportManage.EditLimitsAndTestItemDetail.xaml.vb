@@ -476,10 +476,9 @@ Partial Public Class Window_FLDQJC_ReportManage
                 TextBox_ChargeStandardID_T.Text = TestItem_ChargeStandardID
                 TextBox_ChargeUnitPrice_T.Text = TestItem_ChargeUnitPrice
             Else
-                ' Cancel deletes the grid's selected row, so the row being added must be the
-                ' selected one when the dialog closes. With no selection, CType yields Nothing and
-                ' Delete throws, and the Catch below reports it.
-                CType(TempLate_FLDQJC_DataGrid.SelectedItem, DataRowView).Delete()
+                ' The add puts no row in the grid, so cancel deletes the selected row only while it
+                ' is a new row still being added (IsNew); an existing or no selection is left as is.
+                If TypeOf TempLate_FLDQJC_DataGrid.SelectedItem Is DataRowView AndAlso CType(TempLate_FLDQJC_DataGrid.SelectedItem, DataRowView).IsNew Then CType(TempLate_FLDQJC_DataGrid.SelectedItem, DataRowView).Delete()
             End If
             ' These are cleared on both OK and cancel, so the next edit or add starts from the
             ' text boxes again rather than from this item's values.
