@@ -462,81 +462,81 @@ Partial Public Class Page_FLDQJC_ReportManage
                              & "ProtectionGrade,TotalFloor,TheFloor,DetectionUnit,DetectionUnit_Code,TestMark,Test_Year,SerialNumber,ReportTypeName,IndustryID,Industry_Type,BranchTypeID,Branch_Type,BarCode,BarCodeImage,CreateTime, DataAddnew_Operator,DataAddnew_StartTime," _
                              & "Province,BrSafetyOfficer,BrSafetyOfficer_TEL,BrSafetyOfficer_TEL1,BrContactPerson,BrContactPerson_TEL,BrContactPerson_TEL1,TestDate,TestNature,ValidDate,TestResult,TestCost_Account,DangerNotice,FJ_number,LastRecheckDate,WeatherState,SoilState,SoilResistivity,TestCondition,TestBasis,TestEquipment,TestPeroration,Jianyi,Notes,TestPopedom,TestHead,TestPerson,Operator,CurrentStatusTag,CurrentStatus,FlowName,submittime," _
                              & "BrandType,ProductName,CarType,RegistryDate,VehicleCode,FullyMass,GeneralMass,LPZ,JF_MJ,LockTag,The_tester,The_Read_Person,The_Write_Person,The_Draw_Person,The_head_of_unit,The_Test_Car,The_Driver,LicenseNumber)" _
-                             & "Values('" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteID & "','" & Window_FLDQJC_UnitsFile_SiteSelected.the_unitid & "'," _
-                             & "'" & TextBox_UnitName.Text & "'," _
-                             & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_BranchID & "'," _
-                             & "'" & TextBox_BranchName.Text & "'," _
-                             & "'" & TextBox_SiteName.Text & "'," _
-                             & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteNature & "'," _
-                             & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteTypeID & "'," _
-                             & "'" & TextBox_SiteType.Text & "'," _
-                             & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_DetectionCycle & "'," _
-                             & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_AdministrativeArea & "' ," _
-                             & "'" & TextBox_City.Text & "'," _
-                             & "'" & TextBox_District.Text & "'," _
-                             & "'" & TextBox_SiteAddress.Text & "'," _
-                             & "'" & TextBox_SiteGPS_E.Text & "'," _
-                             & "'" & TextBox_SiteGPS_N.Text & "'," _
-                             & "'" & TextBox_SiteGPS_H.Text & "'," _
-                             & "'" & TextBox_Environment.Text & "'," _
-                             & "'" & TextBox_Scale.Text & "'," _
-                             & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteOverview & "'," _
-                             & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteNotes & "'," _
-                             & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteBuildDate & "'," _
-                             & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteIsClosing & "'," _
-                             & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteClosingTime & "'," _
-                             & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteProduct & "'," _
-                             & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_SiteDangerousSource & "', " _
-                             & "'" & TextBox_LightningFrequency.Text & "'," _
-                             & "'" & TextBox_ProtectionGrade.Text & "'," _
-                             & "'" & TextBox_TotalFloor.Text & "','" & TextBox_TheFloor.Text & "','" & SYS_DBConnection.DetectionUnit & "','" & SYS_DBConnection.DetectionUnit_Code & "',1,year(getdate())," _
-                             & "'" & Label_Serialnumber.Content & "','" & MainModule.ReportType & "'," _
-                             & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_IndustryID & "'," _
-                             & "'" & TextBox_Industry_Type.Text & "'," _
-                             & "'" & Window_FLDQJC_UnitsFile_SiteSelected.the_BranchtypeID & "'," _
-                             & "'" & TextBox_branch_Type.Text & "'," _
+                             & "Values('" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteID) & "','" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_unitid) & "'," _
+                             & "'" & SqlText(TextBox_UnitName.Text) & "'," _
+                             & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_BranchID) & "'," _
+                             & "'" & SqlText(TextBox_BranchName.Text) & "'," _
+                             & "'" & SqlText(TextBox_SiteName.Text) & "'," _
+                             & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteNature) & "'," _
+                             & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteTypeID) & "'," _
+                             & "'" & SqlText(TextBox_SiteType.Text) & "'," _
+                             & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_DetectionCycle) & "'," _
+                             & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_AdministrativeArea) & "' ," _
+                             & "'" & SqlText(TextBox_City.Text) & "'," _
+                             & "'" & SqlText(TextBox_District.Text) & "'," _
+                             & "'" & SqlText(TextBox_SiteAddress.Text) & "'," _
+                             & "'" & SqlText(TextBox_SiteGPS_E.Text) & "'," _
+                             & "'" & SqlText(TextBox_SiteGPS_N.Text) & "'," _
+                             & "'" & SqlText(TextBox_SiteGPS_H.Text) & "'," _
+                             & "'" & SqlText(TextBox_Environment.Text) & "'," _
+                             & "'" & SqlText(TextBox_Scale.Text) & "'," _
+                             & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteOverview) & "'," _
+                             & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteNotes) & "'," _
+                             & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteBuildDate) & "'," _
+                             & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteIsClosing) & "'," _
+                             & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteClosingTime) & "'," _
+                             & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteProduct) & "'," _
+                             & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_SiteDangerousSource) & "', " _
+                             & "'" & SqlText(TextBox_LightningFrequency.Text) & "'," _
+                             & "'" & SqlText(TextBox_ProtectionGrade.Text) & "'," _
+                             & "'" & SqlText(TextBox_TotalFloor.Text) & "','" & SqlText(TextBox_TheFloor.Text) & "','" & SqlText(SYS_DBConnection.DetectionUnit) & "','" & SqlText(SYS_DBConnection.DetectionUnit_Code) & "',1,year(getdate())," _
+                             & "'" & SqlText(Label_Serialnumber.Content) & "','" & SqlText(MainModule.ReportType) & "'," _
+                             & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_IndustryID) & "'," _
+                             & "'" & SqlText(TextBox_Industry_Type.Text) & "'," _
+                             & "'" & SqlText(Window_FLDQJC_UnitsFile_SiteSelected.the_BranchtypeID) & "'," _
+                             & "'" & SqlText(TextBox_branch_Type.Text) & "'," _
                              & "'" & MainModule.strBarCode & "',@imgDataT,'" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "'," _
-                             & "'" & MainModule.LoginName & "','" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "'," _
-                             & "'" & TextBox_Province.Text & "', " _
-                             & "'" & TextBox_BrSafetyOfficer.Text & "'," _
-                             & "'" & TextBox_BrSafetyOfficer_TEL.Text & "'," _
-                             & "'" & TextBox_BrSafetyOfficer_TEL1.Text & "'," _
-                             & "'" & TextBox_BrContactPerson.Text & "'," _
-                             & "'" & TextBox_BrContactPerson_TEL.Text & "'," _
-                             & "'" & TextBox_BrContactPerson_TEL1.Text & "','" & Format(CDate(TextBox_TestDate.Text), "") & "'," _
-                             & "'" & TextBox_TestNature.Text & "'," _
-                             & "'" & TextBox_Validdate.Text & "'," _
-                             & "'" & TextBox_TestResult.Text & "'," _
-                             & "'" & TextBox_Account.Text & "'," _
-                             & "'" & TextBox_DangerNotice.Text & "'," _
-                             & "'" & TextBox_FJ_number.Text & "'," _
-                             & "'" & TextBox_LastRecheckDate.Text & "'," _
-                             & "'" & TextBox_WeatherState.Text & "'," _
-                             & "'" & TextBox_SoilState.Text & "'," _
-                             & "'" & TextBox34.Text & "'," _
-                             & "'" & TextBox_TestCondition.Text & "'," _
-                             & "'" & TextBox_TestBasis.Text & "'," _
-                             & "'" & TextBox_TestEquipment.Text & "'," _
-                             & "'" & TextBox_TestPeroration.Text & "'," _
-                             & "'" & TextBox_Jianyi.Text & "'," _
-                             & "'" & TextBox_Notes.Text & "'," _
-                             & "'" & TextBox_TestPopedom.Text & "'," _
-                             & "'" & TextBox_TestHead.Text & "'," _
-                             & "'" & TextBox_TestPerson.Text & "'," _
-                             & "'" & MainModule.LoginName & "'," _
+                             & "'" & SqlText(MainModule.LoginName) & "','" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "'," _
+                             & "'" & SqlText(TextBox_Province.Text) & "', " _
+                             & "'" & SqlText(TextBox_BrSafetyOfficer.Text) & "'," _
+                             & "'" & SqlText(TextBox_BrSafetyOfficer_TEL.Text) & "'," _
+                             & "'" & SqlText(TextBox_BrSafetyOfficer_TEL1.Text) & "'," _
+                             & "'" & SqlText(TextBox_BrContactPerson.Text) & "'," _
+                             & "'" & SqlText(TextBox_BrContactPerson_TEL.Text) & "'," _
+                             & "'" & SqlText(TextBox_BrContactPerson_TEL1.Text) & "','" & Format(CDate(TextBox_TestDate.Text), "") & "'," _
+                             & "'" & SqlText(TextBox_TestNature.Text) & "'," _
+                             & "'" & SqlText(TextBox_Validdate.Text) & "'," _
+                             & "'" & SqlText(TextBox_TestResult.Text) & "'," _
+                             & "'" & SqlText(TextBox_Account.Text) & "'," _
+                             & "'" & SqlText(TextBox_DangerNotice.Text) & "'," _
+                             & "'" & SqlText(TextBox_FJ_number.Text) & "'," _
+                             & "'" & SqlText(TextBox_LastRecheckDate.Text) & "'," _
+                             & "'" & SqlText(TextBox_WeatherState.Text) & "'," _
+                             & "'" & SqlText(TextBox_SoilState.Text) & "'," _
+                             & "'" & SqlText(TextBox34.Text) & "'," _
+                             & "'" & SqlText(TextBox_TestCondition.Text) & "'," _
+                             & "'" & SqlText(TextBox_TestBasis.Text) & "'," _
+                             & "'" & SqlText(TextBox_TestEquipment.Text) & "'," _
+                             & "'" & SqlText(TextBox_TestPeroration.Text) & "'," _
+                             & "'" & SqlText(TextBox_Jianyi.Text) & "'," _
+                             & "'" & SqlText(TextBox_Notes.Text) & "'," _
+                             & "'" & SqlText(TextBox_TestPopedom.Text) & "'," _
+                             & "'" & SqlText(TextBox_TestHead.Text) & "'," _
+                             & "'" & SqlText(TextBox_TestPerson.Text) & "'," _
+                             & "'" & SqlText(MainModule.LoginName) & "'," _
                              & "'" & "1" & "'," _
                              & "'" & "数据整理" & "'," _
                              & "'" & "等待审核" & "'," _
                              & "'" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "'," _
-                             & "'" & TextBox_BrandType.Text & "'," _
-                             & "'" & TextBox_ProductName.Text & "'," _
-                             & "'" & TextBox_CarType.Text & "'," _
+                             & "'" & SqlText(TextBox_BrandType.Text) & "'," _
+                             & "'" & SqlText(TextBox_ProductName.Text) & "'," _
+                             & "'" & SqlText(TextBox_CarType.Text) & "'," _
                              & "" & strRegistryDate & " ," _
-                             & "'" & TextBox_VehicleCode.Text & "'," _
-                             & "'" & TextBox_FullyMass.Text & "'," _
-                             & "'" & TextBox_GeneralMass.Text & "', " _
-                             & "'" & TextBox1.Text & "', " _
-                             & "'" & TextBox_JF_Scale.Text & "','00100001000010000100001000010000100001000010000100001000010000100','" & TextBox_TestPopedom1.Text & "','" & TextBox_TestPopedom11.Text & "','" & TextBox_TestPopedom12.Text & "','" & TextBox_TestPopedom13.Text & "','" & TextBox_TestPopedom131.Text & "','" & TextBox10.Text & "','" & TextBox_TestPopedom132.Text & "','" & MainModule.LicenseNumber & "')"
+                             & "'" & SqlText(TextBox_VehicleCode.Text) & "'," _
+                             & "'" & SqlText(TextBox_FullyMass.Text) & "'," _
+                             & "'" & SqlText(TextBox_GeneralMass.Text) & "', " _
+                             & "'" & SqlText(TextBox1.Text) & "', " _
+                             & "'" & SqlText(TextBox_JF_Scale.Text) & "','00100001000010000100001000010000100001000010000100001000010000100','" & SqlText(TextBox_TestPopedom1.Text) & "','" & SqlText(TextBox_TestPopedom11.Text) & "','" & SqlText(TextBox_TestPopedom12.Text) & "','" & SqlText(TextBox_TestPopedom13.Text) & "','" & SqlText(TextBox_TestPopedom131.Text) & "','" & SqlText(TextBox10.Text) & "','" & SqlText(TextBox_TestPopedom132.Text) & "','" & SqlText(MainModule.LicenseNumber) & "')"
 
                 Me.dada_t = Me.the_svc.EXE_SQL_CAL("", update_sql, ts1, ts2, True, True, True, ms1, MainModule.Province, SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, MainModule.sp1, True)
                 '****************************************
