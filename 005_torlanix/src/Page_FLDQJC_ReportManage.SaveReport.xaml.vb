@@ -643,7 +643,7 @@ Partial Public Class Page_FLDQJC_ReportManage
                 ' ********************
 
                 '***********************************************************************************
-                dada_t = Me.the_svc.EXE_SQL_CAL("", "SELECT * FROM   FLDQJC_BasicInformation WHERE   (year(TestDate)= '" & Format(Now, "yyyy") & "') and ReportTypeName='" & MainModule.ReportType & "' and  TestMark='1' and Operator='" & LoginName & "'and DetectionUnit_Code='" & SYS_DBConnection.DetectionUnit_Code & "' " & global_sql & " order by CreateTime Desc", txtMsg, txtAffectRows, sp, False, sp, Nothing, MainModule.Province, SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, MainModule.sp1, True)
+                dada_t = Me.the_svc.EXE_SQL_CAL("", "SELECT * FROM   FLDQJC_BasicInformation WHERE   (year(TestDate)= '" & Format(Now, "yyyy") & "') and ReportTypeName='" & SqlText(MainModule.ReportType) & "' and  TestMark='1' and Operator='" & SqlText(LoginName) & "'and DetectionUnit_Code='" & SqlText(SYS_DBConnection.DetectionUnit_Code) & "' " & global_sql & " order by CreateTime Desc", txtMsg, txtAffectRows, sp, False, sp, Nothing, MainModule.Province, SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, MainModule.sp1, True)
                 FLJC_BasicInformationDataGrid.ItemsSource = dada_t.Tables(0).DefaultView()
 
                 Button_IsEnable1(True)
