@@ -538,7 +538,7 @@ Partial Public Class Page_FLDQJC_ReportManage
                              & "'" & SqlText(TextBox1.Text) & "', " _
                              & "'" & SqlText(TextBox_JF_Scale.Text) & "','00100001000010000100001000010000100001000010000100001000010000100','" & SqlText(TextBox_TestPopedom1.Text) & "','" & SqlText(TextBox_TestPopedom11.Text) & "','" & SqlText(TextBox_TestPopedom12.Text) & "','" & SqlText(TextBox_TestPopedom13.Text) & "','" & SqlText(TextBox_TestPopedom131.Text) & "','" & SqlText(TextBox10.Text) & "','" & SqlText(TextBox_TestPopedom132.Text) & "','" & SqlText(MainModule.LicenseNumber) & "')"
 
-                Me.dada_t = Me.the_svc.EXE_SQL_CAL("", update_sql, ts1, ts2, True, True, True, ms1, MainModule.Province, SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, MainModule.sp1, True)
+                Me.dada_t = Me.the_svc.EXE_SQL_CAL("", update_sql, txtMsg, txtAffectRows, True, True, True, ms1, MainModule.Province, SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, MainModule.sp1, True)
                 '****************************************
                 Dim num As String = "123"
                 Window_FLDQJC_UnitsFile_SiteSelected.is_add = False
