@@ -506,9 +506,11 @@ Partial Public Class Page_FLDQJC_ReportManage
 
             Else
 
-                ' A cancelled add deletes whatever row the grid has selected. With no selection
-                ' the cast gives Nothing, Delete throws, and the globals below stay set.
-                CType(TempLate_FLDQJC_DataGrid.SelectedItem, System.Data.DataRowView).Delete()
+                ' A cancelled add removes only a new, uncommitted row. The add puts no row in the
+                ' grid, so an existing selected row is left alone.
+                If TypeOf TempLate_FLDQJC_DataGrid.SelectedItem Is System.Data.DataRowView AndAlso CType(TempLate_FLDQJC_DataGrid.SelectedItem, System.Data.DataRowView).IsNew Then
+                    CType(TempLate_FLDQJC_DataGrid.SelectedItem, System.Data.DataRowView).Delete()
+                End If
 
             End If
 
