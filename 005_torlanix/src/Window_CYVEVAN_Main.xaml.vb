@@ -38,11 +38,11 @@ Partial Public Class Window_CYVEVAN_Main
         InitializeComponent()
     End Sub
 
-    Private cdo As New Class_DataOpt("Data Source=203.0.113.10;Initial Catalog=Lighting_Data;User ID=sa;Password=<password>")
-    Private cdo_normal As New Class_DataOpt("Data Source=203.0.113.10;Initial Catalog=FLGLDB_210000_121050000300;User ID=sa;Password=<password>")
+    Private cdo As New Class_DataOpt(My.Settings.Lighting_DataConnectionString)
+    Private cdo_normal As New Class_DataOpt(My.Settings.FLGLDB_210000_121050000300ConnectionString)
 
-    Private cdo_benji As New Class_DataOpt("Data Source=127.0.0.1;Initial Catalog=FLGLDB_210501;User ID=sa;Password=<password>")
-    Private cdo2 As New Class_DataOpt("Data Source=127.0.0.1;Initial Catalog=FLGLDB_210501;User ID=sa;Password=<password>")
+    Private cdo_benji As New Class_DataOpt(My.Settings.FLGLDB_210501ConnectionString)
+    Private cdo2 As New Class_DataOpt(My.Settings.FLGLDB_210501ConnectionString)
     Private dt As New DataTable
     Private DaSet As New DataSet
     Private txtMsg As String = ""
@@ -98,7 +98,7 @@ Partial Public Class Window_CYVEVAN_Main
                     Dim tblinfotemp_lightning_warning As TableInfoServer
 
                     tblinfotemp_lightning_warning = New TableInfoServer("sourcetable")
-                    tblinfotemp_lightning_warning.ConnectString = "Driver={SQL Server};Server=127.0.0.1;database=FLGLDB_210501; Uid=sa; Pwd=<password>;"
+                    tblinfotemp_lightning_warning.ConnectString = My.Settings.FLGLDB_210501OdbcConnectionString
                     ' Single quotes in the page name are doubled so the name stays one SQL string
                     ' literal.
                     tblinfotemp_lightning_warning.Query = "select * from flash_show_table where name='" + the_current_page.Replace("'", "''") + "'"

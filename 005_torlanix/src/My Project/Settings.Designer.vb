@@ -4,7 +4,7 @@ Option Explicit On
 Namespace My
 
     ''' <summary>
-    ''' The program's settings: the service address, connection string and the addresses the login and
+    ''' The program's settings: the service address, connection strings and the addresses the login and
     ''' main windows check (application scope, read from FLGL_DBMS2014.exe.config) and the main
     ''' window's layout (user scope).
     ''' </summary>
@@ -56,6 +56,44 @@ Namespace My
         Public ReadOnly Property Center_Url() As String
             Get
                 Return CType(Me("Center_Url"), String)
+            End Get
+        End Property
+
+        ' The databases Window_CYVEVAN_Main, Window_CYVEVAN_Send and Class_SDYJ open directly (the local
+        ' FLGLDB_210501 both by SqlClient and, for the MapInfo tables, by ODBC).
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.ConnectionString), _
+         Global.System.Configuration.DefaultSettingValueAttribute("Data Source=203.0.113.10;Initial Catalog=Lighting_Data;User ID=sa;Password=<password>")> _
+        Public ReadOnly Property Lighting_DataConnectionString() As String
+            Get
+                Return CType(Me("Lighting_DataConnectionString"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.ConnectionString), _
+         Global.System.Configuration.DefaultSettingValueAttribute("Data Source=203.0.113.10;Initial Catalog=FLGLDB_210000_121050000300;User ID=sa;Password=<password>")> _
+        Public ReadOnly Property FLGLDB_210000_121050000300ConnectionString() As String
+            Get
+                Return CType(Me("FLGLDB_210000_121050000300ConnectionString"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.ConnectionString), _
+         Global.System.Configuration.DefaultSettingValueAttribute("Data Source=127.0.0.1;Initial Catalog=FLGLDB_210501;User ID=sa;Password=<password>")> _
+        Public ReadOnly Property FLGLDB_210501ConnectionString() As String
+            Get
+                Return CType(Me("FLGLDB_210501ConnectionString"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.ConnectionString), _
+         Global.System.Configuration.DefaultSettingValueAttribute("Driver={SQL Server};Server=127.0.0.1;database=FLGLDB_210501; Uid=sa; Pwd=<password>;")> _
+        Public ReadOnly Property FLGLDB_210501OdbcConnectionString() As String
+            Get
+                Return CType(Me("FLGLDB_210501OdbcConnectionString"), String)
             End Get
         End Property
 
