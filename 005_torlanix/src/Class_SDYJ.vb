@@ -43,7 +43,7 @@ Public Class Class_SDYJ
                 End If
             End If
 
-            Dim connstring As String = "Driver={SQL Server};Server=127.0.0.1;database=FLGLDB_210501; Uid=sa; Pwd=<password>;"
+            Dim connstring As String = My.Settings.FLGLDB_210501OdbcConnectionString
             Dim sourcetinfo As TableInfoServer
             sourcetinfo = New MapInfo.Data.TableInfoServer("sourcetable")
             sourcetinfo.ConnectString = connstring
