@@ -46,7 +46,7 @@ Partial Public Class Window_CYVEVAN_Main
             '连接SQLserver数据库服务器，获得连接字符串connectString
 
             Dim sourcetableinfo As New MapInfo.Data.TableInfoServer("sourcetable")
-            sourcetableinfo.ConnectString = "Driver={SQL Server};Server=127.0.0.1;database=FLGLDB_210501; Uid=sa; Pwd=<password>;"
+            sourcetableinfo.ConnectString = My.Settings.FLGLDB_210501OdbcConnectionString
             sourcetableinfo.Query = ("select * from 面省界")
             '连接到空间表
             sourcetableinfo.Toolkit = MapInfo.Data.ServerToolkit.Odbc
