@@ -9,7 +9,7 @@ Imports torlanix.SVC
 ''' the grid.
 ''' </summary>
 Public Class Window_CYVEVAN_Send
-    Dim cdo As New Class_DataOpt("Data Source=203.0.113.10;Initial Catalog=LNFLGL_DB_210501;User ID=<db_user>;Password=<db_password>")
+    Dim cdo As New Class_DataOpt(My.Settings.LNFLGL_DB_210501ConnectionString)
     Dim Search_send As New DataTable("t1")
     Dim daSet As New DataSet
     Dim the_svc As New SVC.Service1()

@@ -97,6 +97,15 @@ Namespace My
             End Get
         End Property
 
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.ConnectionString), _
+         Global.System.Configuration.DefaultSettingValueAttribute("Data Source=203.0.113.10;Initial Catalog=LNFLGL_DB_210501;User ID=<db_user>;Password=<db_password>")> _
+        Public ReadOnly Property LNFLGL_DB_210501ConnectionString() As String
+            Get
+                Return CType(Me("LNFLGL_DB_210501ConnectionString"), String)
+            End Get
+        End Property
+
         <Global.System.Configuration.UserScopedSettingAttribute(), _
          Global.System.Configuration.DefaultSettingValueAttribute("True")> _
         Public Property FirstRun() As Boolean
