@@ -329,7 +329,7 @@ Public Class Window_System_DBSet
     End Sub
 
     Private Sub Button4_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button4.Click
-        If PasswordBox3.Password = "flgl2018" Then
+        If PasswordBox3.Password = My.Settings.ServerSettingsPassword Then
             Border2.Visibility = Windows.Visibility.Collapsed
         Else
             MsgBox("密码错误，不能进行省局服务器连接参数设置！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")

@@ -4,9 +4,9 @@ Option Explicit On
 Namespace My
 
     ''' <summary>
-    ''' The program's settings: the service address, connection strings and the addresses the login and
-    ''' main windows check (application scope, read from FLGL_DBMS2014.exe.config) and the main
-    ''' window's layout (user scope).
+    ''' The program's settings: the service address, connection strings, the addresses the login and
+    ''' main windows check and the server settings password (application scope, read from
+    ''' FLGL_DBMS2014.exe.config) and the main window's layout (user scope).
     ''' </summary>
     Partial Friend NotInheritable Class MySettings
         Inherits Global.System.Configuration.ApplicationSettingsBase
@@ -103,6 +103,15 @@ Namespace My
         Public ReadOnly Property LNFLGL_DB_210501ConnectionString() As String
             Get
                 Return CType(Me("LNFLGL_DB_210501ConnectionString"), String)
+            End Get
+        End Property
+
+        ' The password Window_System_DBSet asks for before it shows the provincial server's connection settings.
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("flgl2018")> _
+        Public ReadOnly Property ServerSettingsPassword() As String
+            Get
+                Return CType(Me("ServerSettingsPassword"), String)
             End Get
         End Property
 
