@@ -298,7 +298,7 @@ Public Class Window_System_DBSet
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As RoutedEventArgs) Handles Button4.Click
-        If PasswordBox3.Password = "<SETTINGS_PASSWORD>" Then
+        If PasswordBox3.Password = torlanix.My.Settings.ServerSettingsPassword Then
             Border2.Visibility = Windows.Visibility.Collapsed
         Else
             MsgBox("密码错误，不能进行省局服务器连接参数设置！", MsgBoxStyle.Information, "提示")
