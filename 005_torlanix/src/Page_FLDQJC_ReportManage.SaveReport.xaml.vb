@@ -541,7 +541,7 @@ Partial Public Class Page_FLDQJC_ReportManage
                 Me.dada_t = Me.the_svc.EXE_SQL_CAL("", update_sql, txtMsg, txtAffectRows, True, True, True, ms1, MainModule.Province, SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, MainModule.sp1, True)
                 '****************************************
                 Dim num As String = "123"
-                Window_FLDQJC_UnitsFile_SiteSelected.is_add = False
+                Window_FLDQJC_UnitsFile_SiteSelected.is_add = (txtMsg <> "执行成功！")
                 ' ********************
                 ' Insert结束
                 ' ********************
