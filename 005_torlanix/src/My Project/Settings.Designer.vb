@@ -4,9 +4,9 @@ Option Explicit On
 Namespace My
 
     ''' <summary>
-    ''' The program's settings: the service address, connection string and the addresses the login and
-    ''' main windows check (application scope, read from FLGL_DBMS2014.exe.config) and the main
-    ''' window's layout (user scope).
+    ''' The program's settings: the service address, connection strings, the addresses the login and
+    ''' main windows check and the server settings password (application scope, read from
+    ''' FLGL_DBMS2014.exe.config) and the main window's layout (user scope).
     ''' </summary>
     Partial Friend NotInheritable Class MySettings
         Inherits Global.System.Configuration.ApplicationSettingsBase
@@ -56,6 +56,62 @@ Namespace My
         Public ReadOnly Property Center_Url() As String
             Get
                 Return CType(Me("Center_Url"), String)
+            End Get
+        End Property
+
+        ' The databases Window_CYVEVAN_Main, Window_CYVEVAN_Send and Class_SDYJ open directly (the local
+        ' FLGLDB_210501 both by SqlClient and, for the MapInfo tables, by ODBC).
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.ConnectionString), _
+         Global.System.Configuration.DefaultSettingValueAttribute("Data Source=203.0.113.10;Initial Catalog=Lighting_Data;User ID=sa;Password=<password>")> _
+        Public ReadOnly Property Lighting_DataConnectionString() As String
+            Get
+                Return CType(Me("Lighting_DataConnectionString"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.ConnectionString), _
+         Global.System.Configuration.DefaultSettingValueAttribute("Data Source=203.0.113.10;Initial Catalog=FLGLDB_210000_121050000300;User ID=sa;Password=<password>")> _
+        Public ReadOnly Property FLGLDB_210000_121050000300ConnectionString() As String
+            Get
+                Return CType(Me("FLGLDB_210000_121050000300ConnectionString"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.ConnectionString), _
+         Global.System.Configuration.DefaultSettingValueAttribute("Data Source=127.0.0.1;Initial Catalog=FLGLDB_210501;User ID=sa;Password=<password>")> _
+        Public ReadOnly Property FLGLDB_210501ConnectionString() As String
+            Get
+                Return CType(Me("FLGLDB_210501ConnectionString"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.ConnectionString), _
+         Global.System.Configuration.DefaultSettingValueAttribute("Driver={SQL Server};Server=127.0.0.1;database=FLGLDB_210501; Uid=sa; Pwd=<password>;")> _
+        Public ReadOnly Property FLGLDB_210501OdbcConnectionString() As String
+            Get
+                Return CType(Me("FLGLDB_210501OdbcConnectionString"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.ConnectionString), _
+         Global.System.Configuration.DefaultSettingValueAttribute("Data Source=203.0.113.10;Initial Catalog=LNFLGL_DB_210501;User ID=<db_user>;Password=<db_password>")> _
+        Public ReadOnly Property LNFLGL_DB_210501ConnectionString() As String
+            Get
+                Return CType(Me("LNFLGL_DB_210501ConnectionString"), String)
+            End Get
+        End Property
+
+        ' The password Window_System_DBSet asks for before it shows the provincial server's connection settings.
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("flgl2018")> _
+        Public ReadOnly Property ServerSettingsPassword() As String
+            Get
+                Return CType(Me("ServerSettingsPassword"), String)
             End Get
         End Property
 
