@@ -91,7 +91,7 @@ Public Class Class_Progress_Update
                                     ftp1.GotoDirectory("/UpdateFiles", True)
                                     ftp1.GotoDirectory("/" & newver_file.Tables(0).Rows(Index)("filepath").ToString, False)   '切换目录
 
-                                    If Not IsInsideFolder(AppDomain.CurrentDomain.BaseDirectory & "/UpdateDownLoaded", newver_file.Tables(0).Rows(Index)("name").ToString) Then
+                                    If newver_file.Tables(0).Rows(Index)("name").ToString <> Path.GetFileName(newver_file.Tables(0).Rows(Index)("name").ToString) Then ' a name with a folder part is not a file of UpdateDownLoaded
                                         MainWindow.state = "异常"
                                         Exit Sub
                                     End If
@@ -106,7 +106,7 @@ Public Class Class_Progress_Update
                                     ftp1.GotoDirectory("/UpdateFiles_bxfl", True)
                                     ftp1.GotoDirectory("/" & newver_file.Tables(0).Rows(Index)("filepath").ToString, False)   '切换目录
 
-                                    If Not IsInsideFolder(AppDomain.CurrentDomain.BaseDirectory & "/UpdateDownLoaded", newver_file.Tables(0).Rows(Index)("name").ToString) Then
+                                    If newver_file.Tables(0).Rows(Index)("name").ToString <> Path.GetFileName(newver_file.Tables(0).Rows(Index)("name").ToString) Then ' a name with a folder part is not a file of UpdateDownLoaded
                                         MainWindow.state = "异常"
                                         Exit Sub
                                     End If
@@ -155,16 +155,4 @@ Public Class Class_Progress_Update
 
 
     End Sub
-    ''' <summary>
-    ''' True when the name, joined to the folder, stays inside that folder.
-    ''' </summary>
-    Private Shared Function IsInsideFolder(ByVal folder As String, ByVal name As String) As Boolean
-        Try
-            Dim root As String = Path.GetFullPath(folder).TrimEnd(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar) & Path.DirectorySeparatorChar
-            Dim target As String = Path.GetFullPath(Path.Combine(folder, name))
-            Return target.StartsWith(root, StringComparison.OrdinalIgnoreCase)
-        Catch ex As Exception
-            Return False
-        End Try
-    End Function
 End Class
