@@ -334,6 +334,9 @@ Partial Public Class Page_FLDQJC_UnitsFile
             If current_cyc = "半年" Then
                 searchresult = Search_site.Select("DetectionCycle = '半年' and State='受检'")
             End If
+            If current_cyc = "其他" Then
+                searchresult = Search_site.Select("DetectionCycle <> '一年' and DetectionCycle <> '半年' and State='受检'")
+            End If
             If current_cyc = "" Then
                 searchresult = Search_site.Select("State='受检'")
             End If
@@ -365,6 +368,9 @@ Partial Public Class Page_FLDQJC_UnitsFile
             End If
             If current_cyc = "半年" Then
                 searchresult = Search_site.Select("DetectionCycle = '半年' and State='拒检'")
+            End If
+            If current_cyc = "其他" Then
+                searchresult = Search_site.Select("DetectionCycle <> '一年' and DetectionCycle <> '半年' and State='拒检'")
             End If
             If current_cyc = "" Then
                 searchresult = Search_site.Select("State='拒检'")

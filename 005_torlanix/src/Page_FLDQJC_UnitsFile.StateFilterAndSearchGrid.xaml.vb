@@ -38,13 +38,16 @@ Partial Public Class Page_FLDQJC_UnitsFile
             ' matching rows and Search_site is left unchanged.
             datatable_sou = Search_site.Clone
             Dim rows As DataRow() = Nothing
-            ' Only the values 一年, 半年 and the empty string select rows, and the loop below relies
-            ' on one of them having matched.
+            ' Only the values 一年, 半年, 其他 and the empty string select rows, and the loop below
+            ' relies on one of them having matched.
             If current_cyc = "一年" Then
                 rows = Search_site.Select("DetectionCycle = '一年' and State='建档中'")
             End If
             If current_cyc = "半年" Then
                 rows = Search_site.Select("DetectionCycle = '半年' and State='建档中'")
+            End If
+            If current_cyc = "其他" Then
+                rows = Search_site.Select("DetectionCycle <> '一年' and DetectionCycle <> '半年' and State='建档中'")
             End If
             If current_cyc = "" Then
                 rows = Search_site.Select("State='建档中'")
@@ -74,6 +77,9 @@ Partial Public Class Page_FLDQJC_UnitsFile
             If current_cyc = "半年" Then
                 rows = Search_site.Select("DetectionCycle = '半年' and State='停业'")
             End If
+            If current_cyc = "其他" Then
+                rows = Search_site.Select("DetectionCycle <> '一年' and DetectionCycle <> '半年' and State='停业'")
+            End If
             If current_cyc = "" Then
                 rows = Search_site.Select("State='停业'")
             End If
@@ -99,6 +105,9 @@ Partial Public Class Page_FLDQJC_UnitsFile
             If current_cyc = "半年" Then
                 rows = Search_site.Select("DetectionCycle = '半年' and State='注销'")
             End If
+            If current_cyc = "其他" Then
+                rows = Search_site.Select("DetectionCycle <> '一年' and DetectionCycle <> '半年' and State='注销'")
+            End If
             If current_cyc = "" Then
                 rows = Search_site.Select("State='注销'")
             End If
@@ -123,6 +132,9 @@ Partial Public Class Page_FLDQJC_UnitsFile
             End If
             If current_cyc = "半年" Then
                 rows = Search_site.Select("DetectionCycle = '半年' and State='作废'")
+            End If
+            If current_cyc = "其他" Then
+                rows = Search_site.Select("DetectionCycle <> '一年' and DetectionCycle <> '半年' and State='作废'")
             End If
             If current_cyc = "" Then
                 rows = Search_site.Select("State='作废'")
@@ -199,7 +211,7 @@ Partial Public Class Page_FLDQJC_UnitsFile
             TextBlock_停业.Text = "0"
             TextBlock_注销.Text = "0"
             TextBlock_作废.Text = "0"
-            current_cyc = "一年"
+            current_cyc = "其他"
             Dim datatable_sou As New DataTable("t2")
             datatable_sou = Search_site.Clone
             ' For example, rows with states 受检, 受检 and 停业 leave 受检 at 2, 停业 at 1 and the rest at
