@@ -116,7 +116,7 @@ Public Class Page_FLSJSH_ReportStatistics
             '!!表示筛选条件展开
             Expander_Find_String = 0
 
-            Me.Report_CurrentStatus_High = 16   ' 16代表办结，即办结前的最后一个状态
+            Me.Report_CurrentStatus_High = 16   ' 16在办结(13)之上，即包含全部状态
             Me.Report_CurrentStatus_Low = 0
 
             Report_Button_QB()
@@ -564,7 +564,7 @@ Public Class Page_FLSJSH_ReportStatistics
                     TextBlock_DDYHLQ.Text = 0
                     TextBlock_YBJ.Text = 0
 
-                Case Is = "12"
+                Case Is = "16"
                     TextBlock_SJZLZ.Text = 0
                     TextBlock_SHWTG.Text = 0
                     TextBlock_DDSH.Text = 0
@@ -579,7 +579,7 @@ Public Class Page_FLSJSH_ReportStatistics
                     TextBlock_YBJ.Text = 0
 
 
-                Case Is = "14"
+                Case Is = "12"
                     TextBlock_SJZLZ.Text = 0
                     TextBlock_SHWTG.Text = 0
                     TextBlock_DDSH.Text = 0
@@ -598,7 +598,7 @@ Public Class Page_FLSJSH_ReportStatistics
                     TextBlock_DDYHLQ.Text = t.ToString
                     TextBlock_YBJ.Text = 0
 
-                Case Is = "16"
+                Case Is = "14"
                     TextBlock_SJZLZ.Text = 0
                     TextBlock_SHWTG.Text = 0
                     TextBlock_DDSH.Text = 0
@@ -852,8 +852,8 @@ Public Class Page_FLSJSH_ReportStatistics
     Private Sub RadioButton_DDYHLQBG_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles RadioButton_DDYHLQBG.Click
         Try
             If RadioButton_DDYHLQBG.IsChecked = True Then
-                Me.Report_CurrentStatus_High = 14     '等待用户领取报告
-                Me.Report_CurrentStatus_Low = 12
+                Me.Report_CurrentStatus_High = 12     '等待用户领取报告
+                Me.Report_CurrentStatus_Low = 10
                 TextBox_State.Text = RadioButton_DDYHLQBG.Content
             End If
 
@@ -868,8 +868,8 @@ Public Class Page_FLSJSH_ReportStatistics
 
         Try
             If RadioButton_YBJ.IsChecked = True Then
-                Me.Report_CurrentStatus_High = 16     '已办结
-                Me.Report_CurrentStatus_Low = 14
+                Me.Report_CurrentStatus_High = 14     '已办结
+                Me.Report_CurrentStatus_Low = 12
                 TextBox_State.Text = RadioButton_YBJ.Content
             End If
 
