@@ -667,7 +667,7 @@ Partial Public Class Page_FLYSJC_ReportStatistics
                     TextBlock_YBJ.Text = 0
 
                 ' Only zeroes the counters here and counts nothing.
-                Case "12"
+                Case "16"
 
                     TextBlock_SJZLZ.Text = 0
                     TextBlock_SHWTG.Text = 0
@@ -681,7 +681,7 @@ Partial Public Class Page_FLYSJC_ReportStatistics
                     TextBlock_DDYHLQ.Text = 0
                     TextBlock_YBJ.Text = 0
 
-                Case "14"
+                Case "12"
 
                     TextBlock_SJZLZ.Text = 0
                     TextBlock_SHWTG.Text = 0
@@ -702,7 +702,7 @@ Partial Public Class Page_FLYSJC_ReportStatistics
                     TextBlock_DDYHLQ.Text = matchCount
                     TextBlock_YBJ.Text = 0
 
-                Case "16"
+                Case "14"
 
                     TextBlock_SJZLZ.Text = 0
                     TextBlock_SHWTG.Text = 0
@@ -1006,8 +1006,8 @@ Partial Public Class Page_FLYSJC_ReportStatistics
     Private Sub RadioButton_DDYHLQBG_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles RadioButton_DDYHLQBG.Click
         Try
             If (RadioButton_DDYHLQBG.IsChecked = True) Then
-                Report_CurrentStatus_High = 14
-                Report_CurrentStatus_Low = 12
+                Report_CurrentStatus_High = 12
+                Report_CurrentStatus_Low = 10
                 TextBox_State.Text = RadioButton_DDYHLQBG.Content
             End If
 
@@ -1023,8 +1023,8 @@ Partial Public Class Page_FLYSJC_ReportStatistics
     Private Sub RadioButton_YBJ_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles RadioButton_YBJ.Click
         Try
             If (RadioButton_YBJ.IsChecked = True) Then
-                Report_CurrentStatus_High = 16
-                Report_CurrentStatus_Low = 14
+                Report_CurrentStatus_High = 14
+                Report_CurrentStatus_Low = 12
                 TextBox_State.Text = RadioButton_YBJ.Content
             End If
 
@@ -1318,7 +1318,7 @@ Partial Public Class Page_FLYSJC_ReportStatistics
         Try
 
             button_is_selected(10)
-            ' These bounds, 10 and 12, differ from the 14 and 12 the 等待用户领取报告 radio stores.
+            ' These bounds, 10 and 12, are the ones the 等待用户领取报告 radio stores.
             Button_Report_CurrentStatus_High = 12
             Button_Report_CurrentStatus_Low = 10
             Dim Rows() As DataRow, i As Integer
@@ -1349,7 +1349,7 @@ Partial Public Class Page_FLYSJC_ReportStatistics
         Try
 
             button_is_selected(11)
-            ' These bounds, 12 and 14, differ from the 14 and 16 the 已办结 radio stores.
+            ' These bounds, 12 and 14, are the ones the 已办结 radio stores.
             Button_Report_CurrentStatus_High = 14
             Button_Report_CurrentStatus_Low = 12
             Dim Rows() As DataRow, i As Integer
