@@ -212,9 +212,9 @@ Public Class Page_FLSJSH_ReportStatistics
             Select Case ComboBox_Filter1.Text
                 Case Is = "全部"
                     If ComboBox_Filter21.Text = "报审日期" Then
-                        sSQL = "SELECT * FROM  SJSH_tblItem  WHERE   (DetectionUnit_Code = '" & SYS_DBConnection.DetectionUnit_Code & "') AND (ProjctNature like '%%') " & "and CurrentStatustag>'0' and CurrentStatustag<'12' and FillInDate>'" & Replace(Me.StartDate, "'", "''") & "' and FillInDate<'" & CDate(Me.StopDate).AddDays(1) & "' " & MainModule.global_sql & " ORDER BY FillInDate DESC"
+                        sSQL = "SELECT * FROM  SJSH_tblItem  WHERE   (DetectionUnit_Code = '" & SYS_DBConnection.DetectionUnit_Code & "') AND (ProjctNature like '%%') " & "and CurrentStatustag>'" & Me.Report_CurrentStatus_Low & "' and CurrentStatustag<'" & Me.Report_CurrentStatus_High & "' and FillInDate>'" & Replace(Me.StartDate, "'", "''") & "' and FillInDate<'" & CDate(Me.StopDate).AddDays(1) & "' " & MainModule.global_sql & " ORDER BY FillInDate DESC"
                     Else
-                        sSQL = "SELECT * FROM  SJSH_tblItem  WHERE   (DetectionUnit_Code = '" & SYS_DBConnection.DetectionUnit_Code & "') AND (ProjctNature like '%%') " & "and CurrentStatustag>'0' and CurrentStatustag<'12' and submittime>'" & Replace(Me.StartDate, "'", "''") & "' and submittime<'" & CDate(Me.StopDate).AddDays(1) & "' " & MainModule.global_sql & " ORDER BY FillInDate DESC"
+                        sSQL = "SELECT * FROM  SJSH_tblItem  WHERE   (DetectionUnit_Code = '" & SYS_DBConnection.DetectionUnit_Code & "') AND (ProjctNature like '%%') " & "and CurrentStatustag>'" & Me.Report_CurrentStatus_Low & "' and CurrentStatustag<'" & Me.Report_CurrentStatus_High & "' and submittime>'" & Replace(Me.StartDate, "'", "''") & "' and submittime<'" & CDate(Me.StopDate).AddDays(1) & "' " & MainModule.global_sql & " ORDER BY FillInDate DESC"
                     End If
                     '-----------------------------------连接数据库-----------------------------------
                     DaSet = the_svc.EXE_SQL_CAL("", sSQL, Me.txtMsg, Me.txtAffectRows, Me.sp, False, Me.sp, Nothing, MainModule.Province, SYS_DBConnection.DetectionUnit, MainModule.LicenseNumber, MainModule.sp1, True)
