@@ -7,9 +7,10 @@ Partial Public Class Page_FLSJSH_XJ
 
 #Region "建设项目安装工程竣工验收自检"
     ''' <summary>
-    ''' Runs in two steps against the remote database. Type "1" reads the counter and builds the
-    ''' next file number locally. Type "2" writes the counter back, so it needs a prior type "1"
-    ''' call to have set SerialNumber_Save.
+    ''' Runs in two steps against the remote database. Type "1" raises the counter on the server in
+    ''' one statement, gets the value it had, and builds the next file number locally from it. Type
+    ''' "2" writes SerialNumber_Save back only where the counter is still below it, so it needs a
+    ''' prior type "1" call to have set SerialNumber_Save and never lowers a later client's number.
     ''' </summary>
     Private Sub SerialNumber_Create(ByVal OptType As String, ByVal BusinessType As String)
         Try
@@ -18,7 +19,7 @@ Partial Public Class Page_FLSJSH_XJ
             If OptType = "1" Then
                 ' Single quotes are doubled so that a value containing an apostrophe stays inside
                 ' the SQL literal.
-                strSQL = "select * from Public_SerialNumber where BusinessType='" & Replace(BusinessType, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "' order by id"
+                strSQL = "with s as (select top (1) CurrentNumber from Public_SerialNumber where BusinessType='" & Replace(BusinessType, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "' order by id) update s set CurrentNumber=CurrentNumber+1 output deleted.CurrentNumber"
                 DaSet = New Data.DataSet
                 DaSet = the_svc.EXE_SQL_CAL("", strSQL, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
                 dt = DaSet.Tables(0)
@@ -42,9 +43,9 @@ Partial Public Class Page_FLSJSH_XJ
 
             '将最大序列号写入到远程数据库中
             If OptType = "2" Then
-                ' SerialNumber_Save is written here as a plain number. It holds the value taken in
-                ' step "1", so calling "2" twice stores the same value twice.
-                strSQL = "update Public_SerialNumber set CurrentNumber=" & SerialNumber_Save.ToString & " where BusinessType='" & Replace(BusinessType, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql
+                ' SerialNumber_Save is written here as a plain number. It holds the value step "1"
+                ' already stored, so this changes nothing unless the counter is still below it.
+                strSQL = "update Public_SerialNumber set CurrentNumber=" & SerialNumber_Save.ToString & " where BusinessType='" & Replace(BusinessType, "'", "''") & "' and LicenseNumber='" & Replace(LicenseNumber, "'", "''") & "'" & global_sql & " and CurrentNumber<" & SerialNumber_Save.ToString
                 the_svc.EXE_SQL_CAL("", strSQL, txtMsg, txtAffectRows, sp, False, sp, Nothing, Province, DetectionUnit, LicenseNumber, sp1, True)
             End If
 
