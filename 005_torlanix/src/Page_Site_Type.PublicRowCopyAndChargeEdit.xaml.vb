@@ -84,6 +84,7 @@ Partial Public Class Page_Site_Type
         rowNew("GroupID") = System.Guid.NewGuid.ToString
         ' Taken from Page_TypeSet, not from this window's own the_reporttype_id.
         rowNew("ReportTypeID") = Page_TypeSet.the_reporttype_id
+        rowNew("LicenseNumber") = LicenseNumber
         ' The position equals the grid's row count, placing the copy last.
         daset_public.Tables(0).Rows.InsertAt(rowNew, DataGrid_public.Items.Count)
 
