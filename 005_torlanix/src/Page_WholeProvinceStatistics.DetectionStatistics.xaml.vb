@@ -366,7 +366,7 @@ Partial Public Class Page_WholeProvinceStatistics
                             ' the delete that just ran.
                             txtMsg = ""
                             txtAffectRows = 0
-                            Sub_Statistics_InsertResult(industryName, "", cityCondition, RadioButton_统计范围_机构.IsChecked)
+                            Sub_Statistics_InsertResult(industryName, "", cityCondition, RadioButton_统计范围_机构.IsChecked, TextBox_DQJC_StartDateTime, TextBox_DQJC_EndDateTime, TextBox_上次统计时段, RadioButton_统计范围_地区, TextBox_City, TextBox_Unit)
                         End If
                         txtMsg = ""
                         txtAffectRows = 0
@@ -389,7 +389,7 @@ Partial Public Class Page_WholeProvinceStatistics
                         End If
                         txtMsg = ""
                         txtAffectRows = 0
-                        Sub_Statistics_InsertResult(industryName, "", cityCondition, RadioButton_统计范围_机构.IsChecked)
+                        Sub_Statistics_InsertResult(industryName, "", cityCondition, RadioButton_统计范围_机构.IsChecked, TextBox_DQJC_StartDateTime, TextBox_DQJC_EndDateTime, TextBox_上次统计时段, RadioButton_统计范围_地区, TextBox_City, TextBox_Unit)
                     End If
                 End If
                 If RadioButton_具体行业类别.IsChecked = True Then

@@ -364,7 +364,7 @@ Partial Public Class Page_WholeProvinceStatistics
                                 txtAffectRows = 0
                                 ' The fourth argument tells the calculation whether the scope is a
                                 ' single service agency.
-                                Sub_Statistics_InsertResult(IndustryName, "", Industry_Type_String, Me.RadioButton_统计范围_机构1.IsChecked)
+                                Sub_Statistics_InsertResult(IndustryName, "", Industry_Type_String, Me.RadioButton_统计范围_机构1.IsChecked, TextBox_DQJC_StartDateTime1, TextBox_DQJC_EndDateTime1, TextBox_上次统计时段1, RadioButton_统计范围_地区1, TextBox_City1, TextBox_Unit1)
                             Else
                                 Me.Cursor = Cursors.Arrow
                                 MsgBox("UPDATE FLDQJC_Statistics_CityDetailed_RE操作时出现错误，错误原因：" & txtMsg, MsgBoxStyle.Exclamation, "提示")
@@ -392,7 +392,7 @@ Partial Public Class Page_WholeProvinceStatistics
                             End If
                             txtMsg = ""
                             txtAffectRows = 0
-                            Sub_Statistics_InsertResult(IndustryName, "", Industry_Type_String, Me.RadioButton_统计范围_机构1.IsChecked)
+                            Sub_Statistics_InsertResult(IndustryName, "", Industry_Type_String, Me.RadioButton_统计范围_机构1.IsChecked, TextBox_DQJC_StartDateTime1, TextBox_DQJC_EndDateTime1, TextBox_上次统计时段1, RadioButton_统计范围_地区1, TextBox_City1, TextBox_Unit1)
                         Else
                             Me.Cursor = Cursors.Arrow
                             MsgBox("UPDATE FLDQJC_Statistics_CityDetailed_RE操作时出现错误，错误原因：" & txtMsg, MsgBoxStyle.Exclamation, "提示")

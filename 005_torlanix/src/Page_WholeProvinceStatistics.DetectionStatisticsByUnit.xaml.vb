@@ -369,7 +369,7 @@ Partial Public Class Page_WholeProvinceStatistics
                             txtMsg = ""
                             txtAffectRows = 0
                             '2设置本次统计
-                            Sub_Statistics_InsertResult(Type, "", Query_Sql_By_Scope, RadioButton_统计范围_机构11.IsChecked)
+                            Sub_Statistics_InsertResult(Type, "", Query_Sql_By_Scope, RadioButton_统计范围_机构11.IsChecked, TextBox_DQJC_StartDateTime11, TextBox_DQJC_EndDateTime11, TextBox_上次统计时段11, RadioButton_统计范围_地区11, TextBox_City11, TextBox_Unit11)
                         End If
                         txtMsg = ""
                         txtAffectRows = 0
@@ -394,7 +394,7 @@ Partial Public Class Page_WholeProvinceStatistics
                         txtMsg = ""
                         txtAffectRows = 0
                         '2设置本次统计
-                        Sub_Statistics_InsertResult(Type, "", Query_Sql_By_Scope, RadioButton_统计范围_机构11.IsChecked)
+                        Sub_Statistics_InsertResult(Type, "", Query_Sql_By_Scope, RadioButton_统计范围_机构11.IsChecked, TextBox_DQJC_StartDateTime11, TextBox_DQJC_EndDateTime11, TextBox_上次统计时段11, RadioButton_统计范围_地区11, TextBox_City11, TextBox_Unit11)
                     End If
                 End If
 

@@ -18,7 +18,7 @@ Partial Public Class Page_WholeProvinceStatistics
     '<===================================地区汇总变量========================================>
     '地区逐年汇总
 
-    Function gettypedata(ByVal s1 As String, ByVal s2 As String, ByVal Find_City As String, ByVal ss As String, ByVal unittype As String, ByVal Strsql As String, ByVal save As Boolean, ByVal nowtimes As String, ByVal SingleUnit As Boolean) As Boolean
+    Function gettypedata(ByVal s1 As String, ByVal s2 As String, ByVal Find_City As String, ByVal ss As String, ByVal unittype As String, ByVal Strsql As String, ByVal save As Boolean, ByVal nowtimes As String, ByVal SingleUnit As Boolean, ByVal RegionButton As RadioButton, ByVal CityBox As TextBox, ByVal UnitBox As TextBox) As Boolean
         Dim sp1 As New Class_Progress_list("进度", "进度", 60)
         sp1.Start()
         sp1.nowtimes = nowtimes
@@ -55,10 +55,10 @@ Partial Public Class Page_WholeProvinceStatistics
         End Select
 
         If SingleUnit = True Then
-            DaSet = the_svc.EXE_SQL_CAL("", "select * from basicinfo_units where DetectionUnit='" & Replace(TextBox_Unit.Text, "'", "''") & "' " & ss & " order by detectionunit_code", txtMsg, txtAffectRows, sp, False, True, Nothing, province, DetectionUnit, LicenseNumber, True, True)
+            DaSet = the_svc.EXE_SQL_CAL("", "select * from basicinfo_units where DetectionUnit='" & Replace(UnitBox.Text, "'", "''") & "' " & ss & " order by detectionunit_code", txtMsg, txtAffectRows, sp, False, True, Nothing, province, DetectionUnit, LicenseNumber, True, True)
         Else
-            If RadioButton_统计范围_地区.IsChecked = True Then
-                DaSet = the_svc.EXE_SQL_CAL("", "select * from basicinfo_units where  Services_Tag='1' and DetectionUnit_Code<>'210103' and city='" & Replace(TextBox_City.Text, "'", "''") & "' " & ss & " order by detectionunit_code", txtMsg, txtAffectRows, sp, False, True, Nothing, province, DetectionUnit, LicenseNumber, True, True)
+            If RegionButton.IsChecked = True Then
+                DaSet = the_svc.EXE_SQL_CAL("", "select * from basicinfo_units where  Services_Tag='1' and DetectionUnit_Code<>'210103' and city='" & Replace(CityBox.Text, "'", "''") & "' " & ss & " order by detectionunit_code", txtMsg, txtAffectRows, sp, False, True, Nothing, province, DetectionUnit, LicenseNumber, True, True)
             End If
         End If
         Dim n_time As DateTime

@@ -28,15 +28,21 @@ Partial Public Class Page_WholeProvinceStatistics
     Private Sub Sub_Statistics_InsertResult(ByVal str_IndustryType As String, _
                                             ByVal str_IndustryTypeListSQL As String, _
                                             ByVal RegionSQL As String, _
-                                            ByVal SingleUnit As Boolean)
+                                            ByVal SingleUnit As Boolean, _
+                                            ByVal StartDateBox As TextBox, _
+                                            ByVal EndDateBox As TextBox, _
+                                            ByVal HistoryBox As TextBox, _
+                                            ByVal RegionButton As RadioButton, _
+                                            ByVal CityBox As TextBox, _
+                                            ByVal UnitBox As TextBox)
         Try
             ''插值
             Dim date_start As String
             Dim date_end As String
             If SingleUnit = True Then
-                date_start = Me.TextBox_DQJC_StartDateTime.Text.Substring(0, 4) + Me.TextBox_DQJC_StartDateTime.Text.Substring(5, 2) + Me.TextBox_DQJC_StartDateTime.Text.Substring(8, 2)
-                date_end = Me.TextBox_DQJC_EndDateTime.Text.Substring(0, 4) + Me.TextBox_DQJC_EndDateTime.Text.Substring(5, 2) + Me.TextBox_DQJC_EndDateTime.Text.Substring(8, 2)
-                gettypedata(date_start, date_end, Nothing, "", str_IndustryType, str_IndustryTypeListSQL, False, "正在统计" & Me.TextBox_DQJC_StartDateTime.Text & "至" & Me.TextBox_DQJC_EndDateTime.Text + "数据，由于数据量较大和网络速度原因可能导致耗时较长，请耐心等待。。。", True)
+                date_start = StartDateBox.Text.Substring(0, 4) + StartDateBox.Text.Substring(5, 2) + StartDateBox.Text.Substring(8, 2)
+                date_end = EndDateBox.Text.Substring(0, 4) + EndDateBox.Text.Substring(5, 2) + EndDateBox.Text.Substring(8, 2)
+                gettypedata(date_start, date_end, Nothing, "", str_IndustryType, str_IndustryTypeListSQL, False, "正在统计" & StartDateBox.Text & "至" & EndDateBox.Text + "数据，由于数据量较大和网络速度原因可能导致耗时较长，请耐心等待。。。", True, RegionButton, CityBox, UnitBox)
 
                 For Each f As cityfinaldata In fdate
                     Local_cdo.ExecuteSQL(("insert into FLDQJC_Statistics_CityDetailed(number,detectionunit_code,city_code,county_code,city,detectionunit,industrytype,industry_type,finddate, " & _
@@ -53,16 +59,16 @@ Partial Public Class Page_WholeProvinceStatistics
                 Dim mgs As String = ""
                 Dim get_AffectRows As Integer = 0
                 Local_cdo.ExecuteSQL("UPDATE FLDQJC_Statistics_CityDetailed_RE SET date=NULL,type=NULL  where type<>'验收检测' and type<>'设计审核'", mgs, get_AffectRows)
-                Me.TextBox_上次统计时段.Text = Me.TextBox_DQJC_StartDateTime.Text & "至" & Me.TextBox_DQJC_EndDateTime.Text
+                HistoryBox.Text = StartDateBox.Text & "至" & EndDateBox.Text
 
             Else
                 Dim date_start1 As String
                 Dim date_end1 As String
-                date_start1 = Me.TextBox_DQJC_StartDateTime.Text.Substring(0, 4) + Me.TextBox_DQJC_StartDateTime.Text.Substring(5, 2) + Me.TextBox_DQJC_StartDateTime.Text.Substring(8, 2)
-                date_end1 = Me.TextBox_DQJC_EndDateTime.Text.Substring(0, 4) + Me.TextBox_DQJC_EndDateTime.Text.Substring(5, 2) + Me.TextBox_DQJC_EndDateTime.Text.Substring(8, 2)
+                date_start1 = StartDateBox.Text.Substring(0, 4) + StartDateBox.Text.Substring(5, 2) + StartDateBox.Text.Substring(8, 2)
+                date_end1 = EndDateBox.Text.Substring(0, 4) + EndDateBox.Text.Substring(5, 2) + EndDateBox.Text.Substring(8, 2)
 
 
-                gettypedata(date_start1, date_end1, Nothing, "", str_IndustryType, str_IndustryTypeListSQL, False, "正在统计" & Me.TextBox_DQJC_StartDateTime.Text & "至" & Me.TextBox_DQJC_EndDateTime.Text + "数据，由于数据量较大和网络速度原因可能导致耗时较长，请耐心等待。。。", False)
+                gettypedata(date_start1, date_end1, Nothing, "", str_IndustryType, str_IndustryTypeListSQL, False, "正在统计" & StartDateBox.Text & "至" & EndDateBox.Text + "数据，由于数据量较大和网络速度原因可能导致耗时较长，请耐心等待。。。", False, RegionButton, CityBox, UnitBox)
 
                 For Each f As cityfinaldata In fdate
                     Local_cdo.ExecuteSQL(("insert into FLDQJC_Statistics_CityDetailed(number,detectionunit_code,city_code,county_code,city,detectionunit,industrytype,industry_type,finddate, " & _
@@ -79,14 +85,14 @@ Partial Public Class Page_WholeProvinceStatistics
 
                 Dim mgs As String = ""
                 Dim get_AffectRows As Integer = 0
-                If Me.RadioButton_统计范围_地区.IsChecked = True Then
+                If RegionButton.IsChecked = True Then
                     Local_cdo.ExecuteSQL("UPDATE FLDQJC_Statistics_CityDetailed_RE SET date=NULL,type=NULL  where type<>'验收检测' and type<>'设计审核'", mgs, get_AffectRows)
                 Else
-                    Local_cdo.ExecuteSQL("UPDATE FLDQJC_Statistics_CityDetailed_RE SET date='" & Replace(Me.TextBox_DQJC_StartDateTime.Text, "'", "''") & Replace(Me.TextBox_DQJC_EndDateTime.Text, "'", "''") & "'  where type='" & Replace(str_IndustryType, "'", "''") & "' ", mgs, get_AffectRows)
+                    Local_cdo.ExecuteSQL("UPDATE FLDQJC_Statistics_CityDetailed_RE SET date='" & Replace(StartDateBox.Text, "'", "''") & Replace(EndDateBox.Text, "'", "''") & "'  where type='" & Replace(str_IndustryType, "'", "''") & "' ", mgs, get_AffectRows)
                     Local_cdo.ExecuteSQL("UPDATE FLDQJC_Statistics_CityDetailed_RE SET date=NULL where type<>'" & Replace(str_IndustryType, "'", "''") & "' and type<>'验收检测' and type<>'设计审核'", mgs, get_AffectRows)
                 End If
 
-                Me.TextBox_上次统计时段.Text = Me.TextBox_DQJC_StartDateTime.Text & "至" & Me.TextBox_DQJC_EndDateTime.Text
+                HistoryBox.Text = StartDateBox.Text & "至" & EndDateBox.Text
 
             End If
             ''结束
