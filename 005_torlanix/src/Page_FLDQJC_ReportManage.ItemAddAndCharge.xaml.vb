@@ -164,7 +164,7 @@ Partial Public Class Page_FLDQJC_ReportManage
                                     sItems.Item("TestItemHeight") = Charge_ChargeHight
                                     sItems.Item("IsCalculatedEnvironment") = Charge_IsCalculatedEnvironment
                                     sItems.Item("ItemEnvironment") = Charge_ItemEnvironment
-                                    sItems.Item("Chargeunitprice") = Charge_ItemEnvironment
+                                    sItems.Item("Chargeunitprice") = Charge_ChargeStandard
                                 End If
                             End If
                         End If

@@ -428,7 +428,7 @@ Partial Public Class Page_FLDQJC_ReportManage
                                 objrowview1("TestItemHeight") = Charge_ChargeHight
                                 objrowview1("IsCalculatedEnvironment") = Charge_IsCalculatedEnvironment
                                 objrowview1("ItemEnvironment") = Charge_ItemEnvironment
-                                objrowview1("Chargeunitprice") = Charge_ItemEnvironment
+                                objrowview1("Chargeunitprice") = Charge_ChargeStandard
                             End If
                         End If
 

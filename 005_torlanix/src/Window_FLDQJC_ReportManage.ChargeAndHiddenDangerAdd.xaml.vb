@@ -161,7 +161,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                                     dv("TestItemHeight") = Charge_ChargeHight
                                     dv("IsCalculatedEnvironment") = Charge_IsCalculatedEnvironment
                                     dv("ItemEnvironment") = Charge_ItemEnvironment
-                                    dv("Chargeunitprice") = Charge_ItemEnvironment
+                                    dv("Chargeunitprice") = Charge_ChargeStandard
 
                                 End If
                             End If

@@ -71,7 +71,7 @@ Partial Public Class Window_FLDQJC_ReportManage
                                 dr("TestItemHeight") = Charge_ChargeHight
                                 dr("IsCalculatedEnvironment") = Charge_IsCalculatedEnvironment
                                 dr("ItemEnvironment") = Charge_ItemEnvironment
-                                dr("Chargeunitprice") = Charge_ItemEnvironment
+                                dr("Chargeunitprice") = Charge_ChargeStandard
                             End If
                         End If
                     End If
