@@ -163,7 +163,7 @@ Partial Public Class Page_FLYSJC_XJZH
                 Case "新建工程综合验收" '新建工程综合验收
                     System.Diagnostics.Process.Start(Directory.GetCurrentDirectory() & "\Report_XCJL\新建建筑物原始报告.doc") '报告为Excel或Word
                 Case "新建工程跟踪验收" '新建工程跟踪验收
-                    System.Diagnostics.Process.Start(Directory.GetCurrentDirectory() & "\Report_XCJL\notepad.exe")
+                    System.Diagnostics.Process.Start(Directory.GetCurrentDirectory() & "\Report_XCJL\新建建筑物原始报告.doc")
                 Case "专项防雷工程验收" '专项防雷工程验收
                     System.Diagnostics.Process.Start(Directory.GetCurrentDirectory() & "\Report_XCJL\专业工程原始报告.doc")
             End Select

@@ -135,7 +135,7 @@ Partial Public Class Window_FLDQJC_ReportManage
             Case "新建工程综合验收"
                 Process.Start(Directory.GetCurrentDirectory() & "\Report_XCJL\新建建筑物原始报告.doc")
             Case "新建工程跟踪验收"
-                Process.Start(Directory.GetCurrentDirectory() & "\Report_XCJL\notepad.exe")
+                Process.Start(Directory.GetCurrentDirectory() & "\Report_XCJL\新建建筑物原始报告.doc")
             Case "专项防雷工程验收"
                 Process.Start(Directory.GetCurrentDirectory() & "\Report_XCJL\专业工程原始报告.doc")
         End Select
