@@ -105,6 +105,7 @@ Partial Public Class Window_FLDQJC_ReportManage
     End Sub
 
     Private Sub button_report_xcjl_Click(sender As Object, e As RoutedEventArgs) Handles button_report_xcjl.Click
+        Try
         Select Case (ReportType)
             Case "建（构）筑物"
                 Process.Start(Directory.GetCurrentDirectory() & "\Report_XCJL\建筑物原始报告.doc")
@@ -139,6 +140,10 @@ Partial Public Class Window_FLDQJC_ReportManage
             Case "专项防雷工程验收"
                 Process.Start(Directory.GetCurrentDirectory() & "\Report_XCJL\专业工程原始报告.doc")
         End Select
+        Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" & ex.Message, vbCritical, SoftWare_Name)
+        End Try
     End Sub
 
     Private Sub button_SYNC_Files_Click(sender As Object, e As RoutedEventArgs) Handles button_SYNC_Files.Click
