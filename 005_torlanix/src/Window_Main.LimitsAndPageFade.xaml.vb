@@ -432,9 +432,8 @@ Partial Public Class Window_Main
 
     Private Sub Button_QSGS_MouseLeave(sender As Object, e As System.Windows.Input.MouseEventArgs)
 
-        ' This also collapses Button2 to almost zero width at its right edge, so the button stays
-        ' squeezed after the pointer leaves.
-        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 0.0001, .ScaleY = 1}
+        ' Leaving restores Button2 to full width.
+        StrCoordinate_xy = New ScaleTransform With {.ScaleX = 1, .ScaleY = 1}
         StrCoordinate_xy.CenterX = Me.Button2.ActualWidth
         StrCoordinate_xy.CenterY = Me.Button2.ActualHeight / 2
 

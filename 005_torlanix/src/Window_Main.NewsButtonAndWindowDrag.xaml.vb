@@ -20,7 +20,7 @@ Partial Public Class Window_Main
 
     Private Sub Button_NBGS_MouseLeave(sender As Object, e As MouseEventArgs)
 
-        StrCoordinate_xy = New ScaleTransform() With {.ScaleX = 0.001, .ScaleY = 1}
+        StrCoordinate_xy = New ScaleTransform() With {.ScaleX = 1, .ScaleY = 1}
         StrCoordinate_xy.CenterX = Button2.ActualWidth
         StrCoordinate_xy.CenterY = Button2.ActualHeight / 2
         Button2.RenderTransform = StrCoordinate_xy
