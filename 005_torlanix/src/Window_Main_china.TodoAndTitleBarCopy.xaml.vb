@@ -87,6 +87,8 @@ Partial Public Class Window_Main_china
         ' FindResource throws if no resource keyed "theChange" is in scope, so that key must stay
         ' defined where this window can reach it.
         themeMenu = Me.FindResource("theChange")
+        themeMenu.PlacementTarget = Button_Style
+        themeMenu.IsOpen = True
 
     End Sub
 
