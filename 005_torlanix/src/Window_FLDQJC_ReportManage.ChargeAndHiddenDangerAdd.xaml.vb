@@ -13,6 +13,7 @@ Partial Public Class Window_FLDQJC_ReportManage
     ''' 调用父模板
     ''' </summary>
     Private Sub Menu_FLDQJC_INPUTMenu_Add1(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs)
+        Try
         FLDQJC_TestItemDataGrid.SelectedIndex = FLDQJC_TestItemDataGrid.SelectedIndex
         If FLDQJC_TestItemDataGrid.SelectedIndex = -1 Then
             If FLDQJC_TestItemDataGrid.Items.Count = 0 Then Exit Sub
@@ -87,6 +88,10 @@ Partial Public Class Window_FLDQJC_ReportManage
         ' The copy is inserted at the position equal to the grid's item count, after the existing
         ' items.
         dada_item.Tables(0).Rows.InsertAt(ns, FLDQJC_TestItemDataGrid.Items.Count)
+        Catch ex As Exception
+            Cursor = System.Windows.Input.Cursors.Arrow
+            MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)
+        End Try
 
     End Sub
 
