@@ -130,7 +130,7 @@ Partial Public Class Page_FLDQJC_UnitsFile
                         Exit Sub
                     Else
                         FLJC_UnitsFile_SiteDataGrid.ScrollIntoView(FLJC_UnitsFile_SiteDataGrid.SelectedValue)
-                        WrapPanel_UnitsFileSite.DataContext = FLJC_UnitsFile_SiteDataGrid.SelectedIndex
+                        WrapPanel_UnitsFileSite.DataContext = FLJC_UnitsFile_SiteDataGrid.SelectedItem
                         ' The unit and branch headers take their rows from the other two grids, so
                         ' those selections must already match this site.
                         WrapPanel_Site01.DataContext = Me.FLJC_UnitsFileDataGrid.SelectedItem

@@ -146,10 +146,10 @@ Partial Public Class Page_FLDQJC_UnitsFile_Charge
             If Limits_Print = True Then
                 Me.Button_archive.IsEnabled = False
             End If
-            Me.GridChange.DataContext = Me.FLDQJC_UnitsFile_ChargeDataGrid.SelectedIndex
-            Me.WrapPanel14.DataContext = Me.FLDQJC_UnitsFile_ChargeDataGrid.SelectedIndex
-            Me.Grid3.DataContext = Me.FLDQJC_UnitsFile_ChargeDataGrid.SelectedIndex
-            Me.WrapPanel_UnitsFile_Cost.DataContext = Me.FLDQJC_UnitsFile_ChargeDataGrid.SelectedIndex
+            Me.GridChange.DataContext = Me.FLDQJC_UnitsFile_ChargeDataGrid.SelectedItem
+            Me.WrapPanel14.DataContext = Me.FLDQJC_UnitsFile_ChargeDataGrid.SelectedItem
+            Me.Grid3.DataContext = Me.FLDQJC_UnitsFile_ChargeDataGrid.SelectedItem
+            Me.WrapPanel_UnitsFile_Cost.DataContext = Me.FLDQJC_UnitsFile_ChargeDataGrid.SelectedItem
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox("错误：" & ex.Message, MsgBoxStyle.Critical, SoftWare_Name)

@@ -203,7 +203,7 @@ Partial Public Class Window_FZBG_WorkPlan
                 ' deletion.
                 DaSet.Tables(0).Rows(DaSet.Tables(0).Rows.Count - 1).Delete()
                 Grid_CreatPW.DataContext = Nothing
-                Grid_CreatPW.DataContext = DataGrid_DwTask_DB.SelectedIndex
+                Grid_CreatPW.DataContext = DataGrid_DwTask_DB.SelectedItem
             End If
             TabItem_CreatPW.Visibility = Windows.Visibility.Collapsed
             TabItem_CarriedOut.Visibility = Windows.Visibility.Collapsed
@@ -451,7 +451,7 @@ Partial Public Class Window_FZBG_WorkPlan
         If isaddoredit_1 = "1" Then
             Daset_DTP.Tables(0).RejectChanges()
             WrapPanel_Content.DataContext = Nothing
-            WrapPanel_Content.DataContext = DataGrid_DwTaskProgress.SelectedIndex
+            WrapPanel_Content.DataContext = DataGrid_DwTaskProgress.SelectedItem
         End If
         TabItem_CreatPW.Visibility = Windows.Visibility.Collapsed
         TabItem_CarriedOut.Visibility = Windows.Visibility.Collapsed
