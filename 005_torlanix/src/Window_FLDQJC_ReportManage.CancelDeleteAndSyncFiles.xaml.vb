@@ -105,6 +105,7 @@ Partial Public Class Window_FLDQJC_ReportManage
     End Sub
 
     Private Sub button_report_xcjl_Click(sender As Object, e As RoutedEventArgs) Handles button_report_xcjl.Click
+        Try
         Select Case (ReportType)
             Case "建（构）筑物"
                 Process.Start(Directory.GetCurrentDirectory() & "\Report_XCJL\建筑物原始报告.doc")
@@ -135,10 +136,14 @@ Partial Public Class Window_FLDQJC_ReportManage
             Case "新建工程综合验收"
                 Process.Start(Directory.GetCurrentDirectory() & "\Report_XCJL\新建建筑物原始报告.doc")
             Case "新建工程跟踪验收"
-                Process.Start(Directory.GetCurrentDirectory() & "\Report_XCJL\notepad.exe")
+                Process.Start(Directory.GetCurrentDirectory() & "\Report_XCJL\新建建筑物原始报告.doc")
             Case "专项防雷工程验收"
                 Process.Start(Directory.GetCurrentDirectory() & "\Report_XCJL\专业工程原始报告.doc")
         End Select
+        Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
+            MsgBox("错误：" & ex.Message, vbCritical, SoftWare_Name)
+        End Try
     End Sub
 
     Private Sub button_SYNC_Files_Click(sender As Object, e As RoutedEventArgs) Handles button_SYNC_Files.Click
