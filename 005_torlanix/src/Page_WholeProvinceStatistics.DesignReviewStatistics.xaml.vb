@@ -264,8 +264,8 @@ Partial Public Class Page_WholeProvinceStatistics
                 ReportViewer5ss.LocalReport.ReportPath = _
           System.IO.Directory.GetCurrentDirectory() & "\report\Report_FLSJSH_设计审核_名录.rdlc"
                 ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("titel", "防雷装置设计技术评价项目名录"))
-                ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("Report_State_DateTime", TextBox_XJYS_StateDateTime.Text))
-                ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("Report_End_DateTime", TextBox_XJYS_EndDateTime.Text))
+                ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("Report_State_DateTime", TextBox_SJSH_StateDateTime.Text))
+                ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("Report_End_DateTime", TextBox_SJSH_EndDateTime.Text))
                 ReportViewer5ss.SetDisplayMode(DisplayMode.PrintLayout)
                 ReportViewer5ss.ZoomMode = ZoomMode.PageWidth
                 ReportViewer5ss.LocalReport.DataSources.Clear()
@@ -314,8 +314,8 @@ Partial Public Class Page_WholeProvinceStatistics
                 ReportViewer5ss.LocalReport.ReportPath = _
           System.IO.Directory.GetCurrentDirectory() & "\report\Report_FLSJSH_设计审核_名录.rdlc"
                 ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("titel", "防雷装置设计技术评价项目名录"))
-                ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("Report_State_DateTime", TextBox_XJYS_StateDateTime.Text))
-                ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("Report_End_DateTime", TextBox_XJYS_EndDateTime.Text))
+                ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("Report_State_DateTime", TextBox_SJSH_StateDateTime.Text))
+                ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("Report_End_DateTime", TextBox_SJSH_EndDateTime.Text))
                 ReportViewer5ss.SetDisplayMode(DisplayMode.PrintLayout)
                 ReportViewer5ss.ZoomMode = ZoomMode.PageWidth
                 ReportViewer5ss.LocalReport.DataSources.Clear()
@@ -363,8 +363,8 @@ Partial Public Class Page_WholeProvinceStatistics
                 ReportViewer5ss.LocalReport.ReportPath = _
           System.IO.Directory.GetCurrentDirectory() & "\report\Report_FLSJSH_设计审核_名录.rdlc"
                 ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("titel", "防雷装置设计技术评价名录"))
-                ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("Report_State_DateTime", TextBox_XJYS_StateDateTime.Text))
-                ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("Report_End_DateTime", TextBox_XJYS_EndDateTime.Text))
+                ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("Report_State_DateTime", TextBox_SJSH_StateDateTime.Text))
+                ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("Report_End_DateTime", TextBox_SJSH_EndDateTime.Text))
                 ReportViewer5ss.SetDisplayMode(DisplayMode.PrintLayout)
                 ReportViewer5ss.ZoomMode = ZoomMode.PageWidth
                 ReportViewer5ss.LocalReport.DataSources.Clear()
@@ -384,8 +384,8 @@ txtMsg, txtAffectRows, sp, False, True, Nothing, MainModule.Province, SYS_DBConn
             ReportViewer5ss.LocalReport.ReportPath = _
       System.IO.Directory.GetCurrentDirectory() & "\report\Report_FLSJSH_设计审核_名录.rdlc"
             ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("titel", "防雷装置设计技术评价项目名录"))
-            ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("Report_State_DateTime", TextBox_XJYS_StateDateTime.Text))
-            ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("Report_End_DateTime", TextBox_XJYS_EndDateTime.Text))
+            ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("Report_State_DateTime", TextBox_SJSH_StateDateTime.Text))
+            ReportViewer5ss.LocalReport.SetParameters(New ReportParameter("Report_End_DateTime", TextBox_SJSH_EndDateTime.Text))
             ReportViewer5ss.SetDisplayMode(DisplayMode.PrintLayout)
             ReportViewer5ss.ZoomMode = ZoomMode.PageWidth
             ReportViewer5ss.LocalReport.DataSources.Clear()
