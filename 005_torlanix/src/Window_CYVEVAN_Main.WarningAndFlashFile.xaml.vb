@@ -373,8 +373,8 @@ Partial Public Class Window_CYVEVAN_Main
 
 
             cdo._Begin()
-            For i As Integer = 0 To myflashheader.nGridDataXNum - 1
-                For j As Integer = 0 To myflashheader.nGridDataYNum - 1
+            For i As Integer = 0 To myflashheader.nGridDataYNum - 1
+                For j As Integer = 0 To myflashheader.nGridDataXNum - 1
                     ishape = Nothing
                     dpolygon = New MapInfo.Geometry.DRect
                     '给定坐标全部值
