@@ -58,11 +58,16 @@ Partial Public Class Window_CYVEVAN_Main
             ' The city total must be saved here, because the next query overwrites txtAffectRows
             ' and DaSet.
             iQu = txtAffectRows '''城市总数
+            ' The city rows are kept, and each district query below records its rows, so Nanfen's
+            ' peak can be taken from the city strikes that no district returned.
+            Dim ds_city As DataSet = DaSet
+            Dim hs_Boxed As New HashSet(Of String)
             '==================================================溪湖区
             DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM [" & str_Data.Substring(0, 7) & "]" & vbTab & "WHERE county='本溪市市辖区' and longitude>'123.5955755332' and longitude<'123.7880103206' and latitude>'41.29663265534' and latitude<'41.545810668'  AND date='" & str_Data & "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
             If txtAffectRows > 0 Then d_xihuCCC_Max = Double.Parse(DaSet.Tables(0).Rows(0).Item("Strength").ToString())
             For ix As Integer = 0 To txtAffectRows - 1
                 If Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString()) > d_xihuCCC_Max Then d_xihuCCC_Max = Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())
+                hs_Boxed.Add(String.Join("|", DaSet.Tables(0).Rows(ix).ItemArray))
             Next
             i_xihuCCC_Count = txtAffectRows
             '=================================================明山区
@@ -70,6 +75,7 @@ Partial Public Class Window_CYVEVAN_Main
             If txtAffectRows > 0 Then d_mingshanAAA_Max = Double.Parse(DaSet.Tables(0).Rows(0).Item("Strength").ToString())
             For ix As Integer = 0 To txtAffectRows - 1
                 If Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString()) > d_mingshanAAA_Max Then d_mingshanAAA_Max = Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())
+                hs_Boxed.Add(String.Join("|", DaSet.Tables(0).Rows(ix).ItemArray))
             Next
             i_mingshanAAA_Count = txtAffectRows
             '================================================平山区
@@ -77,6 +83,7 @@ Partial Public Class Window_CYVEVAN_Main
             If txtAffectRows > 0 Then d_pingshanBBB_Max = Double.Parse(DaSet.Tables(0).Rows(0).Item("Strength").ToString())
             For ix As Integer = 0 To txtAffectRows - 1
                 If Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString()) > d_pingshanBBB_Max Then d_pingshanBBB_Max = Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())
+                hs_Boxed.Add(String.Join("|", DaSet.Tables(0).Rows(ix).ItemArray))
             Next
             i_pingshanBBB_Count = txtAffectRows
             '================================================桓仁
@@ -84,6 +91,7 @@ Partial Public Class Window_CYVEVAN_Main
             If txtAffectRows > 0 Then d_huanrenEEE_Max = Double.Parse(DaSet.Tables(0).Rows(0).Item("Strength").ToString())
             For ix As Integer = 0 To txtAffectRows - 1
                 If Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString()) > d_huanrenEEE_Max Then d_huanrenEEE_Max = Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())
+                hs_Boxed.Add(String.Join("|", DaSet.Tables(0).Rows(ix).ItemArray))
             Next
             i_huanrenEEE_Count = txtAffectRows
             '================================================本溪
@@ -91,11 +99,18 @@ Partial Public Class Window_CYVEVAN_Main
             If txtAffectRows > 0 Then d_benxiFFF_Max = Double.Parse(DaSet.Tables(0).Rows(0).Item("Strength").ToString())
             For ix As Integer = 0 To txtAffectRows - 1
                 If Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString()) > d_benxiFFF_Max Then d_benxiFFF_Max = Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())
+                hs_Boxed.Add(String.Join("|", DaSet.Tables(0).Rows(ix).ItemArray))
             Next
             i_benxiFFF_Count = txtAffectRows
             '================================================南芬
             i_nanfenDDD_Count = iQu - i_xihuCCC_Count - i_mingshanAAA_Count - i_pingshanBBB_Count - i_huanrenEEE_Count - i_benxiFFF_Count
-            d_nanfenDDD_Max = d_pingshanBBB_Max
+            Dim b_nanfen_Seeded As Boolean = False
+            For ix As Integer = 0 To iQu - 1
+                If Not hs_Boxed.Contains(String.Join("|", ds_city.Tables(0).Rows(ix).ItemArray)) Then
+                    If Not b_nanfen_Seeded OrElse Double.Parse(ds_city.Tables(0).Rows(ix).Item("Strength").ToString()) > d_nanfenDDD_Max Then d_nanfenDDD_Max = Double.Parse(ds_city.Tables(0).Rows(ix).Item("Strength").ToString())
+                    b_nanfen_Seeded = True
+                End If
+            Next
             '================================================
 
             Dim bp As New MainWindow("", False, "    据辽宁省闪电定位监测显示，从" & Now.Day.ToString() & " 日 0 时 至 " & Now.Day.ToString() & "日 " & Now.Hour.ToString() & " 时，全市共发生闪电" & iQu.ToString() & "次，其中明山区" & i_mingshanAAA_Count.ToString() & "次，平山区" & i_pingshanBBB_Count.ToString() & "次，溪湖区" & i_xihuCCC_Count.ToString() & "次，南芬区" & i_nanfenDDD_Count.ToString() & "次，桓仁满族自治县" & i_huanrenEEE_Count.ToString() & "次，本溪满族自治县" & i_benxiFFF_Count.ToString() & "次。(闪电分布图如下图所示)")
