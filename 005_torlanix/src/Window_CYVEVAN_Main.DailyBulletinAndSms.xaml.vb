@@ -141,6 +141,10 @@ Partial Public Class Window_CYVEVAN_Main
 
             ' The city count must be taken here, before the next query overwrites txtAffectRows.
             num = txtAffectRows
+            ' The city rows are kept, and each box query below records its rows, so the last
+            ' district's peak can be taken from the city strikes that no box returned.
+            Dim citySet As DataSet = Me.DaSet
+            Dim boxed As New HashSet(Of String)
 #End Region
 
 #Region "蓟县"
@@ -157,6 +161,7 @@ Partial Public Class Window_CYVEVAN_Main
                 If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > tlnmaxfd) Then
                     tlnmaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
+                boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
             Next
 
             ' Each district count is captured right after its own query for the same reason as the
@@ -176,6 +181,7 @@ Partial Public Class Window_CYVEVAN_Main
                 If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > ttjmaxfd) Then
                     ttjmaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
+                boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
             Next
 
             ttjm = txtAffectRows
@@ -193,6 +199,7 @@ Partial Public Class Window_CYVEVAN_Main
                 If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > hymaxfd) Then
                     hymaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
+                boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
             Next
 
             hym = txtAffectRows
@@ -211,6 +218,7 @@ Partial Public Class Window_CYVEVAN_Main
                 If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > gwmaxfd) Then
                     gwmaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
+                boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
             Next
 
             gwm = txtAffectRows
@@ -230,6 +238,7 @@ Partial Public Class Window_CYVEVAN_Main
                 If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > cyjmaxfd) Then
                     cyjmaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
+                boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
             Next
 
             cyjm = txtAffectRows
@@ -247,6 +256,7 @@ Partial Public Class Window_CYVEVAN_Main
                 If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > dcwmaxfd) Then
                     dcwmaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
+                boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
             Next
 
             dcwm = txtAffectRows
@@ -265,6 +275,7 @@ Partial Public Class Window_CYVEVAN_Main
                 If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > dlmaxfd) Then
                     dlmaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
+                boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
             Next
 
             dlm = txtAffectRows
@@ -283,6 +294,7 @@ Partial Public Class Window_CYVEVAN_Main
                 If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > sczmaxfd) Then
                     sczmaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
+                boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
             Next
 
             sczm = txtAffectRows
@@ -301,6 +313,7 @@ Partial Public Class Window_CYVEVAN_Main
                 If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > jnsmaxfd) Then
                     jnsmaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
+                boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
             Next
 
             jns = txtAffectRows
@@ -318,6 +331,7 @@ Partial Public Class Window_CYVEVAN_Main
                 If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > jhmaxfd) Then
                     jhmaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
+                boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
             Next
 
             jhm = txtAffectRows
@@ -326,7 +340,15 @@ Partial Public Class Window_CYVEVAN_Main
             ' Whatever the city count leaves after the ten boxes goes to the last district. For
             ' example, 50 city strikes with 42 in the boxes gives 8.
             hhm = num - tlnm - ttjm - hym - gwm - cyjm - dcwm - dlm - sczm - jns - jhm
-            hhmaxfd = jhmaxfd
+            Dim hhSeeded As Boolean = False
+            For iRow = 0 To num - 1
+                If Not boxed.Contains(String.Join("|", citySet.Tables(0).Rows(iRow).ItemArray)) Then
+                    If (Not hhSeeded OrElse Double.Parse(citySet.Tables(0).Rows(iRow).Item("Strength").ToString) > hhmaxfd) Then
+                        hhmaxfd = Double.Parse(citySet.Tables(0).Rows(iRow).Item("Strength").ToString)
+                    End If
+                    hhSeeded = True
+                End If
+            Next
             ' The map window is built here but only shown after the bulletin text is set. Its text
             ' uses Now, the date queried.
             Dim mywindow As New MainWindow("", False, "    据全国闪电定位监测显示，从" + Now.Day.ToString + " 日 0 时 至 " + Now.Day.ToString + "日 " + Now.Hour.ToString + " 时，全市共发生闪电" + num.ToString + "次，其中明山区" + ttjm.ToString + "次，平山区" + hym.ToString + "次，溪湖区" + tlnm.ToString + "次，南芬区" + gwm.ToString + "次，桓仁满族自治县" + cyjm.ToString + "次，本溪满族自治县" + dcwm.ToString + "次。(闪电分布图如下图所示)")
