@@ -142,6 +142,7 @@ Partial Public Class Window_FLDQJC_ReportManage
             ''
             adapter.SelectCommand = New OleDbCommand("SELECT   *  FROM      FLDQJC_TestHiddenDanger  WHERE   SerialNumber= '" + Replace(CStr(Label_Serialnumber.Content), "'", "''") + "' " + global_sql + " order by YHSequenceNumber", sqlconnection1)
             builder = New OleDbCommandBuilder(adapter)
+            dada_item_yh.Clear()
             adapter.Fill(dada_item_yh)
             sqlconnection1.Close()
             FLDQJC_TestHiddenDangerDataGrid_Last.ItemsSource = dada_item_yh.Tables(0).DefaultView
