@@ -133,6 +133,9 @@ Partial Public Class Page_FLSJSH_XJ
                 OrderBy_PublicStartDate = "0"
             End If
             SubItem_Judge()
+            If Msg = "2" Then
+                Exit Sub
+            End If
             If isaddoredit_1 = 1 Then
 
                 TextBox_SubDataAddnew_StopTime.Text = Format(Now, "yyyy-MM-dd HH:mm:ss")
