@@ -150,12 +150,22 @@ Public Class Page_FZBG_FLFG
 
                 ' isaddoredit holds "1" for add and "2" for modify. Here the string is compared as
                 ' a number.
+                txtMsg = ""
                 If isaddoredit = 1 Then
                     Data_Information("FL_FLFG", "Insert")
 
                 End If
                 If isaddoredit = 2 Then
                     Data_Information("FL_FLFG", "Update")
+                End If
+                ' A refused date or a failed write keeps the page in edit mode with the edits.
+                If Msg = "2" Then
+                    Msg = ""
+                    Exit Sub
+                End If
+                If txtMsg <> "执行成功！" Then
+                    MsgBox("保存失败！", MsgBoxStyle.Information, "提示")
+                    Exit Sub
                 End If
                 isedit(True)
                 Button_IsEnable(True)
