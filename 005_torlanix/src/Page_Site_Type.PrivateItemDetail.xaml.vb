@@ -13,7 +13,8 @@ Partial Public Class Page_Site_Type
 
 
         DataGrid_private.SelectedIndex = DataGrid_private.SelectedIndex
-        ' With no row selected, SelectedItem is Nothing and the first column lookup throws.
+        ' With no row selected (or an empty grid) there is nothing to edit.
+        If Not TypeOf DataGrid_private.SelectedItem Is DataRowView Then Exit Sub
         Dim selectedItem = DataGrid_private.SelectedItem
 
         ' A DBNull cell gives an empty string here, so null and blank are treated alike.

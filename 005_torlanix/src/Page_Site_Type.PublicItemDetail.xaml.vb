@@ -19,8 +19,8 @@ Partial Public Class Page_Site_Type
 
         Dim productdetail As Window_FLDQJC_TestItemDetail
 
-        ' A row must be selected. With no selection SelectedItem is Nothing and this late-bound
-        ' lookup throws.
+        ' With no row selected (or an empty grid) there is nothing to edit.
+        If Not TypeOf Me.DataGrid_public.SelectedItem Is DataRowView Then Exit Sub
         TestItem_SequenceNumber = Me.DataGrid_public.SelectedItem("SequenceNumber").ToString
 
         ' This compares strings, not numbers. An empty value sorts below "0" and becomes "0",
