@@ -149,6 +149,10 @@ Partial Public Class Page_FLDQJC_TestState
             For k As Integer = 1 To 40
                 dt.Columns.Add(columns(k))
             Next
+            ' Province and City, which the grid's click and the units-file menu read, are the logged-in unit's, as
+            ' its units-file queries pass them; the view gives no province.
+            dt.Columns.Add("Province", Type.GetType("System.String")).DefaultValue = Province
+            dt.Columns.Add("City", Type.GetType("System.String")).DefaultValue = City
             Dim ds1 As DataSet = Nothing
             Dim SerialNumber As String = ""
             Dim rows As Integer = 0

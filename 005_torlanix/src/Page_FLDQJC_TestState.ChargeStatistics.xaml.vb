@@ -177,6 +177,10 @@ Partial Public Class Page_FLDQJC_TestState
             For col As Integer = 1 To 44
                 dt.Columns.Add(sqlCol(col))
             Next
+            ' Province and City, which the grid's click and the units-file menu read, are the logged-in unit's, as
+            ' its units-file queries pass them; the view gives no province.
+            dt.Columns.Add("Province", Type.GetType("System.String")).DefaultValue = Province
+            dt.Columns.Add("City", Type.GetType("System.String")).DefaultValue = City
 
             Dim ds_sl As DataSet
             ds_sl = Nothing

@@ -192,6 +192,10 @@ Partial Public Class Page_FLDQJC_TestState
             For i As Integer = 1 To 40
                 dt.Columns.Add(Columns(i))
             Next
+            ' Province and City, which the grid's click and the units-file menu read, are the logged-in unit's, as
+            ' its units-file queries pass them; the view gives no province.
+            dt.Columns.Add("Province", Type.GetType("System.String")).DefaultValue = Province
+            dt.Columns.Add("City", Type.GetType("System.String")).DefaultValue = City
             fs = Nothing
             sp_unit = ""
             brcount = 0
