@@ -279,8 +279,9 @@ Partial Public Class Page_FLDQJC_ReportManage
             ' The builder derives INSERT, UPDATE and DELETE commands from this single-table select
             ' for adapter.Update, which needs the key column in the result.
             builder = New OleDbCommandBuilder(adapter)
-            ' Fill merges into the table already held in dada_item_yh. Rows matching on a primary
-            ' key are updated and the rest are appended.
+            ' The tables are cleared first so that Fill creates a fresh table 0 from this query
+            ' instead of appending the rows again to the table already held in dada_item_yh.
+            dada_item_yh.Tables.Clear()
             adapter.Fill(dada_item_yh)
             the_conn.Close()
             FLDQJC_TestHiddenDangerDataGrid_Last.ItemsSource = dada_item_yh.Tables(0).DefaultView
