@@ -66,7 +66,7 @@ Partial Public Class Window_CYVEVAN_Main
             DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM [" & str_Data.Substring(0, 7) & "]" & vbTab & "WHERE county='本溪市市辖区' and longitude>'123.5955755332' and longitude<'123.7880103206' and latitude>'41.29663265534' and latitude<'41.545810668'  AND date='" & str_Data & "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
             If txtAffectRows > 0 Then d_xihuCCC_Max = Double.Parse(DaSet.Tables(0).Rows(0).Item("Strength").ToString())
             For ix As Integer = 0 To txtAffectRows - 1
-                If Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString()) > d_xihuCCC_Max Then d_xihuCCC_Max = Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())
+                If Math.Abs(Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())) > Math.Abs(d_xihuCCC_Max) Then d_xihuCCC_Max = Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())
                 hs_Boxed.Add(String.Join("|", DaSet.Tables(0).Rows(ix).ItemArray))
             Next
             i_xihuCCC_Count = txtAffectRows
@@ -74,7 +74,7 @@ Partial Public Class Window_CYVEVAN_Main
             DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM [" & str_Data.Substring(0, 7) & "]" & vbTab & "WHERE county='本溪市市辖区' and longitude>'123.7661737490' and longitude<'124.0350365370' and latitude>'41.21049704602' and latitude<'41.50069201550'   AND date='" & str_Data & "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
             If txtAffectRows > 0 Then d_mingshanAAA_Max = Double.Parse(DaSet.Tables(0).Rows(0).Item("Strength").ToString())
             For ix As Integer = 0 To txtAffectRows - 1
-                If Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString()) > d_mingshanAAA_Max Then d_mingshanAAA_Max = Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())
+                If Math.Abs(Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())) > Math.Abs(d_mingshanAAA_Max) Then d_mingshanAAA_Max = Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())
                 hs_Boxed.Add(String.Join("|", DaSet.Tables(0).Rows(ix).ItemArray))
             Next
             i_mingshanAAA_Count = txtAffectRows
@@ -82,7 +82,7 @@ Partial Public Class Window_CYVEVAN_Main
             DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM [" & str_Data.Substring(0, 7) & "]" & vbTab & "WHERE county='本溪市市辖区' and longitude>'123.5832924617' and longitude<'123.7770920348' and latitude>'41.14384449120' and latitude<'41.26586993773'   AND date='" & str_Data & "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
             If txtAffectRows > 0 Then d_pingshanBBB_Max = Double.Parse(DaSet.Tables(0).Rows(0).Item("Strength").ToString())
             For ix As Integer = 0 To txtAffectRows - 1
-                If Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString()) > d_pingshanBBB_Max Then d_pingshanBBB_Max = Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())
+                If Math.Abs(Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())) > Math.Abs(d_pingshanBBB_Max) Then d_pingshanBBB_Max = Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())
                 hs_Boxed.Add(String.Join("|", DaSet.Tables(0).Rows(ix).ItemArray))
             Next
             i_pingshanBBB_Count = txtAffectRows
@@ -90,7 +90,7 @@ Partial Public Class Window_CYVEVAN_Main
             DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM [" & str_Data.Substring(0, 7) & "]" & vbTab & "WHERE county='桓仁满族自治县' AND date='" & str_Data & "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
             If txtAffectRows > 0 Then d_huanrenEEE_Max = Double.Parse(DaSet.Tables(0).Rows(0).Item("Strength").ToString())
             For ix As Integer = 0 To txtAffectRows - 1
-                If Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString()) > d_huanrenEEE_Max Then d_huanrenEEE_Max = Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())
+                If Math.Abs(Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())) > Math.Abs(d_huanrenEEE_Max) Then d_huanrenEEE_Max = Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())
                 hs_Boxed.Add(String.Join("|", DaSet.Tables(0).Rows(ix).ItemArray))
             Next
             i_huanrenEEE_Count = txtAffectRows
@@ -98,7 +98,7 @@ Partial Public Class Window_CYVEVAN_Main
             DaSet = the_svc.EXE_SQL_MAP("", "SELECT * FROM [" & str_Data.Substring(0, 7) & "]" & vbTab & "WHERE county='本溪满族自治县' AND date='" & str_Data & "'", txtMsg, txtAffectRows, sp, False, True, Nothing)
             If txtAffectRows > 0 Then d_benxiFFF_Max = Double.Parse(DaSet.Tables(0).Rows(0).Item("Strength").ToString())
             For ix As Integer = 0 To txtAffectRows - 1
-                If Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString()) > d_benxiFFF_Max Then d_benxiFFF_Max = Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())
+                If Math.Abs(Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())) > Math.Abs(d_benxiFFF_Max) Then d_benxiFFF_Max = Double.Parse(DaSet.Tables(0).Rows(ix).Item("Strength").ToString())
                 hs_Boxed.Add(String.Join("|", DaSet.Tables(0).Rows(ix).ItemArray))
             Next
             i_benxiFFF_Count = txtAffectRows
@@ -107,7 +107,7 @@ Partial Public Class Window_CYVEVAN_Main
             Dim b_nanfen_Seeded As Boolean = False
             For ix As Integer = 0 To iQu - 1
                 If Not hs_Boxed.Contains(String.Join("|", ds_city.Tables(0).Rows(ix).ItemArray)) Then
-                    If Not b_nanfen_Seeded OrElse Double.Parse(ds_city.Tables(0).Rows(ix).Item("Strength").ToString()) > d_nanfenDDD_Max Then d_nanfenDDD_Max = Double.Parse(ds_city.Tables(0).Rows(ix).Item("Strength").ToString())
+                    If Not b_nanfen_Seeded OrElse Math.Abs(Double.Parse(ds_city.Tables(0).Rows(ix).Item("Strength").ToString())) > Math.Abs(d_nanfenDDD_Max) Then d_nanfenDDD_Max = Double.Parse(ds_city.Tables(0).Rows(ix).Item("Strength").ToString())
                     b_nanfen_Seeded = True
                 End If
             Next
