@@ -371,9 +371,9 @@ Partial Public Class Page_WholeProvinceStatistics
 
     Private Sub ComboBox_SJPJ_City_DropDownOpened(sender As Object, e As EventArgs) Handles ComboBox_SJPJ_City.DropDownOpened
         Try
-            ' Same query as the non-B2 branch of the unit list, run in every mode, so this list is
-            ' never narrowed by City.
-            sql = "SELECT DISTINCT DetectionUnit,DetectionUnit_Code FROM BasicInfo_Units WHERE Services_Tag = 1 and detectionunit_code<>'210103' ORDER BY DetectionUnit_Code"
+            ' The city list, as the detection region list queries it: city codes 0, 1 and 2 are
+            ' left out.
+            sql = "SELECT  City, City_Code FROM BasicInfo_Units WHERE City_Code <> 0 AND City_Code <> 1 AND City_Code <> 2 ORDER BY City_Code"
 
             BasicInfo_Units = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, SYS_DBConnection.DetectionUnit, LicenseNumber, SP1, True)
 

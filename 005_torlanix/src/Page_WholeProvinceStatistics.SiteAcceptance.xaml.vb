@@ -266,8 +266,8 @@ Partial Public Class Page_WholeProvinceStatistics
 #Region "验收检测统计范围"
     Private Sub ComboBox_YSJC_City_DropDownOpened(sender As Object, e As EventArgs) Handles ComboBox_YSJC_City.DropDownOpened
         Try
-            sql = "SELECT DISTINCT DetectionUnit,DetectionUnit_Code FROM BasicInfo_Units WHERE Services_Tag = 1 and detectionunit_code<>'210103' ORDER BY DetectionUnit_Code"
-            ' The unit list is queried again each time the drop-down opens, and its table's
+            sql = "SELECT  City, City_Code FROM BasicInfo_Units WHERE City_Code <> 0 AND City_Code <> 1 AND City_Code <> 2 ORDER BY City_Code"
+            ' The city list is queried again each time the drop-down opens, and its table's
             ' default view is bound to every unit and city list on the page. Any failure is
             ' reported, and the lists keep their previous items.
             BasicInfo_Units = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, SP1, True)
