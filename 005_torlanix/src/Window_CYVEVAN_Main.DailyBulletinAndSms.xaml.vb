@@ -158,7 +158,7 @@ Partial Public Class Window_CYVEVAN_Main
             For iRow = 0 To txtAffectRows - 1
 
 
-                If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > tlnmaxfd) Then
+                If (Math.Abs(Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)) > Math.Abs(tlnmaxfd)) Then
                     tlnmaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
                 boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
@@ -178,7 +178,7 @@ Partial Public Class Window_CYVEVAN_Main
             For iRow = 0 To txtAffectRows - 1
 
 
-                If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > ttjmaxfd) Then
+                If (Math.Abs(Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)) > Math.Abs(ttjmaxfd)) Then
                     ttjmaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
                 boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
@@ -196,7 +196,7 @@ Partial Public Class Window_CYVEVAN_Main
             For iRow = 0 To txtAffectRows - 1
 
 
-                If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > hymaxfd) Then
+                If (Math.Abs(Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)) > Math.Abs(hymaxfd)) Then
                     hymaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
                 boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
@@ -215,7 +215,7 @@ Partial Public Class Window_CYVEVAN_Main
             For iRow = 0 To txtAffectRows - 1
 
 
-                If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > gwmaxfd) Then
+                If (Math.Abs(Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)) > Math.Abs(gwmaxfd)) Then
                     gwmaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
                 boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
@@ -235,7 +235,7 @@ Partial Public Class Window_CYVEVAN_Main
             For iRow = 0 To txtAffectRows - 1
 
 
-                If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > cyjmaxfd) Then
+                If (Math.Abs(Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)) > Math.Abs(cyjmaxfd)) Then
                     cyjmaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
                 boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
@@ -253,7 +253,7 @@ Partial Public Class Window_CYVEVAN_Main
             For iRow = 0 To txtAffectRows - 1
 
 
-                If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > dcwmaxfd) Then
+                If (Math.Abs(Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)) > Math.Abs(dcwmaxfd)) Then
                     dcwmaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
                 boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
@@ -272,7 +272,7 @@ Partial Public Class Window_CYVEVAN_Main
             For iRow = 0 To txtAffectRows - 1
 
 
-                If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > dlmaxfd) Then
+                If (Math.Abs(Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)) > Math.Abs(dlmaxfd)) Then
                     dlmaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
                 boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
@@ -291,7 +291,7 @@ Partial Public Class Window_CYVEVAN_Main
             For iRow = 0 To txtAffectRows - 1
 
 
-                If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > sczmaxfd) Then
+                If (Math.Abs(Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)) > Math.Abs(sczmaxfd)) Then
                     sczmaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
                 boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
@@ -310,7 +310,7 @@ Partial Public Class Window_CYVEVAN_Main
             For iRow = 0 To txtAffectRows - 1
 
 
-                If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > jnsmaxfd) Then
+                If (Math.Abs(Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)) > Math.Abs(jnsmaxfd)) Then
                     jnsmaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
                 boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
@@ -328,7 +328,7 @@ Partial Public Class Window_CYVEVAN_Main
             For iRow = 0 To txtAffectRows - 1
 
 
-                If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > jhmaxfd) Then
+                If (Math.Abs(Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)) > Math.Abs(jhmaxfd)) Then
                     jhmaxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
                 boxed.Add(String.Join("|", Me.DaSet.Tables(0).Rows(iRow).ItemArray))
@@ -343,7 +343,7 @@ Partial Public Class Window_CYVEVAN_Main
             Dim hhSeeded As Boolean = False
             For iRow = 0 To num - 1
                 If Not boxed.Contains(String.Join("|", citySet.Tables(0).Rows(iRow).ItemArray)) Then
-                    If (Not hhSeeded OrElse Double.Parse(citySet.Tables(0).Rows(iRow).Item("Strength").ToString) > hhmaxfd) Then
+                    If (Not hhSeeded OrElse Math.Abs(Double.Parse(citySet.Tables(0).Rows(iRow).Item("Strength").ToString)) > Math.Abs(hhmaxfd)) Then
                         hhmaxfd = Double.Parse(citySet.Tables(0).Rows(iRow).Item("Strength").ToString)
                     End If
                     hhSeeded = True
