@@ -129,8 +129,8 @@ Partial Public Class Window_CYVEVAN_Main
                     ' Substring throws and the catch below reports it.
                     Call Get_Year(Me.DaSet.Tables(0).Rows(iRow).Item("time").ToString.Substring(0, 4), Data24, Start_Time.Text.Substring(0, 4))
                 End If
-                ' The comparison is signed. Strengths of -45 and 12 give a peak of 12, and the
-                ' bulletin prints it as 12 KA after Math.Abs.
+                ' The comparison is signed. Strengths of -45 and 12 give a peak of 12. The
+                ' bulletin never prints this city peak, only each district's.
                 If (Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString) > maxfd) Then
                     maxfd = Double.Parse(Me.DaSet.Tables(0).Rows(iRow).Item("Strength").ToString)
                 End If
