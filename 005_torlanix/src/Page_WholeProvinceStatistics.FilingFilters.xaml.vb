@@ -196,8 +196,9 @@ Partial Public Class Page_WholeProvinceStatistics
     Private Sub ComboBox2_DropDownOpened(sender As Object, e As EventArgs) Handles ComboBox2.DropDownOpened
         Try
 
-            ' Only units with Services_Tag 1 are listed, minus code 210103, ordered by unit code.
-            sql = "SELECT DISTINCT DetectionUnit,DetectionUnit_Code FROM BasicInfo_Units WHERE Services_Tag = 1 and detectionunit_code<>'210103' ORDER BY DetectionUnit_Code"
+            ' The region list offers the cities, as the detection city list does; city codes 0, 1
+            ' and 2 are left out.
+            sql = "SELECT  City, City_Code FROM BasicInfo_Units WHERE City_Code <> 0 AND City_Code <> 1 AND City_Code <> 2 ORDER BY City_Code"
             BasicInfo_Units = the_svc.EXE_SQL_CAL("", sql, txtMsg, txtAffectRows, sp, False, True, Nothing, Province, DetectionUnit, LicenseNumber, SP1, True)
 
 
