@@ -1333,7 +1333,7 @@ Public Class Window_Public_FileStore
             sData = ds1.Tables(0).Rows(0).Item("CADImage")
 
             Dim targetFile As New IO.FileInfo(fileName)
-            Dim objFS As IO.FileStream = targetFile.OpenWrite
+            Dim objFS As IO.FileStream = targetFile.Open(IO.FileMode.Create, IO.FileAccess.Write)
             objFS.Write(sData, 0, sData.Length)
             objFS.Close()
 
