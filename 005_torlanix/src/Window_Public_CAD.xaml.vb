@@ -439,7 +439,7 @@ Public Class Window_Public_CAD
                 Dim rollbackFile As FileInfo = Nothing
                 If type = 0 Then rollbackFile = New FileInfo(str + "CAD_Temp_Rollback.dwg")
                 If type = 1 Then rollbackFile = New FileInfo(str + "JPG_Temp_Rollback.jpg")
-                Dim fw As FileStream = rollbackFile.OpenWrite()
+                Dim fw As FileStream = rollbackFile.Open(FileMode.Create, FileAccess.Write)
                 fw.Write(FileImage, 0, FileImage.Length)
                 fw.Close()
             End If
