@@ -340,13 +340,11 @@ Partial Public Class Window_CYVEVAN_Main
             ' Whatever the city count leaves after the ten boxes goes to the last district. For
             ' example, 50 city strikes with 42 in the boxes gives 8.
             hhm = num - tlnm - ttjm - hym - gwm - cyjm - dcwm - dlm - sczm - jns - jhm
-            Dim hhSeeded As Boolean = False
             For iRow = 0 To num - 1
                 If Not boxed.Contains(String.Join("|", citySet.Tables(0).Rows(iRow).ItemArray)) Then
-                    If (Not hhSeeded OrElse Math.Abs(Double.Parse(citySet.Tables(0).Rows(iRow).Item("Strength").ToString)) > Math.Abs(hhmaxfd)) Then
+                    If (Math.Abs(Double.Parse(citySet.Tables(0).Rows(iRow).Item("Strength").ToString)) > Math.Abs(hhmaxfd)) Then
                         hhmaxfd = Double.Parse(citySet.Tables(0).Rows(iRow).Item("Strength").ToString)
                     End If
-                    hhSeeded = True
                 End If
             Next
             ' The map window is built here but only shown after the bulletin text is set. Its text

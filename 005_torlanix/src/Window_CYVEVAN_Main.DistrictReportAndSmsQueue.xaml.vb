@@ -104,11 +104,9 @@ Partial Public Class Window_CYVEVAN_Main
             i_benxiFFF_Count = txtAffectRows
             '================================================南芬
             i_nanfenDDD_Count = iQu - i_xihuCCC_Count - i_mingshanAAA_Count - i_pingshanBBB_Count - i_huanrenEEE_Count - i_benxiFFF_Count
-            Dim b_nanfen_Seeded As Boolean = False
             For ix As Integer = 0 To iQu - 1
                 If Not hs_Boxed.Contains(String.Join("|", ds_city.Tables(0).Rows(ix).ItemArray)) Then
-                    If Not b_nanfen_Seeded OrElse Math.Abs(Double.Parse(ds_city.Tables(0).Rows(ix).Item("Strength").ToString())) > Math.Abs(d_nanfenDDD_Max) Then d_nanfenDDD_Max = Double.Parse(ds_city.Tables(0).Rows(ix).Item("Strength").ToString())
-                    b_nanfen_Seeded = True
+                    If Math.Abs(Double.Parse(ds_city.Tables(0).Rows(ix).Item("Strength").ToString())) > Math.Abs(d_nanfenDDD_Max) Then d_nanfenDDD_Max = Double.Parse(ds_city.Tables(0).Rows(ix).Item("Strength").ToString())
                 End If
             Next
             '================================================
